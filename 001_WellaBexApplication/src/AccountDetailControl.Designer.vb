@@ -1,0 +1,59 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class AccountDetailControl
+    Inherits DetailControl
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents AccountFieldListView1 As AccountFieldListViewControl
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.AccountFieldListView1 = New WellaBex.Application.AccountFieldListViewControl()
+        CType(Me.cmProvider, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'cmProvider
+        '
+        Me.cmProvider.ContainerControl = Me
+        Me.cmProvider.VisualStyle = CType(5, Janus.Windows.UI.VisualStyle)
+        '
+        'AccountFieldListView1
+        '
+        Me.AccountFieldListView1.AutoSize = True
+        Me.AccountFieldListView1.BackColor = System.Drawing.Color.Transparent
+        Me.AccountFieldListView1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.AccountFieldListView1.Location = New System.Drawing.Point(0, 0)
+        Me.AccountFieldListView1.Name = "AccountFieldListView1"
+        Me.AccountFieldListView1.Padding = New System.Windows.Forms.Padding(0, 5, 0, 0)
+        Me.AccountFieldListView1.Size = New System.Drawing.Size(1167, 5)
+        Me.AccountFieldListView1.TabIndex = 4
+        '
+        'AccountDetailControl
+        '
+        Me.AutoSize = True
+        Me.BackColor = System.Drawing.Color.Transparent
+        Me.Controls.Add(Me.AccountFieldListView1)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!)
+        Me.Name = "AccountDetailControl"
+        Me.Size = New System.Drawing.Size(1167, 5)
+        Me.Controls.SetChildIndex(Me.AccountFieldListView1, 0)
+        CType(Me.cmProvider, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+End Class

@@ -1,0 +1,12 @@
+Partial Class AccountDetailFieldsEditorControl
+
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'AccountDetailFieldsEditorControl
+        '
+        Me.Name = "AccountDetailFieldsEditorControl"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

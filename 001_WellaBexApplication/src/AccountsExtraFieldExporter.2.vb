@@ -1,0 +1,9 @@
+Imports DevExpress.XtraGrid.Columns
+
+''' <summary>
+''' Adds nothing to ExtraFieldExporterBase, so all behaviour is inherited.
+''' </summary>
+Friend Class AccountsExtraFieldExporter
+    Inherits ExtraFieldExporterBase
+
+End Class

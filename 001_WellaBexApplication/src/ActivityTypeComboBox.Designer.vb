@@ -1,0 +1,18 @@
+Partial Class ActivityTypeComboBox
+   Inherits Janus.Windows.EditControls.UIComboBox
+
+   Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+	    If disposing AndAlso components IsNot Nothing Then
+         components.Dispose()
+      End If
+      MyBase.Dispose(disposing)
+   End Sub
+
+   Private components As System.ComponentModel.IContainer
+
+   <System.Diagnostics.DebuggerStepThrough()> _
+   Private Sub InitializeComponent()
+      components = New System.ComponentModel.Container()
+   End Sub
+
+End Class

@@ -1,0 +1,5 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CampaignDataTabsControl
+    Inherits DataTabsControl
+
+End Class

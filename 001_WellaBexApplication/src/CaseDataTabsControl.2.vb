@@ -1,0 +1,2 @@
+Partial Public Class CaseDataTabsControl
+End Class

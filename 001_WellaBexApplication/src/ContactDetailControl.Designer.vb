@@ -1,0 +1,57 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class ContactDetailControl
+    Inherits WellaBex.Application.DetailControl
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+		Me.ContactFieldListView1 = New WellaBex.Application.ContactFieldListViewControl()
+		CType(Me.cmProvider, System.ComponentModel.ISupportInitialize).BeginInit()
+		Me.SuspendLayout()
+		'
+		'cmProvider
+		'
+		Me.cmProvider.ContainerControl = Me
+		'
+		'ContactFieldListView1
+		'
+		Me.ContactFieldListView1.AutoSize = True
+		Me.ContactFieldListView1.BackColor = System.Drawing.Color.Transparent
+		Me.ContactFieldListView1.Dock = System.Windows.Forms.DockStyle.Top
+		Me.ContactFieldListView1.Location = New System.Drawing.Point(0, 0)
+		Me.ContactFieldListView1.Name = "ContactFieldListView1"
+		Me.ContactFieldListView1.Padding = New System.Windows.Forms.Padding(0, 5, 0, 0)
+		Me.ContactFieldListView1.Size = New System.Drawing.Size(1167, 5)
+		Me.ContactFieldListView1.TabIndex = 4
+		'
+		'ContactDetailControl
+		'
+		Me.AutoSize = True
+		Me.BackColor = System.Drawing.Color.Transparent
+		Me.Controls.Add(Me.ContactFieldListView1)
+		Me.Font = New System.Drawing.Font("Tahoma", 8.25!)
+		Me.Name = "ContactDetailControl"
+		Me.Size = New System.Drawing.Size(1167, 5)
+		Me.Controls.SetChildIndex(Me.ContactFieldListView1, 0)
+		CType(Me.cmProvider, System.ComponentModel.ISupportInitialize).EndInit()
+		Me.ResumeLayout(False)
+		Me.PerformLayout()
+
+	End Sub
+	Friend WithEvents ContactFieldListView1 As WellaBex.Application.ContactFieldListViewControl
+
+End Class

@@ -1,0 +1,27 @@
+Partial Class ContactQuotationsDataTabPageControl
+    Inherits DataTabPageControl
+
+    Private Sub InitializeComponent()
+        Dim GridEX_DesignTimeLayout As Janus.Windows.GridEX.GridEXLayout = New Janus.Windows.GridEX.GridEXLayout()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ContactQuotationsDataTabPageControl))
+        CType(Me.gbBackground, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.gbBackground.SuspendLayout()
+        CType(Me.GridEX, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'GridEX_DesignTimeLayout
+        '
+        GridEX_DesignTimeLayout.LayoutString = resources.GetString("GridEX_DesignTimeLayout.LayoutString")
+        Me.GridEX.DesignTimeLayout = GridEX_DesignTimeLayout
+        Me.GridEX.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
+        '
+        'ContactQuotationsDataTabPageControl
+        '
+        Me.Name = "ContactQuotationsDataTabPageControl"
+        CType(Me.gbBackground, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.gbBackground.ResumeLayout(False)
+        CType(Me.GridEX, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

@@ -1,0 +1,26 @@
+Partial Class DecProcessesDataTabPageControl
+
+    Private Sub InitializeComponent()
+        Dim GridEX_DesignTimeLayout As Janus.Windows.GridEX.GridEXLayout = New Janus.Windows.GridEX.GridEXLayout()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(DecProcessesDataTabPageControl))
+        CType(Me.gbBackground, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.gbBackground.SuspendLayout()
+        CType(Me.GridEX, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'GridEX
+        '
+        GridEX_DesignTimeLayout.LayoutString = resources.GetString("GridEX_DesignTimeLayout.LayoutString")
+        Me.GridEX.DesignTimeLayout = GridEX_DesignTimeLayout
+        '
+        'DecProcessesDataTabPageControl
+        '
+        Me.Name = "DecProcessesDataTabPageControl"
+        CType(Me.gbBackground, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.gbBackground.ResumeLayout(False)
+        CType(Me.GridEX, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

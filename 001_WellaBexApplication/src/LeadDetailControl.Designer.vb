@@ -1,0 +1,58 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class LeadDetailControl
+    Inherits WellaBex.Application.DetailControl
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.  
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> _
+	Private Sub InitializeComponent()
+		Me.LeadFieldListView1 = New WellaBex.Application.LeadFieldListViewControl()
+		CType(Me.cmProvider, System.ComponentModel.ISupportInitialize).BeginInit()
+		Me.SuspendLayout()
+		'
+		'cmProvider
+		'
+		Me.cmProvider.ContainerControl = Me
+		Me.cmProvider.VisualStyle = CType(5, Janus.Windows.UI.VisualStyle)
+		'
+		'LeadFieldListView1
+		'
+		Me.LeadFieldListView1.AutoSize = True
+		Me.LeadFieldListView1.BackColor = System.Drawing.Color.Transparent
+		Me.LeadFieldListView1.Dock = System.Windows.Forms.DockStyle.Top
+		Me.LeadFieldListView1.Location = New System.Drawing.Point(0, 0)
+		Me.LeadFieldListView1.Name = "LeadFieldListView1"
+		Me.LeadFieldListView1.Padding = New System.Windows.Forms.Padding(0, 5, 0, 0)
+		Me.LeadFieldListView1.Size = New System.Drawing.Size(1167, 5)
+		Me.LeadFieldListView1.TabIndex = 4
+		'
+		'LeadDetailControl
+		'
+		Me.AutoSize = True
+		Me.BackColor = System.Drawing.Color.Transparent
+		Me.Controls.Add(Me.LeadFieldListView1)
+		Me.Font = New System.Drawing.Font("Tahoma", 8.25!)
+		Me.Name = "LeadDetailControl"
+		Me.Size = New System.Drawing.Size(1167, 5)
+		Me.Controls.SetChildIndex(Me.LeadFieldListView1, 0)
+		CType(Me.cmProvider, System.ComponentModel.ISupportInitialize).EndInit()
+		Me.ResumeLayout(False)
+		Me.PerformLayout()
+
+	End Sub
+	Friend WithEvents LeadFieldListView1 As WellaBex.Application.LeadFieldListViewControl
+
+End Class

@@ -1,0 +1,93 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+#Region " Component Designer generated code "
+
+    Friend WithEvents VisualStyleManager As Janus.Windows.Common.VisualStyleManager
+    Friend WithEvents cmdVisualStyle As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents treeActivities As WellaBex.WinControls.SafeGridEX
+    Friend WithEvents uipContentViewGroup As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents uipContent As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipContentContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uipContentTabs As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipContentTabsContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uipAccounts As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents uipOpportunities As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents cmdViewStatusBar1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdViewDetailsPane1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdViewDetailsPane As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdViewTabsPane1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdVisualStyle1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdViewTabsPane As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents tabsPager As Janus.Windows.UI.Dock.UIPager
+    Friend WithEvents uipAccountLookup As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipAccountLookupContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents cmdTools As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdTools1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdDictionaries1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdDictionaries As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents uipAccountFolderView As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipAccountFolderViewContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents cmdSave1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdSave As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents uipOpportunitiesFolderView As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipOpportunitiesFolderViewContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents cmdRefresh As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdActions1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdRefresh1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdRefresh2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator3 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdImportWizard1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator4 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdImportWizard As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents saveResultsWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents cmdDatabase As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdDatabase1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdNewLocalDatabase1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdOpenLocalDatabase1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdCloseDatabase1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdNewLocalDatabase As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdOpenLocalDatabase As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdCloseDatabase As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator5 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents imgStatusBar As System.Windows.Forms.ImageList
+    Friend WithEvents cmdDbFile As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdExit2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdDbFile1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdSync As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdSyncOptions As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator6 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdSync1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdSyncOptions1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdReports As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdReports1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdAccountReport As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdContactReport As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdActivityReport As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdPipelineReport As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdAccountReport1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdContactReport1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdActivityReport1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdPipelineReport1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdRegistration1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdRegistration As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator8 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents uipQuotations As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents uipQuotationsFolderView As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipQuotationsFolderViewContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents cmdManageItems As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdManageItems1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator9 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdImportItems1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdImportItems As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents saveItemsResultsWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents uiOpportinitiesForecast As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiOpportinitiesForecastContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents gridForecast As WinControls.SafeGridEX
+    Friend WithEvents cmdServerDatabase1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdServerDatabase As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents cmdOutlookSync As Janus.Windows.UI.CommandBars.UICommand
+#End Region
+
+End Class

@@ -1,0 +1,5 @@
+Partial Public Class ManageActivitiesForm
+    Inherits System.Windows.Forms.Form
+
+
+End Class

@@ -1,0 +1,5 @@
+Partial Public Class ManageCampaignsForm
+    Inherits System.Windows.Forms.Form
+
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class ManageCasesForm
+
+
+End Class

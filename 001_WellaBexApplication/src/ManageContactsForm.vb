@@ -1,0 +1,6 @@
+Imports WellaBex.BusinessLayer
+
+Partial Public Class ManageContactsForm
+
+
+End Class

@@ -1,0 +1,6 @@
+Imports System.Windows.Forms
+
+Partial Public Class ManageLeadsForm
+
+
+End Class

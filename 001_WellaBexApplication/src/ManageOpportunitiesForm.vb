@@ -1,0 +1,7 @@
+Imports System.Windows.Forms
+Imports WellaBex.BusinessLayer
+
+Partial Public Class ManageOpportunitiesForm
+    Inherits ManageItemsForm
+
+End Class

@@ -1,0 +1,5 @@
+Partial Public Class ManageQuotationsForm
+    Inherits System.Windows.Forms.Form
+
+
+End Class

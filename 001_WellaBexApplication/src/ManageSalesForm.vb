@@ -1,0 +1,5 @@
+Partial Public Class ManageSalesForm
+    Inherits System.Windows.Forms.Form
+
+
+End Class

@@ -1,0 +1,154 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class NotesDataForm
+    Inherits DataForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(NotesDataForm))
+        Me.NoteDataControl1 = New NoteDataControl()
+        Me.uipTopContainer.SuspendLayout()
+        CType(Me.uipMain, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.uipMain.SuspendLayout()
+        CType(Me.uipLeft, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.uipLeft.SuspendLayout()
+        CType(Me.uipRight, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.uipRight.SuspendLayout()
+        CType(Me.uipTop, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.uipTop.SuspendLayout()
+        CType(Me.uipBottom, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.uipBottom.SuspendLayout()
+        CType(Me.panelManager, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'uipRightContainer
+        '
+        Me.uipRightContainer.Size = New System.Drawing.Size(220, 402)
+        '
+        'uipTopContainer
+        '
+        Me.uipTopContainer.Controls.Add(Me.NoteDataControl1)
+        Me.uipTopContainer.Size = New System.Drawing.Size(693, 550)
+        '
+        'uipBottomContainer
+        '
+        Me.uipBottomContainer.Size = New System.Drawing.Size(758, 209)
+        '
+        'uipMain
+        '
+        Me.uipMain.Size = New System.Drawing.Size(695, 574)
+        '
+        'uipLeft
+        '
+        Me.uipLeft.Size = New System.Drawing.Size(695, 574)
+        '
+        'uipRight
+        '
+        Me.uipRight.Closed = True
+        Me.uipRight.Location = New System.Drawing.Point(538, 0)
+        Me.uipRight.Size = New System.Drawing.Size(222, 426)
+        '
+        'uipTop
+        '
+        Me.uipTop.CaptionStyle = Janus.Windows.UI.Dock.PanelCaptionStyle.Small
+        Me.uipTop.MinimumSize = New System.Drawing.Size(0, 0)
+        Me.uipTop.Size = New System.Drawing.Size(695, 574)
+        '
+        'uipBottom
+        '
+        Me.uipBottom.Closed = True
+        Me.uipBottom.Location = New System.Drawing.Point(0, 132)
+        Me.uipBottom.Size = New System.Drawing.Size(627, 294)
+        '
+        'uipMain
+        '
+        Me.uipMain.Id = New System.Guid("d654554c-ea78-481a-b31f-4f5c7ceca311")
+        Me.uipMain.StaticGroup = True
+        '
+        'uipLeft
+        '
+        Me.uipLeft.Id = New System.Guid("db139920-d3d2-4a60-9501-85fb48f22d6b")
+        Me.uipLeft.StaticGroup = True
+        '
+        'uipTop
+        '
+        Me.uipTop.Id = New System.Guid("ddd2c572-b2f1-46a1-8c0d-b7684c95ca5c")
+        Me.uipLeft.Panels.Add(Me.uipTop)
+        '
+        'uipBottom
+        '
+        Me.uipBottom.Id = New System.Guid("6f892caf-4b57-4ee4-9e31-a2940537fb1f")
+        Me.uipLeft.Panels.Add(Me.uipBottom)
+        Me.uipMain.Panels.Add(Me.uipLeft)
+        '
+        'uipRight
+        '
+        Me.uipRight.Id = New System.Guid("2fbb51cc-eefc-4948-93f4-3af043c09203")
+        Me.uipMain.Panels.Add(Me.uipRight)
+        Me.panelManager.Panels.Add(Me.uipMain)
+        Me.panelManager.BeginPanelInfo()
+        Me.panelManager.AddDockPanelInfo(New System.Guid("d654554c-ea78-481a-b31f-4f5c7ceca311"), Janus.Windows.UI.Dock.PanelGroupStyle.Tab, Janus.Windows.UI.Dock.PanelDockStyle.Fill, True, New System.Drawing.Size(695, 574), True)
+        Me.panelManager.AddDockPanelInfo(New System.Guid("db139920-d3d2-4a60-9501-85fb48f22d6b"), New System.Guid("d654554c-ea78-481a-b31f-4f5c7ceca311"), Janus.Windows.UI.Dock.PanelGroupStyle.NotSet, True, 527, True)
+        Me.panelManager.AddDockPanelInfo(New System.Guid("ddd2c572-b2f1-46a1-8c0d-b7684c95ca5c"), New System.Guid("db139920-d3d2-4a60-9501-85fb48f22d6b"), 225, True)
+        Me.panelManager.AddDockPanelInfo(New System.Guid("6f892caf-4b57-4ee4-9e31-a2940537fb1f"), New System.Guid("db139920-d3d2-4a60-9501-85fb48f22d6b"), 197, True)
+        Me.panelManager.AddDockPanelInfo(New System.Guid("2fbb51cc-eefc-4948-93f4-3af043c09203"), New System.Guid("d654554c-ea78-481a-b31f-4f5c7ceca311"), 197, True)
+        Me.panelManager.AddFloatingPanelInfo(New System.Guid("d654554c-ea78-481a-b31f-4f5c7ceca311"), Janus.Windows.UI.Dock.PanelGroupStyle.Tab, True, New System.Drawing.Point(-1, -1), New System.Drawing.Size(-1, -1), False)
+        Me.panelManager.AddFloatingPanelInfo(New System.Guid("db139920-d3d2-4a60-9501-85fb48f22d6b"), Janus.Windows.UI.Dock.PanelGroupStyle.NotSet, True, New System.Drawing.Point(-1, -1), New System.Drawing.Size(-1, -1), False)
+        Me.panelManager.AddFloatingPanelInfo(New System.Guid("ddd2c572-b2f1-46a1-8c0d-b7684c95ca5c"), New System.Drawing.Point(-1, -1), New System.Drawing.Size(-1, -1), False)
+        Me.panelManager.AddFloatingPanelInfo(New System.Guid("6f892caf-4b57-4ee4-9e31-a2940537fb1f"), New System.Drawing.Point(-1, -1), New System.Drawing.Size(-1, -1), False)
+        Me.panelManager.AddFloatingPanelInfo(New System.Guid("2fbb51cc-eefc-4948-93f4-3af043c09203"), New System.Drawing.Point(-1, -1), New System.Drawing.Size(-1, -1), False)
+        Me.panelManager.EndPanelInfo()
+        '
+        'NoteDataControl1
+        '
+        Me.NoteDataControl1.BackColor = System.Drawing.Color.Transparent
+        Me.NoteDataControl1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.NoteDataControl1.Location = New System.Drawing.Point(0, 0)
+        Me.NoteDataControl1.Name = "NoteDataControl1"
+        Me.NoteDataControl1.Size = New System.Drawing.Size(693, 550)
+        Me.NoteDataControl1.TabIndex = 0
+        '
+        'NotesDataForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(701, 612)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Name = "NotesDataForm"
+        Me.Text = "NotesDataForm"
+        Me.Controls.SetChildIndex(Me.uipMain, 0)
+        Me.uipTopContainer.ResumeLayout(False)
+        CType(Me.uipMain, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.uipMain.ResumeLayout(False)
+        CType(Me.uipLeft, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.uipLeft.ResumeLayout(False)
+        CType(Me.uipRight, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.uipRight.ResumeLayout(False)
+        CType(Me.uipTop, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.uipTop.ResumeLayout(False)
+        CType(Me.uipBottom, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.uipBottom.ResumeLayout(False)
+        CType(Me.panelManager, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents NoteDataControl1 As NoteDataControl
+
+End Class

@@ -1,0 +1,12 @@
+Partial Class OpportunityDetailFieldsEditorControl
+
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'OpportunityDetailFieldsEditorControl
+        '
+        Me.Name = "OpportunityDetailFieldsEditorControl"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

@@ -1,0 +1,12 @@
+Partial Class OpportunityTabsEditorControl
+
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'OpportunityTabsEditorControl
+        '
+        Me.Name = "OpportunityTabsEditorControl"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

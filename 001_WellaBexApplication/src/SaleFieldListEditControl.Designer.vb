@@ -1,0 +1,21 @@
+Partial Public Class SaleFieldListEditControl
+
+#Region "Windows Form Designer generated code"
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'SaleFieldListEditControl
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.Name = "SaleFieldListEditControl"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+#End Region
+
+End Class

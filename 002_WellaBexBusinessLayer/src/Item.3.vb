@@ -1,0 +1,13 @@
+Imports WellaBex.DataLayer
+Imports WellaBex.CommonData
+
+''' <summary>
+''' Serializable so instances can cross the CSLA data portal.
+''' </summary>
+<Serializable()> _
+Public Class Item
+    Inherits CslaBusinessBase(Of Item)
+    Implements IRefreshableObject
+    Implements IHasAuditInfo
+
+End Class

@@ -1,0 +1,37 @@
+Option Strict On
+Option Explicit On
+
+Imports WellaBex.CommonData.Objects
+Imports WellaBex.BusinessLayer.ServiceBrokers
+
+Namespace Linq
+<Global.System.Data.Linq.Mapping.DatabaseAttribute(Name:="D:\Users\DevUser\AppData\Local\WellaBex\Databases\acmebeta.mdf")>  _
+Partial Public Class ClarityGridDataContext
+	Inherits Global.System.Data.Linq.DataContext
+	
+	Implements ILinqCommandHost
+
+	<Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
+	Public Class AccountLinqHelper
+
+		Public Function Find(ByVal id As Guid, ByVal table As IQueryable(Of AccountsView)) As AccountsView
+			Return (From x As AccountsView In table Where x.AccountId = id).FirstOrDefault
+		End Function
+	End Class
+
+	<Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
+	Public Class ContactLinqHelper
+		Public Function Find(ByVal id As Guid, ByVal table As IQueryable(Of ContactsView)) As ContactsView
+			Return (From x As ContactsView In table Where x.ContactId = id).FirstOrDefault
+		End Function
+	End Class
+
+	<Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
+		Public Class LeadLinqHelper
+		Public Function Find(ByVal id As Guid, ByVal table As IQueryable(Of LeadsView)) As LeadsView
+			Return (From x As LeadsView In table Where x.LeadID = id).FirstOrDefault
+		End Function
+	End Class
+
+End Class
+End Namespace

@@ -1,0 +1,11 @@
+Imports WellaBex.CommonData
+
+Partial Public Class TypeListExtendedField
+    Implements IExtendedField, IExtendedDescriptorInfo
+
+    Public Iterator Function GetHints() As IEnumerable(Of String) Implements CommonData.IExtendedField.GetHints
+        ' The field's own name is the only hint offered.
+        Yield Name
+    End Function
+
+End Class

@@ -1,0 +1,7 @@
+Public Enum UserSecurityMode
+	''' <summary>
+	''' Legacy is zero, so it is the default for unset values.
+	''' </summary>
+	Legacy = 0
+	GroupDriven = 1
+End Enum

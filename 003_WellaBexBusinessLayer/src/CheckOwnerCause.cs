@@ -1,0 +1,13 @@
+namespace WellaBex.BusinessLayer
+{
+    public enum CheckOwnerCause
+    {
+        Unknown,
+        IsOwnerOfEverything,
+        IsLeadManager,
+        IsDirectOwner,
+        HasVisibilityAndOwnership,
+        OwnerOfParentAccount,
+        OwnerOfParentContact
+    }
+}

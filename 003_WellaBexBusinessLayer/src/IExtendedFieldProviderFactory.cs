@@ -1,0 +1,10 @@
+using WellaBex.CommonData;
+
+namespace WellaBex.BusinessLayer
+{
+    public interface IExtendedFieldProviderFactory
+    {
+        IAccountExtendedFieldProvider ExtendAccount(IAccountRefObject account);
+        IContactExtendedFieldProvider ExtendContact(IContactRefObject contact);
+    }
+}

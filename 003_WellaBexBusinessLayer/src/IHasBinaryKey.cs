@@ -1,0 +1,7 @@
+namespace WellaBex.BusinessLayer
+{
+    public interface IHasBinaryKey
+    {
+        byte[] BinaryKey { get; }
+    }
+}

@@ -1,0 +1,9 @@
+using WellaBex.CommonData;
+
+namespace WellaBex.BusinessLayer
+{
+    public interface IObjectMoniker : IHasId
+	{
+	 	ObjectTypeID ObjectTypeId { get; }
+	}
+}

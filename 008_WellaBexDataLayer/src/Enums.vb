@@ -1,0 +1,96 @@
+Option Explicit On
+#Region " Enums "
+Public Enum AccountField
+    Name
+    CompanyPhone
+    Website
+End Enum
+
+Public Enum ContactField
+    AccountName
+    ContactName
+    Title
+    Address1
+    Address2
+    City
+    State
+    Phone
+    Mobile
+    Fax
+    PhoneExt
+    Email
+    Salutation
+End Enum
+
+Public Enum ActivitiesSelectMode
+    None
+    WithContactDetails
+End Enum
+
+Public Enum ActivityMode
+    All
+    Today
+    TodayAndFuture
+    Completed
+End Enum
+
+Public Enum TaskSelectMode
+    None
+    WithContactDetails
+End Enum
+
+''' <summary>
+''' Upsert sets Collect while adding parameters, then switches to Insert or Update before GetSql
+''' builds the statement.
+''' </summary>
+Public Enum CommandSqlMode
+    None
+    Insert
+    Update
+    Collect
+End Enum
+
+''' <summary>
+''' The explicit values keep the numbering fixed if members are reordered.
+''' </summary>
+Public Enum GetRecordsMode As Integer
+    FullRecord = 0
+    ShortVersion = 1
+    ExistsWithKeyFields = 2
+    ExistsOnly = 3
+End Enum
+
+''' <summary>
+''' The values are explicit, so keep existing numbers when adding modes.
+''' </summary>
+Public Enum DetailMatchMode
+    [Part] = 0
+    [Exact] = 1
+    [TextMultichoice] = 2
+    [GuidMultichoice] = 3
+    [DecimalRange] = 4
+    [DateRange] = 5
+    [DateExact] = 6
+    [DecimalExact] = 7
+End Enum
+
+Public Enum FieldSortMode
+    None
+    Ascending
+    Descending
+End Enum
+
+Public Enum AddressFormatVersion
+    Version0
+    Version1
+End Enum
+
+''' <summary>
+''' TooManyIds is the zero member, so an unassigned AppendIdsResult reads as TooManyIds.
+''' </summary>
+Public Enum AppendIdsResult
+    TooManyIds  'Total count of ID's exceeds maximum
+    NoneAppended  'No ID's were added to collection (nothing qualified to add)
+    AllAppended  'All qualified ID's were added to collection successfully
+End Enum
+#End Region

@@ -1,0 +1,21 @@
+using System.Runtime.Serialization;
+using System.CodeDom.Compiler;
+using System.ServiceModel;
+
+namespace WellaBex.Integration.Outlook.OutlookSync.DataContracts
+{
+    [GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
+    [DataContractAttribute(Name = "NetMeetingType", Namespace = "http://schemas.datacontract.org/2004/07/WellaBex.Integration.Outlook.OutlookSync")]
+    public enum NetMeetingType
+    {
+
+        [EnumMemberAttribute()]
+        NetMeeting,
+
+        [EnumMemberAttribute()]
+        NetShow,
+
+        [EnumMemberAttribute()]
+        ExchangeConferencing,
+    }
+}

@@ -1,0 +1,27 @@
+using System.Runtime.Serialization;
+using System.CodeDom.Compiler;
+using System.ServiceModel;
+
+namespace WellaBex.Integration.Outlook.OutlookSync.DataContracts
+{
+    [GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
+    [DataContractAttribute(Name = "SendEmailErrorCode", Namespace = "http://schemas.datacontract.org/2004/07/WellaBex.Integration.Outlook")]
+    public enum SendEmailErrorCode
+    {
+
+        [EnumMemberAttribute()]
+        Unknown,
+
+        [EnumMemberAttribute()]
+        Success,
+
+        [EnumMemberAttribute()]
+        RuntimeError,
+
+        [EnumMemberAttribute()]
+        UnableToProceedWithEmptyEmail,
+
+        [EnumMemberAttribute()]
+        ServerUnavailable,
+    }
+}

@@ -1,0 +1,15 @@
+namespace WellaBex.Integration.Outlook.OutlookSync
+{
+	/// <summary>
+	/// What to do when a filed message has no matching contact.
+	/// </summary>
+	public enum ImportOutlookItemCreateContactMode
+		{
+			AlwaysSkip,
+			AlwaysCreate,
+			/// <summary>
+			/// Asks the user each time.
+			/// </summary>
+			AskUser
+		}
+}

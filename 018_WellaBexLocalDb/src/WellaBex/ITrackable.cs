@@ -1,0 +1,7 @@
+namespace WellaBex
+{
+    public interface ITrackable
+    {
+        LocalDb.TrackObject LoadTrackingObject();
+    }
+}

@@ -1,0 +1,141 @@
+Option Strict Off
+Option Explicit On
+
+Imports Microsoft.Synchronization.Data.Server
+Imports System.Data.SqlClient
+
+Public Class OpportunityTabsDataSyncAdapter
+    Inherits Microsoft.Synchronization.Data.Server.SyncAdapter
+
+#Region " Constructor "
+    Public Sub New()
+        MyBase.New()
+        Me.InitializeCommands()
+        Me.InitializeAdapterProperties()
+    End Sub
+#End Region
+
+#Region " Adapter Configuration "
+
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Private Sub InitializeAdapterProperties()
+        Me.TableName = "OpportunityTabsData"
+    End Sub
+
+#End Region
+
+#Region " Command Initialization "
+
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Private Sub InitializeCommands()
+        ' 
+        ' InsertCommand
+        ' 
+        Me.InsertCommand = New System.Data.SqlClient.SqlCommand()
+        Me.InsertCommand.CommandText = "INSERT INTO dbo.OpportunityTabsData ([TabDataId], [TabId], [ObjectId], [Data2], [" & _
+            "Data3], [LastEditDate], [CreationDate], [Data1]) VALUES (@TabDataId, @TabId, @Ob" & _
+            "jectId, @Data2, @Data3, @LastEditDate, @CreationDate, @Data1) SET @sync_row_coun" & _
+            "t = @@rowcount"
+        Me.InsertCommand.CommandType = System.Data.CommandType.Text
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabDataId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@ObjectId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@Data2", System.Data.SqlDbType.NVarChar))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@Data3", System.Data.SqlDbType.NVarChar))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@LastEditDate", System.Data.SqlDbType.DateTime))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@CreationDate", System.Data.SqlDbType.DateTime))
+        Me.InsertCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@Data1", System.Data.SqlDbType.NVarChar))
+        Dim param As System.Data.SqlClient.SqlParameter
+        param = New System.Data.SqlClient.SqlParameter("@sync_row_count", System.Data.SqlDbType.Int)
+        param.Direction = System.Data.ParameterDirection.Output
+        Me.InsertCommand.Parameters.Add(param)
+        ' 
+        ' DeleteCommand
+        ' 
+        Me.DeleteCommand = New System.Data.SqlClient.SqlCommand()
+        Me.DeleteCommand.CommandText = "DELETE FROM dbo.OpportunityTabsData WHERE ([TabDataId] = @TabDataId) AND (@sync_f" & _
+            "orce_write = 1 OR ([LastEditDate] <= @sync_last_received_anchor)) SET @sync_row_" & _
+            "count = @@rowcount"
+        Me.DeleteCommand.CommandType = System.Data.CommandType.Text
+        Me.DeleteCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabDataId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.DeleteCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_force_write", System.Data.SqlDbType.Bit))
+        Me.DeleteCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_last_received_anchor", System.Data.SqlDbType.DateTime))
+        param = New System.Data.SqlClient.SqlParameter("@sync_row_count", System.Data.SqlDbType.Int)
+        param.Direction = System.Data.ParameterDirection.Output
+        Me.DeleteCommand.Parameters.Add(param)
+        ' 
+        ' UpdateCommand
+        ' 
+        Me.UpdateCommand = New System.Data.SqlClient.SqlCommand()
+        Me.UpdateCommand.CommandText = "UPDATE dbo.OpportunityTabsData SET [TabId] = @TabId, [ObjectId] = @ObjectId, [Dat" & _
+            "a2] = @Data2, [Data3] = @Data3, [LastEditDate] = @LastEditDate, [CreationDate] =" & _
+            " @CreationDate, [Data1] = @Data1 WHERE ([TabDataId] = @TabDataId) AND (@sync_for" & _
+            "ce_write = 1 OR ([LastEditDate] <= @sync_last_received_anchor)) SET @sync_row_co" & _
+            "unt = @@rowcount"
+        Me.UpdateCommand.CommandType = System.Data.CommandType.Text
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@ObjectId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@Data2", System.Data.SqlDbType.NVarChar))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@Data3", System.Data.SqlDbType.NVarChar))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@LastEditDate", System.Data.SqlDbType.DateTime))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@CreationDate", System.Data.SqlDbType.DateTime))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@Data1", System.Data.SqlDbType.NVarChar))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabDataId", System.Data.SqlDbType.UniqueIdentifier))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_force_write", System.Data.SqlDbType.Bit))
+        Me.UpdateCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_last_received_anchor", System.Data.SqlDbType.DateTime))
+        param = New System.Data.SqlClient.SqlParameter("@sync_row_count", System.Data.SqlDbType.Int)
+        param.Direction = System.Data.ParameterDirection.Output
+        Me.UpdateCommand.Parameters.Add(param)
+        ' 
+        ' SelectConflictDeletedRowsCommand
+        ' 
+        Me.SelectConflictDeletedRowsCommand = New System.Data.SqlClient.SqlCommand()
+        Me.SelectConflictDeletedRowsCommand.CommandText = "SELECT [TabDataId], [DeletionDate] FROM dbo.OpportunityTabsData_Tombstone WHERE (" & _
+            "[TabDataId] = @TabDataId)"
+        Me.SelectConflictDeletedRowsCommand.CommandType = System.Data.CommandType.Text
+        Me.SelectConflictDeletedRowsCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabDataId", System.Data.SqlDbType.UniqueIdentifier))
+        ' 
+        ' SelectConflictUpdatedRowsCommand
+        ' 
+        Me.SelectConflictUpdatedRowsCommand = New System.Data.SqlClient.SqlCommand()
+        Me.SelectConflictUpdatedRowsCommand.CommandText = "SELECT [TabDataId], [TabId], [ObjectId], [Data2], [Data3], [LastEditDate], [Creati" & _
+            "onDate], [Data1] FROM dbo.OpportunityTabsData WHERE ([TabDataId] = @TabDataId)"
+        Me.SelectConflictUpdatedRowsCommand.CommandType = System.Data.CommandType.Text
+        Me.SelectConflictUpdatedRowsCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@TabDataId", System.Data.SqlDbType.UniqueIdentifier))
+        ' 
+        ' SelectIncrementalInsertsCommand
+        ' 
+        Me.SelectIncrementalInsertsCommand = New System.Data.SqlClient.SqlCommand()
+        Me.SelectIncrementalInsertsCommand.CommandText = "SELECT [TabDataId], [TabId], [ObjectId], [Data2], [Data3], [LastEditDate], [Creati" & _
+            "onDate], [Data1] FROM dbo.OpportunityTabsData WHERE ([CreationDate] > @sync_las" & _
+            "t_received_anchor AND [CreationDate] <= @sync_new_received_anchor)"
+        Me.SelectIncrementalInsertsCommand.CommandType = System.Data.CommandType.Text
+        Me.SelectIncrementalInsertsCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_last_received_anchor", System.Data.SqlDbType.DateTime))
+        Me.SelectIncrementalInsertsCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_new_received_anchor", System.Data.SqlDbType.DateTime))
+        ' 
+        ' SelectIncrementalDeletesCommand
+        ' 
+        Me.SelectIncrementalDeletesCommand = New System.Data.SqlClient.SqlCommand()
+        Me.SelectIncrementalDeletesCommand.CommandText = "SELECT [TabDataId], [DeletionDate] FROM dbo.OpportunityTabsData_Tombstone WHERE (@" & _
+            "sync_initialized = 1 AND [DeletionDate] > @sync_last_received_anchor AND [Deleti" & _
+            "onDate] <= @sync_new_received_anchor)"
+        Me.SelectIncrementalDeletesCommand.CommandType = System.Data.CommandType.Text
+        Me.SelectIncrementalDeletesCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_initialized", System.Data.SqlDbType.Bit))
+        Me.SelectIncrementalDeletesCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_last_received_anchor", System.Data.SqlDbType.DateTime))
+        Me.SelectIncrementalDeletesCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_new_received_anchor", System.Data.SqlDbType.DateTime))
+        ' 
+        ' SelectIncrementalUpdatesCommand
+        ' 
+        Me.SelectIncrementalUpdatesCommand = New System.Data.SqlClient.SqlCommand()
+        Me.SelectIncrementalUpdatesCommand.CommandText = "SELECT [TabDataId], [TabId], [ObjectId], [Data2], [Data3], [LastEditDate], [Creati" & _
+            "onDate], [Data1] FROM dbo.OpportunityTabsData WHERE ([LastEditDate] > @sync_las" & _
+            "t_received_anchor AND [LastEditDate] <= @sync_new_received_anchor AND [CreationD" & _
+            "ate] <= @sync_last_received_anchor)"
+        Me.SelectIncrementalUpdatesCommand.CommandType = System.Data.CommandType.Text
+        Me.SelectIncrementalUpdatesCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_last_received_anchor", System.Data.SqlDbType.DateTime))
+        Me.SelectIncrementalUpdatesCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_new_received_anchor", System.Data.SqlDbType.DateTime))
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,9 @@
+Imports Microsoft.VisualBasic
+Imports System.Data.Common
+
+Imports Microsoft.Synchronization
+Imports Microsoft.Synchronization.Data
+
+Partial Public Class QuotationDetailFieldsSyncAdapter
+
+End Class

@@ -1,0 +1,27 @@
+using WellaBex.BusinessLayer;
+using WellaBex.CommonData;
+using System.Runtime.CompilerServices;
+using WellaBex.Windows.Desktop.ObjectFactories.CustomFields;
+using WellaBex.Windows.Desktop.ObjectFactories.CustomFieldsets;
+
+namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
+{
+    /// <summary>
+    /// Registered as the default provider factory; each call fetches the active account or contact
+    /// from the global cache by id.
+    /// </summary>
+    [DefaultService(typeof(IExtendedFieldProviderFactory))]
+    public class DesktopExtendedFieldProviderFactory : IExtendedFieldProviderFactory
+    {
+        public IAccountExtendedFieldProvider ExtendAccount(IAccountRefObject account)
+        {
+            return new AccountExtendedFieldProvider(GlobalCache.Instance.FetchActiveAccount(account.AccountId, false));
+        }
+
+        public IContactExtendedFieldProvider ExtendContact(IContactRefObject contact)
+        {
+            return new ContactExtendedFieldProvider(GlobalCache.Instance.FetchActiveContact(contact.ContactId, false));
+        }
+    }
+
+}
