@@ -1,5 +1,4 @@
 using System;
-using WellaBex.IntegrationServices;
 
 namespace WellaBex.CommonData
 {

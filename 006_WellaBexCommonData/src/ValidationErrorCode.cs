@@ -23,6 +23,8 @@ namespace WellaBex.CommonData
 
         TooBig,
 
+        TypeMismatch,
+
         OtherProblem = 99
     }
 }

@@ -38,7 +38,7 @@ Public Class GZipHelper
                     Dim writeSettings As New XmlWriterSettings()
                     writeSettings.NewLineHandling = NewLineHandling.Entitize
                     writeSettings.CheckCharacters = False
-                    Using xmlWriter = XmlWriter.Create(output, writeSettings)
+                    Using xmlWriter = System.Xml.XmlWriter.Create(output, writeSettings)
                         serializer.Serialize(xmlWriter, value)
                     End Using
                 End Using
@@ -87,7 +87,7 @@ Public Class GZipHelper
                 Dim writeSettings As New XmlWriterSettings()
                 writeSettings.NewLineHandling = NewLineHandling.Entitize
                 writeSettings.CheckCharacters = False
-                Using xmlWriter = XmlWriter.Create(zgStream, writeSettings)
+                Using xmlWriter = System.Xml.XmlWriter.Create(zgStream, writeSettings)
                     s.Serialize(xmlWriter, obj)
                 End Using
             End If

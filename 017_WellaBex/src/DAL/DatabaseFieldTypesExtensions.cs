@@ -4,16 +4,16 @@ namespace WellaBex.DAL
 {
     public static class DatabaseFieldTypesExtensions
     {
-        public static bool IsNumeric(this WellaBex.DataLayer.DatabaseFieldTypes databaseType)
+        public static bool IsNumeric(this DatabaseFieldTypes databaseType)
         {
             // Both tests require every bit of the flag to be set, so a combined value like Numeric
             // plus other bits still counts.
-            return ((databaseType & DataLayer.DatabaseFieldTypes.Numeric) == DataLayer.DatabaseFieldTypes.Numeric);
+            return ((databaseType & DatabaseFieldTypes.Numeric) == DatabaseFieldTypes.Numeric);
         }
 
-        public static bool IsDate(this WellaBex.DataLayer.DatabaseFieldTypes databaseType)
+        public static bool IsDate(this DatabaseFieldTypes databaseType)
         {
-            return ((databaseType & DataLayer.DatabaseFieldTypes.DateTime) == DataLayer.DatabaseFieldTypes.DateTime);
+            return ((databaseType & DatabaseFieldTypes.DateTime) == DatabaseFieldTypes.DateTime);
         }
     }
 
@@ -26,7 +26,7 @@ namespace WellaBex.DAL
     {
         public string Alias { get; set; }
         public string FieldName { get; set; }
-        public WellaBex.DataLayer.DatabaseFieldInfo Field { get; set; }
+        public DatabaseFieldInfo Field { get; set; }
         public string SqlDbFieldType { get; set; }
         public int SqlDbFieldCharacterSize { get; set; }
     }

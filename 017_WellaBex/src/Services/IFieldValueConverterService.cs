@@ -1,5 +1,4 @@
 using System;
-using WellaBex.Utilities;
 
 namespace WellaBex.Services
 {

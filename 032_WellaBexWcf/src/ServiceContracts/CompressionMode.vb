@@ -9,6 +9,6 @@ Namespace ServiceContracts
         <DataMember>
         Public Property CompressionSpecified As Boolean
         <DataMember>
-        Public Property r As ArchiveCompressionMode
+        Public Property CompressionMode As ArchiveCompressionMode
     End Structure
 End Namespace

@@ -7,10 +7,10 @@ Namespace ServiceContracts
 Public Enum FileEncoding
 
     ''' <summary>
-    ''' GZip is zero, so a default or unset value means GZip, not a plain file.
+    ''' CompressedGZip is zero, so a default or unset value means GZip, not a plain file.
     ''' </summary>
-    GZip = 0
-    PlainFile = 1
+    CompressedGZip = 0
+    Uncompressed = 1
 
 End Enum
 

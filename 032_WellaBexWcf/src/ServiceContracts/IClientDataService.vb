@@ -96,7 +96,7 @@ Namespace ServiceContracts
 
 
         ''' <summary>
-        ''' Flags can be combined: 3 sets both TotalRecordCount and ActualData.
+        ''' Flags can be combined: 3 sets both CountOnly and ForLookup.
         ''' </summary>
         <OperationContract()> _
         Function SearchAuditChanges(ByVal request As AuditObjectRequest, ByVal pagingInfo As PagingInfo, ByVal queryFlags As QueryFlags) As AuditObjectResponse

@@ -12,13 +12,13 @@ Namespace ServiceContracts
         ''' Query returns total number of records not affected PagingInfo
         ''' </summary>
         ''' <remarks></remarks>
-        TotalRecordCount = 1
+        CountOnly = 1
 
         ''' <summary>
         ''' Query return only total record count without actual data
         ''' </summary>
         ''' <remarks></remarks>
-        ActualData = 2
+        ForLookup = 2
 
     End Enum
 

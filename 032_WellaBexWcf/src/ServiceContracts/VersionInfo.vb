@@ -20,7 +20,7 @@ Namespace ServiceContracts
         ' atribute info. Client will know whether server supports audit change via VersionOptionPresent method
         AuditSupported = 2
         ' When present, the server supports chunk uploading. 
-        ChunkUploadsSupported = 3
+        UploadChunks = 3
 
         ' When present, the server supports sync 1.1 Microsoft Sync Framework
         Sync11Supported = 4
@@ -58,6 +58,13 @@ Namespace ServiceContracts
         'When present, server will response on all async attachment requests (UploadAttachmentStart, UploadAttachmentChunk) with True
         AsyncUploadsOnly = 15
 
+        ' Options the client reads that the list above did not name
+        KeepServerDeviceID = 16
+        CustomFields = 17
+        CustomFieldsNative = 18
+        AccountNameSearch = 19
+        OfflineCoordinates = 20
+
         Max = 13
     End Enum ' VersionOption
 
@@ -74,7 +81,7 @@ Namespace ServiceContracts
         ''' True when any pair's Key equals the option number; a null OptionParameters array means
         ''' every option is off.
         ''' </summary>
-        Public Function IsVersionOptionOn([option] As VersionOption) As Boolean
+        Public Function SupportsOption([option] As VersionOption) As Boolean
             If Me.OptionParameters Is Nothing Then Return False
             ' Compared as Integer because option keys travel as plain Integers in
             ' OptionParameters.
@@ -103,9 +110,35 @@ Namespace ServiceContracts
             Next
         End Function
 
+        ''' <summary>
+        ''' The options that are on, each once, in array order; empty when none.
+        ''' </summary>
+        Public ReadOnly Property OptionsTyped As VersionOption()
+            Get
+                If Me.OptionParameters Is Nothing Then Return New VersionOption() {}
+                Return Me.OptionParameters.Select(Function(pair) CType(pair.Key, VersionOption)).Distinct().ToArray()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Each option pair as "option=value", for logging; empty when none.
+        ''' </summary>
+        Public ReadOnly Property Capabilities As String()
+            Get
+                If Me.OptionParameters Is Nothing Then Return New String() {}
+                Return Me.OptionParameters.Select(Function(pair) String.Format("{0}={1}", CType(pair.Key, VersionOption), pair.Value)).ToArray()
+            End Get
+        End Property
+
 #End Region
 
 #Region " Properties "
+
+        ''' <summary>
+        ''' Schema revision of the server database; features are gated on it (e.g. audit from 36).
+        ''' </summary>
+        <DataMember()> _
+            Public Revision As Integer
 
         ''' <summary>
         ''' Version parts are separate numbers: 3.3.120 is carried as 3, 3 and 120.

@@ -1,0 +1,10 @@
+namespace WellaBex.CommonData
+{
+    /// <summary>
+    /// An item with a position in its list.
+    /// </summary>
+    public interface IHasOrder
+    {
+        int Order { get; }
+    }
+}

@@ -1,0 +1,12 @@
+namespace WellaBex
+{
+    /// <summary>
+    /// Answer to an error offered as abort, retry or continue.
+    /// </summary>
+    public enum AbortRetryContinue
+    {
+        Abort,
+        Retry,
+        Continue
+    }
+}

@@ -1,0 +1,7 @@
+namespace WellaBex.DataLayer
+{
+    public interface IDbEngineInfo
+    {
+        DbEngineInfo DbEngineInfo { get; }
+    }
+}

@@ -1,0 +1,11 @@
+namespace WellaBex
+{
+    /// <summary>
+    /// How PredicateBuilder joins its conditions.
+    /// </summary>
+    public enum PredicateJoinMode
+    {
+        And,
+        Or
+    }
+}
