@@ -21,7 +21,7 @@ namespace WellaBex
             return source.Select(a => (IFormattable) new FormattableWrapper<T>(a));
         }
 
-        public static T DeserializeDataFromXml<T>(string xmlData)
+        public static T DeserializeDataFromXml<T>(this string xmlData)
         {
             // Null or empty input never reaches the serializer and yields default(T), which is
             // null for reference types and zero or false for value types.
@@ -47,7 +47,7 @@ namespace WellaBex
             return default(T);
         }
 
-        public static string ToXml<T>(T data)
+        public static string ToXml<T>(this T data)
         {
             if (data == null)
             {

@@ -23,5 +23,40 @@ namespace WellaBex.DAL
         {
             get { return FieldType.IsDate(); }
         }
+
+        /// <summary>
+        /// Maps a server data type name (UserDefinedFields.DataType) to a field type. A
+        /// "Dependent" suffix is ignored; an unknown name counts as numeric.
+        /// </summary>
+        public static DatabaseFieldTypes GetDatabaseFieldType(string legacyDataType)
+        {
+            if (legacyDataType.EndsWith("Dependent"))
+                legacyDataType = legacyDataType.Substring(0, legacyDataType.Length - "Dependent".Length);
+            switch (legacyDataType)
+            {
+                case "Text":
+                case "DropDown":
+                    return DatabaseFieldTypes.Text;
+                case "DropDownMultiSelect":
+                    return DatabaseFieldTypes.DropDownMultiSelect;
+                case "DateTime":
+                    return DatabaseFieldTypes.DateTime;
+                case "Percent":
+                    return DatabaseFieldTypes.Percentage;
+                case "Currency":
+                    return DatabaseFieldTypes.Currency;
+                case "HierarchicalMultiSelect":
+                case "GuidMultiLine":
+                    return DatabaseFieldTypes.HierarchicalMultiSelect;
+                case "ForeignID":
+                    return DatabaseFieldTypes.ForeignId;
+                case "Link":
+                    return DatabaseFieldTypes.Link;
+                case "Integer":
+                    return DatabaseFieldTypes.WholeNumber;
+                default:
+                    return DatabaseFieldTypes.Numeric;
+            }
+        }
     }
 }
