@@ -1,4 +1,5 @@
 using System;
+using System.Xml.Serialization;
 
 namespace WellaBex
 {
@@ -12,6 +13,7 @@ namespace WellaBex
         public string Server { get; set; }
         public string Database { get; set; }
         public string User { get; set; }
+        [XmlIgnore]
         public IUserPassword Password { get; set; }
     }
 }
