@@ -1,0 +1,75 @@
+// Stand-in for Janus.Windows.CalendarCombo (Janus WinForms Controls Suite): a date/time editor that can be empty,
+// built on DateTimePicker (an empty date is an unchecked box).
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+
+namespace Janus.Windows.CalendarCombo
+{
+    public enum DateFormat { Short, Long, Time, Custom }
+    public enum VisualStyle { Standard, Office2003, Office2007, Office2010 }
+
+    public class DropDownCalendar
+    {
+        public string Name { get; set; }
+        public DateTime FirstMonth { get; set; }
+        public VisualStyle VisualStyle { get; set; }
+    }
+
+    public class CalendarCombo : DateTimePicker
+    {
+        private DateFormat dateFormat = DateFormat.Short;
+        private bool readOnly;
+        private DateTime shown;
+
+        public CalendarCombo() { shown = Value; }
+
+        public event CancelEventHandler DroppingDown;
+
+        public DropDownCalendar DropDownCalendar { get; } = new DropDownCalendar();
+        public VisualStyle VisualStyle { get; set; }
+        public int MinuteIncrement { get; set; } = 1;
+        public bool ShowDropDown { get; set; } = true;
+
+        public DateFormat DateFormat
+        {
+            get => dateFormat;
+            set { dateFormat = value; Format = value == DateFormat.Custom ? DateTimePickerFormat.Custom : value == DateFormat.Time ? DateTimePickerFormat.Time : value == DateFormat.Long ? DateTimePickerFormat.Long : DateTimePickerFormat.Short; }
+        }
+
+        /// <summary>True lets the date be empty (shown with a check box).</summary>
+        public bool Nullable { get => ShowCheckBox; set => ShowCheckBox = value; }
+        public bool IsNullDate => ShowCheckBox && !Checked;
+
+        /// <summary>The date, or DBNull when empty.</summary>
+        [Bindable(true)]
+        public object BindableValue
+        {
+            get => IsNullDate ? DBNull.Value : (object)Value;
+            set
+            {
+                if (value == null || value == DBNull.Value) { if (ShowCheckBox) Checked = false; return; }
+                Value = Convert.ToDateTime(value);
+                if (ShowCheckBox) Checked = true;
+            }
+        }
+
+        public new DateTime Value { get => base.Value; set { shown = value; base.Value = value; } }
+
+        /// <summary>A read-only combo keeps its value against the user's edits.</summary>
+        public bool ReadOnly { get => readOnly; set { readOnly = value; shown = Value; } }
+
+        protected override void OnValueChanged(EventArgs e)
+        {
+            if (readOnly && Value != shown) { Value = shown; return; }
+            shown = Value;
+            base.OnValueChanged(e);
+        }
+
+        protected override void OnDropDown(EventArgs e)
+        {
+            DroppingDown?.Invoke(this, new CancelEventArgs());
+            base.OnDropDown(e);
+        }
+    }
+}

@@ -1,0 +1,282 @@
+// Stand-in for Janus.Windows.EditControls (Janus WinForms Controls Suite): buttons, check boxes, radio buttons,
+// combo boxes, group boxes, progress bars and colour pickers, built on the matching Windows Forms controls.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using System.Windows.Forms.VisualStyles;
+using Janus.Windows.UI;
+
+namespace Janus.Windows.EditControls
+{
+    public enum BackgroundStyle
+    {
+        Default, Panel, PanelInherit, ControlContainer, ControlLight, ControlPanel, ButtonFace, ExplorerBarBackground, MetalBlue,
+        Panel2010, Panel3D, PanelGroupBox, PanelInactive, PlainControl, ToolStripManager, TopLeftLineOnly
+    }
+    public enum ButtonStyle { Button, DropDown, DropDownButton, SplitButton }
+    public enum ComboStyle { Combo, DropDown, DropDownList }
+    public enum FrameStyle { None, FixedSingle, Bottom, Left, Top, Right, Default }
+    public enum ImageHorizontalAlignment { Empty, Near, Center, Far, Left, Right }
+    public enum TextAlignment { Empty, Near, Center, Far }
+
+    public class FormatStyle
+    {
+        public TriState FontBold { get; set; }
+        public int Alpha { get; set; } = 255;
+    }
+
+    public class UIButton : Button
+    {
+        private Icon icon;
+        public ButtonStyle ButtonStyle { get; set; }
+        public int HotImageIndex { get; set; } = -1;
+        public Icon Icon { get => icon; set { icon = value; Image = value?.ToBitmap(); } }
+        public ImageHorizontalAlignment ImageHorizontalAlignment { get; set; }
+        public Size ImageSize { get; set; }
+        public TextAlignment TextHorizontalAlignment { get; set; }
+        public string ToolTipText { get; set; }
+        public VisualStyle VisualStyle { get; set; }
+    }
+
+    public class UICheckBox : CheckBox
+    {
+        public string Key { get; set; }
+        public TextAlignment TextAlignment { get; set; }
+        public VisualStyle VisualStyle { get; set; }
+    }
+
+    public class UIRadioButton : RadioButton
+    {
+        public VisualStyle VisualStyle { get; set; }
+    }
+
+    public class UIProgressBar : ProgressBar
+    {
+        public VisualStyle VisualStyle { get; set; }
+    }
+
+    /// <summary>A container; draws a group-box frame with its caption unless FrameStyle is None.</summary>
+    public class UIGroupBox : Panel, ISupportInitialize
+    {
+        public void BeginInit() { }
+        public void EndInit() { }
+        private FrameStyle frameStyle = FrameStyle.Default;
+        public FrameStyle FrameStyle { get => frameStyle; set { frameStyle = value; Invalidate(); } }
+        public BackgroundStyle BackgroundStyle { get; set; }
+        public Point TextOffset { get; set; }
+        public VisualStyle VisualStyle { get; set; }
+        [Browsable(true), EditorBrowsable(EditorBrowsableState.Always)]
+        public override string Text { get => base.Text; set { base.Text = value; Invalidate(); } }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (FrameStyle != FrameStyle.None)
+                GroupBoxRenderer.DrawGroupBox(e.Graphics, ClientRectangle, Text, Font, Enabled ? GroupBoxState.Normal : GroupBoxState.Disabled);
+        }
+    }
+
+    public class UIColorEntry
+    {
+        public UIColorEntry(Color color) { Color = color; }
+        public Color Color { get; set; }
+    }
+
+    public class UIColorPicker : Control
+    {
+        public Color SelectedColor { get; set; }
+        public List<UIColorEntry> ColorEntries { get; } = new List<UIColorEntry>();
+        public int Columns { get; set; }
+        public Size ColorItemSize { get; set; }
+        public bool ShowMoreColorsButton { get; set; } = true;
+        public string AutomaticButtonText { get; set; }
+        public Color AutomaticColor { get; set; }
+        public UI.BorderStyle BorderStyle { get; set; }
+    }
+
+    /// <summary>A button that lets the user pick a colour.</summary>
+    public class UIColorButton : Button
+    {
+        public event EventHandler SelectedColorChanged;
+        public UIColorPicker ColorPicker { get; } = new UIColorPicker();
+        public Color SelectedColor { get => ColorPicker.SelectedColor; set { ColorPicker.SelectedColor = value; Invalidate(); SelectedColorChanged?.Invoke(this, EventArgs.Empty); } }
+        public ImageHorizontalAlignment ImageHorizontalAlignment { get; set; }
+        public Size ImageSize { get; set; }
+        public bool WordWrap { get; set; }
+        public VisualStyle VisualStyle { get; set; }
+
+        protected override void OnClick(EventArgs e)
+        {
+            using (var dlg = new ColorDialog { Color = SelectedColor })
+                if (dlg.ShowDialog(this) == DialogResult.OK) SelectedColor = dlg.Color;
+            base.OnClick(e);
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (!SelectedColor.IsEmpty)
+                using (var b = new SolidBrush(SelectedColor)) e.Graphics.FillRectangle(b, 4, Height - 8, Width - 8, 4);
+        }
+    }
+
+    public class UIComboBoxItem
+    {
+        public UIComboBoxItem() { }
+        public UIComboBoxItem(object value) { Value = value; Text = Convert.ToString(value); }
+        public UIComboBoxItem(string text, object value) { Text = text; Value = value; }
+        public string Text { get; set; }
+        public object Value { get; set; }
+        /// <summary>The list object the item was made from when the combo is bound.</summary>
+        public object DataRow { get; set; }
+        public int ImageIndex { get; set; } = -1;
+        public int IndentLevel { get; set; }
+        public bool IsSeparator { get; set; }
+        public FormatStyle FormatStyle { get; } = new FormatStyle();
+        internal UIComboBoxItemCollection Owner { get; set; }
+        public int Index => Owner?.IndexOf(this) ?? -1;
+        public override string ToString() => Text ?? "";
+    }
+
+    /// <summary>The combo's items; kept in step with the inner ComboBox's own list.</summary>
+    public class UIComboBoxItemCollection : System.Collections.ObjectModel.Collection<UIComboBoxItem>
+    {
+        private readonly UIComboBox combo;
+        internal UIComboBoxItemCollection(UIComboBox combo) { this.combo = combo; }
+
+        public new UIComboBoxItem Add(UIComboBoxItem item) { base.Add(item); return item; }
+        public UIComboBoxItem Add(object value) => Add(value as UIComboBoxItem ?? new UIComboBoxItem(value));
+        public UIComboBoxItem Add(string text, object value) => Add(new UIComboBoxItem(text, value));
+        public void AddRange(UIComboBoxItem[] items) { foreach (var i in items) Add(i); }
+        /// <summary>Puts the items in order of their text.</summary>
+        public void Sort()
+        {
+            var ordered = this.OrderBy(i => i.Text, StringComparer.CurrentCultureIgnoreCase).ToList();
+            Clear();
+            foreach (var i in ordered) Add(i);
+        }
+
+        protected override void InsertItem(int index, UIComboBoxItem item) { base.InsertItem(index, item); item.Owner = this; combo.BaseItems.Insert(index, item); }
+        protected override void RemoveItem(int index) { this[index].Owner = null; base.RemoveItem(index); combo.BaseItems.RemoveAt(index); }
+        protected override void SetItem(int index, UIComboBoxItem item) { base.SetItem(index, item); item.Owner = this; combo.BaseItems[index] = item; }
+        protected override void ClearItems() { base.ClearItems(); combo.BaseItems.Clear(); }
+    }
+
+    /// <summary>A combo box of UIComboBoxItems; bound through DataSource/DisplayMember/ValueMember it makes one item per list object.</summary>
+    public class UIComboBox : ComboBox
+    {
+        private ComboStyle comboStyle = ComboStyle.Combo;
+        private object dataSource;
+        private string displayMember = "", valueMember = "";
+        private bool sorted;
+
+        public UIComboBox()
+        {
+            Items = new UIComboBoxItemCollection(this);
+            base.DropDownStyle = ComboBoxStyle.DropDown;
+        }
+
+        public event EventHandler SelectedItemChanged;
+        public event CancelEventHandler DroppingDown;
+
+        internal ObjectCollection BaseItems => base.Items;
+        public new UIComboBoxItemCollection Items { get; }
+
+        public ComboStyle ComboStyle
+        {
+            get => comboStyle;
+            set { comboStyle = value; base.DropDownStyle = value == ComboStyle.DropDownList ? ComboBoxStyle.DropDownList : ComboBoxStyle.DropDown; }
+        }
+
+        public new object DataSource { get => dataSource; set { dataSource = value; FillFromDataSource(); } }
+        public new string DisplayMember { get => displayMember; set { displayMember = value ?? ""; FillFromDataSource(); } }
+        public new string ValueMember { get => valueMember; set { valueMember = value ?? ""; FillFromDataSource(); } }
+
+        public new UIComboBoxItem SelectedItem
+        {
+            get => SelectedIndex >= 0 && SelectedIndex < Items.Count ? Items[SelectedIndex] : null;
+            set => SelectedIndex = value == null ? -1 : Items.IndexOf(value);
+        }
+
+        public new object SelectedValue
+        {
+            get => SelectedItem?.Value;
+            set
+            {
+                var item = Items.FirstOrDefault(i => Equals(i.Value, value) || (i.Value != null && value != null && i.Value.ToString() == value.ToString() && i.Value.GetType() == value.GetType()));
+                SelectedIndex = item == null ? -1 : item.Index;
+            }
+        }
+
+        public new bool Sorted
+        {
+            get => sorted;
+            set
+            {
+                sorted = value;
+                if (!value) return;
+                var selected = SelectedItem;
+                var ordered = Items.OrderBy(i => i.Text, StringComparer.CurrentCultureIgnoreCase).ToList();
+                Items.Clear();
+                foreach (var i in ordered) Items.Add(i);
+                SelectedItem = selected;
+            }
+        }
+
+        /// <summary>True when the typed text matches no item.</summary>
+        public bool NotInList => !string.IsNullOrEmpty(Text) && !Items.Any(i => string.Equals(i.Text, Text, StringComparison.CurrentCultureIgnoreCase));
+        public bool AllowNotInList { get; set; } = true;
+        public ComboBox TextBox => this;
+        public Form ParentForm => FindForm();
+        /// <summary>A read-only combo keeps its text and selection.</summary>
+        public bool ReadOnly { get; set; }
+        public ImageList ImageList { get; set; }
+        public bool UseThemes { get; set; }
+        public bool SelectInDataSource { get; set; }
+        public VisualStyle VisualStyle { get; set; }
+        public UI.BorderStyle BorderStyle { get; set; }
+        public TextAlignment TextAlignment { get; set; }
+        public FormatStyle SelectedItemFormatStyle { get; } = new FormatStyle();
+
+        private void FillFromDataSource()
+        {
+            if (dataSource == null) return;
+            var list = ListBindingHelper.GetList(dataSource) as IEnumerable;
+            Items.Clear();
+            if (list == null) return;
+            foreach (var row in list)
+            {
+                object display = Member(row, displayMember), value = valueMember.Length == 0 ? row : Member(row, valueMember);
+                Items.Add(new UIComboBoxItem(Convert.ToString(display), value) { DataRow = row });
+            }
+        }
+
+        private static object Member(object row, string member)
+        {
+            if (string.IsNullOrEmpty(member) || row == null) return row;
+            var p = TypeDescriptor.GetProperties(row).Find(member, true);
+            return p == null ? row : p.GetValue(row);
+        }
+
+        protected override void OnDropDown(EventArgs e)
+        {
+            var args = new CancelEventArgs { Cancel = ReadOnly };
+            DroppingDown?.Invoke(this, args);
+            base.OnDropDown(e);
+            if (args.Cancel) BeginInvoke((Action)(() => DroppedDown = false));
+        }
+
+        protected override void OnKeyPress(KeyPressEventArgs e) { if (ReadOnly) e.Handled = true; base.OnKeyPress(e); }
+        protected override void OnKeyDown(KeyEventArgs e) { if (ReadOnly && e.KeyCode != Keys.Tab) e.Handled = e.SuppressKeyPress = true; base.OnKeyDown(e); }
+
+        protected override void OnSelectedIndexChanged(EventArgs e)
+        {
+            base.OnSelectedIndexChanged(e);
+            SelectedItemChanged?.Invoke(this, EventArgs.Empty);
+        }
+    }
+}

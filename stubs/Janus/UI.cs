@@ -1,0 +1,10 @@
+// Stand-in for Janus.Windows.UI (Janus WinForms Controls Suite): the shared enums of the UI assembly.
+namespace Janus.Windows.UI
+{
+    public enum VisualStyle { Standard, Office2003, Office2007, Office2010, OfficeXP, OneNote2007, VisualStudio2005, VS2005 }
+    /// <summary>True/False share the values of Visual Basic's True/False, so a plain Boolean assignment keeps its meaning.</summary>
+    public enum InheritableBoolean { Default = 1, True = -1, False = 0 }
+    public enum BorderStyle { None, Flat, RaisedLight3D, Sunken3D }
+    public enum TriState { Empty, True, False }
+    public enum BackgroundGradientMode { UseBackGradientMode, Forward, Backward }
+}
