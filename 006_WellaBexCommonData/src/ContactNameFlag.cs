@@ -14,7 +14,7 @@ namespace WellaBex.CommonData
         FirstName = 1,
         LastName = 2,
         MiddleName = 4,
-        Prefix = 8,
-        Suffix = 16
+        PrefixName = 8,
+        SuffixName = 16
     }
 }

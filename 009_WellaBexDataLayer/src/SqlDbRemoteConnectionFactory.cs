@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Data.SqlClient;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 using System.IO;
 using System.Data.SqlLocalDb;
 using Microsoft.Win32;

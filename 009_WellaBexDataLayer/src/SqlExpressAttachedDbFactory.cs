@@ -3,7 +3,7 @@ using System.Data.SqlClient;
 using System.ServiceProcess;
 using System.Collections.Generic;
 using System.Security.Principal;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 
 namespace WellaBex.DataLayer
 {

@@ -2,7 +2,7 @@ using System;
 using System.Data.Common;
 using System.Data;
 using System.Globalization;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 
 namespace WellaBex.DataLayer
 {

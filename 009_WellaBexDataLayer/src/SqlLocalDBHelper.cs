@@ -1,6 +1,6 @@
 using System;
 using System.Data.SqlClient;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 using Microsoft.Win32;
 
 namespace WellaBex.DataLayer

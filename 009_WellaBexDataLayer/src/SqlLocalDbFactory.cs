@@ -5,7 +5,7 @@ using System.Globalization;
 using System.IO;
 using System.Data.SqlLocalDb;
 using System.Collections.Generic;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 using System.Threading;
 using System.Data.Common;
 

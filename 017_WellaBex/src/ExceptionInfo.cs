@@ -4,17 +4,25 @@ namespace WellaBex
 {
     /// <summary>
     /// Outcome of an operation that reports a failure as data instead of throwing: a message for
-    /// the user and the technical detail. Success has neither.
+    /// the user and the technical detail. The default value (Success) holds neither.
     /// </summary>
     [Serializable]
-    public class ExceptionInfo
+    public struct ExceptionInfo
     {
         public string UserFriendlyError { get; set; }
         public string TechnicalError { get; set; }
 
+        /// <summary>
+        /// True when an error was recorded.
+        /// </summary>
+        public bool HasValue
+        {
+            get { return !string.IsNullOrEmpty(UserFriendlyError) || !string.IsNullOrEmpty(TechnicalError); }
+        }
+
         public static ExceptionInfo Success
         {
-            get { return new ExceptionInfo(); }
+            get { return default(ExceptionInfo); }
         }
     }
 }

@@ -252,7 +252,7 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 			conflict.ConflictType = ConflictType.ErrorsOccurred
 			conflict.SyncStage = SyncStage.ApplyingInserts
 			conflictWithParameters.TableName = tableMetadata.TableName
-			conflictWithParameters.Parameters = (From p As SqlParameter In cmd.Parameters Select New QueryParameter With {.Name = p.ParameterName, .Value = p.Value}).ToArray
+			conflictWithParameters.Parameters = (From p As SqlParameter In cmd.Parameters Select New QueryParameter(p)).ToArray
 
 			[error] = sqlEx
 		End Try

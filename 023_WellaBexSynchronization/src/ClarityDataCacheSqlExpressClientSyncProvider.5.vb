@@ -578,11 +578,11 @@ ExitWhile1:
         con.Open()
         Using cmd = con.CreateCommand
           cmd.Connection = con
-          For Each sql In replSqlProvider.GetDbCreateSql(catalog, _fileInfo.FullName)
+          For Each sql As String In replSqlProvider.GetDbCreateSql(catalog, _fileInfo.FullName)
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
           Next
-          For Each sql In replSqlProvider.GetDbReplicationInitSql(catalog)
+          For Each sql As String In replSqlProvider.GetDbReplicationInitSql(catalog)
             cmd.CommandText = sql
             cmd.ExecuteNonQuery()
           Next

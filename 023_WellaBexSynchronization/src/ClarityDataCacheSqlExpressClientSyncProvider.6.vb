@@ -151,6 +151,16 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
     Return sb.ToString()
   End Function
 
+  ''' <summary>
+  ''' Drops the local table inside the open transaction, before CreateOcsTable makes it anew.
+  ''' </summary>
+  Private Sub DropOcsTable(ByVal tableName As String)
+    Using cmd As SqlCommand = CreateTransactionCommand()
+      cmd.CommandText = String.Format(CultureInfo.InvariantCulture, "DROP TABLE {0}", FormatDatabaseObjectName(tableName))
+      cmd.ExecuteNonQuery()
+    End Using
+  End Sub
+
   Friend Sub CreateOcsTable(ByVal fmtTableName As String, ByVal createTable As Boolean, ByVal syncTable As SyncTable, ByVal syncSchema As SyncSchema, ByVal cmdUtil As SqlCommand)
     Dim cmd As SqlCommand
     Dim commandText As String

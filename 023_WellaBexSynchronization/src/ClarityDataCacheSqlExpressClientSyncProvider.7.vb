@@ -246,6 +246,17 @@ BelieveWeNeedSyncInfoCreation:
         End If
     End Sub
 
+    ''' <summary>
+    ''' Table factory for the packet upload service: it puts its rows for tableName, marked for the
+    ''' operation, into the upload DataSet of the current GetChanges.
+    ''' </summary>
+    Private Function GetPacketUploadData(ByVal tableName As String, ByVal operation As WellaBex.DataLayer.DataOperation) As DataTable
+        If Not Me._syncContext.DataSet.Tables.Contains(tableName) Then
+            Me._syncContext.DataSet.Tables.Add(tableName)
+        End If
+        Return Me._syncContext.DataSet.Tables(tableName)
+    End Function
+
     Private Overloads Shared Function GetAnchor(ByVal TxSn As Long) As SyncAnchor
         ' The anchor is the 8 bytes that BitConverter gives in machine byte order. On
         ' little-endian hardware 5 becomes {5,0,0,0,0,0,0,0}, and ToInt64 reverses this.

@@ -1,11 +1,12 @@
 namespace WellaBex.CommonData.CacheControl
 {
     /// <summary>
-    /// Sets how long a cached item lives: for the user's session or for a single request.
+    /// Sets how long a cached item lives: for the session (until the global cache is replaced) or for the current user.
     /// </summary>
     public enum CacheLevel
     {
-        UserSession,
-        UserRequest
+        Session,
+        Global = Session,
+        User
     }
 }

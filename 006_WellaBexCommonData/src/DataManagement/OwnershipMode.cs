@@ -6,7 +6,12 @@ namespace WellaBex.CommonData.DataManagement
     public enum OwnershipMode
     {
         Edit,
+        Own = Edit,
+        None = Edit,
         Delete,
-        CanCreateChildObjects
+        Shared = Delete,
+        CanCreateChildObjects,
+        Modify = CanCreateChildObjects,
+        Assignment = CanCreateChildObjects
     }
 }

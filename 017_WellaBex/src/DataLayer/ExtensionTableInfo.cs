@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Text;
 using WellaBex.DAL;
 
@@ -15,9 +16,18 @@ namespace WellaBex.DataLayer
         public ExtensionTableInfo()
         {
             List = new List<ExtendedFieldInfoWorker>();
+            Extra = new List<ExtendedFieldInfoWorker>();
         }
 
+        /// <summary>
+        /// The user-defined fields, each with a value column and a "_f" text column.
+        /// </summary>
         public List<ExtendedFieldInfoWorker> List { get; private set; }
+
+        /// <summary>
+        /// Further fields kept under their own name, with a value column only.
+        /// </summary>
+        public List<ExtendedFieldInfoWorker> Extra { get; private set; }
 
         public string TableName { get; set; }
 
@@ -57,6 +67,11 @@ namespace WellaBex.DataLayer
                     foreach (string column in w.CreateFieldSql(true))
                         sb.Append(", ").Append(column);
                 }
+                foreach (ExtendedFieldInfoWorker w in Extra)
+                {
+                    foreach (string column in w.CreateFieldSql(false))
+                        sb.Append(", ").Append(column);
+                }
                 sb.Append(")");
                 return sb.ToString();
             }
@@ -67,7 +82,7 @@ namespace WellaBex.DataLayer
             get
             {
                 List<string> res = new List<string>();
-                foreach (ExtendedFieldInfoWorker w in List)
+                foreach (ExtendedFieldInfoWorker w in List.Concat(Extra))
                 {
                     string sql = w.CreateIndexSql;
                     if (!string.IsNullOrEmpty(sql))
@@ -78,7 +93,8 @@ namespace WellaBex.DataLayer
         }
 
         /// <summary>
-        /// A new builder each time: "T.ExtKey" then "T.col as ct&lt;i&gt;" per field, comma separated.
+        /// A new builder each time: "T.ExtKey", "T.col as ct&lt;i&gt;" per field, then the extra
+        /// columns, comma separated.
         /// </summary>
         public StringBuilder ViewFieldsSqlBuilder
         {
@@ -88,6 +104,8 @@ namespace WellaBex.DataLayer
                 sb.Append(TableName).Append('.').Append(ExtKeyName);
                 for (int i = 0; i < List.Count; i++)
                     sb.Append(',').Append(TableName).Append('.').Append(List[i].ColumnName).Append(" as ct").Append(i);
+                foreach (ExtendedFieldInfoWorker w in Extra)
+                    sb.Append(',').Append(TableName).Append('.').Append(w.ColumnName);
                 return sb;
             }
         }
