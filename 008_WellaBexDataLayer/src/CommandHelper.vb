@@ -288,7 +288,7 @@ Public NotInheritable Class CommandHelper
   ''' finally the WHERE criteria is updated
   ''' </summary>
   ''' <returns>name of parameter created</returns>
-  Public Function AddLikeParameter(ByVal name As String, ByVal value As String, ByRef where As String) As String
+  Public Function AddLikeParameter(ByVal name As String, ByVal value As String, Optional ByRef where As String = Nothing) As String
     If Not [String].IsNullOrEmpty(value) Then
       'Replace each space with % sign to allow for wildcards
       value = PrepareLikeParameter(value)

@@ -410,6 +410,40 @@ Partial Public NotInheritable Class DatabaseHelper
         Return res
     End Function
 
+    ''' <summary>
+    ''' (Re)creates the view of a parent table with its extension columns, e.g. AccountsView:
+    ''' every Accounts column, then viewFields, from Accounts left joined to Accounts_Ext on the
+    ''' key, plus extraJoin and, when given, extraWhere. With createRestrictView the per-user view
+    ''' is made from it too.
+    ''' </summary>
+    Public Sub CreateExtensionView(parentTable As String, viewFields As String, extensionType As String, pkFieldName As String,
+                                   extraJoin As String, extraWhere As String, createRestrictView As RestrictViewParameters?)
+        Dim success As Boolean
+        Dim viewName As String = CreateViewName(parentTable, Nothing)
+        Dim escapedViewName As String = EscapeObjectName(viewName)
+        Dim extensionTable As String = GetExtensionTableName(parentTable, extensionType)
+
+        Using command As CommandHelper = CreateCommand(True)
+            command.ExecuteNonQuery(String.Format("if not OBJECT_ID('{0}') IS NULL DROP VIEW {0}", escapedViewName), success)
+        End Using
+
+        Dim sql As String = String.Format("CREATE VIEW {0} As Select {1}.*,{2} From {1} LEFT JOIN {3} on {1}.{4}={3}.{5}_{4}",
+                                          escapedViewName, parentTable, viewFields, extensionTable, pkFieldName, extensionType)
+        If Not String.IsNullOrEmpty(extraJoin) Then
+            sql &= " " & extraJoin
+        End If
+        If Not String.IsNullOrEmpty(extraWhere) Then
+            sql &= " WHERE " & extraWhere
+        End If
+        Using command As CommandHelper = CreateCommand(True)
+            command.ExecuteNonQuery(DbFactory.ExecuteCreateView(viewName, sql), success)
+        End Using
+
+        If createRestrictView.HasValue Then
+            CreateExtensionViewRestrict(parentTable, viewName, createRestrictView.Value)
+        End If
+    End Sub
+
     Public Sub CreateExtensionViewRestrict(parentObjectName As String, sourceViewName As String, createRestrictView As RestrictViewParameters)
         Dim createSql As String
         Dim joinFieldName As String
@@ -615,24 +649,6 @@ Partial Public NotInheritable Class DatabaseHelper
         Return exist.Any()
     End Function
 
-    Public Iterator Function GetDeletedSignals(typeId As Guid
-                            ) As IEnumerable(Of DeleteSignal)
-        ' Yields only hidden rows of the given type, oldest UpdateDate first. Data is exposed as
-        ' DeleteReason and JsonData as Data.
-        For Each signal As DeleteSignal In From o In New TDeletedObjects()
-                                           Where o.Hidden AndAlso (o.ObjectTypeID = typeId)
-                                           Order By o.UpdateDate
-                                           Select New DeleteSignal With {
-                                                .ObjectID = o.ObjectID,
-                                                .ObjectTypeID = o.ObjectTypeID,
-                                                .UserID = o.UserID,
-                                                .DeletedDate = o.UpdateDate,
-                                                .DeleteReason = o.Data,
-                                                .Data = o.JsonData}
-            Yield signal
-        Next
-    End Function
-
     ''' <summary>
     ''' Returns the ids that have a row in DeletedObjects. Duplicate ids appear once in the result.
     ''' </summary>
@@ -676,6 +692,15 @@ Partial Public NotInheritable Class DatabaseHelper
         dto.Insert()
         ' Returns True whenever Insert returns.
         Return True
+    End Function
+
+    ''' <summary>
+    ''' A scalar read back as a Guid: Nothing and DBNull give Guid.Empty, text is parsed.
+    ''' </summary>
+    Public Shared Function CastToGuid(value As Object) As Guid
+        If value Is Nothing OrElse TypeOf value Is DBNull Then Return Guid.Empty
+        If TypeOf value Is Guid Then Return CType(value, Guid)
+        Return New Guid(value.ToString())
     End Function
 
     Public Shared Function CollectWhereIds(fieldName As String, ids As IEnumerable(Of Guid)) As String
@@ -901,7 +926,7 @@ Partial Public NotInheritable Class DatabaseHelper
         Return CreateCommand(allowWrite)
     End Function
 
-    Public Function CreateCommand(allowWrite As Boolean) As CommandHelper
+    Public Function CreateCommand(Optional allowWrite As Boolean = True) As CommandHelper
         Return New CommandHelper(Me, allowWrite)
     End Function
 
@@ -2209,7 +2234,7 @@ Partial Public NotInheritable Class DatabaseHelper
         End If
     End Sub
 
-    Public Function LockOpenConnection() As IDisposable
+    Public Function LockOpenConnection() As IDisposable Implements IDatabaseHelper.LockOpenConnection
         UpdateKeepOpen(True)
         Return New HelperLock() With {
             .CB = AddressOf UpdateKeepOpen
@@ -2392,7 +2417,7 @@ Partial Public NotInheritable Class DatabaseHelper
         End Get
     End Property
 
-    Public Sub SetTimeout(command As IDbCommandWrapper, timeout As TimeSpan)
+    Public Sub SetTimeout(command As IDbCommandWrapper, timeout As TimeSpan) Implements IDbCommandFactory.SetTimeout
         _dbFactory.SetTimeout(CType(command, CommandHelper).Command, timeout)
     End Sub
 #End Region

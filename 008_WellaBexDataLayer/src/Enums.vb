@@ -32,6 +32,10 @@ Public Enum ActivityMode
     Today
     TodayAndFuture
     Completed
+    None = All
+    SotdayToLater = TodayAndFuture
+    Future = TodayAndFuture
+    Earlier = Completed
 End Enum
 
 Public Enum TaskSelectMode

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class DatabaseHelper
     ''' This is an iterator. The query runs only when enumeration starts. The command and reader
     ''' stay open until enumeration finishes or the enumerator is disposed.
     ''' </summary>
-    Friend Iterator Function GetDeleteSignals(ByVal objectTypeId As Guid) As IEnumerable(Of DeleteSignal)
+    Public Iterator Function GetDeletedSignals(ByVal objectTypeId As Guid) As IEnumerable(Of DeleteSignal)
         Using helper As New CommandHelper(Me, False)
             helper.AddParameter("@TypeId", objectTypeId)
             ' The window is the last 30 days in UTC, taken at enumeration time, and the comparison
@@ -49,8 +49,6 @@ Public Structure FindCriteriaDetailData
     Public DecMax As Decimal
 End Structure
 
-<Serializable()>
-<TableName("ItemPrices")>
 Partial Public Class TItemPrice
 
     ''' <summary>
@@ -88,7 +86,6 @@ Partial Public Class TItemPrice
     End Function
 End Class
 
-<Serializable()> _
 Partial Public Structure TRelationships
     Implements WellaBex.IHasId
 

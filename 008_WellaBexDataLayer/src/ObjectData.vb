@@ -183,7 +183,7 @@ Public Structure TObjectDetailFields
         End Using
     End Function
 
-    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim result As Boolean = False
         ' updates [ObjectDetailFields]
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
@@ -414,7 +414,7 @@ Public Structure TObjectFeature
         DataSyncHelper.RegisterInsert(Me, parentItem)
     End Function
 
-    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.SqlMode = CommandSqlMode.Update
             Call UpdateCmd(cmd)
@@ -669,7 +669,7 @@ Public Structure TObjectPermissions
         DataSyncHelper.RegisterInsert(Me, parentItem)
     End Function
 
-    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.SqlMode = CommandSqlMode.Update
             Call UpdateCmd(cmd)

@@ -114,7 +114,7 @@ Public NotInheritable Class TAccountDetailData
             oDatabaseHelper.AddParameter("@i_AccountId", _accountId)
             If _detailDataId = Guid.Empty Then
                 _detailDataId =
-                CDataBaseHelper.CastToGuid(oDatabaseHelper.ExecuteScalar("Select AccountDetailDataId from AccountDetailData Where AccountId=@i_AccountId And AccountDetailFieldId=@i_DetailFieldId"))
+                DatabaseHelper.CastToGuid(oDatabaseHelper.ExecuteScalar("Select AccountDetailDataId from AccountDetailData Where AccountId=@i_AccountId And AccountDetailFieldId=@i_DetailFieldId"))
                 ' Passes the same helper, which already holds the account and field parameters
                 ' added above, so the lookup and the update share one command.
                 If _detailDataId <> Guid.Empty Then Return UpdateInner(oDatabaseHelper)

@@ -82,7 +82,7 @@ Public NotInheritable Class TAccountTabs
 		Return False
 	End Function
 
-	Public Function Insert(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Insert
+	Public Function Insert(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			cmd.AddID("@i_Id", _tabId)
@@ -130,7 +130,7 @@ Public NotInheritable Class TAccountTabs
 		Return reader
 	End Function
 
-	Public Function Update(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+	Public Function Update(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			cmd.AddParameter("@i_Id", _tabId)

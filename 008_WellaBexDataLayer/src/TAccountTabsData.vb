@@ -91,7 +91,7 @@ Public NotInheritable Class TAccountTabsData
 		Return False
 	End Function
 
-	Public Function Insert(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Insert
+	Public Function Insert(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			cmd.AddID("@i_DataId", _dataId)
@@ -142,7 +142,7 @@ Public NotInheritable Class TAccountTabsData
 		Return reader
 	End Function
 
-	Public Function Update(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+	Public Function Update(parentItem As IHasAuditInfo) As Boolean
 		' Guid.Empty (a new object, or one whose Insert failed) means no row exists, so Update
 		' becomes Insert.
 		If _dataId = Nothing Then

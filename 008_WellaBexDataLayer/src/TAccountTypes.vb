@@ -79,7 +79,7 @@ Public NotInheritable Class TAccountTypes
 		Return result
 	End Function
 
-	Public Function Insert(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Insert
+	Public Function Insert(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			' A new type always gets MAX(Order) + 1, e.g. existing orders 1, 2 and 5 give 6; an
@@ -155,7 +155,7 @@ Public NotInheritable Class TAccountTypes
 		Return reader
 	End Function
 
-	Public Function Update(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+	Public Function Update(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			cmd.AddParameter("@i_AccountTypeId", _accountTypeId)

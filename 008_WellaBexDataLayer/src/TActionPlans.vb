@@ -88,7 +88,7 @@ Public NotInheritable Class TActionPlans
 		Return result
 	End Function
 
-	Public Function Insert(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Insert
+	Public Function Insert(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			cmd.AddID("@i_Id", _actionPlanId)
@@ -160,7 +160,7 @@ Public NotInheritable Class TActionPlans
 		Return reader
 	End Function
 
-	Public Function Update(parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+	Public Function Update(parentItem As IHasAuditInfo) As Boolean
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			cmd.AddParameter("@i_StartDate", _startDate)

@@ -77,7 +77,7 @@ Public NotInheritable Class TContactOptionData
         Return RowsAffected
     End Function
 
-    Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Insert
+    Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim RowsAffected As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             ' No Order is computed here, unlike for products and option fields.
@@ -128,7 +128,7 @@ Public NotInheritable Class TContactOptionData
         Return dr
     End Function
 
-    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         ' An object without an id is inserted instead, so callers can save both new and existing
         ' values through Update.
         If _optionDataId = Guid.Empty Then Return Insert(parentItem)

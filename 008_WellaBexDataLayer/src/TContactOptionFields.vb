@@ -117,7 +117,7 @@ Public NotInheritable Class TContactOptionFields
         Return RowsAffected
     End Function
 
-    Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Insert
+    Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim RowsAffected As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             Dim obj As Object
@@ -187,7 +187,7 @@ Public NotInheritable Class TContactOptionFields
     ''' Writes Order from the property, unlike Insert, and leaves CreationDate unchanged.
     ''' LastEditDate comes from the parameter that AddTimestamp adds.
     ''' </summary>
-    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean Implements IHasId.Update
+    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim RowsAffected As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             ' The id parameter is named @i_Id here, while Delete and SelectOne use

@@ -87,7 +87,7 @@ Public NotInheritable Class TContactProducts
         Return RowsAffected
     End Function
 
-    Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean Implements WellaBex.IHasId.Insert
+    Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim RowsAffected As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             Dim obj As Object
@@ -186,7 +186,7 @@ Public NotInheritable Class TContactProducts
     ''' Writes Order from the property, unlike Insert, and leaves CreationDate unchanged.
     ''' LastEditDate comes from the parameter that AddTimestamp adds.
     ''' </summary>
-    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean Implements WellaBex.IHasId.Update
+    Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim RowsAffected As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             CH.AddParameter("@i_ContactProductId", _contactProductId)

@@ -47,7 +47,8 @@ Public Class TItemPrice
 
 	<System.Diagnostics.DebuggerStepThrough()> _
 	Public Shared Function ReadForItems(ByVal itemIds As IEnumerable(Of Guid), ByVal itemGroupId As Guid) As IEnumerable(Of TItemPrice)
-		Return QueryStoredProcAsIEnumerable(Of TItemPrice)("wItemPrices_SelectForItems", New With {.itemIds = itemIds, .groupId = itemGroupId})
+		' The rows are read by GetItemPrices (Helper.vb).
+		Return GetItemPrices(itemIds, itemGroupId)
 	End Function
 
 	''' <summary>

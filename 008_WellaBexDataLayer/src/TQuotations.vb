@@ -490,8 +490,8 @@ Public NotInheritable Class TQuotations
     ''' Guid.Empty for the contact are each skipped. If none remain, the method throws rather than
     ''' run an unfiltered query that would return every quotation.
     ''' </summary>
-    Public Shared Function SelectOne(ByVal num As String, ByVal quoteDate As Date?, contactID As Guid, fillRecords As FillRecordParameters) As WellaBex.DAL.ExclusiveDataReader
-        Dim result As WellaBex.DAL.ExclusiveDataReader
+    Public Shared Function SelectOne(ByVal num As String, ByVal quoteDate As Date?, contactID As Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
+        Dim result As ExclusiveDataReader
         Dim fHasRelated = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             Dim where = ""
@@ -513,8 +513,8 @@ Public NotInheritable Class TQuotations
         Return result
     End Function
 
-    Public Shared Function SelectOne(ByVal quotationId As Guid, fillRecords As FillRecordParameters) As WellaBex.DAL.ExclusiveDataReader
-        Dim result As WellaBex.DAL.ExclusiveDataReader
+    Public Shared Function SelectOne(ByVal quotationId As Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
+        Dim result As ExclusiveDataReader
         Dim fHasRelated = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_QuotationId", quotationId)
@@ -524,8 +524,8 @@ Public NotInheritable Class TQuotations
         Return result
     End Function
 
-    Public Shared Function SelectAllByStatus(ByVal status As String()) As WellaBex.DAL.ExclusiveDataReader
-        Dim result As WellaBex.DAL.ExclusiveDataReader
+    Public Shared Function SelectAllByStatus(ByVal status As String()) As ExclusiveDataReader
+        Dim result As ExclusiveDataReader
         Dim fHasRelated = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             Dim whereClause As New System.Text.StringBuilder("q.[Status] IN (")
@@ -548,8 +548,8 @@ Public NotInheritable Class TQuotations
         Return result
     End Function
 
-    Public Shared Function SelectAllByAccountId(ByVal accountId As System.Guid, fillRecords As FillRecordParameters) As WellaBex.DAL.ExclusiveDataReader
-        Dim result As WellaBex.DAL.ExclusiveDataReader
+    Public Shared Function SelectAllByAccountId(ByVal accountId As System.Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
+        Dim result As ExclusiveDataReader
         Dim fHasRelated = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_AccountId", accountId)
@@ -563,8 +563,8 @@ Public NotInheritable Class TQuotations
     ''' The number filter is optional. A null or empty number returns every quotation for the
     ''' contact.
     ''' </summary>
-    Public Shared Function SelectAllByContactId(ByVal contactId As System.Guid, number As String, fillRecords As FillRecordParameters) As WellaBex.DAL.ExclusiveDataReader
-        Dim result As WellaBex.DAL.ExclusiveDataReader
+    Public Shared Function SelectAllByContactId(ByVal contactId As System.Guid, number As String, fillRecords As FillRecordParameters) As ExclusiveDataReader
+        Dim result As ExclusiveDataReader
         Dim fHasRelated = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_ContactId", contactId)
@@ -579,8 +579,8 @@ Public NotInheritable Class TQuotations
         Return result
     End Function
 
-    Public Shared Function SelectAll(fillRecords As FillRecordParameters) As WellaBex.DAL.ExclusiveDataReader
-        Dim result As WellaBex.DAL.ExclusiveDataReader
+    Public Shared Function SelectAll(fillRecords As FillRecordParameters) As ExclusiveDataReader
+        Dim result As ExclusiveDataReader
         Dim fHasRelated = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             result = command.ExecuteReader(GetSqlSelect(fillRecords), CommandType.Text, fHasRelated)
@@ -683,7 +683,7 @@ Public NotInheritable Class TQuotations
     ''' the shared one, and disposes it on return.
     ''' </summary>
     Public Shared Function CountAllQuotations(ByVal date_start As DateTime, ByVal date_end As DateTime) As Integer
-        Using helper = New WellaBex.DAL.DatabaseHelper()
+        Using helper = New DatabaseHelper()
             Using command = helper.CreateCommand(False)
                 command.AddParameter("@taskdts", date_start)
                 command.AddParameter("@taskdte", date_end)
@@ -727,7 +727,7 @@ Public NotInheritable Class TQuotations
     ''' </summary>
     Public Shared Function SelectAllQuotations(ByVal qFields As DAL.DatabaseFieldInfo(), ByVal contactFields As DAL.DatabaseFieldInfo(), ByVal accFields As DAL.DatabaseFieldInfo(), ByVal queryParameters As Reporting.IReportingParameters, AccountsType1 As String, AccountsType2 As String, ContactsType1 As String, ContactsType2 As String) As DataTable
 
-        Using helper = New WellaBex.DAL.DatabaseHelper()
+        Using helper = New DatabaseHelper()
             Using command = helper.CreateCommand(False)
 
                 Dim AccountsType1Label As String = ""
@@ -781,7 +781,7 @@ Public NotInheritable Class TQuotations
                 ' otherwise it is looked up by country code. The discount is a percentage. For
                 ' example, ListPrice 100, Quantity 2, discount 10 and Cost 60 give Total
                 ' 200-20=180 and Margin 180-120=60.
-                Using reader As DAL.ExclusiveDataReader = command.ExecuteReportQuery("Quotations.QuotationID, Quotations.quotenumber, Quotations.Description, Quotations.QuoteDate, Quotations.Status, Quotations.ExpDate, Quotations.SH, Quotations.Rate, Quotations.BtCity, Quotations.BtState, Quotations.BtZip, Quotations.BtCountry, Quotations.BtCountryName, Quotations.StCity, Quotations.StState, Quotations.StZip, Quotations.StCountry, Quotations.StCountryName, Quotations.LastEditDate, Quotations.CreationDate, " & _
+                Using reader As ExclusiveDataReader = command.ExecuteReportQuery("Quotations.QuotationID, Quotations.quotenumber, Quotations.Description, Quotations.QuoteDate, Quotations.Status, Quotations.ExpDate, Quotations.SH, Quotations.Rate, Quotations.BtCity, Quotations.BtState, Quotations.BtZip, Quotations.BtCountry, Quotations.BtCountryName, Quotations.StCity, Quotations.StState, Quotations.StZip, Quotations.StCountry, Quotations.StCountryName, Quotations.LastEditDate, Quotations.CreationDate, " & _
                                                                                 " Accounts.Name AS ""Accounts_AccountName"", case when " & QuoteColumn(AccountsType1) & " is null then 'Undefined' else " & QuoteColumn(AccountsType1) & " end AS " & QuoteAlias("AccountsType1_" & AccountsType1Label) & ", case when " & QuoteColumn(AccountsType2) & " is null then 'Undefined' else " & QuoteColumn(AccountsType2) & " end AS " & QuoteAlias("AccountsType2_" & AccountsType2Label) & "," & _
                                                                                 " Contacts.FirstName AS Contacts_FirstName , " & QuoteColumn(ContactsType1) & " AS " & QuoteAlias("ContactsType1_" & ContactsType1Label) & ", " & QuoteColumn(ContactsType2) & " AS " & QuoteAlias("ContactsType2_" & ContactsType2Label) & ", Contacts.LastName AS Contacts_LastName, Contacts.Salutation AS Contacts_Salutation, Contacts.Title AS Contacts_Title, Contacts.City AS Contacts_City, Contacts.State AS Contacts_State, Contacts.ZipCode AS Contacts_ZipCode, Contacts.CreationDate AS Contacts_CreationDate, Contacts.Country AS Contacts_Country, case when Source.Name is null then 'Undefined' else Source.Name end AS LeadSourceName, " & _
                                                                                 " case when Contacts.CountryName <> '' then Contacts.CountryName else CountryName.Name end AS Contacts_CountryName, " & _

@@ -139,34 +139,25 @@ Public Structure TRelationships
 
     ''' <summary>
     ''' Deferred: the query runs on the first MoveNext. The reader stays open until enumeration ends
-    ''' or the enumerator is disposed. When relTypeFrom is Guid.Empty the query returns every link
-    ''' touching idFrom, and the check below alone decides.
+    ''' or the enumerator is disposed. Yields the other end of each link with relTypeFrom on
+    ''' idFrom's side and relTypeTo on the other, stored in either direction.
     ''' </summary>
     Public Shared Iterator Function ExtractIds(ByVal idFrom As Guid, ByVal relTypeFrom As Guid, ByVal relTypeTo As Guid) As IEnumerable(Of Guid)
-        Using rel As ExclusiveDataReader = TRelationships.SelectByObjectAndRelType(idFrom, relTypeFrom)
-            Do While rel.Read()
-                Dim r As TRelationships = rel.CurrentObject
-                ' A row is kept only when an end holding idFrom carries relTypeTo.
-                If (r.ToObjectID = idFrom AndAlso r.ToRelTypeID = relTypeTo) OrElse (r.FromObjectID = idFrom AndAlso r.FromRelTypeID = relTypeTo) Then
-                    ' Yields the id at the opposite end. A link whose two ends are both idFrom
-                    ' yields idFrom itself.
-                    Yield If(r.FromObjectID = idFrom, r.ToObjectID, r.FromObjectID)
-                End If
-            Loop
-        End Using
+        ' The rows are read by GetRelationshipsEnumerator (Helper.vb).
+        For Each id As Guid In GetRelationshipsEnumerator(idFrom, relTypeFrom, relTypeTo)
+            Yield id
+        Next
     End Function
     
     ''' <summary>
-    ''' Yields the opposite end of every link SelectByObject returns for id and typeId. Enumeration
-    ''' is deferred like ExtractIds.
+    ''' Yields the end carrying targetType of every link SelectByObject returns for id and typeId,
+    ''' leaving out ends that are id itself. Enumeration is deferred like ExtractIds.
     ''' </summary>
     Public Shared Iterator Function ExtractRelationships(ByVal id As Guid, ByVal typeId As Guid, ByVal targetType As Guid) As IEnumerable(Of Guid)
-        Using rel As ExclusiveDataReader = TRelationships.SelectByObject(id, typeId)
-            Do While rel.Read()
-                Dim r As TRelationships = rel.CurrentObject
-                Yield If((r.FromObjectID = id), r.ToObjectID, r.FromObjectID)
-            Loop
-        End Using
+        ' The rows are read by GetRelationshipsEnumeratorDirect (Helper.vb).
+        For Each otherId As Guid In GetRelationshipsEnumeratorDirect(id, typeId, targetType)
+            Yield otherId
+        Next
     End Function
 
     ' Selects Relationships For a given ID and RelTypeID
