@@ -39,7 +39,6 @@ namespace Microsoft.Synchronization.Data
         public int Deletes { get; set; }
         public int ChangesApplied { get; set; }
         public int ChangesFailed { get; set; }
-        public int TotalChanges { get { return Inserts + Updates + Deletes; } }
         public List<SyncConflict> Conflicts { get; set; }
         [System.Xml.Serialization.XmlIgnore]
         public DataTable DataTable { get; set; }
@@ -75,8 +74,6 @@ namespace Microsoft.Synchronization.Data
 
         public string GroupName { get; set; }
         public List<SyncTableProgress> TablesProgress { get; set; }
-        public int TotalChanges { get { return TablesProgress.Sum(t => t.TotalChanges); } }
-        public int TotalChangesApplied { get { return TablesProgress.Sum(t => t.ChangesApplied); } }
         public int TotalChangesFailed { get { return TablesProgress.Sum(t => t.ChangesFailed); } }
 
         public SyncTableProgress FindTableProgress(string tableName)

@@ -46,8 +46,6 @@ namespace Microsoft.Synchronization.Data
             this.serviceProxy = serviceProxy;
         }
 
-        public object ServiceProxy { get { return serviceProxy; } }
-
         public override SyncContext GetChanges(SyncGroupMetadata groupMetadata, SyncSession syncSession)
         {
             return (SyncContext)Call("GetChanges", groupMetadata, syncSession);

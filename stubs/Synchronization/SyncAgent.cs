@@ -14,12 +14,6 @@ namespace Microsoft.Synchronization.Data
     {
         public SyncAgent() { Configuration = new SyncConfiguration(); }
 
-        public SyncAgent(ClientSyncProvider localProvider, ServerSyncProvider remoteProvider) : this()
-        {
-            LocalProvider = localProvider;
-            RemoteProvider = remoteProvider;
-        }
-
         public SyncConfiguration Configuration { get; private set; }
         public ClientSyncProvider LocalProvider { get; set; }
         public ServerSyncProvider RemoteProvider { get; set; }

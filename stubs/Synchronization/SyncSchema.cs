@@ -24,7 +24,6 @@ namespace Microsoft.Synchronization.Data
     {
         private readonly DataTable table;
         internal SyncSchemaTable(DataTable table) { this.table = table; }
-        public string TableName { get { return table.TableName; } }
 
         public SyncSchemaColumn Columns(string columnName)
         {
@@ -46,8 +45,6 @@ namespace Microsoft.Synchronization.Data
         public long AutoIncrementStep { get { return column.AutoIncrementStep; } }
         public string DefaultValue { get { return column.ExtendedProperties["DefaultValue"] as string; } }
         public int MaxLength { get { return column.MaxLength; } }
-        public Type DataType { get { return column.DataType; } }
-        public bool AllowNull { get { return column.AllowDBNull; } }
         public string ProviderDataType { get { return column.ExtendedProperties["ProviderDataType"] as string; } }
         public int NumericPrecision { get { return Convert.ToInt32(column.ExtendedProperties["NumericPrecision"] ?? 0); } }
         public int NumericScale { get { return Convert.ToInt32(column.ExtendedProperties["NumericScale"] ?? 0); } }

@@ -9,7 +9,6 @@ namespace Microsoft.Synchronization.Data
     public class SyncTable
     {
         public SyncTable() { SyncDirection = SyncDirection.DownloadOnly; }
-        public SyncTable(string tableName) : this() { TableName = tableName; }
 
         public string TableName { get; set; }
         public SyncDirection SyncDirection { get; set; }

@@ -10,7 +10,6 @@ namespace Microsoft.Synchronization.Data.Server
     public class SyncAdapter
     {
         public SyncAdapter() { }
-        public SyncAdapter(string tableName) { TableName = tableName; }
 
         public string TableName { get; set; }
         public IDbCommand SelectIncrementalInsertsCommand { get; set; }
