@@ -8,6 +8,7 @@ namespace WellaBex.BusinessLayer
         None = 0,
         Visible = 1,
         Create = 4,
+        Append = Create,
         Edit = 8,
         Delete = 16
     }

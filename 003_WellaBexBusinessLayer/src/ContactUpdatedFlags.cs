@@ -10,6 +10,7 @@ namespace WellaBex.BusinessLayer
         Address = 2,
         Lead = 4,
 
-        All = Phone | Address | Lead
+        All = Phone | Address | Lead,
+        Duplicate = All
     }
 }

@@ -30,6 +30,7 @@ namespace WellaBex.BusinessLayer
     {
         NotSet,
         SetAsPrimary,
+        CoordinatesSet = SetAsPrimary,
         SetAsNonPrimary
     }
 }

@@ -3,9 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using WellaBex.CommonData;
 using WellaBex.CommonData.DataFactory;
-using WellaBex.BusinessLayer.CommonData;
-using WellaBex.CommonData.Security;
-using GCF = WellaBex.BusinessLayer.GlobalCacheFactory;
+using GCF = WellaBex.GCF;
 using DM = WellaBex.CommonData.DataManagement;
 
 namespace WellaBex.BusinessLayer

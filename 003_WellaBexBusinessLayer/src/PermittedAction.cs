@@ -1,5 +1,4 @@
 using System;
-using WellaBex.CommonData.Objects;
 
 namespace WellaBex.BusinessLayer
 {

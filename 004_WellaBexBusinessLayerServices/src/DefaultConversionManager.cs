@@ -4,7 +4,6 @@ using WellaBex.CommonData;
 using WellaBex.CommonData.CacheControl;
 using WellaBex.CommonData.DataFactory;
 using WellaBex.CommonData.DataManagement;
-using WellaBex.CommonData.MetaData;
 
 namespace WellaBex.BusinessLayer.Services
 {

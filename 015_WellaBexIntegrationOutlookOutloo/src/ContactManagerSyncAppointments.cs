@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using WellaBex.CommonData;
 using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
 
 namespace WellaBex.Integration.Outlook.OutlookSync

@@ -5,7 +5,6 @@ using System.IO;
 using System.Linq;
 using GCF;
 using WellaBex.BusinessLayer;
-using WellaBex.CommonData.MetaData;
 using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
 using WellaBex.Integration.Outlook.OutlookSync.ServiceContracts;
 using WellaBex.FileSystem;

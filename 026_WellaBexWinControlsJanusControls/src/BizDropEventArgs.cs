@@ -1,5 +1,6 @@
 using System;
 using WellaBex.LocalDb;
+using WellaBex.Application;
 
 namespace WellaBex.WinControls.JanusControls
 {

@@ -1,6 +1,6 @@
 using System;
 using System.Windows.Forms;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 using Janus.Windows.GridEX;
 
 namespace WellaBex.WinControls

@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using WellaBex.CommonData;
 using WellaBex.CommonData.DataFactory;
-using WellaBex.BusinessLayer.AppUtils;
 using WellaBex.Services;
 using WellaBex.BusinessLayer.Services;
 

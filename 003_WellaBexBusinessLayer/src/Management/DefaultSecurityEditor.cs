@@ -33,7 +33,7 @@ namespace WellaBex.BusinessLayer.Management
             this.type = objectType;
             // Permissions are read once at construction; later changes by others are not seen by
             // this instance.
-            this._permissions = ObjectPermissions.ReadForObject(parentId, objectType);
+            this._permissions = ObjectPermissions.ReadForObject(parentId, objectType, null);
             this._allPermissions = allPermissions;
         }
 

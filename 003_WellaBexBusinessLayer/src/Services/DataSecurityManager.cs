@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using WellaBex.CommonData.DataManagement;
-using WellaBex.CommonData.Objects;
 using WellaBex.CommonData.CacheControl;
 
 namespace WellaBex.BusinessLayer.Services

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using WellaBex.CommonData;
-using WellaBex.CommonData.MetaData;
 using WellaBex.CommonData.DataManagement;
 using WellaBex.CommonData.CacheControl;
 using WellaBex.CommonData.DataFactory;

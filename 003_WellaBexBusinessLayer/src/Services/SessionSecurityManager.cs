@@ -3,7 +3,7 @@ using System.Collections.Generic;
 
 using WellaBex.CommonData;
 using WellaBex.CommonData.CacheControl;
-using WellaBex.CommonData.Constants;
+using WellaBex.CommonData.DataManagement;
 using WellaBex.CommonData.DataFactory;
 
 namespace WellaBex.BusinessLayer.Services
@@ -141,7 +141,7 @@ namespace WellaBex.BusinessLayer.Services
                 session.Permissions = ObjectPermissions.CreateEmpty();
             }
 
-            _sessionCache.SetCache(session, GetType(), CACHEKEY_UserAccessInfo);
+            _sessionCache.SetCache(session, GetType(), CACHEKEY_UserAccessInfo, CacheLevel.Session);
 
             return session;
         }

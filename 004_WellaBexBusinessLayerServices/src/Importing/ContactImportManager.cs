@@ -6,11 +6,10 @@ using System.Data;
 using System.Globalization;
 using System.Linq;
 using System.Text.RegularExpressions;
-using WellaBex.BusinessLayer.BusinessObjects;
 using WellaBex.CommonData;
 using WellaBex.CommonData.DataFactory;
 using WellaBex.CommonData.DataManagement;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 
 #endregion
 
@@ -283,7 +282,7 @@ namespace WellaBex.BusinessLayer.Services.Importing
             AccountNameBuilder accountName;
             // AccountNameBuilder comes from the service locator. When the account field is null,
             // both parts are set to null and BuildFullName is not called.
-            ServiceLocator.GetService(out accountName);
+            GCF.GetService(out accountName);
 
             if (dataRow.IsNull(AccountFieldName.FieldName))
             {
@@ -312,7 +311,7 @@ namespace WellaBex.BusinessLayer.Services.Importing
                     _accountId = result.CommonObject.AccountId;
                 }
 
-                if (sessionOwnershipManager.IsOwnerOfAccount(_accountId, OwnershipMode.Assignment)!=OwnershipCheckResult.OwnershipApproved)
+                if (sessionOwnershipManager.IsOwnerOfAccount(_accountId, OwnershipMode.Assignment)!=CheckCanPerformAttemptResult.Success)
                 {
                     throw
                         new UnauthorizedAccessException(
@@ -355,8 +354,8 @@ namespace WellaBex.BusinessLayer.Services.Importing
                     if (!currentPartnerName.IsEmpty)
                     {
                         if (sessionOwnershipManager.IsOwnerOfAccount(_accountId, OwnershipMode.Assignment) !=
-                            OwnershipCheckResult.
-                                OwnershipApproved)
+                            CheckCanPerformAttemptResult.
+                                Success)
                     {
                         throw
                             new UnauthorizedAccessException(
@@ -383,8 +382,8 @@ namespace WellaBex.BusinessLayer.Services.Importing
                     _accountId = oldContact.AccountId.GetValueOrDefault();
                 }
                 // The contact ownership check runs for both existing and newly created contacts.
-                if (sessionOwnershipManager.IsOwnerOfContact(g, OwnershipMode.Assignment) != OwnershipCheckResult.
-                    OwnershipApproved)
+                if (sessionOwnershipManager.IsOwnerOfContact(g, OwnershipMode.Assignment) != CheckCanPerformAttemptResult.
+                    Success)
                 {
                     throw
                         new UnauthorizedAccessException(

@@ -3,7 +3,7 @@
 using System;
 using System.Collections.Generic;
 using System.Globalization;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 
 #endregion
 

@@ -381,11 +381,11 @@ namespace WellaBex.BusinessLayer.Services.Importing
 		/// Assigns address field from the import record to the provided address object.
 		/// </summary>
 		/// <param name="address">The CAddressInfo object that recieves assignment.</param>
-		/// <param name="field">The custom coordinate object (the 1st part of the address field name).</param>
+		/// <param name="field">The custom coordinate object (the 1st part of the address field name); null for the built-in address, read from the flat address fields.</param>
 		/// <param name="component">The address component to assign (corresponds to the 2nd part of the address field name).</param>
 		void AssignAddressFieldValue(CAddressInfo address, CNamedObject field, AddressFieldComponent component)
 		{
-			string strValue = GetStr(GetExtraAddressFieldName(field, component), addressFieldComponents[component].MaxLength);
+			string strValue = GetStr(field == null ? addressFieldComponents[component].FieldName : GetExtraAddressFieldName(field, component), addressFieldComponents[component].MaxLength);
 			if (!string.IsNullOrEmpty(strValue))
 			{
 				if (component == AddressFieldComponent.Country)
@@ -438,7 +438,7 @@ namespace WellaBex.BusinessLayer.Services.Importing
 				// The full id array, empty entries included, is passed on, so contact names are
 				// returned in the same order as the names looked up.
 				checkedContactNames = businessCache.GetContactNamesWithAccountID(accIDs
-					, ContactNameFlag.IndependantResolution | ContactNameFlag.PhoneNames
+					, ContactNameFlag.FirstName | ContactNameFlag.LastName | ContactNameFlag.MiddleName
 					, ContactImportManager.ToSearch
 					, new Action<int>(HintResolvingContactRecords));
 			}

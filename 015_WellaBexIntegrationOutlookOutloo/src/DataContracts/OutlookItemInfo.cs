@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Runtime.Serialization;
 using WellaBex.BusinessLayer;
-using WellaBex.Integration.Outlook.ApplicationServices;
 
 namespace WellaBex.Integration.Outlook.OutlookSync.DataContracts
 {

@@ -9,6 +9,6 @@ namespace WellaBex.Integration.Outlook.OutlookSync.DataContracts
 		/// Meeting or task request.
 		/// </summary>
 		Meeting,
-		TaskRequest
+		Task
 	}
 }

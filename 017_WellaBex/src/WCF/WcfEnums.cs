@@ -12,6 +12,11 @@ namespace WellaBex.WCF
     public enum OutlookManagerMode
     {
         Default = 0,
-        External = 1
+        External = 1,
+        // Names the callers use: the add-in inside Outlook (light) and the stand-alone helper exe (heavy).
+        Outlook = Default,
+        Light = Default,
+        StandAloneExe = External,
+        Heavy = External
     }
 }

@@ -9,6 +9,11 @@ namespace WellaBex.WinControls.Skins
     {
         TextOnly,
         Full,
+        WithoutCategories,
+        CategoriesHidden,
+        Accounts,
+        NameOrganization,
+        GenericApp,
     }
 
     public interface ILookupTextWithCategories : ISkin, IDisposable

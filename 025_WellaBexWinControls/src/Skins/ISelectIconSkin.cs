@@ -39,8 +39,8 @@ namespace WellaBex.WinControls.Skins
     {
         Unknown,
         TextBox,
-        NumericUpDown,
-        DateSelector,
+        Numeric,
+        DateTime,
     }
 
     /// <summary>

@@ -517,6 +517,7 @@ namespace WellaBex.WinControls.Skins.JanusSkins
          this.txtAccountName.Size = new System.Drawing.Size(126, 20);
          this.txtAccountName.TabIndex = 0;
          this.txtAccountName.KeyDown += new System.Windows.Forms.KeyEventHandler(this.txtAccountName_KeyDown);
+         this.txtAccountName.TextChanged += new System.EventHandler(this.txtAccountName_TextChanged);
          // 
          // Category3Placeholder
          // 

@@ -1,0 +1,17 @@
+namespace WellaBex.BusinessLayer
+{
+    /// <summary>
+    /// Kind of business object a list, view or characteristic belongs to.
+    /// </summary>
+    public enum ObjectType
+    {
+        Unknown,
+        None,
+        Account,
+        Contact,
+        Opportunity,
+        Task,
+        Activity,
+        Report
+    }
+}

@@ -1,0 +1,121 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Linq;
+using WellaBex.BusinessLayer.Services.Importing;
+using WellaBex.CommonData;
+using Xunit;
+
+namespace WellaBex.BusinessLayer.Services.Tests
+{
+    /// <summary>
+    /// Account import from an in-memory table: each row is created, skipped or reported as an
+    /// error, and the statistics and log say which.
+    /// </summary>
+    public class ImportWorkerTests
+    {
+        private readonly FakeAccountFactory accounts = new FakeAccountFactory();
+        private readonly FakeSecurity security = new FakeSecurity();
+        private readonly FakeBusinessCache cache = new FakeBusinessCache();
+        private readonly FakeExtendedFields fields = new FakeExtendedFields();
+        private readonly Guid customerType = Guid.NewGuid();
+        private readonly DataTable table = new DataTable("Accounts");
+
+        public ImportWorkerTests()
+        {
+            GCF.ServiceMap.RegisterService<IMetaDataProvider>(new MetaDataProvider(GCF.ServiceMap.Current));
+            GCF.ServiceMap.RegisterService<IExtendedFieldProviderFactory>(fields);
+            GCF.ServiceMap.RegisterService<IAddressInfoServices>(new FakeAddressServices());
+            GCF.ServiceMap.RegisterService<IBusinessCache>(cache);
+            cache.AccountTypes.Items.Add(new FakeCharacteristic { Id = customerType, Name = "Customer" });
+
+            // Characteristics are read from the two columns right after Description.
+            foreach (var column in new[] { "Account", "Site", "Phone", "Website", "Description", "Type", "Product", "Note 1", "City" })
+                table.Columns.Add(column, typeof(string));
+        }
+
+        private ImportWorker Import(bool overwriteDuplicates = false)
+        {
+            GCF.ServiceMap.RegisterService(new ContactImportManager(accounts, new FakeContactFactory(), security, new FakeOwnership(), null, null));
+            var worker = new ImportWorker(new DataRowProcessingLogic(null)) { OverwriteDuplicates = overwriteDuplicates };
+            worker.PrepareImport(table);
+            worker.PreprocessTable(table, TableKind.Account);
+            worker.PreprocessFinalize();
+            worker.ImportAccounts(table);
+            return worker;
+        }
+
+        private CAccount Stored(string coreName)
+        {
+            return accounts.Stored.Values.Single(a => a.CoreName == coreName);
+        }
+
+        [Fact]
+        public void Rows_AreImportedSkippedOrReported()
+        {
+            cache.Accounts["Initech"] = Guid.NewGuid();
+            table.Rows.Add(" Acme ", "NY", "555-1000", "acme.example", "Main customer", "Customer", null, "Met at fair", "Springfield");
+            table.Rows.Add("Globex", null, null, null, null, "Reseller", null, null, null);
+            table.Rows.Add(null, null, "555-2000", null, null, null, null, null, null);
+            table.Rows.Add("initech", null, null, null, null, null, null, null, null);
+            var progress = new List<int>();
+
+            ImportWorker worker = Import();
+
+            ImportStatisticsElement stats = worker.ImportStatistics.Accounts;
+            Assert.Equal(1, stats.Imported);
+            Assert.Equal(1, stats.Errors);
+            Assert.Equal(2, stats.Skipped);
+            Assert.Equal(100, worker.CurrentPercent);
+            Assert.Equal(new[]
+            {
+                "Accounts",
+                "Source line 2: No permissions to add characteristics; missing characteristic 'Reseller'",
+                "Source line 3: Skip import account: no account name specified, no external ID specified",
+                "Source line 4: Skip import account initech: account already exists",
+            }, worker.ImportStatistics.Logs.ToArray());
+
+            CAccount acme = Stored("Acme");
+            Assert.Equal("NY", acme.BranchName);
+            Assert.Equal("555-1000", acme.CompanyPhone);
+            Assert.Equal("acme.example", acme.Website);
+            Assert.Equal("Main customer", acme.Description);
+            FakeFields acmeFields = fields.For(acme.AccountId);
+            Assert.Equal(new[] { customerType }, acmeFields.TypeLists[1].Ids);
+            Assert.Equal(new[] { "Met at fair" }, acmeFields.Notes);
+            Assert.Equal("Springfield", acmeFields.BillingAddress.City);
+        }
+
+        [Fact]
+        public void Admin_AddsAMissingCharacteristic()
+        {
+            security.Admin = true;
+            table.Rows.Add("Globex", null, null, null, null, "Reseller;Customer", null, null, null);
+
+            ImportWorker worker = Import();
+
+            Assert.Equal(1, worker.ImportStatistics.Accounts.Imported);
+            Guid reseller = cache.AccountTypes.Items.Single(c => c.Name == "Reseller").Id;
+            Assert.Equal(new[] { reseller, customerType }, fields.For(Stored("Globex").AccountId).TypeLists[1].Ids);
+        }
+
+        [Fact]
+        public void WithoutCreateRight_NewAccountsAreErrors_ExistingOnesAreUpdatedWhenOverwriting()
+        {
+            security.MayCreate = false;
+            var existing = new CAccount { AccountId = Guid.NewGuid(), Name = "Initech", CoreName = "Initech", CompanyPhone = "1" };
+            accounts.Stored[existing.AccountId] = existing;
+            cache.Accounts["Initech"] = existing.AccountId;
+            table.Rows.Add("Initech", null, "555-3000", null, null, null, null, null, null);
+            table.Rows.Add("Hooli", null, "555-4000", null, null, null, null, null, null);
+
+            ImportWorker worker = Import(overwriteDuplicates: true);
+
+            Assert.Equal(1, worker.ImportStatistics.Accounts.Imported);
+            Assert.Equal(1, worker.ImportStatistics.Accounts.Errors);
+            Assert.Equal("555-3000", existing.CompanyPhone);
+            Assert.Contains("Source line 2: No access to create new objects of type Account", worker.ImportStatistics.Logs);
+            Assert.DoesNotContain(accounts.Stored.Values, a => a.CoreName == "Hooli");
+        }
+    }
+}
