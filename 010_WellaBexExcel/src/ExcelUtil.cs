@@ -3,12 +3,10 @@ using System.IO;
 using System.Collections.Generic;
 using System.Linq;
 using System.Globalization;
-using NSUtility;
 using System.Data;
 using System.Text.RegularExpressions;
 using Infragistics.Documents.Excel;
 
-using NSDataParser;
 using GCF;
 using WellaBex.Excel.Properties;
 namespace WellaBex.Excel

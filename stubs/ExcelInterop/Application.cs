@@ -55,6 +55,15 @@ namespace Microsoft.Office.Interop.Excel
             return wb;
         }
 
+        /// <summary>Opens a workbook file; Save writes back to that file.</summary>
+        public Workbook Open(string Filename)
+        {
+            string path = Path.GetFullPath(Filename);
+            var wb = new Workbook(this, Read(path), path, Path.GetFileName(path));
+            open.Add(wb);
+            return wb;
+        }
+
         internal void Remove(Workbook wb) { open.Remove(wb); }
 
         private static IWorkbook Read(string path)

@@ -41,10 +41,10 @@ namespace WellaBex.Excel.Reporting
         /// </summary>
         [LCIDConversion(1)]
         [DispId(181)]
-        Workbook Add(object Template);
+        _Workbook Add(object Template);
 
         [DispId(0)]
-        Workbook this[object Index] {get;}
+        _Workbook this[object Index] {get;}
     }
 
     [ComImport, Guid("000208D5-0000-0000-C000-000000000046"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]

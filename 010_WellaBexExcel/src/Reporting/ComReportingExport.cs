@@ -1,4 +1,3 @@
-using NDetails.RPT;
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -42,6 +41,23 @@ namespace WellaBex.Excel.Reporting
                 v.Dispose();
             }
             dict.Clear();
+        }
+
+        /// <summary>
+        /// Releases only real COM objects: an Excel made without COM (a managed host found by its
+        /// ProgId) hands out plain objects, which Marshal.ReleaseComObject refuses.
+        /// </summary>
+        static class Marshal
+        {
+            public static object GetActiveObject(string progID)
+            {
+                return System.Runtime.InteropServices.Marshal.GetActiveObject(progID);
+            }
+
+            public static int ReleaseComObject(object o)
+            {
+                return System.Runtime.InteropServices.Marshal.IsComObject(o) ? System.Runtime.InteropServices.Marshal.ReleaseComObject(o) : 0;
+            }
         }
 
         /// <summary>
@@ -115,7 +131,7 @@ namespace WellaBex.Excel.Reporting
             }
             if (app == null)
             {
-                app = (Excel._Application)Activator.CreateInstance(Type.GetTypeFromProgID("Excel.Application"));
+                app = (Excel._Application)Microsoft.VisualBasic.Interaction.CreateObject("Excel.Application");
             }
 
             var wbs = app.Workbooks;
@@ -145,7 +161,7 @@ namespace WellaBex.Excel.Reporting
                 }
                 if (wb == null)
                 {
-                    wb = (Excel._Workbook)Marshal.BindToMoniker(sourcePath);
+                    wb = wbs.Open(sourcePath);
                 }
             }
             // Only the application and collection references are released here. The workbook

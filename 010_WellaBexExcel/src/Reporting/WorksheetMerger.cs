@@ -602,7 +602,7 @@ namespace WellaBex.Excel.Reporting
             }
             using (keyValuesTable)
             {
-                DataView dtView = (keyValuesTable ?? dt).AsDataView();
+                DataView dtView = new DataView(keyValuesTable ?? dt);
                 using (dtView)
                 {
                     dtView.Sort = currentLevel.Sort;
