@@ -172,10 +172,10 @@ Public Class ActionHelper
                 ' rows per sheet.
                 If dt.Rows.Count > 65000 Then
                     fext = "xlsx"
-                    workbookTyp = Excel.ExcelWorkbookFormat.Xlsx
+                    workbookTyp = Excel.ExcelWorkbookFormat.Excel2007
                 Else
                     fext = "xls"
-                    workbookTyp = Excel.ExcelWorkbookFormat.Xls
+                    workbookTyp = Excel.ExcelWorkbookFormat.Legacy2003
                 End If
                 ' Hour 14, minute 5, second 9 give the suffix _14_05_09. Two exports in the
                 ' same second map to the same file name.

@@ -20,7 +20,7 @@ Imports DevExpress.XtraEditors
 Imports ggrd = WellaBex.WinControls.Integration.GridGroups
 Imports tcbx = WellaBex.WinControls.Integration.TextComboBoxItemCollection
 Imports dbcb = WellaBex.WinControls.Integration.DbControlBinder
-Public Class WellaBexApp
+Partial Public Class WellaBexApp
 
 
     ''' <summary>

@@ -37,12 +37,12 @@ Partial Class MyApplication
     Private Sub CreateMainForm()
         Try
             Dim ProductAttrs As Object() = Assembly.GetExecutingAssembly().GetCustomAttributes(GetType(AssemblyProductAttribute), False)
-            Dim AppMode As WellaBexAppMode = WellaBexAppMode.Student
+            Dim AppMode As WellaBexAppMode = WellaBexAppMode.PE
             ' Teacher mode only when the product name matches "Wellabex", optional whitespace,
             ' then "TE", in any case, e.g. "WellaBex TE". Because the pattern is unanchored,
-            ' "WellabexTEST" also matches. A missing attribute means Student.
+            ' "WellabexTEST" also matches. A missing attribute means PE.
             If ProductAttrs.Count > 0 AndAlso Regex.IsMatch(DirectCast(ProductAttrs(0), AssemblyProductAttribute).Product, "Wellabex\s*TE", RegexOptions.IgnoreCase) Then
-                AppMode = WellaBexAppMode.Teacher
+                AppMode = WellaBexAppMode.TE
             End If
 
             Dim frm = WellaBexApp.Initialize(AppMode)
