@@ -8,11 +8,14 @@ namespace WellaBex.CommonData
         /// <summary>
         /// No extra shared permission check
         /// </summary>
-        NotRequired = 0,
+        Disabled = 0,
+        Never = Disabled,
+        Unknown = Disabled,
+        None = Disabled,
         /// <summary>
         /// Creator can Full, others have Read-only
         /// </summary>
-        RequiredVeryStrict = 1,
+        Always = 1,
         /// <summary>
         /// Creator and Manager Full, others Read-only
         /// </summary>
