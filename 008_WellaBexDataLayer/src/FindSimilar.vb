@@ -9,6 +9,24 @@ Public Interface IBatchAccumulator
     Function MarkStartBatch(ByVal noRefresh As Boolean) As IDisposable
     ReadOnly Property IsBatch() As Boolean
 
+    ''' <summary>
+    ''' Refreshes the object from the database, or queues it while a batch is open.
+    ''' </summary>
+    Sub Refresh(ByVal obj As IBusinessObject)
+
+    ''' <summary>
+    ''' Records that the object with this id was saved (isNew: inserted), so its cached snapshot is rebuilt.
+    ''' </summary>
+    Sub RegisterUpdateContact(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateAccount(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateTask(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateCampaign(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateCase(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateLead(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateSale(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateOpportunity(ByVal id As Guid, ByVal isNew As Boolean)
+    Sub RegisterUpdateQuotation(ByVal id As Guid, ByVal isNew As Boolean)
+
 End Interface
 
 Public Interface IDbReaderOperations

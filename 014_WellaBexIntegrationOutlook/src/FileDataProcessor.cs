@@ -65,7 +65,7 @@ namespace WellaBex.Integration.Outlook
 				using (var converter = GCF.ServiceMap.CreateService<IAttachmentConverterService>())
 				{
 					// The second argument to AddRange is passed as true.
-					foreach (var each in converter.AddRange(source, true))
+					foreach (var each in converter.AddRange(source.Select(f => (IAttachmentData)new FileDataProcessor(f)), true))
 					{
 						yield return each;
 					}

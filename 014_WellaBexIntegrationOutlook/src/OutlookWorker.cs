@@ -11,7 +11,7 @@ using System.Threading;
 using System.Windows.Forms;
 using System.Xml;
 using Microsoft.Win32;
-using static GCF;
+using static WellaBex.GCF;
 
 using WellaBex.Integration.Outlook.OutlookSync;
 using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
@@ -703,10 +703,10 @@ namespace WellaBex.Integration.Outlook
             {
                 // The registration is probed only when no application object is held. The flags
                 // returned are fixed.
-                var strType = Type.GetTypeFromProgID("Outlook.Application");
+                var strType = Marshal.GetTypeFromProgID("Outlook.Application");
                 if (strType == null) throw new InvalidOperationException("Outlook application not found");
             }
-            var result = AvailableFunctionality.SyncObjects | AvailableFunctionality.SendMail | AvailableFunctionality.DisplayMeeting;
+            var result = AvailableFunctionality.Outlook | AvailableFunctionality.PartialGetItems;
             return result;
         }
 
@@ -719,7 +719,7 @@ namespace WellaBex.Integration.Outlook
             LogService.LogInformation("IsRunning call received");
             try
             {
-                var strType = Type.GetTypeFromProgID("Outlook.Application");
+                var strType = Marshal.GetTypeFromProgID("Outlook.Application");
                 if (strType == null) throw new InvalidOperationException("Outlook application not found");
                 OpenConnection();
                 return true;
@@ -882,6 +882,7 @@ namespace WellaBex.Integration.Outlook
                     throw new Exception("Problem: should have called LotusNotes worker");
                 }
 
+                EnsureOutlookApp();
                 using (SendMailStrategyInlineSession inlineSession = new SendMailStrategyInlineSession())
                 {
                     inlineSession.Init(GetMapiSession());
@@ -1356,7 +1357,7 @@ namespace WellaBex.Integration.Outlook
             try
             {
                 //for a meeting organized by the current user the organizer has to be excluded
-                isExchangeMeeting = (int)ComHelper.GetProperty(comItem, "ResponseStatus") == (int)OlResponseStatus.olResponseOrganized;
+                isExchangeMeeting = (int)ComHelper.GetProperty(comItem, "ResponseStatus") == (int)olResponseStatus.olResponseOrganized;
             }
             catch
             {
@@ -1381,7 +1382,7 @@ namespace WellaBex.Integration.Outlook
         {
 
             var result = new List<EmailRecipientInfo>();
-            EmailRecipientInfo? organizerNative = null;
+            EmailRecipientInfo organizerNative = null;
             int count = (int)GetProperty(recipients, "Count");
             for (int j = 1; j <= count; j++)
             {
@@ -1434,7 +1435,7 @@ namespace WellaBex.Integration.Outlook
                     {
                         ignoreCurrent = true;
                     }
-                    else if (!organizerNative.HasValue)
+                    else if (organizerNative == null)
                     {
                         //organizer is added as the last one
                         organizerNative = rec;
@@ -1492,9 +1493,9 @@ namespace WellaBex.Integration.Outlook
                 }
                 Marshal.ReleaseComObject(comRec);
             }
-            if (organizerNative.HasValue)
+            if (organizerNative != null)
             {
-                result.Add(organizerNative.Value);
+                result.Add(organizerNative);
             }
             return result;
         }
@@ -1719,7 +1720,7 @@ namespace WellaBex.Integration.Outlook
                     Type strType = null;
                     foreach (var n in associatedNames)
                     {
-                        strType = Type.GetTypeFromProgID(n);
+                        strType = Marshal.GetTypeFromProgID(n);
                         if (strType != null)
                         {
                             break;
@@ -2030,7 +2031,7 @@ namespace WellaBex.Integration.Outlook
                             {
                                 foreach (var tstap in outlook.Appointments)
                                 {
-                                    if (tstap.Sensitivity.GetValueOrDefault(Sensitivity.dynPublic) != Sensitivity.dynPublic)
+                                    if (tstap.Sensitivity.GetValueOrDefault(Sensitivity.Normal) != Sensitivity.Normal)
                                     {
                                         tstap.Body = "(unavailable)";
                                         tstap.Subject = "(unavailable)";
@@ -2186,9 +2187,9 @@ namespace WellaBex.Integration.Outlook
         {
             OutlookSyncContextInfoProcessor ctx = new OutlookSyncContextInfoProcessor(context);
 
-            responseContacts = default(ObjectResponseInfo);
-            responseTasks = default(ObjectResponseInfo);
-            responseAppointments = default(ObjectResponseInfo);
+            responseContacts = new ObjectResponseInfo();
+            responseTasks = new ObjectResponseInfo();
+            responseAppointments = new ObjectResponseInfo();
             EmailManager eman = null;
             SendEmailSettings settings = SendEmailSettings.Load() ?? new SendEmailSettings();
             try

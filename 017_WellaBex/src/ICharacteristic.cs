@@ -5,9 +5,9 @@ namespace WellaBex
     /// <summary>
     /// A named characteristic (account or contact type, product) that accounts and contacts are tagged with.
     /// </summary>
-    public interface ICharacteristic : IHasId
+    public interface ICharacteristic : IHasId, IHasName
     {
-        string Name { get; }
+        new string Name { get; }
         string Description { get; }
         Guid GetId();
     }

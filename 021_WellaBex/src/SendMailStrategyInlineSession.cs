@@ -77,8 +77,8 @@ namespace WellaBex
 
         public WellaBex.Integration.Outlook.ComImport._TaskItem CreateTaskRequest(MeetingRequestProcessor request, bool autoSend)
         {
-            var mail = (WellaBex.Integration.Outlook.ComImport._TaskItem)RunMethod(OutlookApp, "CreateItem", WellaBex.Integration.Outlook.olItemType.olTaskItem);
-            mail.Status = WellaBex.Integration.Outlook.olTaskStatus.olTaskNotStarted;
+            var mail = (WellaBex.Integration.Outlook.ComImport._TaskItem)RunMethod(OutlookApp, "CreateItem", WellaBex.olItemType.olTaskItem);
+            mail.Status = (int)WellaBex.Integration.Outlook.olTaskStatus.olTaskNotStarted;
             // explicitly set to the request date only; the submitter may
             // want to get updates at certain time of the day
             mail.StartDate = request.Start.Date;
@@ -101,10 +101,10 @@ namespace WellaBex
 
         public WellaBex.Integration.Outlook.ComImport._AppointmentItem CreateMeeting(MeetingRequestProcessor request, bool autoSend)
         {
-            var mail = (WellaBex.Integration.Outlook.ComImport._AppointmentItem)RunMethod(OutlookApp, "CreateItem", WellaBex.Integration.Outlook.olItemType.olAppointmentItem);
+            var mail = (WellaBex.Integration.Outlook.ComImport._AppointmentItem)RunMethod(OutlookApp, "CreateItem", WellaBex.olItemType.olAppointmentItem);
             // Setting olMeeting makes the appointment a meeting request that can carry recipients,
             // not a plain calendar entry.
-            mail.MeetingStatus = WellaBex.Integration.Outlook.olMeetingStatus.olMeeting;
+            mail.MeetingStatus = (int)WellaBex.olMeetingStatus.olMeeting;
             mail.Location = request.Location;
             mail.Start = request.Start;
             mail.End = request.End;
@@ -238,7 +238,7 @@ namespace WellaBex
                     {
                         switch (this._mailClass)
                         {
-                            case WellaBex.Integration.Outlook.MailClass.MailItem:
+                            case WellaBex.MailClass.MailItem:
                                 // A mail item counts as inbound only when ReceivedByName is
                                 // non-empty. Other mail classes, or any COM failure, report false.
                                 if (!string.IsNullOrEmpty((string)GetProperty(ComObject, "ReceivedByName")))
@@ -266,7 +266,7 @@ namespace WellaBex
                     {
                         switch (this._mailClass)
                         {
-                            case WellaBex.Integration.Outlook.MailClass.MailItem:
+                            case WellaBex.MailClass.MailItem:
                                 result.Name = (string)GetProperty(ComObject, "SenderName");
                                 result.Email = (string)GetProperty(ComObject, "SenderEmailAddress");
                                 break;

@@ -970,7 +970,7 @@ namespace WellaBex
                             // A name without an extension makes Substring(1) throw.
                             var mimetype = String.Format("image/{0}", new FileInfo(fname).Extension.Substring(1));
                             Attachment a = null;
-                            foreach (var fi in FileDataProcessor.GetFiles(image))
+                            foreach (var fi in FileDataProcessor.GetFiles(new[] { image }))
                             {
                                 a = attachments.Add(fi.FullName, Type.Missing, Type.Missing, Type.Missing);
                                 a[PR_ATTACH_MIME_TAG_A] = mimetype;

@@ -139,14 +139,14 @@ namespace WellaBex.OutlookManager
         {
             try
             {
-                worker.OpenConnection();
+                if (worker != null) worker.OpenConnection();
 
                 // Connect using the default Outlook
                 object app;
 
                 // .NET way of connecting (no extra assembly references needed)
                 app = Activator.CreateInstance(
-                    Type.GetTypeFromProgID("Outlook.Application"));
+                    Marshal.GetTypeFromProgID("Outlook.Application"));
 
                 _outlookObj = app;
 
@@ -254,7 +254,7 @@ namespace WellaBex.OutlookManager
                         new ObjectInfoUpdate() { Restrictions = restr },
                         new ObjectInfoUpdate() { Restrictions = restr },
                         items.Contacts, items.Tasks, items.Appointments,
-                        ref contactsResponse, ref tasksResponse, ref appointmentsResponse);
+                        out contactsResponse, out tasksResponse, out appointmentsResponse);
                 }
             }
             catch (Exception ex)

@@ -212,6 +212,10 @@ Friend NotInheritable Class FakeDbFactory
         Return ex.Message = "duplicate key"
     End Function
 
+    Public Function GetWellKnownExceptionMessage(ex As Exception) As Exception Implements IDbExceptionHandler.GetWellKnownExceptionMessage
+        Return Nothing
+    End Function
+
     Public ReadOnly Property DbFactoryType As DbFactoryType Implements IDbFactory.DbFactoryType
         Get
             Return DbFactoryType.SqlServer

@@ -29,6 +29,12 @@ namespace WellaBex.LocalDb.Tests
             public event PropertyChangedEventHandler PropertyChanged;
             public void RegisterCoObject(IBusinessCoObject coObject) { CoObject = coObject; }
             public void SetDirty() { DirtyCount++; }
+            public bool OkToDataFetch { get; set; }
+            public int Seed => 0;
+            public void SetAsyncLoadingState(object loader, AsyncLoadingState state) { }
+            public AsyncLoadingState QueryAsyncLoadState(int viewerId) { return AsyncLoadingState.None; }
+            public System.Collections.IEnumerable GetDetails() { return null; }
+            public bool RefreshSubObject(object sourceObject) { return false; }
         }
 
         [Fact]

@@ -8,8 +8,7 @@ namespace WellaBex.Integration.Outlook.OutlookSync
     using System.Runtime.Serialization.Json;
     using System.Text.RegularExpressions;
     using WellaBex;
-    using WellaBex.GCF;
-    using WellaBex.GCF.Properties;
+    using static WellaBex.GCF;
     using WellaBex.Integration.Outlook.ComImport;
     using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
     using Redemption;
@@ -41,7 +40,7 @@ namespace WellaBex.Integration.Outlook.OutlookSync
     /// Wraps an OutlookItemBase and maps its essential fields between the item and COM objects;
     /// every property reads and writes the wrapped item.
     /// </summary>
-    public abstract class OutlookItemBaseProcessor : IHasId
+    public abstract partial class OutlookItemBaseProcessor : IHasId
     {
         readonly OutlookItemBase item;
 
@@ -286,9 +285,9 @@ namespace WellaBex.Integration.Outlook.OutlookSync
                         {
                             foreach (var r in ea.ExtraValidationResults)
                             {
-                                // Ok and MustSkip never get their own field set, so GetByLevel
+                                // CanImportAll and MustSkip never get their own field set, so GetByLevel
                                 // yields nothing for them.
-                                if (r != ItemValidateResult.Ok && r != ItemValidateResult.MustSkip)
+                                if (r != ItemValidateResult.CanImportAll && r != ItemValidateResult.MustSkip)
                                 {
                                     HashSet<PropertyInfo> lst;
                                     if (mi.AdditionalMappings.ContainsKey(r))

@@ -1,5 +1,5 @@
 using System;
-using WellaBex.GCF;
+using static WellaBex.GCF;
 using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
 
 namespace WellaBex.Integration.Outlook.OutlookSync

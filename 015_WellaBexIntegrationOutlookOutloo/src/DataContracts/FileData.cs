@@ -11,6 +11,21 @@ namespace WellaBex.Integration.Outlook.OutlookSync.DataContracts
     [DataContract(Name = "FileData", Namespace = "http://schemas.datacontract.org/2004/07/WellaBex.Integration.Outlook")]
     public class FileData
     {
+        public FileData()
+        {
+        }
+
+        /// <summary>
+        /// The file of an e-mail image or attachment: read from its path when it has one, else its bytes
+        /// under its name.
+        /// </summary>
+        public FileData(WellaBex.CommonData.ImageData data)
+        {
+            if (data == null) throw new ArgumentNullException("data");
+            FileName = string.IsNullOrEmpty(data.FilePath) ? data.FileName : data.FilePath;
+            FileBytes = string.IsNullOrEmpty(data.FilePath) ? data.FileBytes : null;
+        }
+
         [DataMember]
         public string FileName { get; set; }
 

@@ -361,7 +361,7 @@ namespace WellaBex.Integration
             if (up != null)
             {
                 SetProperty(up, "Value", value);
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(up);
+                Marshal.ReleaseComObject(up);
             }
         }
 

@@ -45,11 +45,11 @@ namespace WellaBex.Integration.Outlook
 
         public static SendEmailResponse CreateFailure(Exception ex, string contactEmail)
         {
-            return CreateFailure(SendEmailErrorCode.Failure, string.Format("Error sending email to '{0}': {1}", contactEmail, GetErrorMessage(ex)));
+            return CreateFailure(SendEmailErrorCode.RuntimeError, string.Format("Error sending email to '{0}': {1}", contactEmail, GetErrorMessage(ex)));
         }
         public static SendEmailResponse CreateFailure(Exception ex)
         {
-            return CreateFailure(SendEmailErrorCode.Failure, GetErrorMessage(ex));
+            return CreateFailure(SendEmailErrorCode.RuntimeError, GetErrorMessage(ex));
         }
         /// <summary>
         /// Rejects Success and Unknown because a failure must carry a failing code, and rejects a

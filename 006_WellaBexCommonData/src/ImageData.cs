@@ -1,0 +1,18 @@
+using System;
+
+namespace WellaBex.CommonData
+{
+    /// <summary>
+    /// A file put into an e-mail (an attachment or an inline image): a path on disk, or the bytes
+    /// themselves with the name to show.
+    /// </summary>
+    [Serializable]
+    public class ImageData
+    {
+        public string FilePath { get; set; }
+
+        public byte[] FileBytes { get; set; }
+
+        public string FileName { get; set; }
+    }
+}
