@@ -9,7 +9,7 @@ runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.ex
 passed=0; failed=0
 for dll in tests/*/bin/Debug/*.Tests.dll; do
   [ -f "$dll" ] || continue
-  out=$(MONO_IOMAP=all xvfb-run -a mono "$runner" "$dll" -parallel none 2>&1)
+  out=$(MONO_IOMAP=all timeout 900 xvfb-run -a mono "$runner" "$dll" -parallel none 2>&1)
   echo "$out"
   line=$(echo "$out" | grep -Eo 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' | tail -1)
   if [ -z "$line" ]; then failed=$((failed + 1)); continue; fi

@@ -46,35 +46,41 @@ Partial Public Class Account
     ''' </summary>
     Private _creation As Date = Date.Now
     Private _lastedit As Date = Date.Now
-    Private _attachmentsAsync As ReadValueDataLoader(Of AccountAttachments, Guid) = Me.NewAsyncLoader(Of AccountAttachments)(AccountAttachments.Loading, AddressOf FetchAttachments)
-    Private _objectAttachmentsAsync As ReadValueDataLoader(Of ObjectAttachments, Guid) = Me.NewAsyncLoader(Of ObjectAttachments)(ObjectAttachments.Loading, AddressOf FetchObjectAttachments)
+    Private _attachmentsAsync As AsyncLoader(Of AccountAttachments, Guid) = Me.NewAsyncLoader(Of AccountAttachments)(AccountAttachments.Loading, AddressOf FetchAttachments)
+    Private _objectAttachmentsAsync As AsyncLoader(Of ObjectAttachments, Guid) = Me.NewAsyncLoader(Of ObjectAttachments)(ObjectAttachments.Loading, AddressOf FetchObjectAttachments)
     ''' <summary>
     ''' The wrapper shares the same two loaders used by AttachmentsAsyncHasData and
     ''' ObjectAttachments.
     ''' </summary>
     Private attachmentsWrapper As IAttachmentsCollectionWrapper = New AttachmentsCollectionWrapper(Of AccountAttachments)(_objectAttachmentsAsync, _attachmentsAsync)
     Private _objectAttachments As ObjectAttachments = Nothing
-    Private _branches As Branches = Nothing
-    Private _branchesAsync As ReadValueDataLoader(Of Branches, Guid) = Me.NewAsyncLoader(Of Branches)(Branches.Loading, AddressOf FetchBranches)
-    Private _accountTypes As AccountAccountTypes = Nothing
-    Private _accountProducts As AccountAccountProducts = Nothing
+    Friend _branches As Branches = Nothing
+    Private _branchesAsync As AsyncLoader(Of Branches, Guid) = Me.NewAsyncLoader(Of Branches)(Branches.Loading, AddressOf FetchBranches)
+    Friend _accountTypes As AccountAccountTypes = Nothing
+    Friend _accountProducts As AccountAccountProducts = Nothing
     Private _notes As AccountNotes = Nothing
-    Private _notesAsync As ReadValueDataLoader(Of AccountNotes, Guid) = Me.NewAsyncLoader(Of AccountNotes)(AddressOf AccountNotes.Loading, AddressOf FetchNotes)
-    Private _optionDatas As AccountOptionDatas = Nothing
+    Private _notesAsync As AsyncLoader(Of AccountNotes, Guid) = Me.NewAsyncLoader(Of AccountNotes)(AddressOf AccountNotes.Loading, AddressOf FetchNotes)
+    Friend _optionDatas As AccountOptionDatas = Nothing
     Private _detailDatas As AccountDetailDatas = Nothing
     Private _tabDatas As AccountTabDatas = Nothing
+    Private _coords As Coords = Nothing
+    ''' <summary>
+    ''' Set by a deep solidify: the next save writes types, products and detail values even when
+    ''' they did not change.
+    ''' </summary>
+    Private needSolidify As Boolean
     Private _owner As UserInfo = Nothing
     Private _contacts As Contacts = Nothing
     Private _opportunities As Opportunities = Nothing
-    Private _opportunitiesAsync As ReadValueDataLoader(Of Opportunities, Guid) = Me.NewAsyncLoader(Of Opportunities)(Opportunities.Loading, AddressOf FetchOpportunities)
+    Private _opportunitiesAsync As AsyncLoader(Of Opportunities, Guid) = Me.NewAsyncLoader(Of Opportunities)(Opportunities.Loading, AddressOf FetchOpportunities)
     Private _quotations As Quotations = Nothing
-    Private _quotationsAsync As ReadValueDataLoader(Of Quotations, Guid) = Me.NewAsyncLoader(Of Quotations)(Quotations.Loading, AddressOf FetchQuotations)
+    Private _quotationsAsync As AsyncLoader(Of Quotations, Guid) = Me.NewAsyncLoader(Of Quotations)(Quotations.Loading, AddressOf FetchQuotations)
     Private _sales As Sales = Nothing
-    Private _salesAsync As ReadValueDataLoader(Of Sales, Guid) = Me.NewAsyncLoader(Of Sales)(Sales.Loading, AddressOf FetchSales)
+    Private _salesAsync As AsyncLoader(Of Sales, Guid) = Me.NewAsyncLoader(Of Sales)(Sales.Loading, AddressOf FetchSales)
     Private _subs As Accounts = Nothing
-    Private _subsAsync As ReadValueDataLoader(Of Accounts, Guid) = Me.NewAsyncLoader(Of Accounts)(Accounts.Loading, AddressOf FetchSubs)
+    Private _subsAsync As AsyncLoader(Of Accounts, Guid) = Me.NewAsyncLoader(Of Accounts)(Accounts.Loading, AddressOf FetchSubs)
     Private _relationships As Relationships = Nothing
-    Private _contactsAsync As ReadValueDataLoader(Of Contacts, Guid) = Me.NewAsyncLoader(Of Contacts)(Contacts.Loading, AddressOf FetchContacts)
+    Private _contactsAsync As AsyncLoader(Of Contacts, Guid) = Me.NewAsyncLoader(Of Contacts)(Contacts.Loading, AddressOf FetchContacts)
 
     ''' <summary>
     ''' The private wrappers read and write _info directly without change notification. Loading
@@ -1383,7 +1389,7 @@ Partial Public Class Account
         Me.MarkAsChild()
     End Sub
 
-    Public ReadOnly Property IsLoading As Boolean
+    Public ReadOnly Property IsLoading As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get
@@ -2498,9 +2504,25 @@ Partial Public Class Account
         Return Me.Notes
     End Function
 
+    ''' <summary>
+    ''' The most recent note by its date; Nothing when the account has none.
+    ''' </summary>
+    Private Function GetLastNote() As IObjectNote Implements INoteContainer.GetLastNote
+        Return GetAllNotes1().OrderByDescending(Function(note) note.NoteDate).FirstOrDefault()
+    End Function
+
 #End Region
 
 #Region " IContactTasksContainer Implementation "
+
+    ''' <summary>
+    ''' The tasks and activities of the account's contacts, kept in one list that bound views follow.
+    ''' </summary>
+    Public ReadOnly Property AllActivities() As IList(Of Object) Implements IContactTasksContainer.AllActivities
+        Get
+            Return EnsureActivitiesCollection()
+        End Get
+    End Property
 
     Private Function GetActivities() As IBusinessCollection(Of Activity)
         Return Nothing

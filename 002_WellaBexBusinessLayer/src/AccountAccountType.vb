@@ -285,7 +285,7 @@ Public Class AccountAccountTypes
     ''' <summary>
     ''' Yields the type ids of the current items. Items waiting in DeletedList are not included.
     ''' </summary>
-    Public Function GetIds() As System.Collections.Generic.IEnumerable(Of System.Guid)
+    Public Function GetIds() As System.Collections.Generic.IEnumerable(Of System.Guid) Implements ITypeList.GetIds
         Return From x In Me _
             Select CType(x.GetId(), System.Guid)
     End Function
@@ -300,14 +300,14 @@ Public Class AccountAccountTypes
         MyBase.ClearItems()
     End Sub
 
-    Public Sub Assign(ByVal accountTypeId As Guid)
+    Public Sub Assign(ByVal accountTypeId As Guid) Implements ITypeList.Assign
         ' Assigning an id that is already present does nothing, so this method never adds the
         ' same type twice. A type that is only in DeletedList is added again as a new item.
         If Not Contains(accountTypeId) Then
             Add(AccountAccountType.NewAccountAccountType(accountTypeId))
         End If
     End Sub
-    Public Overloads Sub Remove(ByVal accountTypeId As Guid)
+    Public Overloads Sub Remove(ByVal accountTypeId As Guid) Implements ITypeList.Remove
         For Each account As AccountAccountType In Me
             If account.AccountTypeId = accountTypeId Then
                 ' Only the first match is removed. The loop exits at once because the
@@ -317,7 +317,7 @@ Public Class AccountAccountTypes
             End If
         Next
     End Sub
-    Public Overloads Function Contains(ByVal accountTypeId As Guid) As Boolean
+    Public Overloads Function Contains(ByVal accountTypeId As Guid) As Boolean Implements ITypeList.Contains
         For Each account As AccountAccountType In Me
             If account.AccountTypeId = accountTypeId Then Return True
         Next

@@ -377,7 +377,7 @@ Public NotInheritable Class AccountAttachment
 
     Private _isLoading As Boolean
 
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

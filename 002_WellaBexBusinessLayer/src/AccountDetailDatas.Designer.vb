@@ -13,7 +13,7 @@ Partial Public Class AccountDetailData
     Private _detailDataId As Guid = Guid.Empty
     Private _detailFieldId As Guid = Guid.Empty
     Public Overrides Function Clone(ByVal newAccountID As Guid) As AccountDetailData
-        Dim copy As AccountDetailData = Me.Clone()
+        Dim copy As AccountDetailData = DirectCast(Me.MemberwiseClone(), AccountDetailData)
         copy._accountId = newAccountID
         Return copy
     End Function
@@ -50,6 +50,18 @@ Partial Public Class AccountDetailData
     Private _fieldType As String = String.Empty
     Private _fieldFormat As String = String.Empty
     Private _fieldDropDownValues As String = String.Empty
+    Private _splitDDV As String()
+    Private _sortOrder As Integer
+    Private _enabled As Boolean
+    ''' <summary>
+    ''' The scope stamp of the last save of the owning account.
+    ''' </summary>
+    Private _detailsStamp As Date
+    ''' <summary>
+    ''' While an account saves this value (Update), the row written is kept in _lastDetailData.
+    ''' </summary>
+    <NonSerialized()> Private _collectDetailData As Boolean
+    <NonSerialized()> Private _lastDetailData As DataLayer.TAccountDetailData
 
     Public Overrides ReadOnly Property FieldName() As String
         Get

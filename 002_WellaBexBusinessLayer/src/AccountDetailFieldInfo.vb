@@ -34,14 +34,14 @@ Public Class AccountDetailFieldInfo
 
 
     Private _dataType As String = String.Empty
-    Public ReadOnly Property DataType() As String Implements IFieldInfo.DataType, ILegacyFieldInfo.DataType
+    Public ReadOnly Property DataType() As String Implements ILegacyFieldInfo.DataType
         Get
             Return _dataType
         End Get
     End Property
 
     Private _dataFormat As String = String.Empty
-    Public ReadOnly Property DataFormat() As String Implements IFieldInfo.DataFormat, ILegacyFieldInfo.DataFormat
+    Public ReadOnly Property DataFormat() As String Implements ILegacyFieldInfo.DataFormat
         Get
             ' column type holds no formatting information - therefore we suppress data format.
             Select Case UserFieldsHelper.GetDatabaseFieldType(Me)
@@ -58,7 +58,7 @@ Public Class AccountDetailFieldInfo
     End Property
 
     Private _dropDownValues As String = String.Empty
-    Public ReadOnly Property DropDownValues() As String Implements IFieldInfo.DropDownValues, ILegacyFieldInfo.DropDownValues
+    Public ReadOnly Property DropDownValues() As String
         Get
             Return _dropDownValues
         End Get
@@ -68,7 +68,7 @@ Public Class AccountDetailFieldInfo
     ''' does not change after fetch.
     ''' </summary>
     Private _list As String()
-    Public ReadOnly Property DropDownValueList() As List(Of String) Implements IFieldInfo.DropDownValueList, ILegacyFieldInfo.DropDownValueList
+    Public ReadOnly Property DropDownValueList() As List(Of String)
         Get
             Dim result As New List(Of String)
             ' The list always starts with an empty entry so a drop-down can show no selection.
@@ -101,21 +101,21 @@ Public Class AccountDetailFieldInfo
     End Function
 
     Private _description As String = String.Empty
-    Public ReadOnly Property Description() As String Implements IFieldInfo.Description, ILegacyFieldInfo.Description
+    Public ReadOnly Property Description() As String
         Get
             Return _description
         End Get
     End Property
 
     Private _order As Integer = 0
-    Public ReadOnly Property Order() As Integer Implements IFieldInfo.Order, ILegacyFieldInfo.Order
+    Public ReadOnly Property Order() As Integer
         Get
             Return _order
         End Get
     End Property
 
     Private _enabled As Boolean = True
-    Public ReadOnly Property Enabled() As Boolean Implements IFieldInfo.Enabled, ILegacyFieldInfo.Enabled
+    Public ReadOnly Property Enabled() As Boolean Implements ILegacyFieldInfo.Enabled
         Get
             Return _enabled
         End Get
@@ -155,13 +155,13 @@ Public Class AccountDetailFieldInfo
         Return _name
     End Function
 
-    Public ReadOnly Property FieldId() As System.Guid Implements WellaBex.IFieldInfo.FieldId
+    Public ReadOnly Property FieldId() As System.Guid Implements IFieldInfo.FieldId
         Get
             Return _accountDetailFieldId
         End Get
     End Property
 
-    Public ReadOnly Property FieldType() As String Implements WellaBex.CommonData.IDescriptorInfo.FieldType, IFieldInfo.FieldType
+    Public ReadOnly Property FieldType() As String Implements IFieldInfo.FieldType
         Get
             Return _dataType
         End Get

@@ -149,6 +149,18 @@ Partial Public Class AccountInfo
         addressAssigned = True
     End Sub
 
+    ''' <summary>
+    ''' Takes the address of the branch row dr is on (branch rows keep the postal code in
+    ''' "ZipCode"); with no row the account has no address, and Address does not look it up.
+    ''' </summary>
+    Friend Sub ReadAddressFromBranch(ByVal dr As SafeDataReader)
+        If dr Is Nothing Then
+            AssignAddress(New ContactAddress())
+        Else
+            AssignAddress(New ContactAddress(TAddress.Read(dr, "", True, AddressFormatVersion.Version0)))
+        End If
+    End Sub
+
     Public Sub New(ByVal acc As Account)
         _accountId = acc.AccountId
         _name = acc.Name

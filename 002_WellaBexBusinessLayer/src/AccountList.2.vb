@@ -1,4 +1,3 @@
-<Serializable()> _
 Partial Public Class AccountList
     Inherits CslaReadOnlyComboCollection(Of AccountList, AccountInfo)
 

@@ -326,7 +326,7 @@ Public NotInheritable Class AccountNote
     End Sub
 
     Private _isLoading As Boolean
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

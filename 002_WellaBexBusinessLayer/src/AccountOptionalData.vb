@@ -53,12 +53,12 @@ Public Class AccountOptionData
             Return _optionDataId
         End Get
     End Property
-    Public ReadOnly Property FieldName() As String Implements ICustomFieldRef.FieldName
+    Public ReadOnly Property FieldName() As String Implements ILegacyDetailData.FieldName
         Get
             Return _fieldName
         End Get
     End Property
-    Public ReadOnly Property FieldType() As String
+    Public ReadOnly Property FieldType() As String Implements ILegacyDetailData.FieldType
         Get
             Return _fieldType
         End Get
@@ -81,7 +81,7 @@ Public Class AccountOptionData
             Return result
         End Get
     End Property
-    Public Property Data() As String
+    Public Property Data() As String Implements ILegacyDetailData.Data
         Get
             ' A drop-down value that is not among the choices is cleared on read. This does not
             ' call PropertyHasChanged, so the object does not become dirty.

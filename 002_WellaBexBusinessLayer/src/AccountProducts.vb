@@ -135,7 +135,7 @@ Public Class AccountProducts
         MyBase.Remove(DirectCast(c, AccountProduct))
     End Sub
 
-    Public Shadows Sub Save()
+    Public Shadows Sub Save() Implements ICharacteristicCollection.Save
         MyBase.Save()
     End Sub
 

@@ -39,7 +39,7 @@ Public Class AccountType
     Private _accountTypeId As Guid = Guid.Empty
 
 
-    Public Property Name() As String
+    Public Property Name() As String Implements ICharacteristic.Name
         Get
             Return _name
         End Get
@@ -56,7 +56,7 @@ Public Class AccountType
     Private _name As String = String.Empty
 
 
-    Public Property Description() As String Implements IOrderedEditableDetail.Description
+    Public Property Description() As String Implements IOrderedEditableDetail.Description, ICharacteristic.Description
         Get
             Return _description
         End Get
@@ -275,7 +275,7 @@ Public Class AccountType
         Return _name
     End Function
 
-    Public Function GetId() As Guid
+    Public Function GetId() As Guid Implements ICharacteristic.GetId
         Return _accountTypeId
     End Function
 

@@ -174,7 +174,7 @@ Public Class AccountTypes
         MyBase.Remove(DirectCast(c, AccountType))
     End Sub
 
-    Shadows Sub Save()
+    Shadows Sub Save() Implements ICharacteristicCollection.Save
         MyBase.Save()
     End Sub
 

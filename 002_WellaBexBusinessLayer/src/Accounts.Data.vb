@@ -25,9 +25,9 @@ Partial Public Class Accounts
   Public Shared Function GetAllAccounts(ByVal queryParameters As IReportingParameters) As System.Data.DataTable
     ' Type and product column names come from the snapshot helper, so the report query uses the
     ' same naming as the cached snapshot.
-    Dim typeFields As String = Services.AccountsSnapshotHelper.TransformFieldName(Services.AccountsSnapshotHelper.PROPID_MULTITYPE_TYPES, True)
-    Dim productFields As String = Services.AccountsSnapshotHelper.TransformFieldName(Services.AccountsSnapshotHelper.PROPID_MULTITYPE_PRODUCTS, True)
-    Return TAccounts.SelectAllAccounts(Services.AccountsSnapshotHelper.GetCustomFields(False), typeFields, productFields, queryParameters)
+    Dim typeFields As String = AccountsSnapshotHelper.TransformFieldName(AccountsSnapshotHelper.PROPID_MULTITYPE_TYPES, True)
+    Dim productFields As String = AccountsSnapshotHelper.TransformFieldName(AccountsSnapshotHelper.PROPID_MULTITYPE_PRODUCTS, True)
+    Return TAccounts.SelectAllAccounts(AccountsSnapshotHelper.GetCustomFields(False), typeFields, productFields, queryParameters)
   End Function
 
   ''' <summary>
@@ -239,7 +239,7 @@ Partial Public Class Accounts
       deletedItem.DeleteSelf(account)
     Next
     Me.DeletedList.Clear()
-    For Each item In Me
+    For Each item As Account In Me
       If item.IsNew Then
         item.Insert(account)
       ElseIf item.IsDirty Then
@@ -325,7 +325,7 @@ Partial Public Class Accounts
       Me.CompleteFetch(Of AccountTypeInfo)(dr, types, actlTypes)
     End Using
 
-    Dim products As Dictionary(Of Guid, AccountProductInfo) = WellaBex.CommonData.GlobalCache.Instance.GetAccountProductList.ToDictionary(Function(a) a.AccountProductId)
+    Dim products As Dictionary(Of Guid, AccountProductInfo) = GlobalCache.Instance.GetAccountProductList.ToDictionary(Function(a) a.AccountProductId)
     Using dr As New SafeExclusiveDataReader(TAccountProducts.SelectAccountProductIDWithAccountID)
       Me.CompleteFetch(Of AccountProductInfo)(dr, products, actlProducts)
     End Using

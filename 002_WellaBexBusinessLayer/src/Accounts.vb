@@ -22,6 +22,10 @@ Partial Public Class Accounts
 
     Public Sub New()
     End Sub
+    ''' <summary>
+    ''' Lead ids whose accounts the list takes besides IdList's.
+    ''' </summary>
+    Public Property LeadList() As HashSet(Of Guid)
     Public Overrides ReadOnly Property IsEmptyCritList() As Boolean
       Get
         ' A lead list alone makes the criteria non-empty, and the fetch then passes True to
@@ -169,7 +173,7 @@ Partial Public Class Accounts
   End Sub
 
   Public Shared Function GetAccountExtFieldNames() As DatabaseFieldInfo()
-    Return WellaBex.BusinessLayer.Services.AccountsSnapshotHelper.GetCustomFields(True)
+    Return AccountsSnapshotHelper.GetCustomFields(True)
   End Function
 
 #Region " Factory Methods "
@@ -253,7 +257,7 @@ Partial Public Class Accounts
   ''' An empty IdList puts no restriction on account ids. LeadList is read only when IdList is not
   ''' Nothing.
   ''' </summary>
-  Public Shared Function FindAccounts(ByVal search As WellaBex.CommonData.FindAccountsCriteria, ByVal host As IAsyncOpHost) As Accounts
+  Public Shared Function FindAccounts(ByVal search As FindAccountsCriteria, ByVal host As IAsyncOpHost) As Accounts
     Dim critObject As New AdvancedFindCriteria(search.Account, Nothing, Nothing, Nothing, Nothing, search.Types, search.Products)
     With critObject
       .AsyncOpHost = host
@@ -279,7 +283,7 @@ Partial Public Class Accounts
   ''' key is unknown, the result is an empty order rather than Nothing, so the name default is not
   ''' applied.
   ''' </summary>
-  Private Shared Function GetSortOrder(ByVal cond As WellaBex.CommonData.ExtendedConditions) As AccountSortOrder
+  Private Shared Function GetSortOrder(ByVal cond As ExtendedConditions) As AccountSortOrder
     If cond IsNot Nothing AndAlso cond.SortedColumns IsNot Nothing AndAlso cond.SortedColumns.Any Then
       Dim Result As New AccountSortOrder
       For Each c In cond.SortedColumns
@@ -289,7 +293,7 @@ Partial Public Class Accounts
           Case "Name", "AccountName", "Account"
             Result.Add(AccountField.Name, Mode)
           Case "CompanyPhone"
-            Result.Add(AccountField.Phone, Mode)
+            Result.Add(AccountField.CompanyPhone, Mode)
           Case "Website"
             Result.Add(AccountField.Website, Mode)
         End Select
@@ -317,6 +321,11 @@ Partial Public Class Accounts
 
     Private _AccountIds As Guid()
     Private _LeadIds As Guid()
+    ''' <summary>
+    ''' The account values to match (its empty parts match everything).
+    ''' </summary>
+    Public SearchAccount As AccountFullInfo
+    Public SearchText As String
     Private _city As String
     Private _State As String
     Private _Address1 As String

@@ -41,6 +41,139 @@ Public Class AccountsSnapshotHelper
         End If
     End Function
 
+    ''' <summary>
+    ''' Writes the extension row of each account (all accounts when objectIds is Nothing): the names
+    ''' and ids of its types and products (the first two fields) and its detail values (read from
+    ''' AccountDetailData unless custom fields are native, when they are left as they are).
+    ''' </summary>
+    Protected Overrides Sub DoCoreWork(ByVal objectIds() As Guid, ByVal newObjectIds() As Guid)
+        allData.Clear()
+        allDataIndex = 0
+        Dim parentIds As HashSet(Of Guid) = GetParentIds(objectIds, newObjectIds)
+        Dim nativeFields As Boolean = ConnectionManager.CustomFieldsNative
+
+        If Not nativeFields Then
+            Dim fieldList As AccountDetailFieldList = GlobalCache.Instance.GetAccountDetailFieldList()
+            Using dr As New SafeExclusiveDataReader(TAccountDetailData.SelectAllValues(parentIds))
+                While dr.Read
+                    Dim data As AccountDetailData = AccountDetailData.GetAccountDetailData(dr, fieldList)
+                    If parentIds Is Nothing OrElse parentIds.Contains(data.AccountId) Then
+                        GetAccountRow(data.AccountId)(data.FieldId) = data.Value
+                    End If
+                End While
+            End Using
+        End If
+
+        ' Type and product ids by account, from the link tables.
+        Dim types As Dictionary(Of Guid, List(Of Guid)) = ReadLinks(TAccountTypes.SelectAllWithAccounts(parentIds), parentIds)
+        Dim products As Dictionary(Of Guid, List(Of Guid)) = ReadLinks(TAccountProducts.SelectAllWithAccounts(parentIds), parentIds)
+        For Each accountId In types.Keys.Concat(products.Keys)
+            GetAccountRow(accountId)
+        Next
+        ' Requested accounts without any value still get their row rewritten, with every field empty.
+        If objectIds IsNot Nothing Then
+            For Each accountId In objectIds
+                GetAccountRow(accountId)
+            Next
+        End If
+
+        Dim productList As AccountProductList = GlobalCache.Instance.GetAccountProductList()
+        Dim oneDbRow(allFields.Count - 1) As DatabaseFieldAndValue
+        For i As Integer = 0 To allFields.Count - 1
+            oneDbRow(i) = New DatabaseFieldAndValue() With {.FieldInfo = allFields(i)}
+        Next
+
+        Using dbInstance.CreateIgnoreErrorScope(Nothing)
+            ' A full rebuild first adds an empty row for every account.
+            If objectIds Is Nothing Then
+                dbInstance.UpdateExtensionTable(Nothing, TableName, Ext, PkFieldName, oneDbRow, False, False)
+            End If
+
+            For Each oneRecord In allData
+                allDataIndex += 1
+                If oneRecord.Key = Guid.Empty Then Continue For
+                For i As Integer = 0 To allFields.Count - 1
+                    Dim dbResult = oneDbRow(i)
+                    Dim fieldId As Guid = sourceFields(i).FieldId
+                    Dim fieldType As String = sourceFields(i).FieldType
+                    If fieldId = PROPID_MULTITYPE_TYPES OrElse fieldId = PROPID_MULTITYPE_PRODUCTS Then
+                        Dim typeList As ITypeList = Nothing
+                        Dim ids As List(Of Guid) = Nothing
+                        If fieldId = PROPID_MULTITYPE_TYPES AndAlso types.TryGetValue(oneRecord.Key, ids) Then
+                            typeList = New AccountAccountTypes(ids.Select(Function(id) AccountAccountType.NewAccountAccountType(id)))
+                        ElseIf fieldId = PROPID_MULTITYPE_PRODUCTS AndAlso products.TryGetValue(oneRecord.Key, ids) Then
+                            typeList = New AccountAccountProducts(ids.Select(Function(id) productList(id)).Where(Function(p) p IsNot Nothing))
+                        End If
+                        If typeList Is Nothing Then
+                            dbResult.DataValue = Nothing
+                            dbResult.LegacyValue = Nothing
+                        Else
+                            Dim field As New TypeListExtendedField(fieldId, allFields(i).Name, typeList, True)
+                            dbResult.DataValue = field.UntypedValue
+                            dbResult.LegacyValue = field.FormattedValue
+                        End If
+                    ElseIf oneRecord.Value.ContainsKey(fieldId) Then
+                        Dim val As FieldValue = oneRecord.Value(fieldId)
+                        ' Hierarchical values keep the raw id list as DataValue and a text as LegacyValue.
+                        If fieldType = "HierarchicalMultiSelect" Then
+                            dbResult.LegacyValue = UserFieldsHelper.GetHierarchicalText(fieldId, val.Data, Nothing)
+                            dbResult.DataValue = val.Data
+                        ElseIf ConnectionManager.CustomFieldsExplicit Then
+                            dbResult.DataValue = UserFieldsHelper.GetObjValue(fieldType, val, fieldId)
+                            If dbResult.DataValue Is Nothing Then
+                                dbResult.LegacyValue = ""
+                            Else
+                                dbResult.LegacyValue = UserFieldsHelper.GetDbValue(fieldType, dbResult.DataValue.ToString())
+                            End If
+                        Else
+                            dbResult.LegacyValue = val.Data
+                            dbResult.DataValue = UserFieldsHelper.GetObjValue(fieldType, val.Data, fieldId)
+                        End If
+                    Else
+                        dbResult.LegacyValue = Nothing
+                        dbResult.DataValue = Nothing
+                    End If
+                    oneDbRow(i) = dbResult
+                Next
+                ' Native detail values are not read here, so empty fields are skipped rather than cleared.
+                dbInstance.UpdateExtensionTable(oneRecord.Key, TableName, Ext, PkFieldName, oneDbRow, nativeFields OrElse objectIds Is Nothing, newObjectIds)
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The values of an account in allData, added empty on first use.
+    ''' </summary>
+    Private Function GetAccountRow(ByVal accountId As Guid) As Dictionary(Of Guid, FieldValue)
+        Dim row As Dictionary(Of Guid, FieldValue) = Nothing
+        If Not allData.TryGetValue(accountId, row) Then
+            row = New Dictionary(Of Guid, FieldValue)
+            allData.Add(accountId, row)
+        End If
+        Return row
+    End Function
+
+    ''' <summary>
+    ''' Reads link rows (column 0 the type or product id, column 1 the account id) into lists by
+    ''' account, keeping only the given accounts (all when parentIds is Nothing).
+    ''' </summary>
+    Private Shared Function ReadLinks(ByVal reader As ExclusiveDataReader, ByVal parentIds As HashSet(Of Guid)) As Dictionary(Of Guid, List(Of Guid))
+        Dim result As New Dictionary(Of Guid, List(Of Guid))
+        Using dr As New SafeExclusiveDataReader(reader)
+            While dr.Read
+                Dim accountId As Guid = dr.GetGuid(1)
+                If parentIds IsNot Nothing AndAlso Not parentIds.Contains(accountId) Then Continue While
+                Dim ids As List(Of Guid) = Nothing
+                If Not result.TryGetValue(accountId, ids) Then
+                    ids = New List(Of Guid)
+                    result.Add(accountId, ids)
+                End If
+                ids.Add(dr.GetGuid(0))
+            End While
+        End Using
+        Return result
+    End Function
+
 #End Region
 
 #Region " Field preparation "
@@ -158,7 +291,7 @@ Public Class AccountsSnapshotHelper
     Protected Overrides Function ExtraFieldIds() As IEnumerable(Of Guid)
         Dim productList As AccountProductList = GlobalCache.Instance.GetAccountProductList
         Dim typeList As AccountTypeList = GlobalCache.Instance.GetAccountTypeList
-        Return From f As FieldBase In GlobalCache.Instance.GetAccountDetailFieldList _
+        Return From f As AccountDetailFieldInfo In GlobalCache.Instance.GetAccountDetailFieldList _
                     Where f.DataType <> DatabaseFieldTypes.Multivalue _
                     Select f.Id
     End Function

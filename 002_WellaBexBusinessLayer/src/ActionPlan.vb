@@ -65,6 +65,8 @@ Imports Csla.Validation
     ''' table holds.
     ''' </summary>
     Private _actionPlanId As Guid = Guid.NewGuid
+    Private _creationDate As DateTime = DateTime.Now
+    Private _lastEdit As DateTime = DateTime.Now
     <System.ComponentModel.DataObjectField(True, True)> _
     Public ReadOnly Property ActionPlanId() As Guid
         Get

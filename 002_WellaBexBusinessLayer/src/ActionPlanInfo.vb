@@ -152,6 +152,15 @@ Public Class ActionPlanInfo
 
 #Region " Data Access "
 
+    Private Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' One action plan of a list, read from the row the reader is on.
+    ''' </summary>
+    Friend Sub New(ByVal dr As SafeDataReader)
+        FetchObject(dr)
+    End Sub
 
     ''' <summary>
     ''' Only ids and display text are loaded here. The owner's UserInfo is fetched later, on

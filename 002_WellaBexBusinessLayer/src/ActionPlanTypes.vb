@@ -81,7 +81,7 @@ Public Class ActionPlanTypes
 		End Using
 	End Sub
 
-	Private Sub Fetch(ByVal reader As Data.SafeDataReader)
+	Private Sub Fetch(ByVal reader As Csla.Data.SafeDataReader)
 		StartFetch()
 		While reader.Read
 			MyBase.Items.Add(ActionPlanType.GetActionPlanType(reader))

@@ -9,7 +9,7 @@ Imports WellaBex.DataLayer.Db
 
 <Serializable()> Public Class Activities
     Inherits CslaBusinessCollectionBase(Of Activities, Activity)
-    Implements WellaBex.Windows.ObjectFactories.IUpdateableChild(Of Contact), WellaBex.Windows.ObjectFactories.IUpdateableChild(Of Lead)
+    Implements IUpdateableChild(Of Contact), IUpdateableChild(Of Lead)
 
 #Region " static Members "
     Public Shared Function CountAllActivities(ByVal date_start As DateTime, ByVal date_end As DateTime) As Integer
@@ -193,7 +193,7 @@ Imports WellaBex.DataLayer.Db
 	Public Sub Remove(ByVal activityId As Guid)
 		For i As Integer = 0 To Count - 1
 			If Item(i).ActivityID = activityId Then
-				Me.Remove(Item(i))
+				MyBase.Remove(Item(i))
 				Exit For
 			End If
 		Next
@@ -263,7 +263,7 @@ Imports WellaBex.DataLayer.Db
 		EndFetch()
 	End Sub
 
-	Private Sub IUpdateableChild_Update(ByVal contact As Contact) Implements WellaBex.Windows.ObjectFactories.IUpdateableChild(Of Contact).Update
+	Private Sub IUpdateableChild_Update(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update
 		Me.Update(contact)
 	End Sub
 
@@ -290,7 +290,7 @@ Imports WellaBex.DataLayer.Db
 		EndFetch()
 	End Sub
 
-	Private Sub IUpdateableChild_Update(ByVal lead As Lead) Implements WellaBex.Windows.ObjectFactories.IUpdateableChild(Of Lead).Update
+	Private Sub IUpdateableChild_Update(ByVal lead As Lead) Implements IUpdateableChild(Of Lead).Update
 		Me.Update(lead)
 	End Sub
 #End Region

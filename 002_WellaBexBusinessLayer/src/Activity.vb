@@ -25,13 +25,22 @@ Partial Public NotInheritable Class Activity
     Private _usedCoord As String
     Private _sourceObjectID As Guid
     Private _sourceObjectTypeID As Guid
-    Private _ownerInfo As IUserInfo = Nothing
+    Private _ownerInfo As UserInfo = Nothing
     Private _contactId As Guid = Guid.Empty
     Private _status As String = "Completed"
     Private _caseID As Guid
     Private _campaignId As Guid
     Private _contact As IContactInfo = Nothing
-    Private _activityType As IActivityType = Nothing
+    Private _activityType As ActivityType = Nothing
+    ''' <summary>
+    ''' Unset until read from the row; Creation then gives the time of first use.
+    ''' </summary>
+    Private _creationDate As Date?
+    Private _lastEditDate As Date?
+    ''' <summary>
+    ''' The activity shown as a task (DetailData), made on first use.
+    ''' </summary>
+    <NonSerialized()> Private _reflectedToTask As Task
     ''' <summary>
     ''' The loader starts from the shared ObjectAttachments.Loading placeholder and uses
     ''' FetchAttachments to read the real list for an activity id.
@@ -94,7 +103,7 @@ Partial Public NotInheritable Class Activity
     ''' </summary>
     ''' <value>The activity id.</value>
     <System.ComponentModel.DataObjectField(True, True)> _
-    Public ReadOnly Property ActivityID() As Guid
+    Public ReadOnly Property ActivityID() As Guid Implements IActivity.ActivityID
         Get
             Return _activityId
         End Get
@@ -225,7 +234,7 @@ Partial Public NotInheritable Class Activity
         End Set
     End Property
 
-    Public Property OwnerId() As Guid Implements IActivity.OwnerId
+    Public Property OwnerId() As Guid Implements IActivity.OwnerId, IHasOwner.OwnerId
         Get
             Return _ownerID
         End Get
@@ -962,7 +971,7 @@ Partial Public NotInheritable Class Activity
 
 #Region "integration"
 
-    Public ReadOnly Property IsLoading As Boolean Implements IAsyncLoader.IsLoading
+    Public ReadOnly Property IsLoading As Boolean Implements IDetailData.IsLoading
         Get
             ' Reports loading for a placeholder, or while an attachment load that has been started
             ' is still running.

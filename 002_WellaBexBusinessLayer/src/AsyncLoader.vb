@@ -289,7 +289,7 @@ NoParent:
     ''' <summary>
     ''' Loads on the calling thread, bypassing the worker, when nothing is loaded yet.
     ''' </summary>
-    Public Sub EnsureLoadInSync()
+    Public Sub EnsureLoadInSync() Implements IAsyncLoader.EnsureLoadInSync
         If Not Initialized Then
             Data = _initializer(InputData())
         End If

@@ -39,7 +39,7 @@ Imports WellaBex.DataLayer
 #Region " Properties "
 
     <ComponentModel.DataObjectField(True, True)> _
-    Public ReadOnly Property AttachmentId() As Guid Implements IDetailData.Id
+    Public ReadOnly Property AttachmentId() As Guid
         Get
             Return Me._attachmentId
         End Get
@@ -322,7 +322,7 @@ Imports WellaBex.DataLayer
         End Get
     End Property
 
-    Public ReadOnly Property IsLoading() As Boolean Implements IHasAuditInfo.IsLoading
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

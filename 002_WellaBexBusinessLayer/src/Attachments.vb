@@ -54,6 +54,19 @@ Partial Public Class Attachments
         End Get
     End Property
 
+    ''' <summary>
+    ''' The contact (or contact reference) the attachments belong to; new items take its id.
+    ''' </summary>
+    Private parentRef As IContactRefObject
+
+    ''' <summary>
+    ''' An empty child list of parentObj.
+    ''' </summary>
+    Private Sub New(ByVal parentObj As IContactRefObject)
+        MarkAsChild()
+        parentRef = parentObj
+    End Sub
+
     Private Sub New(ByVal parentObj As IContactRefObject, ByVal list As IList(Of Attachment))
         Me.New(parentObj)
         ' Items are imported without marking the list as changed.

@@ -15,7 +15,7 @@ Public NotInheritable Class AttachmentsHelper
                 File.Delete(tempFile)
             Catch
                 Try
-                    File.Move(tempFile, Path.ChangeExtension(tempFile, "csold"))
+                    File.Move(tempFile, IO.Path.ChangeExtension(tempFile, "csold"))
                 Catch ex As Exception
                 End Try
             End Try
@@ -26,7 +26,7 @@ Public NotInheritable Class AttachmentsHelper
     Public Shared Function GetDeleteFolder(ByVal autoCreate As Boolean, ByVal attemptClean As Boolean) As String
         Dim loc As LocalDatabase = LocalDatabase.Current
         If loc Is Nothing OrElse loc.AttachmentsRootPath Is Nothing Then Return Nothing
-        Dim f As String = Path.Combine(loc.AttachmentsRootPath.FullName, "~d")
+        Dim f As String = IO.Path.Combine(loc.AttachmentsRootPath.FullName, "~d")
         If (Not Directory.Exists(f)) Then
             If autoCreate Then
                 Directory.CreateDirectory(f)
@@ -51,7 +51,7 @@ Public NotInheritable Class AttachmentsHelper
         Dim loc As LocalDatabase = LocalDatabase.Current
         If loc Is Nothing OrElse loc.AttachmentsRootPath Is Nothing Then Return Nothing
         Dim d As String = loc.AttachmentsRootPath.FullName
-        Dim f As String = Path.Combine(BizUtils.RootLocalFolder, "AttachmentsTemp")
+        Dim f As String = IO.Path.Combine(BizUtils.RootLocalFolder, "AttachmentsTemp")
         ' Files left in RootLocalFolder\AttachmentsTemp\<database> are moved into the
         ' attachments root. When a file of the same name already exists there, the root copy
         ' wins and the old one is deleted. Move and delete errors are not caught; only the
@@ -60,7 +60,7 @@ Public NotInheritable Class AttachmentsHelper
             f = f & "\" & ConnectionManager.Instance.LocalDbInfo.ServerInfo.Database
             If Directory.Exists(f) Then
                 For Each fn As String In Directory.GetFiles(f)
-                    Dim p As String = Path.Combine(d, Path.GetFileName(fn))
+                    Dim p As String = IO.Path.Combine(d, IO.Path.GetFileName(fn))
                     If File.Exists(p) Then
                         File.Delete(fn)
                     Else
@@ -98,7 +98,7 @@ Public NotInheritable Class AttachmentsHelper
             tempFilesPath = String.Format("{0}\{1}", GetTempFolder(), GetTempFileName(attachmentId, type))
             ' The compressed file is complete only after this Using block ends, and the length
             ' comparison below runs after that point.
-            Using fz As DisposableHolder(Of GZipStream) = File.Create(tempFilesPath).Wrap().Wrap(Function(x) New GZipStream(x, CompressionMode.Compress))
+            Using fz As DisposableHolder(Of GZipStream) = File.Create(tempFilesPath).Wrap().Wrap(Function(x) New GZipStream(x, IO.Compression.CompressionMode.Compress))
                 Using src As IO.FileStream = fi.Open(FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                     ' The whole source file is read into memory in a single call before it is
                     ' compressed.
@@ -125,21 +125,21 @@ Public NotInheritable Class AttachmentsHelper
         Const maxLen As Integer = 205
         ' The folder is <temp folder>\<first letter of the type name>\<id as 32 hex digits>,
         ' cut to 205 characters.
-        Dim f As String = Path.Combine(GetTempFolder(), Path.Combine(type.ToString().Substring(0, 1), attachmentId.ToString("n")))
+        Dim f As String = IO.Path.Combine(GetTempFolder(), IO.Path.Combine(type.ToString().Substring(0, 1), attachmentId.ToString("n")))
         If f.Length > maxLen Then f = f.Substring(0, maxLen)
         If (Not Directory.Exists(f)) Then
             Directory.CreateDirectory(f)
         End If
         fileName = FileServices.GetValidFileName(fileName)
-        Dim newPath As String = Path.Combine(f, fileName)
+        Dim newPath As String = IO.Path.Combine(f, fileName)
         ' Full paths are capped at 218 characters (205 + 13). For example, a 230-character
         ' path loses the last 12 characters of the file name, and the extension is kept.
         If newPath.Length > maxLen + 13 Then
-            Dim ext As String = Path.GetExtension(fileName)
+            Dim ext As String = IO.Path.GetExtension(fileName)
             Dim ext2 As String = ext.TrimStart("."c)
-            Dim fnext As String = Path.GetFileNameWithoutExtension(fileName)
+            Dim fnext As String = IO.Path.GetFileNameWithoutExtension(fileName)
             fnext = fnext.Remove(fnext.Length - newPath.Length + maxLen + 13)
-            f = Path.Combine(f, fnext + "." + ext2)
+            f = IO.Path.Combine(f, fnext + "." + ext2)
         Else
             f = newPath
         End If
@@ -334,7 +334,7 @@ Public NotInheritable Class AttachmentsHelper
                                 Dim result As KeyValuePair(Of String, FileStream) = WellaBex.FileServices.CreateTempFile(tempFilesPath)
                                 tempSourcePath = result.Key
                                 Using fz As FileStream = result.Value ' this is the attachment
-                                    Using Z As GZipStream = New GZipStream(f, CompressionMode.Decompress)
+                                    Using Z As GZipStream = New GZipStream(f, IO.Compression.CompressionMode.Decompress)
                                         Dim buffer(4096) As Byte
                                         Dim n As Integer = Z.Read(buffer, 0, buffer.Length)
                                         Do While (n <> 0)

@@ -173,7 +173,7 @@ Public NotInheritable Class BatchAccumulator
     ''' <summary>
     ''' True while at least one marker is open.
     ''' </summary>
-    Public ReadOnly Property IsBatch() As Boolean
+    Public ReadOnly Property IsBatch() As Boolean Implements IBatchAccumulator.IsBatch
         Get
             Return _batchMarkers.Any
         End Get
@@ -183,7 +183,7 @@ Public NotInheritable Class BatchAccumulator
     ''' Does nothing inside a batch. noRefresh suppresses only the object refreshes and not the
     ''' snapshot work. Queued objects are discarded either way.
     ''' </summary>
-    Public Sub DispatchBatch(ByVal noRefresh As Boolean)
+    Public Sub DispatchBatch(ByVal noRefresh As Boolean) Implements IBatchAccumulator.DispatchBatch
         If Not IsBatch Then
             If _accountIds.Any Then
                 Using helper As New AccountsSnapshotHelper

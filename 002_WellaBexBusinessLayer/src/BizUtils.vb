@@ -55,12 +55,12 @@ Public Module BizUtils
 
     Public Function DeserializeData(Of T)(ByVal xmlData As String) As T
 
-        Return GCF.ServiceMap.GetService(Of Services.IFieldValueConverterService)().FromXml(Of T)(xmlData)
+        Return GCF.ServiceMap.GetService(Of WellaBex.Services.IFieldValueConverterService)().FromXml(Of T)(xmlData)
     End Function
 
     Public Function SerializeData(Of T)(ByVal data As T) As String
 
-        Return GCF.ServiceMap.GetService(Of Services.IFieldValueConverterService)().ToXml(data)
+        Return GCF.ServiceMap.GetService(Of WellaBex.Services.IFieldValueConverterService)().ToXml(data)
     End Function
 
     Friend Function ToExtendedFieldSearchInfo(Of T As {IExtendedField, IDetailData})(ByVal obj As IEnumerable(Of T)) As DP.FindCriteriaWorker
@@ -93,7 +93,7 @@ Public Module BizUtils
     End Function
 
     Public Function ParseInputDecimal(ByVal val As Object) As Decimal?
-        Return ParseInputDecimal(val, CommonData.ExpectedInputStyles.None)
+        Return ParseInputDecimal(val, ExpectedInputStyles.None)
     End Function
 
     ''' <summary>
@@ -120,7 +120,7 @@ Public Module BizUtils
         End If
 
         Dim mult As Decimal = decimal.One
-        If (styles And CommonData.ExpectedInputStyles.Percent) = CommonData.ExpectedInputStyles.Percent AndAlso s.EndsWith("%") Then
+        If (styles And ExpectedInputStyles.Percent) = ExpectedInputStyles.Percent AndAlso s.EndsWith("%") Then
             mult = decimal.One * 100
             s = s.TrimEnd("%"c)
         End If
@@ -498,8 +498,9 @@ Public Module BizUtils
 
     Friend Readonly ZeroDate As New DateTime()
 
+    <Runtime.CompilerServices.Extension()> _
     Public Function IsValidCrmDate(ByVal d As DateTime) As Boolean
-        Return GCF.ServiceMap.GetService(Of Services.IFieldValueConverterService)().IsValidDate(d)
+        Return GCF.ServiceMap.GetService(Of WellaBex.Services.IFieldValueConverterService)().IsValidDate(d)
     End Function
 
 
@@ -821,7 +822,7 @@ Public Class LocalCryptoKeyFactory
     <DebuggerStepThrough()>
     Private Function GetAvailableCryptoKeys(ByVal max As Integer, ByVal fileMask As String) As IEnumerable(Of CryptoKeyInfo)
         Return LocalDb.LocalDatabase.Current.GetLocalFiles(max, fileMask, CryptoKeyFolder, CryptoKeyExtension) _
-        .Select(Function(x) New CryptoKeyInfo(x.FilePath, CryptoKeyFileType.CryptoKeyFilePath))
+        .Select(Function(x) CryptoKeyInfo.LoadFrom(x.FilePath)).Where(Function(k) k IsNot Nothing)
     End Function
 
     Private Function GetAvailableCryptoKeys(ByVal max As Integer) As IEnumerable(Of CryptoKeyInfo)

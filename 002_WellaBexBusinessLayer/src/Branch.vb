@@ -439,7 +439,7 @@ Public Class Branch
 	End Sub
 
 
-	Public ReadOnly Property IsLoading As Boolean
+	Public ReadOnly Property IsLoading As Boolean Implements IDetailData.IsLoading
 		Get
 			Return _isLoading
 		End Get

@@ -138,7 +138,7 @@ Partial Public NotInheritable Class Campaign
   End Property
 
   Private _isLoading As Boolean
-  Public ReadOnly Property IsLoading() As Boolean
+  Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
     Get
       Return _isLoading
     End Get
@@ -160,7 +160,7 @@ Partial Public NotInheritable Class Campaign
     Return ContainsText(text, _innerObj.Description, _innerObj.Name)
   End Function
 
-  Public ReadOnly Property CampaignID() As Guid
+  Public ReadOnly Property CampaignID() As Guid Implements ICampaign.CampaignID
     Get
       Return _innerObj.CampaignID
     End Get
@@ -748,7 +748,7 @@ Partial Public NotInheritable Class Campaign
 
   <Serializable()> _
   Protected Class AdvancedSearch
-    Public Data As String
+    Public Data As CampaignSearchCriteria
     Public Text As String
     Public Sub New()
 

@@ -103,7 +103,7 @@ Public NotInheritable Class CaseGeneral
     End Property
 
     Private _isLoading As Boolean
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get
@@ -258,7 +258,7 @@ Public NotInheritable Class CaseGeneral
             End If
         End Set
     End Property
-    Private _category As NamedObjectInfo
+    Private _category As NamedObject
     Public ReadOnly Property CategoryName() As String
         Get
             ' If Find returns nothing, the cache stays empty and the lookup is repeated on every
@@ -285,7 +285,7 @@ Public NotInheritable Class CaseGeneral
             End If
         End Set
     End Property
-    Private _status As NamedObjectInfo
+    Private _status As NamedObject
     Public ReadOnly Property StatusName() As String
         Get
             If _status Is Nothing AndAlso StatusID <> Guid.Empty Then

@@ -90,7 +90,7 @@ Public Class CaseSnapshotHelper
         Dim parentIds = GetParentIds(objectIds, newObjectIds)
         ' The in-memory load is skipped only for a full refresh (no parent filter) on a database
         ' that supports views.
-        Dim optimized = parentIds Is Nothing AndAlso dbInstance.SupportsViews
+        Dim optimized = parentIds Is Nothing AndAlso DatabaseHelper.DbFactory.SupportsViews
 
         If Not optimized Then
             Dim fieldList = GlobalCache.Instance.GetObjectDetailFieldList(ObjectTypeID.CaseID)
@@ -133,7 +133,7 @@ Public Class CaseSnapshotHelper
             dvfav(index) = fieldAndValue
         Next index
 
-        Using dbInstance.CreateIgnoreErrorScope
+        Using dbInstance.CreateIgnoreErrorScope(Nothing)
             ' Make sure that we have at least an empty row for every record in the dbo.Cases table
             If objectIds Is Nothing Then
                 ' Full refresh only: a Nothing key makes sure every case gets at least an empty
@@ -171,7 +171,7 @@ Public Class CaseSnapshotHelper
                         Dim fieldType As String = sourceFields(index).FieldType
                         Select Case fieldType
                             Case "HierarchicalMultiSelect"
-                                fieldAndValue.LegacyValue = UserFieldsHelper.GetHierarchicalText(mappedFieldInfo.FieldId, mappedFieldValue.Data)
+                                fieldAndValue.LegacyValue = UserFieldsHelper.GetHierarchicalText(mappedFieldInfo.FieldId, mappedFieldValue.Data, Nothing)
                                 fieldAndValue.DataValue = mappedFieldValue.Data
                             Case Else
                                 fieldAndValue.LegacyValue = mappedFieldValue.Data

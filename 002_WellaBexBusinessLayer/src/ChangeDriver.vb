@@ -10,6 +10,11 @@ Public Class ChangeDriver
     Inherits CslaBusinessBase(Of ChangeDriver)
     Implements IHasAuditInfo
 
+    ''' <summary>
+    ''' The message when a saved object with unsaved changes is to be deleted; {0} is the object kind.
+    ''' </summary>
+    Private Const SavedObjectDeletedExceptionMessage As String = "The {0} has unsaved changes and cannot be deleted now."
+
 #Region " Business Methods "
 
     Private _changeDriverId As Guid = Guid.NewGuid

@@ -438,7 +438,7 @@ Public Class ConnectionManager
     Public Shared Sub RunScriptsOnOpenDb(ByVal assumeCreate As Boolean, ByVal additionalScripts As IEnumerable(Of String))
         Using dataHelper As WellaBex.DataLayer.CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 
-            dataHelper.IgnoreExceptions = True
+            dataHelper.IgnoreErrors = True
             For Each [stmt] In DatabaseHelper.DbFactory.RunScriptsOnOpenDb(assumeCreate)
                 ' ExecuteDDL may split or rewrite one statement into several for the current
                 ' engine.
@@ -637,7 +637,7 @@ Public Class ConnectionManager
         Return DatabaseHelper.DbFactory.GetLocalConnectionString(fileName, password, allowWrite)
     End Function
 
-    Public Function GetLocalConnectionString(ByVal allowWrite As Boolean) As String
+    Public Function GetLocalConnectionString(ByVal allowWrite As Boolean) As String Implements IDbConnectionInfoProvider.GetLocalConnectionString
         Return GetLocalConnectionStringStatic(allowWrite)
     End Function
 

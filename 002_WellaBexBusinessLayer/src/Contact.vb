@@ -132,6 +132,18 @@ Partial Public NotInheritable Class Contact
         End Set
     End Property
 
+    ''' <summary>
+    ''' Whether the contact is synchronized with Outlook (read and written through SyncToOutlookInner).
+    ''' </summary>
+    Public Property SyncToOutlookLocal() As Boolean
+        Get
+            Return SyncToOutlookInner
+        End Get
+        Set(ByVal value As Boolean)
+            SyncToOutlookInner = value
+        End Set
+    End Property
+
     Private ReadOnly Property HasFullInfo As Boolean Implements IContactData.HasFullInfo
         Get
             Return True
@@ -901,7 +913,7 @@ Partial Public NotInheritable Class Contact
                     ' keeps "x". The loop works on a snapshot because it removes items.
                     For Each c As Coord In _coords.ToArray()
                         If byType.ContainsKey(c.CoordTypeID) Then
-                            If String.IsNullOrEmpty(c.Value) OrElse Not String.IsNullOrEmpty(byType(c.CoordTypeID).Value) Then
+                            If String.IsNullOrEmpty(c.Coord) OrElse Not String.IsNullOrEmpty(byType(c.CoordTypeID).Coord) Then
                                 _coords.Remove(c)
                             Else
                                 _coords.Remove(byType(c.CoordTypeID))
@@ -1121,7 +1133,7 @@ Partial Public NotInheritable Class Contact
         End Set
     End Property
 
-    Public Property FullName() As String
+    Public Property FullName() As String Implements IContactInfo.FullName
         Get
             Return _contactName.GetFullName()
         End Get
@@ -1345,7 +1357,7 @@ Partial Public NotInheritable Class Contact
         End Set
     End Property
 
-    Public Property OwnerId() As Guid Implements CommonData.IHasOwner.OwnerId
+    Public Property OwnerId() As Guid Implements CommonData.IHasOwner.OwnerId, IContactObject.OwnerID
         Get
             Return _ownerID
         End Get
@@ -1419,7 +1431,7 @@ Partial Public NotInheritable Class Contact
             End If
             Dim coord = GetCoord(typeID, idx, defTypeID, Not String.IsNullOrEmpty(value))
             If coord IsNot Nothing Then
-                coord.Value = value
+                coord.Coord = value
             End If
         End If
     End Sub
@@ -1956,7 +1968,7 @@ Partial Public NotInheritable Class Contact
             ' Uninitialized loaders are skipped, so checking validity never triggers a load.
             For Each loader As IAsyncLoaderCsla In GetLazyInitializers()
                 If loader IsNot Nothing AndAlso loader.Initialized Then
-                    Dim transition As WellaBex.ICslaTransition = loader.CslaTransition
+                    Dim transition As ICslaTransition = loader.CslaTransition
                     If transition IsNot Nothing AndAlso Not transition.IsValid Then
                         Return False
                     End If
@@ -1976,7 +1988,7 @@ Partial Public NotInheritable Class Contact
             End If
             For Each loader As IAsyncLoaderCsla In GetLazyInitializers()
                 If loader IsNot Nothing AndAlso loader.Initialized Then
-                    Dim transition As WellaBex.ICslaTransition = loader.CslaTransition
+                    Dim transition As ICslaTransition = loader.CslaTransition
                     If transition IsNot Nothing AndAlso transition.IsDirty Then
                         Return True
                     End If
@@ -2778,7 +2790,7 @@ Partial Public NotInheritable Class Contact
 
     Private Shared Function FetchAttachments(ByVal contactID As Guid) As Attachments
 
-        If contactID = Guid.Empty Then Return New Attachments(contactID)
+        If contactID = Guid.Empty Then Return Attachments.NewAttachments(New ContactMoniker(contactID))
         Dim result As Attachments
         Using dr = New SafeExclusiveDataReader(TAttachments.SelectAllByContact(contactID))
             Dim contact = New ContactMoniker(contactID)
@@ -2912,6 +2924,13 @@ Partial Public NotInheritable Class Contact
                 Return ContactDetailDatas.GetContactDetailDatas(dr, contactid, fieldInfos)
             End Using
         End If
+    End Function
+
+    ''' <summary>
+    ''' The details of each contact, aligned by index with contactIDs (as ContactBatchLoader needs).
+    ''' </summary>
+    Private Shared Function FetchDetailDatas(ByVal contactIDs() As Guid) As ContactDetailDatas()
+        Return contactIDs.Select(Function(id) FetchDetailDatas(id)).ToArray()
     End Function
 
     Protected Overrides Sub CloneDetailsFrom(ByVal source As Contact)
@@ -3357,7 +3376,7 @@ Partial Public NotInheritable Class Contact
 
 #End Region
 
-    Public ReadOnly Property ObjectTypeId As CommonData.ObjectTypeID
+    Public ReadOnly Property ObjectTypeId As CommonData.ObjectTypeID Implements IObjectMoniker.ObjectTypeId
         Get
             Return ObjectTypeID.ContactID
         End Get
@@ -3373,6 +3392,13 @@ Partial Public NotInheritable Class Contact
 
     Private Function GetAllObjectNotes() As IEnumerable(Of IObjectNote) Implements INoteContainer.GetAllNotes
         Return GetAllNotesInner()
+    End Function
+
+    ''' <summary>
+    ''' The most recent note by its date; Nothing when the contact has none.
+    ''' </summary>
+    Private Function GetLastNote() As IObjectNote Implements INoteContainer.GetLastNote
+        Return GetAllObjectNotes().OrderByDescending(Function(note) note.NoteDate).FirstOrDefault()
     End Function
 
     Public Sub SetAccountAndContact(ByVal accountId As Guid, ByVal contactId As Guid) Implements IInitializableWithAccountAndContact.SetAccountAndContact

@@ -6,9 +6,10 @@ Imports WellaBex.DataLayer
 <Serializable()> _
 Partial Public Class ContactContactProducts
     Inherits CslaBusinessCollectionBase(Of ContactContactProducts, ContactContactProduct)
-    Implements ITypeList
+    Implements ITypeList, IUpdateableChild(Of Contact)
 
 #Region " Business Methods "
+    Private Shared _loading As ContactContactProducts
     ''' <summary>
     ''' Shared placeholder list holding one item built with "..loading..". It is created on
     ''' first read and the same instance is returned to every caller afterwards.
@@ -41,13 +42,13 @@ Partial Public Class ContactContactProducts
         Return Nothing
     End Function
 
-    Public Function GetIds() As IEnumerable(Of Guid)
+    Public Function GetIds() As IEnumerable(Of Guid) Implements ITypeList.GetIds
         ' DirectCast throws an InvalidCastException if an item's GetId value is not a boxed
         ' Guid.
         Return From x In Me Select DirectCast(x.GetId, Guid)
     End Function
 
-    Public Overloads Sub Assign(ByVal contactProductId As Guid)
+    Public Overloads Sub Assign(ByVal contactProductId As Guid) Implements ITypeList.Assign
         ' Assign does nothing when the id is already present, so an id never appears twice. A
         ' Nothing result from the factory is skipped.
         If Not Contains(contactProductId) Then
@@ -58,7 +59,7 @@ Partial Public Class ContactContactProducts
         End If
     End Sub
 
-    Public Overloads Sub Remove(ByVal contactProductId As Guid)
+    Public Overloads Sub Remove(ByVal contactProductId As Guid) Implements ITypeList.Remove
         ' Only the first matching item is removed. Exit For is needed because removing
         ' invalidates the enumerator. Any exception from removal ends the search without
         ' reaching the caller.
@@ -76,7 +77,7 @@ Partial Public Class ContactContactProducts
         Next
     End Sub
 
-    Public Function Contains(ByVal contactProductId As Guid) As Boolean
+    Public Function Contains(ByVal contactProductId As Guid) As Boolean Implements ITypeList.Contains
         For Each child As ContactContactProduct In Me
             If child.ContactProductId = contactProductId Then
                 Return True

@@ -207,6 +207,16 @@ Public Class ContactContactType
         EndInit()
     End Sub
 
+    ''' <summary>
+    ''' BeginInit and EndInit bracket setting the fields directly from a type: nothing is raised or
+    ''' checked for them, so the assignment stays as it was built (like a fetched one).
+    ''' </summary>
+    Private Sub BeginInit()
+    End Sub
+
+    Private Sub EndInit()
+    End Sub
+
     Private Sub New(ByVal reader As SafeDataReader)
         Me.New()
         FetchObject(reader)
@@ -302,7 +312,7 @@ Public Class ContactContactType
 
     Private _isLoading As Boolean
 
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

@@ -6,8 +6,9 @@ Imports WellaBex.DataLayer
 <Serializable()> _
 Partial Public Class ContactContactTypes
     Inherits CslaBusinessCollectionBase(Of ContactContactTypes, ContactContactType)
-    Implements ITypeList
+    Implements ITypeList, IUpdateableChild(Of Contact)
 #Region " Business Methods "
+    Private Shared _loading As ContactContactTypes
     ''' <summary>
     ''' One shared placeholder list with a single "..loading.." item. It is built on first
     ''' access and reused by every caller.
@@ -44,12 +45,12 @@ Partial Public Class ContactContactTypes
         Return Nothing
     End Function
 
-    Public Function GetIds() As IEnumerable(Of Guid)
+    Public Function GetIds() As IEnumerable(Of Guid) Implements ITypeList.GetIds
         ' DirectCast fails with InvalidCastException if GetId does not return a boxed Guid.
         Return From x In Me Select DirectCast(x.GetId, Guid)
     End Function
 
-    Public Overloads Sub Assign(ByVal contactTypeId As System.Guid)
+    Public Overloads Sub Assign(ByVal contactTypeId As System.Guid) Implements ITypeList.Assign
         ' Duplicate type ids are ignored. A Nothing result from the factory is not added.
         If Not Contains(contactTypeId) Then
             Dim childct As ContactContactType = CType(ContactContactType.NewContactContactType(contactTypeId, False), ContactContactType)
@@ -59,7 +60,7 @@ Partial Public Class ContactContactTypes
         End If
     End Sub
 
-    Public Overloads Sub Remove(ByVal contactTypeId As System.Guid)
+    Public Overloads Sub Remove(ByVal contactTypeId As System.Guid) Implements ITypeList.Remove
         ' Removes only the first match. Exit For must follow Remove because the enumerator is
         ' no longer valid afterwards.
         For Each value As ContactContactType In Me
@@ -70,7 +71,7 @@ Partial Public Class ContactContactTypes
         Next
     End Sub
 
-    Public Function Contains(ByVal contactTypeId As System.Guid) As Boolean
+    Public Function Contains(ByVal contactTypeId As System.Guid) As Boolean Implements ITypeList.Contains
         For Each child As ContactContactType In Me
             If child.ContactTypeId = contactTypeId Then
                 Return True

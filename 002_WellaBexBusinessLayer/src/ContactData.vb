@@ -10,7 +10,7 @@ Public Structure ContactCoordInfo
     ''' </summary>
     Friend Sub New(ByVal info As Coord)
         CoordTypeID = info.CoordTypeID
-        Me.Coord = info.vb
+        Me.Coord = info.Coord
     End Sub
 End Structure
 
@@ -21,14 +21,14 @@ End Structure
 Public Structure ContactData
     Implements IContactData
 
-    Public Property CompanyName As String
-    Public Property Email As String
-    Public Property Fax As String
-    Public Property Mobile As String
-    Public Property Phone As String
-    Public Property PhoneExt As String
-    Public Property Salutation As String
-    Public Property Title As String
+    Public Property CompanyName As String Implements IContactData.CompanyName
+    Public Property Email As String Implements IContactData.Email
+    Public Property Fax As String Implements IContactData.Fax
+    Public Property Mobile As String Implements IContactData.Mobile
+    Public Property Phone As String Implements IContactData.Phone
+    Public Property PhoneExt As String Implements IContactData.PhoneExt
+    Public Property Salutation As String Implements IContactData.Salutation
+    Public Property Title As String Implements IContactData.Title
 
     Public Property ContactName As ContactName Implements IHasContactName.ContactName
     Public Property DefaultAddress As ContactAddress Implements IHasDefaultAddress.DefaultAddress

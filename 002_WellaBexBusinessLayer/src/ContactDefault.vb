@@ -338,7 +338,7 @@ Public Class TypeListExtendedField
         _bl = TryCast(_list, IBusinessObjectList)
     End Sub
 
-    ReadOnly Property Enabled As Boolean Implements CommonData.IExtendedField.Enabled
+    ReadOnly Property Enabled As Boolean Implements CommonData.ICustomFieldDescriptor.Enabled
         Get
             Return _enabled
         End Get

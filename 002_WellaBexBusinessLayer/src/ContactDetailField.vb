@@ -72,7 +72,7 @@ Public Class ContactDetailField
     ''' <summary>
     ''' Name database field, name to display for given Contact Detail Field
     ''' </summary>
-    Public Property Name() As String Implements IFieldInfo.Name, ICustomField.Name
+    Public Property Name() As String Implements ICustomField.Name
         Get
             Return _name
         End Get
@@ -179,7 +179,7 @@ Public Class ContactDetailField
     ''' <summary>
     ''' Description database field, description of given Contact Detail Field
     ''' </summary>
-    Public Property Description() As String Implements IFieldInfo.Description, IOrderedEditableDetail.Description
+    Public Property Description() As String Implements IOrderedEditableDetail.Description
         Get
             Return _description
         End Get
@@ -198,7 +198,7 @@ Public Class ContactDetailField
     ''' <summary>
     ''' Order database field, order in which this Contact Detail Field will be displayed
     ''' </summary>
-    Public Overloads Property Order() As Integer Implements ICustomFieldDescriptor.Order, IOrderedEditableDetail.Order
+    Public Overloads Property Order() As Integer Implements IOrderedEditableDetail.Order
         Get
             Return _order
         End Get
@@ -374,7 +374,7 @@ Public Class ContactDetailField
 
     ' creation date field
     Private _creationDate As Date
-    Public ReadOnly Property CreationDate() As Date
+    Public ReadOnly Property CreationDate() As Date Implements IHasAuditInfo.CreationDate
         Get
             Return _creationDate
         End Get
@@ -382,7 +382,7 @@ Public Class ContactDetailField
 
     ' last edit date field
     Private _lastEditDate As Date
-    Public ReadOnly Property LastEditDate() As Date
+    Public ReadOnly Property LastEditDate() As Date Implements IHasAuditInfo.LastEditDate
         Get
             Return _lastEditDate
         End Get

@@ -36,7 +36,7 @@ Public Class ContactDetailFieldInfo
         End Get
     End Property
 
-    Public ReadOnly Property DataType() As String Implements IFieldInfo.FieldType
+    Public ReadOnly Property DataType() As String Implements IFieldInfo.FieldType, WellaBex.CommonData.IDescriptorInfo.DataType
         Get
             Return _dataType
         End Get
@@ -46,7 +46,7 @@ Public Class ContactDetailFieldInfo
     ''' For binary storage and for the listed VarChar storage types the stored format is ignored
     ''' and an empty string is returned. Any other type returns the stored DataFormat.
     ''' </summary>
-    Public ReadOnly Property DataFormat() As String
+    Public ReadOnly Property DataFormat() As String Implements WellaBex.CommonData.IDescriptorInfo.DataFormat
         Get
             Dim dbType As DatabaseFieldTypes = UserFieldsHelper.GetDatabaseFieldType(Me)
             Select Case dbType

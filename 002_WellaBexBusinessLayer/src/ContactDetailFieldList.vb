@@ -10,7 +10,7 @@ Public Class ContactDetailFieldList
     Inherits CslaReadOnlyCollection(Of ContactDetailFieldList, ContactDetailFieldInfo)
     Implements IDescriptors
 
-    Public Function Contains(ByVal Id As Guid) As Boolean Implements IDescriptors.Contains
+    Public Function Contains(ByVal Id As Guid) As Boolean
         For Each item As ContactDetailFieldInfo In Me
             If item.Id = Id Then Return True
         Next

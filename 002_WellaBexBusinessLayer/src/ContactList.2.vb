@@ -1,7 +1,6 @@
 Option Strict On
 Imports WellaBex.CommonData
 
-<Serializable()> _
 Partial Public Class ContactList
     Inherits CslaReadOnlyComboCollection(Of ContactList, ContactInfo)
 
@@ -36,9 +35,9 @@ Partial Public Class ContactList
                     ' Same text rule as GetItemText, so the shown text matches whether or not
                     ' the list is loaded.
                     If _comboFilterAccountID = Nothing Then
-                        Return ContactList.GetItemText(c.ContactFullName, c.AccountName)
+                        Return ContactList.GetItemText(c.FullName, c.AccountName)
                     Else
-                        Return c.ContactFullName
+                        Return c.FullName
                     End If
                 End If
             End If
@@ -56,6 +55,12 @@ Partial Public Class ContactList
         End Function
 
         Private _comboFilterAccountID As Guid
+        ''' <summary>
+        ''' The order of the combo items, from the user's setting (see New); kept for later sources.
+        ''' </summary>
+        Private Shared SORT_COMBO As ContactComboSorting = ContactComboSorting.AccountThenLastFirstName
+        ''' <summary> Hides the contacts that belong to no account. </summary>
+        Public Property HideNoAccount As Boolean
         ''' <summary> Available to select Contat from a specific account (set ComboFilterAccount in the ComboBox to activate this Feature) </summary>
         Public Property ComboFilterAccountID() As Guid
             Get

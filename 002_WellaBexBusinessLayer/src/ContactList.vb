@@ -29,7 +29,7 @@ Public Class ContactList
         Me.IsReadOnly = False
         ' The list is writable only while these items are added, and is made read-only again
         ' afterwards.
-        For Each item In list
+        For Each item As ContactInfo In list
             Me.Add(item)
         Next
         Me.IsReadOnly = True

@@ -19,7 +19,7 @@ Imports WellaBex.LocalDb.EntityMessageQueue
 #End If
 
 Partial Public Class ContactManagerSyncLogic
-	Implements IContactManagerSyncLogicLegacy
+	Implements IDisposable
 
 	''' <summary>
 	''' One switch per sync direction and kind of change for contacts. ValidateSettings can only
@@ -46,8 +46,8 @@ Partial Public Class ContactManagerSyncLogic
 	End Structure
 
 
-	Public Event OnBeginLongOperation As EventHandler Implements IContactManagerSyncLogicLegacy.OnBeginLongOperation
-	Public Event ProgressReported As EventHandler(Of LongOperationEventArgs) Implements IContactManagerSyncLogicLegacy.ProgressReported
+	Public Event OnBeginLongOperation As EventHandler
+	Public Event ProgressReported As EventHandler(Of LongOperationEventArgs)
 
 	''' <summary>
 	''' Shared by every instance and can be replaced. The default reads the application settings
@@ -95,7 +95,7 @@ Partial Public Class ContactManagerSyncLogic
 		Return New NullableDate With {.Set = True, .DateTime = dt}
 	End Function
 
-	Public Sub Dispose() Implements IContactManagerSyncLogicLegacy.Dispose
+	Public Sub Dispose() Implements IDisposable.Dispose
 		Me.Dispose(True)
 		GC.SuppressFinalize(Me)
 	End Sub
@@ -265,7 +265,7 @@ Partial Public Class ContactManagerSyncLogic
 		End If
 	End Sub
 
-	Public Sub TestConnection() Implements IContactManagerSyncLogicLegacy.TestConnection
+	Public Sub TestConnection()
 	End Sub
 
 	Private Shared Sub UpdateTaskFromAppointment(ByVal mappedTask As Task, ByVal c As OutlookAppointmentInfo)
@@ -315,7 +315,7 @@ Partial Public Class ContactManagerSyncLogic
 		End If
 	End Sub
 
-	Public ReadOnly Property OkToRun As Boolean Implements IContactManagerSyncLogicLegacy.OkToRun
+	Public ReadOnly Property OkToRun As Boolean
 		Get
 			Return True
 		End Get

@@ -207,7 +207,7 @@ Public Class ContactManagerSyncLogic2
         End RaiseEvent
     End Event
 
-    Public Sub TestConnection()
+    Public Sub TestConnection() Implements IContactManagerSyncLogicLegacy.TestConnection
 
     End Sub
 

@@ -20,7 +20,7 @@ Friend Class ContactManagerTaskDataWrapper
     ''' <summary>
     ''' remoteId is ignored. The tracking object is saved right away.
     ''' </summary>
-    Public Sub SetSyncWithOutlookEnabled(ByVal remoteId As String) Implements IContactManagerDataWrapper.SetSyncWithOutlookEnabled
+    Public Sub SetSyncWithOutlookEnabled(ByVal remoteId As String) Implements IContactManagerDataWrapperBase.SetSyncWithOutlookEnabled
         'Task does not have ItemId ('Mapping') in external system.
         'SOLUTION: Just flag it as SyncEnabled:True.
         Dim trackObj As TrackObject = t.LoadTrackingObject()
@@ -28,7 +28,7 @@ Friend Class ContactManagerTaskDataWrapper
         trackObj.Save()
     End Sub
 
-    Public Function GetLinkedRemoteId() As String Implements IContactManagerDataWrapper.GetLinkedRemoteId
+    Public Function GetLinkedRemoteId() As String Implements IContactManagerDataWrapperBase.GetLinkedRemoteId
         'Task does not have ItemId ('Mapping') in external system.
         'SOLUTION #1: So we have to load the ItemId from other Activity technique.
         'SOLUTION #2: OR just flag it as SyncEnabled:True.
@@ -47,7 +47,7 @@ Friend Class ContactManagerTaskDataWrapper
     ''' Every path returns Guid.Empty. A missing activity type is filled in before
     ''' CorrectImportedValues runs.
     ''' </summary>
-    Public Function SaveAsRemotelyUpdated(lastUpdated As DateTime) As Guid Implements IContactManagerDataWrapper.SaveAsRemotelyUpdated
+    Public Function SaveAsRemotelyUpdated(lastUpdated As DateTime) As Guid Implements IContactManagerDataWrapperBase.SaveAsRemotelyUpdated
         'Task is not saved when is deleted from Outlook (Marking as deleted 'Task.IsDeleted:True').
         'SOLUTION: Save task to track ItemId.
         If t.ActivityTypeId = Guid.Empty Then
@@ -184,7 +184,7 @@ Friend Class ContactManagerTaskDataWrapper
         End Set
     End Property
 
-    Public Sub UpdateContactFromRecipients(recipients() As EmailRecipientInfo) Implements IContactManagerTaskDataWrapper.UpdateContactFromRecipients, IContactManagerAppointmentDataWrapper.UpdateContactFromRecipients
+    Public Sub UpdateContactFromRecipients(recipients() As EmailRecipientInfo) Implements IContactManagerAppointmentDataWrapper.UpdateContactFromRecipients
         ' The first recipient that resolves to a contact with a non-empty id sets ContactId. A
         ' null array, or no match, leaves ContactId unchanged.
         If recipients IsNot Nothing Then
@@ -198,14 +198,14 @@ Friend Class ContactManagerTaskDataWrapper
         End If
     End Sub
 
-    Public ReadOnly Property AllowEdit() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapper.AllowEdit
+    Public ReadOnly Property AllowEdit() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapperBase.AllowEdit
         Get
             'Our synchronization technique (Update name if Outlook -> WellaBex) does not need to lock object when Outlook Task is not, at least, assigned to current user.
             Return t.AllowEdit
         End Get
     End Property
 
-    Public ReadOnly Property IsAssignedToCurrentUser() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapper.IsAssignedToCurrentUser
+    Public ReadOnly Property IsAssignedToCurrentUser() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapperBase.IsAssignedToCurrentUser
         Get
             ' True only when the task's owner is the connected user.
             Return t.OwnerId = ConnectionManager.UserId
@@ -213,7 +213,7 @@ Friend Class ContactManagerTaskDataWrapper
     End Property
 
 
-    Public ReadOnly Property SyncAnchor() As Long? Implements IContactManagerDataWrapper.SyncAnchor
+    Public ReadOnly Property SyncAnchor() As Long? Implements IContactManagerDataWrapperBase.SyncAnchor
         Get
             Return Nothing
         End Get
@@ -262,7 +262,7 @@ Friend Class ContactManagerContactDataWrapper
     End Property
 
     ''' <summary>Update downloaded info and generate sync info.</summary>
-    Public Function SaveAsRemotelyUpdated(ByVal lastUpdated As DateTime) As System.Guid Implements IContactManagerDataWrapper.SaveAsRemotelyUpdated
+    Public Function SaveAsRemotelyUpdated(ByVal lastUpdated As DateTime) As System.Guid Implements IContactManagerDataWrapperBase.SaveAsRemotelyUpdated
         ' Pushes edits made to the cached common object back into the contact before saving.
         If cachedCommon IsNot Nothing Then
             ct.RefreshFromCommon(cachedCommon)
@@ -288,28 +288,28 @@ Friend Class ContactManagerContactDataWrapper
     End Function
 
     'Contact "SyncToOutlook" is not synchronized. Then it is enabled by default when an update from WellaBex is detected.
-    Public Sub SetSyncWithOutlookEnabled(ByVal remoteId As String) Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapper.SetSyncWithOutlookEnabled
+    Public Sub SetSyncWithOutlookEnabled(ByVal remoteId As String) Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapperBase.SetSyncWithOutlookEnabled
         ' remoteId is ignored. The tracking object is loaded before the flag is set, and nothing
         ' is saved here.
         ct.LoadTrackingObject()
         ct.SyncToOutlookLocal = True
     End Sub
 
-    Public Function GetLinkedRemoteId() As String Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapper.GetLinkedRemoteId
+    Public Function GetLinkedRemoteId() As String Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapperBase.GetLinkedRemoteId
         'Contact has not Outlook ItemId property.
         Return Nothing
 
     End Function
 
 
-    Public ReadOnly Property AllowEdit() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapper.AllowEdit
+    Public ReadOnly Property AllowEdit() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapperBase.AllowEdit
         Get
             ' Editable only when the current user owns the contact under SameUser ownership.
             Return Settings.IsOwner(ct, DataManagement.OwnershipMode.SameUser)
         End Get
     End Property
 
-    Public ReadOnly Property IsAssignedToCurrentUser() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapper.IsAssignedToCurrentUser
+    Public ReadOnly Property IsAssignedToCurrentUser() As Boolean Implements WellaBex.Integration.Outlook.OutlookSync.IContactManagerDataWrapperBase.IsAssignedToCurrentUser
         Get
             ' Contacts never count as assigned to the current user.
             Return False
@@ -344,7 +344,7 @@ Friend Class ContactManagerContactDataWrapper
         ct.RefreshFromCommon(data)
     End Sub
 
-    Public ReadOnly Property SyncAnchor() As Long? Implements IContactManagerDataWrapper.SyncAnchor
+    Public ReadOnly Property SyncAnchor() As Long? Implements IContactManagerDataWrapperBase.SyncAnchor
         Get
             Return Nothing
         End Get

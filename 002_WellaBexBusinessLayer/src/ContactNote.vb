@@ -8,7 +8,7 @@ Imports System.Data.SqlTypes
 <Serializable()> _
 Public NotInheritable Class ContactNote
     Inherits CslaBusinessBase(Of ContactNote)
-    Implements IDetailData, CommonData.IContactRefObject, IEncryptable, IObjectNote, CommonData.IHasAuditInfo
+    Implements IDetailData, CommonData.IContactRefObject, IEncryptable, IObjectNote, CommonData.IHasAuditInfo, CommonData.ILoadingObject
 
     Private _contactNoteId As Guid = Guid.Empty
     Private _contactId As Guid = Guid.Empty
@@ -454,7 +454,7 @@ Public NotInheritable Class ContactNote
 #Region " ILoadingObject "
 
     Private _isLoading As Boolean
-    Public ReadOnly Property IsLoading() As Boolean Implements CommonData.ILoadingObject.IsLoading
+    Public ReadOnly Property IsLoading() As Boolean Implements CommonData.ILoadingObject.IsLoading, IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

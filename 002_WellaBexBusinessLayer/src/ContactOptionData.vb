@@ -6,7 +6,7 @@ Imports Csla
 <Serializable()> _
 Public Class ContactOptionData
     Inherits CslaBusinessBase(Of ContactOptionData)
-    Implements IDetailData, ILegacyDetailData, CommonData.IContactRefObject, CommonData.IObjectRef, CommonData.ICustomFieldRef, CommonData.IHasAuditInfo
+    Implements IDetailData, ILegacyDetailData, CommonData.IContactRefObject, CommonData.IObjectRef, CommonData.ICustomFieldRef, CommonData.IHasAuditInfo, CommonData.ILoadingObject
 
     Private _optionDataId As Guid = Guid.Empty                      'ContactOptionData Table Key
     Private _optionFieldId As Guid = Guid.Empty                     'ContactOptionField Key generated from default criteria factories
@@ -49,7 +49,7 @@ Public Class ContactOptionData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property FieldName() As String Implements CommonData.ICustomFieldRef.FieldName
+    Public ReadOnly Property FieldName() As String Implements ILegacyDetailData.FieldName
         Get
             Return _fieldName
         End Get
@@ -61,7 +61,7 @@ Public Class ContactOptionData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property FieldType() As String
+    Public ReadOnly Property FieldType() As String Implements ILegacyDetailData.FieldType
         Get
             Return _fieldType
         End Get
@@ -103,7 +103,7 @@ Public Class ContactOptionData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property Data() As String
+    Public Property Data() As String Implements ILegacyDetailData.Data
         Get
             ' Reading a drop-down value that is not in the current list clears it to "". This
             ' does not call PropertyHasChanged, so the cleared value reaches storage only if
@@ -379,7 +379,7 @@ Public Class ContactOptionData
 #Region " ILoadingObject "
 
     Private _isLoading As Boolean
-    Public ReadOnly Property IsLoading() As Boolean Implements CommonData.ILoadingObject.IsLoading
+    Public ReadOnly Property IsLoading() As Boolean Implements CommonData.ILoadingObject.IsLoading, IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

@@ -31,7 +31,7 @@ Implements ICharacteristic
     End Property
 
     'Standard Name Field
-    Public Property Name() As String
+    Public Property Name() As String Implements ICharacteristic.Name
         Get
             Return _name
         End Get
@@ -48,7 +48,7 @@ Implements ICharacteristic
         End Set
     End Property
 
-    Public Property Description() As String Implements IOrderedEditableDetail.Description
+    Public Property Description() As String Implements IOrderedEditableDetail.Description, ICharacteristic.Description
         Get
             Return _description
         End Get
@@ -287,7 +287,7 @@ Implements ICharacteristic
     End Function
 
     <Obsolete()> _
-    Public Function GetId() As System.Guid
+    Public Function GetId() As System.Guid Implements ICharacteristic.GetId
         Return _contactProductId
     End Function
 

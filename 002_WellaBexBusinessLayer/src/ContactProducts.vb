@@ -133,7 +133,7 @@ Implements ICharacteristicCollection
 
 #End Region
 
-    Public Shadows Sub Save()
+    Public Shadows Sub Save() Implements ICharacteristicCollection.Save
         MyBase.Save()
     End Sub
 

@@ -47,7 +47,7 @@ Public Class ContactTabData
     End Property
 
     Private _objectId As Guid = Guid.Empty
-    Public Property ObjectID() As Guid Implements WellaBex.IDetailData.ObjectID, ITabData.ObjectID
+    Public Property ObjectID() As Guid Implements ITabData.ObjectID
         Get
             Return _objectId
         End Get
@@ -328,7 +328,7 @@ Public Class ContactTabData
     ''' True only for instances built from a single value string.
     ''' </summary>
     Private _isLoading As Boolean
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get

@@ -133,7 +133,7 @@ Public Class ContactTabList
     Private Function GetInfo() As System.Collections.Generic.IEnumerable(Of ICustomTabInfo) Implements ICustomTabList.GetInfo
         ' Every item is a ContactTabInfo, which implements ICustomTabInfo, so the cast cannot
         ' fail.
-        Return Linq.Enumerable.Cast(Of ICustomTabInfo)(Me)
+        Return Enumerable.Cast(Of ICustomTabInfo)(Me)
     End Function
 
     Public Function GetItem(ByVal Id As Guid) As ContactTabInfo

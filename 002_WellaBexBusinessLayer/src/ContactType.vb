@@ -48,7 +48,7 @@ Public Class ContactType
     End Property
 
     Private _description As String = String.Empty
-    Public Property Description() As String Implements IOrderedEditableDetail.Description
+    Public Property Description() As String Implements IOrderedEditableDetail.Description, ICharacteristic.Description
         Get
             Return _description
         End Get

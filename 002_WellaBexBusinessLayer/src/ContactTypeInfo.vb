@@ -73,7 +73,7 @@ Public Class ContactTypeInfo
         ' prevent direct creation
     End Sub
 
-    Friend Sub New(ByVal reader As Data.SafeDataReader)
+    Friend Sub New(ByVal reader As Csla.Data.SafeDataReader)
         FetchObject(reader)
     End Sub
 
@@ -249,7 +249,7 @@ Public Class ContactTypeList
         End Using
     End Sub
 
-    Private Sub Fetch(ByVal reader As Data.SafeDataReader)
+    Private Sub Fetch(ByVal reader As Csla.Data.SafeDataReader)
         StartFetch()
         While reader.Read()
             Add(New ContactTypeInfo(reader))

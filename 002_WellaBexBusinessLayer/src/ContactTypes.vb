@@ -15,7 +15,7 @@ Public Class ContactTypes
     ''' <summary>
     ''' Linear scan that stops at the first match. An unknown Id gives False.
     ''' </summary>
-    Public Function Contains(ByVal Id As Guid) As Boolean Implements ICharacteristicCollection.Contains
+    Public Function Contains(ByVal Id As Guid) As Boolean
         Dim found As Boolean
 
         For Each ct As ContactType In Me
@@ -30,7 +30,7 @@ Public Class ContactTypes
     ''' <summary>
     ''' Returns the first match, or Nothing when no item has that Id.
     ''' </summary>
-    Public Function GetItem(ByVal Id As Guid) As ContactType Implements ICharacteristicCollection.GetItem
+    Public Function GetItem(ByVal Id As Guid) As ContactType
         Dim found As ContactType = Nothing
 
         For Each ct As ContactType In Me
@@ -43,7 +43,7 @@ Public Class ContactTypes
         Return found
     End Function
 
-    Protected Overrides Function AddNewCore() As Object Implements ICharacteristicCollection.AddNew
+    Protected Overrides Function AddNewCore() As Object
         Dim ct As ContactType
         ct = ContactType.NewContactType(True)
         Me.Add(ct)
@@ -91,7 +91,7 @@ Public Class ContactTypes
         End Using
     End Sub
 
-    Private Sub Fetch(ByVal reader As Data.SafeDataReader)
+    Private Sub Fetch(ByVal reader As Csla.Data.SafeDataReader)
         Me.StartFetch()
         While reader.Read()
             Me.Add(ContactType.GetContactType(reader))

@@ -194,7 +194,7 @@ Imports WellaBex.CommonData.UserFields
    Public Function LoadTrackingObject() As LocalDb.TrackObject Implements ITrackable.LoadTrackingObject
       ' Loads tracking data into each contact. The list itself has no tracking object, so this
       ' returns Nothing.
-      For Each item In Me
+      For Each item As Contact In Me
          item.LoadTrackingObject()
       Next
       Return Nothing

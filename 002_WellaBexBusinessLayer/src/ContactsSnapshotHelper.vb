@@ -121,13 +121,149 @@ Partial Public Class ContactsSnapshotHelper
     End Function
 
 
+    ''' <summary>
+    ''' Writes the extension row of each contact (all contacts when objectIds is Nothing): the names
+    ''' and ids of its types and products (the first two fields), its detail values (read from
+    ''' ContactDetailData unless custom fields are native, when they are left as they are), and the
+    ''' dates of its latest activity and document.
+    ''' </summary>
+    Protected Overrides Sub DoCoreWork(ByVal objectIds() As Guid, ByVal newObjectIds() As Guid)
+        allData.Clear()
+        allDataIndex = 0
+        Dim parentIds As HashSet(Of Guid) = GetParentIds(objectIds, newObjectIds)
+        Dim nativeFields As Boolean = ConnectionManager.CustomFieldsNative
+
+        If Not nativeFields Then
+            Dim fieldList As ContactDetailFieldList = GlobalCache.Instance.GetContactDetailFieldList()
+            Using dr As New SafeExclusiveDataReader(TContactDetailData.SelectAllValues(parentIds))
+                While dr.Read
+                    Dim data As ContactDetailData = ContactDetailData.GetContactDetailData(dr, fieldList)
+                    If parentIds Is Nothing OrElse parentIds.Contains(data.ContactId) Then
+                        GetContactRow(data.ContactId)(data.FieldId) = data.Value
+                    End If
+                End While
+            End Using
+        End If
+
+        ' Type and product ids by contact, from the link tables.
+        Dim types As Dictionary(Of Guid, List(Of Guid)) = ReadLinks(TContactTypes.SelectAllWithContacts(parentIds), parentIds)
+        Dim products As Dictionary(Of Guid, List(Of Guid)) = ReadLinks(TContactProducts.SelectAllWithContacts(parentIds), parentIds)
+        For Each contactId In types.Keys.Concat(products.Keys)
+            GetContactRow(contactId)
+        Next
+        ' Requested contacts without any value still get their row rewritten, with every field empty.
+        If objectIds IsNot Nothing Then
+            For Each contactId In objectIds
+                GetContactRow(contactId)
+            Next
+        End If
+
+        Dim oneDbRow(allFields.Count - 1) As DatabaseFieldAndValue
+        For i As Integer = 0 To allFields.Count - 1
+            oneDbRow(i) = New DatabaseFieldAndValue() With {.FieldInfo = allFields(i)}
+        Next
+
+        Using dbInstance.CreateIgnoreErrorScope(Nothing)
+            ' A full rebuild first adds an empty row for every contact.
+            If objectIds Is Nothing Then
+                dbInstance.UpdateExtensionTable(Nothing, TableName, Ext, PkFieldName, oneDbRow, False, False)
+            End If
+
+            For Each oneRecord In allData
+                allDataIndex += 1
+                If oneRecord.Key = Guid.Empty Then Continue For
+                For i As Integer = 0 To allFields.Count - 1
+                    Dim dbResult = oneDbRow(i)
+                    Dim fieldId As Guid = sourceFields(i).FieldId
+                    Dim fieldType As String = sourceFields(i).FieldType
+                    If fieldId = PROPID_MULTITYPE_TYPES OrElse fieldId = PROPID_MULTITYPE_PRODUCTS Then
+                        Dim typeList As ITypeList = Nothing
+                        Dim ids As List(Of Guid) = Nothing
+                        If fieldId = PROPID_MULTITYPE_TYPES AndAlso types.TryGetValue(oneRecord.Key, ids) Then
+                            typeList = New ContactContactTypes(ids.Select(Function(id) ContactContactType.NewContactContactType(id, True)))
+                        ElseIf fieldId = PROPID_MULTITYPE_PRODUCTS AndAlso products.TryGetValue(oneRecord.Key, ids) Then
+                            typeList = New ContactContactProducts(ids.Select(Function(id) ContactContactProduct.NewContactContactProduct(id, True)))
+                        End If
+                        If typeList Is Nothing Then
+                            dbResult.DataValue = Nothing
+                            dbResult.LegacyValue = Nothing
+                        Else
+                            Dim field As New TypeListExtendedField(fieldId, allFields(i).Name, typeList, True)
+                            dbResult.DataValue = field.UntypedValue
+                            dbResult.LegacyValue = field.FormattedValue
+                        End If
+                    ElseIf oneRecord.Value.ContainsKey(fieldId) Then
+                        Dim val As FieldValue = oneRecord.Value(fieldId)
+                        ' Hierarchical values keep the raw id list as DataValue and a text as LegacyValue.
+                        If fieldType = "HierarchicalMultiSelect" Then
+                            dbResult.LegacyValue = UserFieldsHelper.GetHierarchicalText(fieldId, val.Data, Nothing)
+                            dbResult.DataValue = val.Data
+                        ElseIf ConnectionManager.CustomFieldsExplicit Then
+                            dbResult.DataValue = UserFieldsHelper.GetObjValue(fieldType, val, fieldId)
+                            If dbResult.DataValue Is Nothing Then
+                                dbResult.LegacyValue = ""
+                            Else
+                                dbResult.LegacyValue = UserFieldsHelper.GetDbValue(fieldType, dbResult.DataValue.ToString())
+                            End If
+                        Else
+                            dbResult.LegacyValue = val.Data
+                            dbResult.DataValue = UserFieldsHelper.GetObjValue(fieldType, val.Data, fieldId)
+                        End If
+                    Else
+                        dbResult.LegacyValue = Nothing
+                        dbResult.DataValue = Nothing
+                    End If
+                    oneDbRow(i) = dbResult
+                Next
+                ' Native detail values are not read here, so empty fields are skipped rather than cleared.
+                dbInstance.UpdateExtensionTable(oneRecord.Key, TableName, Ext, PkFieldName, oneDbRow, nativeFields OrElse objectIds Is Nothing, newObjectIds)
+            Next
+
+            Dim tableInfo As New ExtensionTableInfo With {.TableName = dbInstance.GetExtensionTableName(TableName, Ext), .ExtKeyName = Ext & "_" & PkFieldName}
+            FillLastActivityDate(tableInfo, LastActivityField.Name, LastDocumentField.Name, parentIds)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The values of a contact in allData, added empty on first use.
+    ''' </summary>
+    Private Function GetContactRow(ByVal contactId As Guid) As Dictionary(Of Guid, FieldValue)
+        Dim row As Dictionary(Of Guid, FieldValue) = Nothing
+        If Not allData.TryGetValue(contactId, row) Then
+            row = New Dictionary(Of Guid, FieldValue)
+            allData.Add(contactId, row)
+        End If
+        Return row
+    End Function
+
+    ''' <summary>
+    ''' Reads link rows (column 0 the type or product id, column 1 the contact id) into lists by
+    ''' contact, keeping only the given contacts (all when parentIds is Nothing).
+    ''' </summary>
+    Private Shared Function ReadLinks(ByVal reader As ExclusiveDataReader, ByVal parentIds As HashSet(Of Guid)) As Dictionary(Of Guid, List(Of Guid))
+        Dim result As New Dictionary(Of Guid, List(Of Guid))
+        Using dr As New SafeExclusiveDataReader(reader)
+            While dr.Read
+                Dim contactId As Guid = dr.GetGuid(1)
+                If parentIds IsNot Nothing AndAlso Not parentIds.Contains(contactId) Then Continue While
+                Dim ids As List(Of Guid) = Nothing
+                If Not result.TryGetValue(contactId, ids) Then
+                    ids = New List(Of Guid)
+                    result.Add(contactId, ids)
+                End If
+                ids.Add(dr.GetGuid(0))
+            End While
+        End Using
+        Return result
+    End Function
+
     Protected Overrides Function ExtraFieldIds() As System.Collections.Generic.IEnumerable(Of System.Guid)
         Dim mvTypeID = PROPID_MULTITYPE_TYPES
         Dim mvProdID = PROPID_MULTITYPE_PRODUCTS
 
-        ' The query is deferred, so _allFields is read when the result is enumerated, not when
+        ' The query is deferred, so sourceFields is read when the result is enumerated, not when
         ' this method returns.
-        Dim vle = From f In _allFields _
+        Dim vle = From f In sourceFields _
                   Where Not (f.FieldId = mvTypeID OrElse f.FieldId = mvProdID) _
                   Select f.FieldId
         Return vle

@@ -84,6 +84,15 @@ Imports Csla.Data
         Coord = NewCoord.ToString
     End Sub
 
+    ''' <summary>
+    ''' The value, with an empty string for none.
+    ''' </summary>
+    Public ReadOnly Property NotNullValue() As String
+        Get
+            Return If(_data.Coord, String.Empty)
+        End Get
+    End Property
+
     Public Property Coord() As String
         Get
             Return _data.Coord
@@ -103,7 +112,7 @@ Imports Csla.Data
 #Region " Data Access "
 
     Protected Overrides Sub DataPortal_DeleteSelf()
-        _data.Delete(DelArgs(ObjectTypeID.Coords))
+        _data.Delete(Settings.DelArgs(ObjectTypeID.Coords))
     End Sub
 
     Protected Overrides Sub DataPortal_Insert()
@@ -317,7 +326,7 @@ Imports Csla.Data
     Private _lastEditDate As DateTime
 
 
-    Private Sub FetchObject(ByVal dr As Data.SafeDataReader)
+    Private Sub FetchObject(ByVal dr As Csla.Data.SafeDataReader)
         With dr
 
             _data.ID = .GetGuid("ID")

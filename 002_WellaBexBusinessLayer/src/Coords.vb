@@ -22,13 +22,13 @@ Imports WellaBex.CommonData
     Public Shared ReadOnly CoordTypeID_AccountMailingAddress As Guid = New Guid("23C81A46-CCFE-413C-AA10-76784D1B50BC")
     Public Shared ReadOnly CoordTypeID_AccountBillingAddress As Guid = New Guid("454AC600-93DE-4452-961B-C678E86F92D7")
 
-    Public Shared ReadOnly AccountPhoneTypeID As ObjectTypeID = ObjectTypeID.AccountPhone
-    Public Shared ReadOnly AccountShippingAddressTypeID As ObjectTypeID = ObjectTypeID.AccountShippingAddress
-    Public Shared ReadOnly AccountBillingAddressTypeID As ObjectTypeID = ObjectTypeID.AccountBillingAddress
+    Public Shared ReadOnly AccountPhoneTypeID As ObjectTypeID = ObjectTypeID.RELID_COORD_PHONE ' no own account-phone group id exists; shares the phone group (guess)
+    Public Shared ReadOnly AccountShippingAddressTypeID As ObjectTypeID = ObjectTypeID.CoordTypeId_AccountShippingAddressTypeId
+    Public Shared ReadOnly AccountBillingAddressTypeID As ObjectTypeID = ObjectTypeID.CoordTypeId_AccountBillingAddressTypeId
 
-    Public Shared ReadOnly ContactPhoneTypeID As ObjectTypeID = ObjectTypeID.ContactPhone
-    Public Shared ReadOnly ContactAddressTypeID As ObjectTypeID = ObjectTypeID.ContactAddress
-    Public Shared ReadOnly ContactEmailTypeID As ObjectTypeID = ObjectTypeID.ContactEmail
+    Public Shared ReadOnly ContactPhoneTypeID As ObjectTypeID = ObjectTypeID.RELID_COORD_PHONE
+    Public Shared ReadOnly ContactAddressTypeID As ObjectTypeID = ObjectTypeID.RELID_COORD_ADDRESS
+    Public Shared ReadOnly ContactEmailTypeID As ObjectTypeID = ObjectTypeID.RELID_COORD_EMAIL
 
     ''' <summary>
     ''' Finds the entry at position idx whose type belongs to the named-object group typeId. With

@@ -83,7 +83,7 @@ End Class
     Protected Sub New()
     End Sub
 
-    Public Overridable Sub SetUpdated(scope As UpdateScope)
+    Public Overridable Sub SetUpdated(scope As UpdateScope) Implements IBusinessElementData.SetUpdated
         SetDirty()
     End Sub
 
@@ -356,6 +356,27 @@ End Class
     End Sub
 
     Public Property IgnoreBindingErrors As Boolean Implements ICslaTransition.IgnoreBindingErrors
+
+    <NonSerialized()> Private _propertyChangedError As Boolean
+
+    Public ReadOnly Property PropertyChangedError As Boolean Implements IClaritySaveable.PropertyChangedError
+        Get
+            Return _propertyChangedError
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Records whether the handlers of this notification threw; the exception still goes to the caller.
+    ''' </summary>
+    Protected Overrides Sub OnPropertyChanged(ByVal propertyName As String)
+        Try
+            MyBase.OnPropertyChanged(propertyName)
+            _propertyChangedError = False
+        Catch
+            _propertyChangedError = True
+            Throw
+        End Try
+    End Sub
 
     Private ReadOnly Property IsNew As Boolean Implements ICslaTransition.IsNew
         Get

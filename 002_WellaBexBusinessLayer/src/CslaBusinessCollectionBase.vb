@@ -266,6 +266,21 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
         MyBase.RaiseListChangedEvents = True
     End Sub
 
+    Public ReadOnly Property PropertyChangedError As Boolean Implements IClaritySaveable.PropertyChangedError
+        Get
+            Return Me.Any(Function(child) child IsNot Nothing AndAlso child.PropertyChangedError)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Adds the items in their order.
+    ''' </summary>
+    Public Sub AddRange(ByVal items As IEnumerable(Of C))
+        For Each item As C In items
+            Add(item)
+        Next
+    End Sub
+
     Public Sub MarkAsSaved() Implements IClaritySaveable.MarkAsSaved
         For Each child In Me.ToArray
             child.MarkAsSaved()
@@ -285,6 +300,8 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
             Return True
         End Get
     End Property
+
+    Public Property IgnoreBindingErrors As Boolean Implements ICslaTransition.IgnoreBindingErrors
 
     Private ReadOnly Property IsNew As Boolean Implements ICslaTransition.IsNew
         Get
@@ -416,7 +433,7 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
 
         ' Every item is visited even after one reports False, so each child's SolidifyUpdate
         ' still runs.
-        For Each item In Me
+        For Each item As C In Me
             If Not item.SolidifyUpdate(force) Then
                 hasFalse = True
             End If

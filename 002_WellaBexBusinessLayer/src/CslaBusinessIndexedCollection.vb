@@ -106,7 +106,7 @@
         Return Me.Find(id)
     End Function
 
-    Public Function Contains(ByVal name As String) As Boolean Implements IComboSource.Contains
+    Public Function Contains(ByVal name As String) As Boolean
         Return Not Find(name) Is Nothing
     End Function
 
@@ -140,6 +140,15 @@
         End If
         Return Nothing
     End Function
+
+    ''' <summary>
+    ''' Indexes the item under its display text, so Find(text) finds it; an item without text is
+    ''' not indexed by name.
+    ''' </summary>
+    Private Sub SetDictName(ByVal item As C)
+        Dim name As String = GetItemText(item)
+        If Not String.IsNullOrEmpty(name) Then dictNames(name) = item
+    End Sub
 
     Protected Sub EnsureIndexer()
         If dictIndexer Is Nothing Then
@@ -182,7 +191,7 @@
 
     Dim dictNames As Generic.Dictionary(Of String, C)
 
-    Public Function Find(ByVal text As String) As C Implements IComboSource.Find
+    Public Function Find(ByVal text As String) As C
         EnsureIndexer()
         ' Nothing or empty text never matches, even if an item's text is empty.
         If Not String.IsNullOrEmpty(text) AndAlso dictNames.ContainsKey(text) Then

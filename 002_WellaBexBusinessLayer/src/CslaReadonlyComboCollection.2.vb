@@ -2,7 +2,6 @@ Imports System.Collections.Generic
 Imports CommonData=WellaBex.CommonData
 Imports System.Linq
 
-<Serializable()> _
 Partial Public MustInherit Class CslaReadOnlyComboCollection(Of T As Csla.ReadOnlyListBase(Of T, C), C As {Class, IHasId})
     Inherits CslaReadOnlyCollection(Of T, C)
 
@@ -22,7 +21,10 @@ Partial Public MustInherit Class CslaReadOnlyComboCollection(Of T As Csla.ReadOn
             Return Nothing
         End Function
 
-        Private ReadOnly Property IComboSource_Presorted As Boolean Implements IComboSource.Presorted
+        ''' <summary>
+        ''' True when ComboSourceSelector already gives the items in display order.
+        ''' </summary>
+        Protected Overridable ReadOnly Property PreSorted As Boolean Implements IComboSource.Presorted
             Get
                 Return False
             End Get
@@ -99,6 +101,17 @@ Partial Public MustInherit Class CslaReadOnlyComboCollection(Of T As Csla.ReadOn
 
         Public Function GetById(ByVal id As System.Guid) As Object Implements IComboSource.GetById
             Return Parent.Find(id)
+        End Function
+
+        ''' <summary>
+        ''' The id of the first item shown with this text; Guid.Empty when none is.
+        ''' </summary>
+        Public Function GetIdByText(ByVal text As String) As Guid Implements IComboSource.GetIdByText
+            If String.IsNullOrEmpty(text) Then Return Guid.Empty
+            For Each element As C In ComboSourceSelector()
+                If String.Equals(GetItemText(element), text) Then Return element.Id
+            Next
+            Return Guid.Empty
         End Function
 
 

@@ -25,6 +25,10 @@ Imports Csla.Validation
     Private _uniqueAdvantage As String = String.Empty
 
     Private _decisionTeamMemberId As Guid = Guid.Empty
+    ''' <summary>
+    ''' The team member of _decisionTeamMemberId, looked up on first use.
+    ''' </summary>
+    Private _decisionTeamMember As DecisionTeamMember
 
 #End Region
 

@@ -26,6 +26,8 @@ Public Class DecisionTeamMember
     Private _decisionRoleId As System.Guid = Guid.Empty
     Private _opportunityId As System.Guid = Guid.Empty
     Private _contactId As System.Guid = Guid.Empty
+    Private _creationDate As Date
+    Private _lastEditDate As Date
 
     <System.ComponentModel.DataObjectField(True, True)> _
     Public ReadOnly Property DecisionTeamMemberId() As System.Guid
@@ -111,7 +113,7 @@ Public Class DecisionTeamMember
             If _role Is Nothing Then
                 Return ""
             Else
-                Return _role.vc
+                Return _role.Name
             End If
         End Get
     End Property

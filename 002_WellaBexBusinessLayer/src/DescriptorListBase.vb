@@ -14,6 +14,27 @@ Partial Public MustInherit Class DescriptorListBase(Of C As CslaBusinessCollecti
         Return ToFields(ownerId, True)
     End Function
 
+    ''' <summary>
+    ''' The values as API fields of the object ownerId, in list order; without isFull only the
+    ''' fields that hold a value.
+    ''' </summary>
+    Public Function ToFields(ByVal ownerId As Guid, ByVal isFull As Boolean) As UiApiField()
+        Dim result As New List(Of UiApiField)
+        For Each item As T In Items
+            Dim holder = TryCast(item, IContainsFieldValue)
+            Dim value As FieldValue = If(holder Is Nothing, FieldValue.Empty, holder.Value)
+            If Not isFull AndAlso Not value.HasNonEmptyValue Then Continue For
+            Dim field As New UiApiField With {.OwnerId = ownerId, .FieldValue = value}
+            field.FieldDef = New UiApiActiveObjectMoniker With {
+                .ObjectID = item.FieldId,
+                .ObjectName = item.Name,
+                .ObjectTypeID = CommonData.ObjectTypeID.CustomFieldID,
+                .ObjectTypeName = item.DataType}
+            result.Add(field)
+        Next
+        Return result.ToArray()
+    End Function
+
     ' indexer based on name field
     Default Public Overloads ReadOnly Property Item(ByVal fieldName As String) As T
         Get
@@ -50,7 +71,7 @@ Partial Public MustInherit Class DescriptorListBase(Of C As CslaBusinessCollecti
     ''' Copies legacy field data from source into the matching items of this list. Each source item
     ''' is matched to descriptors by field name and data type, ignoring case.
     ''' </summary>
-    Public Sub Import(Of S As {ILegacyDetailData, CommonData.IDescriptorInfo})(ByVal source As IEnumerable(Of S))
+    Public Overloads Sub Import(Of S As {ILegacyDetailData, CommonData.IDescriptorInfo})(ByVal source As IEnumerable(Of S))
         Dim map As New Dictionary(Of String, ILegacyDetailData)
 
         For Each element As T In Items

@@ -231,7 +231,7 @@ Partial Public MustInherit Class DetailDataBase(Of T As {Csla.BusinessBase(Of T)
         End If
     End Sub
 
-    Public Property Data() As String
+    Public Property Data() As String Implements ILegacyDetailData.Data
         Get
             Dim result As String = _fieldData.Data
             If result Is Nothing Then

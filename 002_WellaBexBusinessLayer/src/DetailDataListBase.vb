@@ -5,12 +5,12 @@ Public Class DetailDataListBase(Of C As CslaBusinessCollectionBase(Of C, T), _
                                     T As {Class, Csla.Core.IEditableBusinessObject, IBusinessDetailData(Of T), IClaritySaveable})
     Inherits CslaBusinessCollectionBase(Of C, T)
     Public Sub SubscribeItems()
-        For Each item In Me
+        For Each item As T In Me
         Next
     End Sub
 
     Public Sub UnsubscribeItems()
-        For Each item In Me
+        For Each item As T In Me
         Next
     End Sub
 

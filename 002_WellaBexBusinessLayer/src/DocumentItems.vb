@@ -1,4 +1,5 @@
 Imports CSLA
+Imports Csla.Data
 Imports WellaBex.Reporting
 
 <Serializable()> _
@@ -24,6 +25,13 @@ Partial Public Class DocumentItems
             item.SetUpdated(scope)
         Next
     End Sub
+
+    ''' <summary>
+    ''' The lines as CommonData objects, in list order.
+    ''' </summary>
+    Public Function ToCommonObject() As Object Implements IBusinessElementData.ToCommonObject
+        Return (From item As DocumentItem In Items Select commonObject = item.ToCommonObject()).ToArray()
+    End Function
 
 #Region " Business Methods "
 
@@ -57,7 +65,7 @@ Partial Public Class DocumentItems
     Public Function CalculateTax(ByVal rate As Decimal) As Decimal
         Dim price As Decimal = 0
 
-        For Each item In Me
+        For Each item As DocumentItem In Me
             If Not item.IsTaxExempt Then
                 price += item.TotalPrice
             End If
@@ -128,6 +136,15 @@ Partial Public Class DocumentItems
         result.ApplySort(propertyName, direction)
         Return New DocumentItems(result)
     End Function
+
+    ''' <summary>
+    ''' The lines in their line order (ItemIndex).
+    ''' </summary>
+    Public ReadOnly Property Sorted() As IEnumerable(Of DocumentItem)
+        Get
+            Return Me.Cast(Of DocumentItem)().OrderBy(Function(item) item.ItemIndex)
+        End Get
+    End Property
 
     Private Sub Fetch(ByVal dr As SafeDataReader, ByVal currency As CurrencyFormat)
 

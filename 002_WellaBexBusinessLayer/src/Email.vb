@@ -6,7 +6,7 @@ Imports WellaBex.Integration.Outlook.OutlookSync
 Imports WellaBex.GCF
 
 <Serializable()>
-Public Class EmailContactsModule
+Partial Public Class EmailContactsModule
 
     Public Property Subject As String
     Public Property BodyTemplate As String
@@ -300,7 +300,7 @@ Public Class EmailContactsModule
         Dim template As String = templateValue
 
         ' Jira #LETS-86 Add FullName Filed for Bulk Email 
-        Dim obj_contactname As DataContracts.ContactName = DirectCast(obj, Objects.IHasContactName).ContactName
+        Dim obj_contactname As ContactName = DirectCast(obj, IHasContactName).ContactName
 
         ' Placeholders are bare words replaced by case-sensitive String.Replace, so the same
         ' word anywhere in ordinary text is replaced too. A Nothing value removes the
@@ -411,8 +411,8 @@ Public Class EmailContactsModule
                         fd.ContactID = DirectCast(obj, CommonData.IContactRefObject).ContactId
                     End If
 
-                    If TypeOf obj Is Objects.ILeadSubObject Then
-                        fd.LeadID = DirectCast(obj, Objects.ILeadSubObject).LeadID
+                    If TypeOf obj Is ILeadSubObject Then
+                        fd.LeadID = DirectCast(obj, ILeadSubObject).LeadID
                     End If
 
                 End If

@@ -1,7 +1,6 @@
 Imports System.IO
 
-<Serializable()> _
-Public Class EmailContactsModule
+Partial Public Class EmailContactsModule
 
 #Region "Commend Attachments"
 

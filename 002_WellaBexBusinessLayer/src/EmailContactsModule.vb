@@ -1,5 +1,4 @@
-<Serializable()> _
-Public Class EmailContactsModule
+Partial Public Class EmailContactsModule
 
 #Region " Enumerators "
 

@@ -14,7 +14,7 @@ Public Structure FieldInfoVirtual
         Me.ID = value
     End Sub
 
-    Private ReadOnly Property FieldID() As Guid Implements IFieldInfo.Id
+    Private ReadOnly Property FieldID() As Guid Implements IFieldInfo.Id, IFieldInfo.FieldId
         Get
             Return Me.ID
         End Get

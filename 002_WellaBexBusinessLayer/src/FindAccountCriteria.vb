@@ -18,6 +18,14 @@ End Structure
 Public Class FindAccountsCriteria
     Inherits Accounts.AccountListCrit
 
+    Public Property Search() As String
+    Public Property Types() As Guid()
+    Public Property Products() As Guid()
+    ''' <summary>
+    ''' The sorted columns of the view, which give the order of the list.
+    ''' </summary>
+    Public Property Cond() As ExtendedConditions
+
     Public Property Account() As AccountFullInfo
         Get
             Dim crit As Object = LookupCriteriaSerializeableObject

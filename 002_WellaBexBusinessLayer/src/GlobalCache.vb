@@ -755,7 +755,7 @@ Public Class GlobalCache
     ''' of every group in the expanded set. A Nothing argument gives Nothing, and an empty
     ''' sequence gives an empty array.
     ''' </summary>
-    Public Function GetUserIdsByGroups(ByVal groupIds As IEnumerable(Of Guid)) As Guid()
+    Public Function GetUserIdsByGroups(ByVal groupIds As IEnumerable(Of Guid)) As Guid() Implements IDbCacheObject.GetUserIdsByGroups
         If groupIds Is Nothing Then Return Nothing
         Dim hs As HashSet(Of Guid) = New HashSet(Of Guid)(groupIds)
         'read all groups deep including groups and its parents 
@@ -1789,7 +1789,7 @@ Public Class GlobalCache
     ''' A user is cached even when the lookup gave Nothing, so an unknown id is not queried
     ''' again. In that case the result is Nothing.
     ''' </summary>
-    Public Function GetUserSupervisionScope(ByVal userId As Guid) As SupervisionScope
+    Public Function GetUserSupervisionScope(ByVal userId As Guid) As SupervisionScope Implements IDbCacheObject.GetUserSupervisionScope
         Dim usr As User
         If dictUsers.ContainsKey(userId) Then
             usr = dictUsers(userId)
@@ -1803,7 +1803,7 @@ Public Class GlobalCache
         Return Nothing
     End Function
 
-    Public Function IsGroupLevelSecurity() As Boolean
+    Public Function IsGroupLevelSecurity() As Boolean Implements IDbCacheObject.IsGroupLevelSecurity
         Return Users.UserSecurityMode = UserSecurityMode.GroupDriven
     End Function
 

@@ -30,4 +30,10 @@ Public Interface IClaritySaveable
   ''' </summary>
   Sub MarkAsSaved()
 
+  ''' <summary>
+  ''' True when the last property-change notification of the object failed (a bound control
+  ''' threw), so its state in the controls is not to be trusted
+  ''' </summary>
+  ReadOnly Property PropertyChangedError As Boolean
+
 End Interface

@@ -10,5 +10,14 @@ Public Interface IContactData
 	''' </summary>
 	ReadOnly Property HasFullInfo() As Boolean
 
+	Property CompanyName() As String
+	Property Salutation() As String
+	Property Title() As String
+	Property Phone() As String
+	Property PhoneExt() As String
+	Property Fax() As String
+	Property Mobile() As String
+	Property Email() As String
+
 
 End Interface

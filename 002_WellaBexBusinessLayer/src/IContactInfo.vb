@@ -10,6 +10,11 @@ Public Interface IContactInfo
   ''' </summary>
   ReadOnly Property CustomFields As IEnumerable(Of ILegacyDetailData)
 
+  ''' <summary>
+  ''' The full name of the contact person.
+  ''' </summary>
+  Property FullName As String
+
 
   ''' <summary>
   ''' The activities load through this IAsyncLoader, and AllActivities comes from

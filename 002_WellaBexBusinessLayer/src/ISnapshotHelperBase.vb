@@ -8,4 +8,8 @@ Public Interface ISnapshotHelperBase
 	Sub CreateExtensionInfo()
 	Function ValidateSnapshotFields() As Boolean
 	Sub PrepareFields()
+	''' <summary>
+	''' The extension table columns of the prepared fields.
+	''' </summary>
+	ReadOnly Property AllCustomFields As WellaBex.DAL.DatabaseFieldInfo()
 End Interface

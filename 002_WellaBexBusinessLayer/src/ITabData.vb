@@ -1,6 +1,6 @@
 Imports WellaBex
 
-Public Interface ITabData(Of Data)
+Public Interface ITabData
 	Inherits ICslaTransition
 	''' <summary>
 	''' Shadows keeps these typed members apart from any inherited from ICslaTransition.

@@ -1,7 +1,6 @@
 Imports WellaBex.CommonData
 Imports WellaBex.CommonData.MetaData
 
-<Serializable()> _
 Partial Public Class Item
   Inherits CslaBusinessBase(Of Item)
   Implements IRefreshableObject

@@ -4,8 +4,7 @@ Imports WellaBex.CommonData
 ''' <summary>
 ''' Serializable so instances can cross the CSLA data portal.
 ''' </summary>
-<Serializable()> _
-Public Class Item
+Partial Public Class Item
     Inherits CslaBusinessBase(Of Item)
     Implements IRefreshableObject
     Implements IHasAuditInfo

@@ -15,7 +15,7 @@ Imports System.ComponentModel
 ''' saved with the item row.
 ''' </summary>
 <Serializable()> _
-Public Class Item
+Partial Public Class Item
     Inherits CslaBusinessBase(Of Item)
     Implements IRefreshableObject, IHasAuditInfo
 
@@ -577,7 +577,7 @@ Public Class Item
     <DebuggerStepThrough()> 
     Public Shared Function ListAllUnitQtyModes() As IEnumerable(Of KeyValuePair(Of UnitQtyMode, String))
         ' Lists every mode except _Unset_ and None, each paired with its enum name for display.
-        Return From m As UnitQtyMode In System.Enum.GetValues(GetType(UnitQtyMode))
+        Return From m As UnitQtyMode In System.Enum.GetValues(GetType(UnitQtyMode)).Cast(Of UnitQtyMode)()
                Where Not (m = UnitQtyMode._Unset_ OrElse m = UnitQtyMode.None)
                Select New KeyValuePair(Of UnitQtyMode, String)(m, System.Enum.GetName(GetType(UnitQtyMode), m))
     End Function

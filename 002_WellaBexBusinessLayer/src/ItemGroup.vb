@@ -46,6 +46,8 @@ Public Class ItemGroup
 
 
     Private _group As String = String.Empty
+    Private _creationDate As Date
+    Private _lastEditDate As Date
 
     Public Property [Group]() As String
         Get

@@ -102,6 +102,7 @@ Partial Public Class ItemGroups
 
     <Serializable()> _
     Partial Private Class ChildCriteria
+        Friend _groupId As Guid
         Public Sub New(ByVal groupId As Guid)
             Me._groupId = groupId
         End Sub

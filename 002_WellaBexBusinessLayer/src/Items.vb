@@ -10,7 +10,7 @@ Partial Public Class Items
     Inherits CslaBusinessIndexedCollection(Of Items, Item)
 
     Protected Overrides Function AddNewCore() As Object
-        Dim child As Item = Item.NewItem()
+        Dim child As Item = WellaBex.BusinessLayer.Item.NewItem()
         child.MarkChild()
         Me.Add(child)
         Return child
@@ -118,6 +118,7 @@ End Sub
 
 <Serializable()> _
 Partial Private Class GroupCriteria
+    Friend _groupId As Guid
     Public Sub New(ByVal groupId As Guid)
         Me._groupId = groupId
     End Sub
@@ -134,7 +135,7 @@ End Sub
 Private Sub Fetch(ByVal reader As Csla.Data.SafeDataReader)
     MyBase.StartFetch()
     While reader.Read()
-        Me.Add(Item.GetItem(reader))
+        Me.Add(WellaBex.BusinessLayer.Item.GetItem(reader))
     End While
     MyBase.EndFetch()
 End Sub

@@ -155,7 +155,7 @@ Partial Public Class Lead
     ''' <summary>
     ''' Also used for account matching and for name searches on copies.
     ''' </summary>
-    Public Property CompanyName() As String
+    Public Property CompanyName() As String Implements IContactData.CompanyName
         Get
             Return _innerObj.CompanyName
         End Get
@@ -219,7 +219,7 @@ Partial Public Class Lead
     ''' Built fresh on each read, so changing the returned value does not change the lead until
     ''' it is assigned back.
     ''' </summary>
-    Public Property ContactName() As ContactName
+    Public Property ContactName() As ContactName Implements IHasContactName.ContactName, ILead.ContactName
         Get
             Return New ContactName With {.FirstName = FirstName, _
                                          .LastName = LastName, _
@@ -249,7 +249,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property FullName() As String
+    Public Property FullName() As String Implements IContactInfo.FullName
         Get
             Return Me.ContactName.GetFullName()
         End Get
@@ -297,7 +297,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property Salutation() As String
+    Public Property Salutation() As String Implements IContactData.Salutation
         Get
             Return _innerObj.Salutation
         End Get
@@ -312,7 +312,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property Title() As String
+    Public Property Title() As String Implements IContactData.Title
         Get
             Return _innerObj.Title
         End Get
@@ -327,7 +327,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property Phone() As String
+    Public Property Phone() As String Implements IContactData.Phone
         Get
             Return _innerObj.Phone
         End Get
@@ -342,7 +342,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property PhoneExt() As String
+    Public Property PhoneExt() As String Implements IContactData.PhoneExt
         Get
             Return _innerObj.PhoneExt
         End Get
@@ -357,7 +357,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property Email() As String
+    Public Property Email() As String Implements IContactData.Email
         Get
             Return _innerObj.Email
         End Get
@@ -372,7 +372,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property Mobile() As String
+    Public Property Mobile() As String Implements IContactData.Mobile
         Get
             Return _innerObj.Mobile
         End Get
@@ -387,7 +387,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property Fax() As String
+    Public Property Fax() As String Implements IContactData.Fax
         Get
             Return _innerObj.Fax
         End Get
@@ -402,7 +402,7 @@ Partial Public Class Lead
         End Set
     End Property
 
-    Public Property DefaultAddress() As ContactAddress
+    Public Property DefaultAddress() As ContactAddress Implements IHasDefaultAddress.DefaultAddress
         Get
             ' Returns a copy; edits reach the lead only by assigning the value back.
             Dim rv As New ContactAddress(_innerObj.Address)
@@ -706,7 +706,7 @@ Partial Public Class Lead
         End Get
     End Property
 
-    Public Property OwnerId() As Guid
+    Public Property OwnerId() As Guid Implements WellaBex.CommonData.IHasOwner.OwnerId
         Get
             ' A bound contact's owner overrides the stored owner.
             Dim boundOwnerId As Guid = GetBoundOwnerId()
@@ -979,7 +979,7 @@ Partial Public Class Lead
     ''' <summary>
     ''' Property collection of detail data objects
     ''' </summary>
-    Public ReadOnly Property DetailDatas() As ObjectDetailDatas Implements WellaBex.IDetailData.DetailDatas
+    Public ReadOnly Property DetailDatas() As ObjectDetailDatas
         Get
             ' Loaded on first access. Until then, IsValid and IsDirty ignore custom fields.
             If _detailDatas Is Nothing Then
@@ -998,7 +998,7 @@ Partial Public Class Lead
     ''' Activities load asynchronously through this container. Activities.Loading is the
     ''' placeholder while the load runs.
     ''' </summary>
-    Private _activities As FetchContainer(Of Activities) = Me.NewAsyncLoader(Of Activities)(Activities.Loading, New Converter(Of Guid, Activities)(AddressOf FetchActivities))
+    Private _activities As AsyncLoader(Of Activities) = Me.NewAsyncLoader(Of Activities)(Activities.Loading, New Converter(Of Guid, Activities)(AddressOf FetchActivities))
 
     Public ReadOnly Property Activities() As Activities
         Get
@@ -1010,7 +1010,7 @@ Partial Public Class Lead
     ''' In-memory checks come first. Only collections not yet loaded are queried, and with
     ''' existence-only fill modes instead of a full load.
     ''' </summary>
-    Public Function ActivitiesHasData() As Boolean Implements WellaBex.CommonData.IContactRefObject.ActivitiesHasData
+    Public Function ActivitiesHasData() As Boolean
         Dim tasks As Tasks
         Dim activities As Activities
 

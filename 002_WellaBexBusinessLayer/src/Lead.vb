@@ -223,7 +223,7 @@ Public NotInheritable Class Lead
         End If
     End Sub
 
-    Public ReadOnly Property ObjectTypeId() As CommonData.ObjectTypeID
+    Public ReadOnly Property ObjectTypeId() As CommonData.ObjectTypeID Implements IObjectMoniker.ObjectTypeId
         Get
             Return WellaBex.CommonData.ObjectTypeID.LeadID
         End Get
@@ -266,9 +266,15 @@ Public NotInheritable Class Lead
         Return Me.Activities
     End Function
 
-    Public ReadOnly Property TaskContainer() As IContactTasksContainer
+    Public ReadOnly Property TaskContainer() As IContactTasksContainer Implements ILead.TaskContainer
         Get
             Return Me
+        End Get
+    End Property
+
+    Private ReadOnly Property ILead_ReflectedDetailDatas() As CommonData.IDescriptors Implements ILead.ReflectedDetailDatas
+        Get
+            Return ReflectedDetailDatas
         End Get
     End Property
 
@@ -840,9 +846,9 @@ Public NotInheritable Class Lead
 
 #Region "IContactInfo Members"
 
-    Private ReadOnly Property IContactInfo_CustomFields() As IEnumerable(Of SharedTypes.ILegacyDetailData) Implements IContactInfo.CustomFields
+    Private ReadOnly Property IContactInfo_CustomFields() As IEnumerable(Of ILegacyDetailData) Implements IContactInfo.CustomFields
         Get
-            Return Me.DetailDatas.Cast(Of SharedTypes.ILegacyDetailData)()
+            Return Me.DetailDatas.Cast(Of ILegacyDetailData)()
         End Get
     End Property
 

@@ -27,7 +27,7 @@ Public Class LeadSnapshotHelper
         sourceFields.Clear()
         allFields.Clear()
 
-        For Each fieldInfo As ObjectDetailFieldInfo In GlobalCache.Instance.GetLeadDetailFieldList()
+        For Each fieldInfo As ObjectDetailFieldInfo In GlobalCache.Instance.GetLeadDetailFieldList(False)
             Dim dbField As DatabaseFieldInfo = UserFieldsHelper.CreateDatabaseFieldInfo(fieldInfo.DetailFieldId, fieldInfo.Name, fieldInfo.DataType, fieldInfo.DataFormat, fieldInfo.DropDownValueList)
             sourceFields.Add(fieldInfo)
             allFields.Add(dbField)
@@ -153,9 +153,9 @@ Public Class LeadSnapshotHelper
             updateFieldValues(ix) = pair
         Next
 
-        Using dbInstance.CreateIgnoreErrorScope()
+        Using dbInstance.CreateIgnoreErrorScope(Nothing)
             If objectIds Is Nothing Then
-                dbInstance.UpdateExtensionTable(Nothing, TableName, Ext, PkFieldName, updateFieldValues, False)
+                dbInstance.UpdateExtensionTable(Nothing, TableName, Ext, PkFieldName, updateFieldValues, False, False)
                 If allExistingFieldsOnSql Then
                     PopulateExtFieldsOnSql(updateFieldValues)
                 End If
@@ -206,8 +206,8 @@ Public Class LeadSnapshotHelper
                     ' is a value type.
                     updateFieldValues(ix) = pair2
                 Next
-                ' The last flag is True only when both objectIds and newObjectIds are Nothing.
-                dbInstance.UpdateExtensionTable(pair.Key, TableName, Ext, PkFieldName, updateFieldValues, objectIds Is Nothing AndAlso newObjectIds Is Nothing)
+                ' The ignore-null flag is True only when both objectIds and newObjectIds are Nothing.
+                dbInstance.UpdateExtensionTable(pair.Key, TableName, Ext, PkFieldName, updateFieldValues, objectIds Is Nothing AndAlso newObjectIds Is Nothing, newObjectIds)
             Next pair
         End Using
     End Sub

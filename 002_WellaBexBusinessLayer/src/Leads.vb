@@ -66,6 +66,8 @@ Partial Public Class Leads
 
 #Region " Factory Methods "
 
+        Private Shared _loading As Leads
+
         ''' <summary>
         ''' Instance of Leads holding a single placeholder lead shown while loading
         ''' </summary>

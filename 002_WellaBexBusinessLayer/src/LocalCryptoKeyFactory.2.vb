@@ -2,7 +2,6 @@ Imports System.IO
 Imports WellaBex.CommonData
 
 
-<DefaultService(GetType(ICryptoKeyStorageFactory))> _
 Partial Public Class LocalCryptoKeyFactory
     Implements ICryptoKeyStorageFactory
 

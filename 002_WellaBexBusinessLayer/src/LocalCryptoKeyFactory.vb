@@ -1,11 +1,10 @@
-<DefaultService(GetType(ICryptoKeyStorageFactory))> _
 Partial Public Class LocalCryptoKeyFactory
     Implements ICryptoKeyStorageFactory
 
 
 #Region " Public methods "
 
-    Public Iterator Function GetCryptoKeys(ByVal maxCount As Integer, ByVal namePrefix As String) As IEnumerable(Of CryptoKeyInfo) Implements ICryptoKeyStorageFactory.GetCryptoKeys
+    Public Iterator Function GetCryptoKeys(ByVal maxCount As Integer, ByVal namePrefix As String) As IEnumerable(Of CryptoKeyInfo)
         Dim directory As String = CryptoKeyFolder
         Dim counter As Integer = 0
         If IO.Directory.Exists(directory) Then

@@ -15,6 +15,11 @@ Partial Public Class NamedObjects
     ''' sequence.
     ''' </summary>
     Private prvLookup As ILookup(Of String, NamedObject)
+
+    ''' <summary>
+    ''' The list type every entry of this collection belongs to.
+    ''' </summary>
+    Private _typeID As Guid
     Public Function FindByCode(ByVal code As String) As IEnumerable(Of NamedObject)
 
         If prvLookup Is Nothing Then

@@ -30,7 +30,7 @@ Public Class ObjectDetailData
     ''' Internal shared id for objects in database
     ''' </summary>
     <DataObjectField(True, True)> _
-    Public ReadOnly Property DetailDataFieldId() As Guid Implements IHasAuditInfo.DetailDataFieldId
+    Public ReadOnly Property DetailDataFieldId() As Guid
         Get
             Return _detailDataId
         End Get
@@ -51,6 +51,10 @@ Public Class ObjectDetailData
     ''' Guid fields initialised to Nothing start as Guid.Empty.
     ''' </summary>
     Private _detailDataId As Guid = Nothing
+    ''' <summary>
+    ''' The scope stamp of the save that last wrote the value.
+    ''' </summary>
+    Private _detailsStamp As Date
     Private _detailFieldId As Guid = Nothing
     Public Overrides ReadOnly Property FieldName() As String
         Get
@@ -272,13 +276,13 @@ Public Class ObjectDetailData
     Private _creationDate As Date
     Private _lastEditDate As Date
 
-    Public ReadOnly Property CreationDate() As Date
+    Public ReadOnly Property CreationDate() As Date Implements IHasAuditInfo.CreationDate
         Get
             Return _creationDate
         End Get
     End Property
 
-    Public ReadOnly Property LastEditDate() As Date
+    Public ReadOnly Property LastEditDate() As Date Implements IHasAuditInfo.LastEditDate
         Get
             Return _lastEditDate
         End Get

@@ -49,6 +49,11 @@ Partial Public Class ObjectDetailDatas
     ''' <summary>
     ''' List of Descriptors which hold values
     ''' </summary>
+    ''' <summary>
+    ''' The type of object the values belong to; it selects the field list.
+    ''' </summary>
+    Private _sourceObjectTypeId As ObjectTypeID
+
     Public Overrides ReadOnly Property Descriptors() As CommonData.IDescriptors
         Get
             ' The descriptor list is looked up in the global cache by the source object type

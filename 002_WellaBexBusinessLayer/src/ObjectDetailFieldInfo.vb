@@ -35,7 +35,7 @@ Public Class ObjectDetailFieldInfo
     ''' <summary>
     ''' Gets the object detail data identifier
     ''' </summary>
-    Public ReadOnly Property DetailFieldId() As Guid Implements ILegacyFieldInfo.DetailFieldId
+    Public ReadOnly Property DetailFieldId() As Guid
         Get
             Return _ObjectDetailFieldId
         End Get
@@ -77,7 +77,7 @@ Public Class ObjectDetailFieldInfo
         End Get
     End Property
 
-    Private ReadOnly Property IDescriptorInfo_DataType As String Implements IDescriptorInfo.DataType
+    Private ReadOnly Property IDescriptorInfo_DataType As String
         Get
             Return DataType
         End Get

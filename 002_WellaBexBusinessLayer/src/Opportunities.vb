@@ -418,7 +418,6 @@ Partial Public Class Opportunities
         End Sub
     End Structure
 
-    <Serializable()> _
     Partial Public Class FindOpportunityCriteria
         Public Sub New()
         End Sub

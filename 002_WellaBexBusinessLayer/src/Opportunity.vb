@@ -17,7 +17,7 @@ Imports BO = WellaBex.BusinessLayer.BusinessObjects
 <ObjectTypeAttribute(KnownObjectType.Opportunity)> _
 Partial Public NotInheritable Class Opportunity
     Inherits ClarityObjectCsla(Of Opportunity)
-    Implements IDetailData, IContactTasksContainer, IDocumentObject, IOpportunity, IHasContactName, IHasOwner, INoteContainer, IInitializableWithAccountAndContact
+    Implements IDetailData, IContactTasksContainer, IDocumentObject, IOpportunity, IHasContactName, IHasOwner, INoteContainer, IInitializableWithAccountAndContact, IContactRefObject, IAccountRefObject, ILeadRefObject
 
 #Region " Business Methods "
 
@@ -54,7 +54,7 @@ Partial Public NotInheritable Class Opportunity
     ''' The lead source is taken from the lead only when the lead carries one. An existing
     ''' source is never cleared by a lead without one.
     ''' </summary>
-    Public Sub SetLead(ByVal lead As ILeadRefObject)
+    Public Sub SetLead(ByVal lead As ILeadRefObject) Implements ILeadRefObject.SetLead
         If lead Is Nothing Then
             _leadID = Guid.Empty
         Else
@@ -75,7 +75,7 @@ Partial Public NotInheritable Class Opportunity
         End Get
     End Property
 
-    Public ReadOnly Property ObjectTypeId() As ObjectTypeID Implements IContainsFields.ObjectTypeId
+    Public ReadOnly Property ObjectTypeId() As ObjectTypeID Implements IObjectMoniker.ObjectTypeId
         Get
             Return ObjectTypeID.OpportunityID
         End Get
@@ -203,7 +203,7 @@ Partial Public NotInheritable Class Opportunity
         End Set
     End Property
 
-    Public ReadOnly Property IsLoading() As Boolean Implements BO.IOpportunity.IsLoading
+    Public ReadOnly Property IsLoading() As Boolean Implements BO.IOpportunity.IsLoading, IDetailData.IsLoading
         Get
             Return _isLoading
         End Get
@@ -435,7 +435,7 @@ Partial Public NotInheritable Class Opportunity
         End Get
     End Property
 
-    Public Property OwnerId() As Guid Implements IOpportunity.OwnerId, BO.IOpportunity.OwnerId
+    Public Property OwnerId() As Guid Implements IOpportunity.OwnerId, BO.IOpportunity.OwnerId, IHasOwner.OwnerId
         Get
             Return _ownerID
         End Get
@@ -513,7 +513,7 @@ Partial Public NotInheritable Class Opportunity
         End Set
     End Property
 
-    Public Property LeadSourceID() As Guid Implements BO.IOpportunity.LeadSourceID
+    Public Property LeadSourceID() As Guid Implements BO.IOpportunity.LeadSourceID, IHasLeadSource.LeadSourceID
         Get
             Return _leadSourceId
         End Get
@@ -749,6 +749,15 @@ Partial Public NotInheritable Class Opportunity
     Public Function NotesHasData() As Boolean Implements BO.IOpportunity.NotesHasData
         Return Me.Notes.Any()
     End Function
+
+    ''' <summary>
+    ''' The most recent note by its date; Nothing when the opportunity has none.
+    ''' </summary>
+    Public ReadOnly Property LastNote() As OpportunityNote
+        Get
+            Return Me.Notes.OrderByDescending(Function(note) note.NoteDate).FirstOrDefault()
+        End Get
+    End Property
 
     Public ReadOnly Property AttachmentsLegacy() As OpportunityAttachments Implements IOpportunity.AttachmentsLegacy
         Get
@@ -1672,7 +1681,7 @@ Partial Public NotInheritable Class Opportunity
 
     Private Sub FetchDecProcess()
 
-        _decProcess = Processes.GetProcessesForOpportunityByType(_opportunityId, ProcessType.Decision)
+        _decProcess = Processes.GetProcessesForOpportunityByType(_opportunityId, ProcessTypeEnum.DecisionProcess)
 
     End Sub
 
@@ -1680,17 +1689,17 @@ Partial Public NotInheritable Class Opportunity
 
     Private Sub FetchAppProcess()
 
-        _appProcess = Processes.GetProcessesForOpportunityByType(_opportunityId, ProcessType.Application)
+        _appProcess = Processes.GetProcessesForOpportunityByType(_opportunityId, ProcessTypeEnum.AppProcess)
 
     End Sub
 
     Private Sub FetchCloseSteps()
 
-        _closeSteps = Processes.GetProcessesForOpportunityByType(_opportunityId, ProcessType.Close)
+        _closeSteps = Processes.GetProcessesForOpportunityByType(_opportunityId, ProcessTypeEnum.CloseSteps)
 
     End Sub
 
-    Public ReadOnly Property LeadID() As Guid
+    Public ReadOnly Property LeadID() As Guid Implements ILeadSubObject.LeadID
         Get
             Return _leadID
         End Get
@@ -2036,7 +2045,7 @@ Partial Public NotInheritable Class Opportunity
 #End Region
 
 #Region " IDetailBase "
-    Friend Sub MarkChild() Implements IDetailData.MarkChild
+    Friend Sub MarkChild()
         Me.MarkAsChild()
     End Sub
 
@@ -2186,7 +2195,7 @@ Partial Public NotInheritable Class Opportunity
         Return Me.AllActivities.Any
     End Function
 
-    Public Function GetActivities() As WellaBex.IBusinessCollection(Of BO.Activity) Implements BO.IOpportunity.GetActivities
+    Public Function GetActivities() As IBusinessCollection(Of Activity) Implements BO.IOpportunity.GetActivities
         Return Nothing
     End Function
     Public Overrides Function RefreshSubObject(ByVal sourceObject As Object) As Boolean

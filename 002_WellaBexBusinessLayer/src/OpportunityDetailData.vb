@@ -266,13 +266,13 @@ Partial Public Class OpportunityDetailData
 
 #Region " Dates "
 
-    Public ReadOnly Property CreationDate() As Date Implements IHasCreationDate.CreationDate
+    Public ReadOnly Property CreationDate() As Date Implements IHasAuditInfo.CreationDate
         Get
             Return _creationDate
         End Get
     End Property
 
-    Public ReadOnly Property LastEditDate() As Date Implements IHasCreationDate.LastEditDate
+    Public ReadOnly Property LastEditDate() As Date Implements IHasAuditInfo.LastEditDate
         Get
             Return _lastEditDate
         End Get

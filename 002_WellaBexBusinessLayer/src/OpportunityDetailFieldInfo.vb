@@ -82,7 +82,7 @@ Public Class OpportunityDetailFieldInfo
         End Get
     End Property
 
-    Public Function GetDropDownValueList() As String()
+    Public Function GetDropDownValueList() As String() Implements IFieldInfo.GetDropDownValueList
         ' CR and LF are separate separators, and empty pieces are dropped. For example, "A"
         ' CRLF CRLF "B" gives {"A","B"}, and an empty string gives an empty array.
         Return _dropDownValues.Split(vbNewLine.ToCharArray, StringSplitOptions.RemoveEmptyEntries)

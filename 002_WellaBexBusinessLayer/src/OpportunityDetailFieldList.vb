@@ -17,7 +17,7 @@ Public Class OpportunityDetailFieldList
     ''' <summary>
     ''' Linear scan that stops at the first matching id.
     ''' </summary>
-    Public Function Contains(ByVal Id As System.Guid) As Boolean Implements WellaBex.CommonData.IDescriptors.Contains
+    Public Function Contains(ByVal Id As System.Guid) As Boolean
         For Each dfi As OpportunityDetailFieldInfo In Me
             If dfi.DetailFieldId = Id Then Return True
         Next

@@ -13,7 +13,7 @@ Imports WellaBex.CommonData
 Public Class OpportunityOptionData
     Inherits CslaBusinessBase(Of OpportunityOptionData)
     Implements ILegacyDetailData
-    Implements IBusinessDetailData
+    Implements IBusinessDetailData, IDetailData
     Implements IObjectRef
     Implements ICustomFieldRef
     Implements IHasAuditInfo
@@ -90,13 +90,13 @@ Public Class OpportunityOptionData
         End Get
     End Property
 
-    Public ReadOnly Property FieldName() As String Implements IBusinessDetailData.FieldName
+    Public ReadOnly Property FieldName() As String Implements IBusinessDetailData.FieldName, ILegacyDetailData.FieldName
         Get
             Return _fieldName
         End Get
     End Property
 
-    Public ReadOnly Property FieldType() As String Implements IBusinessDetailData.FieldType
+    Public ReadOnly Property FieldType() As String Implements IBusinessDetailData.FieldType, ILegacyDetailData.FieldType
         Get
             Return _fieldType
         End Get
@@ -126,7 +126,7 @@ Public Class OpportunityOptionData
     ''' Gets and sets the OpportunityOptionData value
     ''' </summary>
     ''' <value>String</value>
-    Public Property Data() As String
+    Public Property Data() As String Implements ILegacyDetailData.Data
         Get
             ' A stored value that is no longer among the drop-down choices is cleared on read. The
             ' reset bypasses PropertyHasChanged, so reading alone does not mark the object dirty.

@@ -13,7 +13,7 @@ Public Class AccountProduct
     Inherits CslaBusinessBase(Of AccountProduct)
     Implements ICharacteristic
     Implements WellaBex.CommonData.IHasAuditInfo
-    Implements IOrderedEditableDetail
+    Implements IOrderedEditableDetail, IOrderedSelection
 
 #Region "Business Methods"
 
@@ -288,7 +288,7 @@ Public Class AccountProduct
         Return _name
     End Function
 
-    Public Function GetId() As System.Guid Implements CommonData.IHasId.GetId
+    Public Function GetId() As System.Guid Implements ICharacteristic.GetId
         Return _accountProductId
     End Function
 

@@ -1,3 +1,4 @@
+Imports WellaBex.GCF
 Imports WellaBex.Integration.Outlook.OutlookSync
 Imports WellaBex.Integration.Outlook.OutlookSync.DataContracts
 Imports System.ServiceModel
@@ -15,7 +16,7 @@ Partial Public Class OutlookRemoteManager
 
 #Region " Protected "
 
-    Public Shared Sub WriteToIcs(task As DataLayer.Task, writer As StreamWriter)
+    Public Shared Sub WriteToIcs(task As Task, writer As StreamWriter)
         ' Without associated e-mails the task is published as a plain entry, with no attendees and
         ' no organizer.
         Dim goesToManager As Boolean = False
@@ -321,7 +322,7 @@ Partial Public Class OutlookRemoteManager
 
 #Region " IOutlookWorkerFactory "
 
-    Public Function CreateWorker() As IOutlookSyncWorker Implements IOutlookWorkerFactory.CreateWorker
+    Public Function CreateWorker() As IOutlookSyncWorker
         With Me
             Dim retVal = .GetSyncWorker()
             Dim targetTimeout = WcfHelper.DefaultTimeout
@@ -361,10 +362,10 @@ Partial Public Class OutlookRemoteManager
                 Dim info = GetFileInfo()
 
                 '1. First perform cleanup(in case of crash of previous application instance)
-                Dim runningProcesses = Process.GetProcessesByName(info.FileName)
+                Dim runningProcesses = System.Diagnostics.Process.GetProcessesByName(info.FileName)
 
                 ' On Terminal Server, do not kill processes of different sessions.
-                Dim curTSessionId As Int32 = Process.GetCurrentProcess().SessionId
+                Dim curTSessionId As Int32 = System.Diagnostics.Process.GetCurrentProcess().SessionId
 
                 For Each prs In runningProcesses
                     ' CloseMainWindow only asks the process to close and does not kill it. Close
@@ -393,7 +394,7 @@ Partial Public Class OutlookRemoteManager
                 Dim timeoutPoint = DateTime.Now.AddSeconds(30)
                 Dim nextGUIReadinessPoint = DateTime.Now
 
-                Using prs = Process.Start(startInfo)
+                Using prs = System.Diagnostics.Process.Start(startInfo)
                     Do While Not prs.HasExited
                         Try
                             ' Blocks up to 5 seconds. Once the helper's GUI is idle, the readiness
@@ -492,10 +493,10 @@ Partial Public Class OutlookRemoteManager
 
     Private Function GetRemoteAddresses(typeName As String) As IEnumerable(Of KeyValuePair(Of EndpointAddress, System.ServiceModel.Channels.Binding))
         Dim helper As New WcfHelper(_relAddresses)
-        Return helper.CreateClientParameters()
+        Return helper.CreateClientParameters(typeName)
     End Function
 
-    Public Function SendItemWorker() As ISendItemWorkerSimplex
+    Public Function SendItemWorker() As ISendItemWorkerSimplex Implements IOutlookWorkerFactory.SendItemWorker
         Return GetSendItemWorker(sendItemWorkerIndex)
     End Function
 
@@ -515,7 +516,7 @@ Partial Public Class OutlookRemoteManager
         DisposeFaulted(_sendWorker)
 
         If _sendWorker Is Nothing Then
-            Dim addr = GetSelectedAddress("ISendItemWorker", index)
+            Dim addr = GetSelectedAddress("ISendItemWorkerSimplex", index)
             _sendWorker = New SendItemWorkerClientSimplex(addr.Value, addr.Key)
             ConfigureEndpoint(_sendWorker.Endpoint)
             LogService.Log("Querying for ISendItemWorker at {0}", _sendWorker.Endpoint.Address.Uri)
@@ -528,11 +529,11 @@ Partial Public Class OutlookRemoteManager
 
     Private _outlookWorker As OutlookWorkerClientSimplex
 
-    Public Function OutlookWorker() As IOutlookWorkerSimplex
+    Public Function OutlookWorker() As IOutlookWorkerSimplex Implements IOutlookWorkerFactory.OutlookWorker
         DisposeFaulted(_outlookWorker)
 
         If _outlookWorker Is Nothing Then
-            Dim addr = GetSelectedAddress("IOutlookSyncWorker", sendItemWorkerIndex)
+            Dim addr = GetSelectedAddress("IOutlookWorker", sendItemWorkerIndex)
             _outlookWorker = New OutlookWorkerClientSimplex(addr.Value, addr.Key)
             ConfigureEndpoint(_outlookWorker.Endpoint)
 
@@ -598,7 +599,7 @@ Partial Public Class OutlookRemoteManager
     End Sub
 
     Private Sub ReportWork2(progressMeter As Int32, state As Object) Implements ISendItemWorkerCallback.ReportProgress
-        Me.ReportProgress(progressMeter, state)
+        Me.ReportWork(progressMeter, state)
     End Sub
 
 #End Region
@@ -703,7 +704,7 @@ Partial Public Class OutlookRemoteManager
                     End If
 
                     Try
-                        Return cli.GetAvailableFunctionality <> AvailableFunctionality.Nothing
+                        Return cli.GetAvailableFunctionality <> AvailableFunctionality.None
                     Finally
                         .OperationTimeout = existingTimeout
                     End Try

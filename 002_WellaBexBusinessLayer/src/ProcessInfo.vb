@@ -99,6 +99,16 @@ Public Class ProcessInfo
     End Using
   End Sub
 
+  Private Sub New()
+  End Sub
+
+  ''' <summary>
+  ''' One process step of a list, read from the row the reader is on.
+  ''' </summary>
+  Friend Sub New(ByVal dr As SafeDataReader)
+    FetchObject(dr)
+  End Sub
+
   Private Sub FetchObject(ByVal dr As SafeDataReader)
 
     _processId = dr.GetGuid("ProcessId")

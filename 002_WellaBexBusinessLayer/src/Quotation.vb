@@ -14,14 +14,14 @@ Imports WellaBex.GCF
 <ObjectType(KnownObjectType.Quotation)> _
 Partial Public NotInheritable Class Quotation
   Inherits ClarityObjectCsla(Of Quotation)
-  Implements IDetailData, IQuotation, IDocumentObject, IHasContactName, IHasOwner, IInitializableWithAccountAndContact
+  Implements IDetailData, IQuotation, IDocumentObject, IHasContactName, IHasOwner, IInitializableWithAccountAndContact, IAccountRefObject, IContactRefObject, ILeadRefObject
 
   ''' <summary>
   ''' Passing Nothing clears the lead id but leaves LeadSourceID as it is. A lead without a source
   ''' never clears an existing LeadSourceID. The LeadID notification is raised even when the id
   ''' did not change.
   ''' </summary>
-  Public Sub SetLead(ByVal lead As ILeadRefObject) Implements ILeadSubObject.SetLead
+  Public Sub SetLead(ByVal lead As ILeadRefObject) Implements ILeadRefObject.SetLead
     If lead Is Nothing Then
       _leadID = Guid.Empty
     Else
@@ -124,7 +124,7 @@ Partial Public NotInheritable Class Quotation
     End Get
   End Property
   Private _leadID As Guid
-  Public Property LeadID As Guid Implements ILeadRefObject.LeadID
+  Public Property LeadID As Guid
     Get
       Return _leadID
     End Get
@@ -138,7 +138,7 @@ Partial Public NotInheritable Class Quotation
 
   Private _leadSourceID As System.Guid
 
-  Public Property LeadSourceID As System.Guid Implements IOpportunityTask.LeadSourceID
+  Public Property LeadSourceID As System.Guid Implements IOpportunityTask.LeadSourceID, IHasLeadSource.LeadSourceID
     Get
       Return _leadSourceID
     End Get
@@ -152,7 +152,7 @@ Partial Public NotInheritable Class Quotation
   End Property
 
   Private _formID As System.Guid
-  Public Property FormID As System.Guid Implements ILeadSubObject.FormID
+  Public Property FormID As System.Guid
     Get
       Return _formID
     End Get
@@ -165,7 +165,7 @@ Partial Public NotInheritable Class Quotation
   End Property
 
   Private _campaignId As Guid
-  Public Property CampaignId As Guid Implements ILeadSubObject.CampaignId
+  Public Property CampaignId As Guid
     Get
       Return _campaignId
     End Get
@@ -314,7 +314,7 @@ Partial Public NotInheritable Class Quotation
   ''' </summary>
   <NonSerialized()> Private _isLoading As Boolean
 
-  Public Overrides Property LastEdit As DateTime Implements IContainsAuditInfo.LastEdit, ILeadSubObject.LastEdit
+  Public Overrides Property LastEdit As DateTime Implements IContainsAuditInfo.LastEdit
     Get
       Return _lastEdit
     End Get
@@ -334,7 +334,7 @@ Partial Public NotInheritable Class Quotation
     Return Me.Items
   End Function
 
-  Public ReadOnly Property IsLoading() As Boolean
+  Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
     Get
       Return _isLoading
     End Get
@@ -386,7 +386,7 @@ Partial Public NotInheritable Class Quotation
   End Property
 #End Region
 
-  Public Property Email() As String Implements ICoordinatesContact.Email, ILeadSubObject.Email
+  Public Property Email() As String Implements ICoordinatesContact.Email
     Get
       ' Nothing means no override. The first read copies the contact's value into _coord and
       ' keeps it, so later contact edits are not seen until ResetCoord runs, which the ContactId
@@ -399,7 +399,7 @@ Partial Public NotInheritable Class Quotation
     End Set
   End Property
 
-  Public Property Phone() As String Implements ICoordinatesContact.Phone, ILeadSubObject.Phone
+  Public Property Phone() As String Implements ICoordinatesContact.Phone
     Get
       If _coord.Phone Is Nothing Then _coord.Phone = Nz(Me.ContactPhone)
       Return _coord.Phone
@@ -410,7 +410,7 @@ Partial Public NotInheritable Class Quotation
   End Property
 
 
-  Public Property Fax() As String Implements ICoordinatesContact.Fax, ILeadSubObject.Fax
+  Public Property Fax() As String Implements ICoordinatesContact.Fax
     Get
       If _coord.Fax Is Nothing Then _coord.Fax = Nz(Me.ContactFax)
       Return _coord.Fax
@@ -420,7 +420,7 @@ Partial Public NotInheritable Class Quotation
     End Set
   End Property
 
-  Public Property BtCountry() As String Implements IHasBillingAddress.BtCountry, ICommonOrderInfo.BtCountry, ILeadSubObject.Country
+  Public Property BtCountry() As String Implements IHasBillingAddress.BtCountry, ICommonOrderInfo.BtCountry
     Get
       Return _btCountry
     End Get
@@ -486,7 +486,7 @@ Partial Public NotInheritable Class Quotation
 #Region " Basic Properties "
 
   <ComponentModel.DataObjectField(True, True)> _
-  Public ReadOnly Property QuotationID() As Guid
+  Public ReadOnly Property QuotationID() As Guid Implements IQuotation.QuotationID
     Get
       Return _quotationId
     End Get
@@ -1103,7 +1103,7 @@ Partial Public NotInheritable Class Quotation
     End Get
   End Property
 
-  Public ReadOnly Property ContactOwnerID As Guid Implements IQuotation.ContactOwnerID, ILeadSubObject.OwnerID
+  Public ReadOnly Property ContactOwnerID As Guid Implements IQuotation.ContactOwnerID
     Get
       ' The owner is chosen in this order: explicit owner, then the contact's owner, then the
       ' account's owner. It is Guid.Empty if none is set.
@@ -1164,7 +1164,7 @@ Partial Public NotInheritable Class Quotation
       ' If term=>Not Fetched Then Fetch it(Takes from cache,If not on cache=>Charges from [DB]
       If _term Is Nothing Then _term = Term.GetTerm(_termId)
       If _term Is Nothing Then Return ""
-      Return _term.ve
+      Return _term.Term
     End Get
   End Property
 

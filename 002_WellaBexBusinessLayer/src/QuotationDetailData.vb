@@ -249,14 +249,14 @@ Public Class QuotationDetailData : Inherits DetailDataBase(Of QuotationDetailDat
   End Sub
 
   Dim _creationDate As DateTime
-  Public ReadOnly Property CreationDate() As DateTime
+  Public ReadOnly Property CreationDate() As DateTime Implements WellaBex.CommonData.IHasAuditInfo.CreationDate
     Get
       Return _creationDate
     End Get
   End Property
 
   Dim _lastEditDate As DateTime
-  Public ReadOnly Property LastEditDate() As DateTime
+  Public ReadOnly Property LastEditDate() As DateTime Implements WellaBex.CommonData.IHasAuditInfo.LastEditDate
     Get
       Return _lastEditDate
     End Get

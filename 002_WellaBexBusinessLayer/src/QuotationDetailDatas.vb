@@ -44,7 +44,7 @@ Imports WellaBex.BusinessLayer.UserFieldsHelper
     End Get
   End Property
 
-  Friend Shared Function GetQuotationDetailDatas(ByVal dr As Data.SafeDataReader, ByVal fieldList As QuotationDetailFieldList, ByVal parentid As Nullable(Of Guid)) As QuotationDetailDatas
+  Friend Shared Function GetQuotationDetailDatas(ByVal dr As Csla.Data.SafeDataReader, ByVal fieldList As QuotationDetailFieldList, ByVal parentid As Nullable(Of Guid)) As QuotationDetailDatas
     Return New QuotationDetailDatas(dr, fieldList, parentid)
   End Function
   Friend Shared Function GetQuotationDetailDatas(ByVal detailFields As QuotationDetailFieldList, ByVal detailData As IEnumerable(Of QuotationDetailData), ByVal parentId As Guid) As QuotationDetailDatas
@@ -88,7 +88,7 @@ Imports WellaBex.BusinessLayer.UserFieldsHelper
     ' require use of factory methods
     MyBase.MarkAsChild()
   End Sub
-  Private Sub New(ByVal dr As Data.SafeDataReader, ByVal fieldlist As QuotationDetailFieldList, ByVal parentID As Nullable(Of Guid))
+  Private Sub New(ByVal dr As Csla.Data.SafeDataReader, ByVal fieldlist As QuotationDetailFieldList, ByVal parentID As Nullable(Of Guid))
     MyBase.MarkAsChild()
     ' With a parent id the rows are matched against the field definitions. Without one, each row
     ' becomes an item as read.
@@ -116,7 +116,7 @@ Imports WellaBex.BusinessLayer.UserFieldsHelper
   End Function
 
 
-  Private Sub Fetch(ByVal fields As QuotationDetailFieldList, ByVal dr As Data.SafeDataReader, ByVal parentID As Guid)
+  Private Sub Fetch(ByVal fields As QuotationDetailFieldList, ByVal dr As Csla.Data.SafeDataReader, ByVal parentID As Guid)
     Dim preData As New List(Of QuotationDetailData)
     While dr.Read
       preData.Add(QuotationDetailData.GetQuotationDetailData(dr, fields))

@@ -555,7 +555,7 @@ Public Class QuotationDetailFieldList
     Private ReadOnly Property AllElements() As System.Collections.Generic.IEnumerable(Of WellaBex.CommonData.IDescriptorInfo) Implements WellaBex.CommonData.IDescriptors.AllElements
         Get
             ' Lazy cast over the list's current contents; nothing is copied.
-            Return Linq.Enumerable.Cast(Of WellaBex.CommonData.IDescriptorInfo)(Me)
+            Return Enumerable.Cast(Of WellaBex.CommonData.IDescriptorInfo)(Me)
         End Get
     End Property
 

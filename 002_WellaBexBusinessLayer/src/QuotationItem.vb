@@ -494,7 +494,7 @@ Public NotInheritable Class QuotationItem
 
     Private Sub DataPortal_Delete(ByVal criteria As Criteria)
         ' Delete options come from settings, not from the caller.
-        Dim delArgs As DeleteArgs = Settings.DelArgs()
+        Dim delArgs As DeleteArgs = Settings.DelArgs(CommonData.ObjectTypeID.DocumentItemId)
         TQuotationItems.Delete(criteria.QuotationItemId, delArgs)
     End Sub
 
@@ -673,7 +673,7 @@ End Class
 
     Friend Sub New(ByVal list As IEnumerable(Of QuotationItem))
         Me.New()
-        Import(list)
+        Import(list, False)
     End Sub
 
     Private Sub New(ByVal dr As SafeDataReader)
@@ -712,13 +712,13 @@ End Class
     Friend Sub Update(ByVal quotation As Quotation)
         StartFetch()
 
-        For Each item In DeletedList
+        For Each item As QuotationItem In DeletedList
             item.DeleteSelf(quotation)
         Next
 
         DeletedList.Clear()
 
-        For Each item In Me
+        For Each item As QuotationItem In Me
             If item.IsNew Then
                 item.Insert(quotation)
             ElseIf item.IsDirty Then

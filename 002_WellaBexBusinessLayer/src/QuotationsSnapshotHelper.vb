@@ -34,7 +34,7 @@ Public Class QuotationsSnapshotHelper
 
         ' DirectCast throws InvalidCastException if the cached list is not a Collection of
         ' QuotationDetailFieldInfo.
-        For Each fieldInfo As QuotationDetailFieldInfo In DirectCast(GlobalCache.Instance.GetQuotationDetailFieldList(), Global.System.Collections.ObjectModel.Collection(Of QuotationDetailFieldInfo))
+        For Each fieldInfo As QuotationDetailFieldInfo In DirectCast(GlobalCache.Instance.GetQuotationDetailFieldList(False), Global.System.Collections.ObjectModel.Collection(Of QuotationDetailFieldInfo))
             Dim newField = UserFieldsHelper.CreateDatabaseFieldInfo(fieldInfo.DetailFieldId, fieldInfo.Name, fieldInfo.DataType, fieldInfo.DataFormat, fieldInfo.DropDownValueList)
             sourceFields.Add(fieldInfo)
             allFields.Add(newField)
@@ -94,7 +94,7 @@ Public Class QuotationsSnapshotHelper
 
         'do get data (if needed)
         If Not useSql Then
-            Dim quotationDetailFields As QuotationDetailFieldList = GlobalCache.Instance.GetQuotationDetailFieldList()
+            Dim quotationDetailFields As QuotationDetailFieldList = GlobalCache.Instance.GetQuotationDetailFieldList(False)
             Using dataReader As New SafeExclusiveDataReader(TQuotationDetailData.SelectAll(subObjectIds))
                 Do While dataReader.Read
                     Dim dataItem As QuotationDetailData = QuotationDetailData.GetQuotationDetailData(dataReader, quotationDetailFields)
@@ -134,7 +134,7 @@ Public Class QuotationsSnapshotHelper
             field.FieldInfo = allFields(i)
             emptyFields(i) = field
         Next
-        Using dbInstance.CreateIgnoreErrorScope()
+        Using dbInstance.CreateIgnoreErrorScope(Nothing)
             ' With no object ids, the whole table is rebuilt. With ids, only those rows are
             ' written.
             If objectIds Is Nothing Then
@@ -162,7 +162,7 @@ Public Class QuotationsSnapshotHelper
                             ' the display text and the data column keeps the raw value.
                             If customFieldType = "HierarchicalMultiSelect" Then
                                 Dim multiValue = fieldData.Data
-                                newField.LegacyValue = UserFieldsHelper.GetHierarchicalText(customFieldId, multiValue)
+                                newField.LegacyValue = UserFieldsHelper.GetHierarchicalText(customFieldId, multiValue, Nothing)
                                 newField.DataValue = fieldData.Data
                             ElseIf ConnectionManager.CustomFieldsExplicit Then
                                 newField.DataValue = UserFieldsHelper.GetObjValue(customFieldType, fieldData, customFieldId)

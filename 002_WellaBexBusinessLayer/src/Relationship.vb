@@ -9,6 +9,7 @@ Partial Public NotInheritable Class Relationship
 
 
 	Private ReadOnly _originalObjectID As Guid
+	Private ReadOnly _originalObjectTypeID As ObjectTypeID
 	Private _data As WellaBex.DataLayer.TRelationships = New DataLayer.TRelationships()
 	Private _entityMoniker As NamedMoniker
 	Private _isLoading As Boolean
@@ -32,6 +33,7 @@ Partial Public NotInheritable Class Relationship
 		If parent IsNot Nothing Then
 			MarkAsChild()
 			_originalObjectID = parent.SourceObjectID
+			_originalObjectTypeID = parent.SourceObjectTypeID
 		End If
 		If isNew Then
 			_creationDate = DateTime.Now
@@ -98,6 +100,15 @@ Partial Public NotInheritable Class Relationship
 	Private ReadOnly Property OriginalObjectID As Guid Implements WellaBex.BusinessLayer.ISubObject.SourceObjectID
 		Get
 			Return _originalObjectID
+		End Get
+	End Property
+
+	''' <summary>
+	''' The type of the object whose list loaded this link (that of its parent list).
+	''' </summary>
+	Private ReadOnly Property OriginalObjectTypeID As ObjectTypeID Implements WellaBex.BusinessLayer.ISubObject.SourceObjectTypeID
+		Get
+			Return _originalObjectTypeID
 		End Get
 	End Property
 
@@ -226,7 +237,25 @@ Partial Public NotInheritable Class Relationship
 		End Set
 	End Property
 
-	Public WriteOnly Property EntityMoniker As NamedMoniker
+	''' <summary>
+	''' The getter fills in the entity's id, its type (from the relationship type's source
+	''' object type, when not set) and its name (looked up once when not yet known).
+	''' </summary>
+	Public Property EntityMoniker As NamedMoniker
+		Get
+			Dim moniker As NamedMoniker = _entityMoniker
+			moniker.ID = EntityObjectID
+			If moniker.TypeID.IsEmpty Then
+				Dim relType As RelationshipType = GlobalCache.Instance.GetRelationshipTypes.FirstOrDefault(Function(x) x.Id = RelationshipTypeID)
+				If relType IsNot Nothing Then moniker.TypeID = CType(relType.SourceObjectTypeID, ObjectTypeID)
+			End If
+			If moniker.Name Is Nothing AndAlso moniker.ID <> Guid.Empty Then
+				moniker.ResolveName()
+				_entityMoniker.Name = moniker.Name
+				_entityMoniker.TypeID = moniker.TypeID
+			End If
+			Return moniker
+		End Get
 		Set(value As NamedMoniker)
 			_entityMoniker = value
 			EntityObjectID = value.ID
@@ -312,7 +341,7 @@ Partial Public NotInheritable Class Relationship
 		End Get
 	End Property
 
-	Public ReadOnly Property LastEditDate As Date
+	Public ReadOnly Property LastEditDate As Date Implements IHasAuditInfo.LastEditDate
 		Get
 			Return _lastEditDate
 		End Get

@@ -130,7 +130,7 @@ Partial Public NotInheritable Class Sale
             _lastEditDate = value
         End Set
     End Property
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get
@@ -434,7 +434,7 @@ Partial Public NotInheritable Class Sale
             ' empty string, and an empty TermId with nothing cached returns Nothing.
             If _termName Is Nothing AndAlso Not TermId = Guid.Empty Then
                 Dim t As Term = Term.GetTerm(TermId)
-                If t IsNot Nothing Then _termName = t.Name
+                If t IsNot Nothing Then _termName = t.Term
                 If _termName Is Nothing Then _termName = ""
             End If
             Return _termName
@@ -537,7 +537,7 @@ Partial Public NotInheritable Class Sale
         End Get
     End Property
 
-    Public Property OwnerId() As Guid
+    Public Property OwnerId() As Guid Implements IHasOwner.OwnerId
         Get
             Return _innerObj.SaleRepID
         End Get
@@ -550,7 +550,7 @@ Partial Public NotInheritable Class Sale
         End Set
     End Property
 
-    Public ReadOnly Property EffectiveOwnerID() As Guid Implements IHasOwner.OwnerID
+    Public ReadOnly Property EffectiveOwnerID() As Guid
         Get
             ' The owner falls back from the sales rep to the contact's owner, then to the
             ' account's owner, and finally to an empty Guid.
@@ -569,7 +569,7 @@ Partial Public NotInheritable Class Sale
         End Get
     End Property
 
-    Public ReadOnly Property OwnerName() As String Implements IHasOwner.OwnerName
+    Public ReadOnly Property OwnerName() As String
         Get
             Dim ui As UserInfo = UserInfo.GetUserInfoFromCache(EffectiveOwnerID)
             If ui Is Nothing Then
@@ -832,7 +832,7 @@ Partial Public NotInheritable Class Sale
 
 #End Region
 
-    Public ReadOnly Property DetailDatas() As ObjectDetailDatas Implements IContainsFields.DetailDatas
+    Public ReadOnly Property DetailDatas() As ObjectDetailDatas
         Get
             If _detailDatas Is Nothing Then
                 FetchDetailDatas(Nothing)

@@ -45,6 +45,11 @@ Partial Public Class Sales
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The id of the option that keeps the last month of the financial year.
+    ''' </summary>
+    Private Shared ReadOnly PROP_END_OF_FIN_YEAR As New Guid("4CBD9756-AC6F-4CFA-BFEA-8605083F7FAC")
+
     Public Shared Property EndOfFinYearInMonth As Integer
         Set(value As Integer)
             ' The setter does not check the range; an out-of-range stored value reads back as 12.
@@ -168,6 +173,10 @@ Partial Public Class Sales
                 Return _innerObj.SourceObjectTypeID
             End Get
         End Property
+        ''' <summary>
+        ''' The words to look for in the sales (not part of the inner object).
+        ''' </summary>
+        Public Property Search As String
         Friend ReadOnly Property InnerObj As OrderSearchCriteria
             Get
                 Return _innerObj

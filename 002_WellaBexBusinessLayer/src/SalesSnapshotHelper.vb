@@ -128,7 +128,7 @@ FILL_RESULT_ARRAY:
       pair.FieldInfo = Me.allFields.Item(fldIndex)
       arrResults(fldIndex) = pair
     Next
-    Using dbInstance.CreateIgnoreErrorScope()
+    Using dbInstance.CreateIgnoreErrorScope(Nothing)
       ' The bulk table update runs only when no specific IDs were requested.
       If objectIds Is Nothing Then
         dbInstance.UpdateExtensionTable(Nothing, TableName, Ext, PkFieldName, arrResults, False, False)
@@ -152,7 +152,7 @@ FILL_RESULT_ARRAY:
             fieldId2 = DirectCast(Me.sourceFields(fldCounter), ICustomFieldRef).FieldId
             Select Case fieldType
               Case "HierarchicalMultiSelect"
-                pair.LegacyValue = UserFieldsHelper.GetHierarchicalText(fieldId2, val.Data)
+                pair.LegacyValue = UserFieldsHelper.GetHierarchicalText(fieldId2, val.Data, Nothing)
                 pair.DataValue = val.Data
               Case Else
                 ' In explicit mode the typed value is computed first and the legacy text is

@@ -298,8 +298,8 @@ Public Class Settings
     Public Shared Function IsOwner(ByVal contactObj As Contact, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
         ' Contacts and accounts use dedicated ownership calls, and the result must equal
         ' Success exactly.
-        Dim ownershipResult As WellaBex.CommonData.DataManagement.OwnershipResultType = SessionOwnershipManager().IsOwnerOfContact(contactObj, mode)
-        Return ownershipResult = OwnershipResultType.Success
+        Dim ownershipResult As CheckCanPerformAttemptResult = SessionOwnershipManager().IsOwnerOfContact(contactObj, mode)
+        Return ownershipResult = CheckCanPerformAttemptResult.Success
     End Function
 
     Public Shared Function IsOwner(ByVal obj As Activity, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
@@ -349,8 +349,8 @@ Public Class Settings
 
     End Function
     Public Shared Function IsOwner(ByVal accountObj As Account, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
-        Dim ownershipResult As WellaBex.CommonData.DataManagement.OwnershipResultType = SessionOwnershipManager().IsOwnerOfAccount(accountObj, mode)
-        Return ownershipResult = OwnershipResultType.Success
+        Dim ownershipResult As CheckCanPerformAttemptResult = SessionOwnershipManager().IsOwnerOfAccount(accountObj, mode)
+        Return ownershipResult = CheckCanPerformAttemptResult.Success
     End Function
 #End Region
 

@@ -16,7 +16,7 @@ Public MustInherit Class SnapshotHelperBase(Of T As SnapshotHelperBase(Of T))
     Protected MustOverride ReadOnly Property PkFieldName() As String
     Protected MustOverride Function PrepareFieldDelegate() As Action(Of List(Of IFieldInfo), List(Of DatabaseFieldInfo))
     Protected MustOverride Sub DoCoreWork(ByVal objectIds() As Guid, ByVal newObjectIds() As Guid)
-    Public MustOverride Function GetCurrentState(ByRef percentCompleted As Integer) As String
+    Public MustOverride Function GetCurrentState(ByRef percentCompleted As Integer) As String Implements ILongRunningStatus.GetCurrentState
 
     ''' <summary>
     ''' Works on fresh lists, so the instance's field lists are left untouched.
@@ -285,7 +285,7 @@ Public MustInherit Class SnapshotHelperBase(Of T As SnapshotHelperBase(Of T))
             }).ToArray
     End Function
 
-    Public ReadOnly Property AllCustomFields As DatabaseFieldInfo()
+    Public ReadOnly Property AllCustomFields As DatabaseFieldInfo() Implements ISnapshotHelperBase.AllCustomFields
         Get
             Return TransformCustomFields(allFields)
         End Get
@@ -325,7 +325,7 @@ Public MustInherit Class SnapshotHelperBase(Of T As SnapshotHelperBase(Of T))
             Dim forceString = False
             ' Feature fields can hold several selections per record. StringJoin collapses them
             ' into one row per record: v holds the joined ids and f holds the joined names.
-            If value.FieldInfo.FieldType = eFieldType.FEATURE Then
+            If value.FieldInfo.FieldType = DatabaseFieldTypes.Multivalue Then
                 Select Case TableName
                     Case "Accounts"
                         ' For Accounts and Contacts the feature query depends on the value's

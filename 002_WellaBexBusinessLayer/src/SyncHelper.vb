@@ -1,3 +1,4 @@
+Imports WellaBex.GCF
 Imports System.ComponentModel
 Imports System.Text
 Imports Microsoft.Synchronization
@@ -236,7 +237,7 @@ Public Class SyncHelper
 
 	Public Shared Function GetSyncAgent(serverUploadOnly As Boolean, ByRef syncBackstage As SyncBackstageInformation, firstSync As Boolean) As SyncAgent
 		GlobalCache.ClearCache()
-		Dim mode As New Wcf.ServiceContracts.CompressionMode() With {.CompressionMode = Wcf.ArchiveCompressionMode.Compressed}
+		Dim mode As New Wcf.ServiceContracts.CompressionMode() With {.CompressionMode = Wcf.ArchiveCompressionMode.DotNetGZip}
 		Dim fact As IClassFactory(Of SyncAgent) = Nothing
 		GCF.GetService(Of IClassFactory(Of SyncAgent))(fact)
 		Dim syncAgentParameters = New SyncAgentParameters With {

@@ -15,7 +15,13 @@ Imports WellaBex.BusinessLayer.MyActivities
 <Serializable(), ObjectType(KnownObjectType.Activity)> _
 Partial Public NotInheritable Class Task
     Inherits ClarityObjectCsla(Of Task)
-    Implements IDetailData, IObjectAttachmentsContainer, IConnectableObject, ITask, IDescriptors, IHasContactName, IHasContactData, IHasOwner, IInitializableWithAccountAndContact
+    Implements IDetailData, IObjectAttachmentsContainer, IConnectableObject, ITask, IDescriptors, IHasContactName, IHasContactData, IHasOwner, IInitializableWithAccountAndContact, IContactRefObject, IAccountRefObject
+
+    ''' <summary>
+    ''' The Status texts of a task (the Tasks.Status column); any other status is stored as in process.
+    ''' </summary>
+    Public Const STATUS_COMPLETED As String = "Completed"
+    Public Const STATUS_INPROCESS As String = "In Process"
 
     Public Function CreateMeetingRequest() As MeetingRequest
 
@@ -76,7 +82,7 @@ Partial Public NotInheritable Class Task
         Return Me
     End Function
 
-    Public ReadOnly Property IsLoading As Boolean
+    Public ReadOnly Property IsLoading As Boolean Implements IDetailData.IsLoading
         Get
             ' Loading counts as unfinished until the attachments loader has been initialised and
             ' has finished.
@@ -205,8 +211,8 @@ Partial Public NotInheritable Class Task
     Private _allowEdit As Boolean
 
     ''' <summary>Gets Id of the Task from TTasks table, used as an index in the DB</summary>
-    <ComponentModel.DataObjectField(True, True)> _
-    Public ReadOnly Property TaskID() As Guid
+    <System.ComponentModel.DataObjectField(True, True)> _
+    Public ReadOnly Property TaskID() As Guid Implements ITask.TaskID
         Get
             Return _taskId
         End Get
@@ -821,6 +827,14 @@ Partial Public NotInheritable Class Task
         End Set
     End Property
     Private _activityTypeId As Guid
+    ''' <summary>
+    ''' The activity type of _activityTypeId, looked up on first use.
+    ''' </summary>
+    Private _activityType As ActivityType
+    ''' <summary>
+    ''' Set on the ..loading.. placeholder only.
+    ''' </summary>
+    Private _isLoading As Boolean
 
     Public Property TimeZoneID() As Guid
         Get
@@ -977,7 +991,7 @@ Partial Public NotInheritable Class Task
         End Get
     End Property
 
-    Public ReadOnly Property AccountId() As Guid Implements IContactRefObject.AccountId
+    Public ReadOnly Property AccountId() As Guid Implements IAccountRefObject.AccountId
         Get
             Dim c = Me.ContactInfo
             ' Contact data that carries an account reference is used first; otherwise the contact
@@ -1192,7 +1206,7 @@ Partial Public NotInheritable Class Task
         End Set
     End Property
 
-    Public ReadOnly Property DetailDatas() As Object Implements IDetailData.DetailDatas
+    Public ReadOnly Property DetailDatas() As Object
         Get
             Return Me
         End Get
@@ -1240,6 +1254,36 @@ Partial Public NotInheritable Class Task
 
 #End Region
 
+
+#Region " Construction "
+
+    ''' <summary>
+    ''' The ..loading.. placeholder a list shows while its tasks load.
+    ''' </summary>
+    Friend Sub New(ByVal data As String)
+        _isLoading = True
+        _name = data
+        Me.MarkAsChild()
+        Me.MarkOld(True)
+    End Sub
+
+    Private Sub New()
+        ' require use of factory methods
+    End Sub
+
+    ''' <summary>
+    ''' A child task read from a row of the Tasks table, or of the Activities table when isActivity.
+    ''' </summary>
+    Private Sub New(ByVal reader As SafeExclusiveDataReader, ByVal userContactList As HashSet(Of Guid), ByVal isActivity As Boolean, ByVal fillRecords As FillRecordParameters)
+        Me.MarkAsChild()
+        If isActivity Then
+            FetchObjectFromActivity(reader, userContactList, Nothing, fillRecords)
+        Else
+            FetchObject(reader, userContactList, Nothing, fillRecords)
+        End If
+    End Sub
+
+#End Region
 
 #Region " Factory Methods "
 
@@ -1293,6 +1337,13 @@ Partial Public NotInheritable Class Task
 
     Friend Shared Function GetTask(reader As SafeExclusiveDataReader, userContactList As HashSet(Of Guid), fillRecords As FillRecordParameters) As Task
         Return New Task(reader, userContactList, False, fillRecords)
+    End Function
+
+    ''' <summary>
+    ''' The ids among ids that belong to stored tasks.
+    ''' </summary>
+    Public Shared Function Exists(ByVal ids As IEnumerable(Of Guid)) As Guid()
+        Return TTasks.SelectExists(ids.ToArray())
     End Function
 
     Public Shared Function Exists(ByVal id As Guid) As Boolean
@@ -1517,6 +1568,82 @@ Partial Public NotInheritable Class Task
 
     Public Sub FetchObject(ByVal sourceObject As Task)
         FetchObject(Nothing, Nothing, sourceObject, FillRecordParameters.Full)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the task from a row of the Activities table (a logged activity or meeting shown as a
+    ''' task), or from another task or activity (source) when one is given. The task is marked old.
+    ''' </summary>
+    Private Sub FetchObjectFromActivity(ByVal dr As SafeExclusiveDataReader, ByVal userContactList As HashSet(Of Guid), ByVal source As Object, ByVal fillRecords As FillRecordParameters)
+        If TypeOf source Is Task Then
+            CopyFieldsFrom(DirectCast(source, Task))
+        ElseIf TypeOf source Is ITaskData Then
+            Dim data = DirectCast(source, ITaskData)
+            _taskId = data.Id
+            _activityTypeId = data.ActivityTypeID
+            _activityType = Nothing
+            _contactId = data.ContactId
+            _creatorID = data.CreatorID
+            _assignedToId = data.OwnerId
+            _name = data.Name
+            _notes = data.Notes
+            _startDate = data.StartDate
+            _endDate = data.EndDate
+            _completeDate = data.CompleteDate
+            _LeadID = data.LeadID
+            _sourceObjectID = data.SourceObjectID
+            _sourceObjectTypeID = data.SourceObjectTypeID
+            _creationDate = data.CreationDate
+            Me.AllowEdit = data.AllowEdit
+            _associatedEmails = data.AssociatedEmails
+        Else
+            _taskId = dr.GetGuid("ActivityId")
+            If fillRecords.FillIds Then
+                _activityTypeId = dr.GetGuid("ActivityTypeId")
+                _contactId = dr.GetGuid("ContactId")
+                ' The owner column may hold a Guid or its text; the owner created the activity.
+                If Not dr.IsDBNull("Owner") Then
+                    Dim owner As Object = dr.GetValue("Owner")
+                    If TypeOf owner Is Guid Then
+                        _creatorID = DirectCast(owner, Guid)
+                    ElseIf TypeOf owner Is String Then
+                        Guid.TryParse(CStr(owner), _creatorID)
+                    End If
+                End If
+                ' The same edit rule as for a task row: no contact list, a visible contact, the
+                ' user's own activity, or no contact at all.
+                If userContactList Is Nothing Then
+                    Me.AllowEdit = True
+                Else
+                    Me.AllowEdit = userContactList.Contains(_contactId) OrElse ConnectionManager.UserId.Equals(_creatorID) OrElse _contactId = Guid.Empty
+                End If
+            End If
+            If fillRecords.FillRecord Then
+                If _contactId = Guid.Empty AndAlso TLeads.Supported Then
+                    _contactId = dr.GetGuid("ConvertedContactId")
+                End If
+                _name = dr.GetString("Description")
+                _notes = dr.GetString("Notes")
+                _startDate = dr.GetDateTime("StartDate")
+                _completeDate = dr.GetDateTime("CompletedDate")
+                ' An activity has one date: it starts and ends then.
+                _endDate = _startDate
+                _status = dr.GetString("Status")
+                If TActivities.SourceObjectSupported Then
+                    _sourceObjectID = dr.GetGuid("SourceObjectID")
+                    _sourceObjectTypeID = dr.GetGuid("SourceObjectTypeID")
+                End If
+                _creationDate = dr.GetDateTimeUtc("CreationDate")
+                _lastEditDate = dr.GetDateTimeUtc("LastEditDate")
+                If TCases.Supported Then
+                    _caseID = dr.GetGuid("CaseID")
+                End If
+                If TCampaigns.SupportRefs Then
+                    _campaignId = dr.GetGuid("CampaignId")
+                End If
+            End If
+        End If
+        MarkOld(True)
     End Sub
 
 
@@ -1890,7 +2017,7 @@ Partial Public NotInheritable Class Task
     End Property
 
     Private _attachments As ObjectAttachments
-    Private _attachmentsAsync As LoadInfoAsync(Of ObjectAttachments)
+    Private _attachmentsAsync As AsyncLoader(Of ObjectAttachments)
     Private Shared Function FetchObjectAttachments(taskId As Guid) As ObjectAttachments
         Dim r As New ObjectAttachments(taskId, ObjectTypeID.TaskID)
         r.FetchFromDatabase()

@@ -5,6 +5,12 @@ Imports System.Linq
 <Serializable()> _
 Partial Public Class Tasks
   Inherits CslaBusinessIndexedCollection(Of Tasks, Task)
+  Implements IUpdateableChild(Of Contact)
+
+  ''' <summary>
+  ''' When False, Fetch drops meetings; set before fetching.
+  ''' </summary>
+  Private includeMeetings As Boolean
 
   Protected Overrides Sub PrepareItem(item As Task)
     ' Every item put into this list becomes a child, saved through the list rather than on its

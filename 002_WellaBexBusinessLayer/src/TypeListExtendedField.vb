@@ -3,7 +3,7 @@ Imports WellaBex.CommonData
 Partial Public Class TypeListExtendedField
     Implements IExtendedField, IExtendedDescriptorInfo
 
-    Public Iterator Function GetHints() As IEnumerable(Of String) Implements CommonData.IExtendedField.GetHints
+    Public Iterator Function GetHints() As IEnumerable(Of String)
         ' The field's own name is the only hint offered.
         Yield Name
     End Function

@@ -583,7 +583,7 @@ Partial Public Class User
     Private Function EnsureUserGroupPermissions() As ObjectPermissions
         If _userGroupPermissions Is Nothing Then
             ' Retrieve SupervisePermissionID permissions to users and groups
-            _userGroupPermissions = ObjectPermissions.ReadForUsers(SupervisePermissionID, Me.UserId)
+            _userGroupPermissions = ObjectPermissions.ReadForUsers(SupervisePermissionID, New Guid() {Me.UserId})
         End If
         Return _userGroupPermissions
     End Function

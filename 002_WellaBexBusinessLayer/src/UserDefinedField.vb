@@ -283,12 +283,11 @@ Public Class UserDefinedField
         ' Nothing is written when no property has changed.
         If MyBase.IsDirty Then
 
-            Using optionFieldTable As New TUserDefinedFields
+            Dim optionFieldTable As New TUserDefinedFields
 
                 FillParameters(optionFieldTable)
                 optionFieldTable.Update(Me)
 
-            End Using
         End If
 
     End Sub
@@ -302,6 +301,10 @@ Public Class UserDefinedField
         ' Deletes by this object's id using the same criteria as DeleteUserDefinedField.
         DataPortal_Delete(New Criteria(_userDefinedFieldId))
 
+    End Sub
+
+    Private Overloads Sub DataPortal_Delete(ByVal criteria As Criteria)
+        TUserDefinedFields.Delete(criteria.UserDefinedFieldId)
     End Sub
 
 
@@ -518,7 +521,7 @@ Public Class UserDefinedFieldList
     ''' </summary>
     Private Sub New(ByVal list As IList(Of UserDefinedFieldInfo))
         Me.IsReadOnly = False
-        For Each item In list
+        For Each item As UserDefinedFieldInfo In list
             Me.Add(item)
         Next
         Me.IsReadOnly = True

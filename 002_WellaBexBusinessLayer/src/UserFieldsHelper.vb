@@ -82,11 +82,11 @@ Public Class UserFieldsHelper
   Public Shared Function GetUserDefinedValueWithDefault(ByVal id As UserDefinedFieldId) As String
     Dim retVal As String = GetUserDefinedValue(id)
     ' Blank or whitespace-only text counts as unset. Only these three ids have defaults.
-    If id = UserDefinedFieldId.ReportWeekdayAbsolute AndAlso String.IsNullOrWhiteSpace(retVal) Then
+    If id = UserDefinedFieldId.Quotes_Number AndAlso String.IsNullOrWhiteSpace(retVal) Then
       retVal = "Q"
-    ElseIf id = UserDefinedFieldId.ReportWeekdayRelative AndAlso String.IsNullOrWhiteSpace(retVal) Then
+    ElseIf id = UserDefinedFieldId.Sale AndAlso String.IsNullOrWhiteSpace(retVal) Then
       retVal = "S"
-    ElseIf id = UserDefinedFieldId.ReportWeekdayCalendar AndAlso String.IsNullOrWhiteSpace(retVal) Then
+    ElseIf id = UserDefinedFieldId.OpportunityTitle AndAlso String.IsNullOrWhiteSpace(retVal) Then
       retVal = "O"
     End If
     Return retVal
@@ -416,6 +416,22 @@ Public Class UserFieldsHelper
   Public Shared Function GetObjValueDate(ByVal value As String) As Date?
     Return ServiceMap.GetService(Of IFieldValueConverterService)().GetValueDate(value)
   End Function
+  ''' <summary>
+  ''' The stored form of a typed value (the reverse of GetObjValue): a date or a number also keeps
+  ''' its own part, and the text is the database text of the value. Nothing gives an empty value.
+  ''' </summary>
+  Public Shared Function GetCommonValue(ByVal _dataType As String, ByVal value As Object, ByVal fieldID As Guid) As FieldValue
+    Dim result As New FieldValue
+    If value Is Nothing OrElse TypeOf value Is DBNull Then Return result
+    If TypeOf value Is Date Then
+      result.Date = CDate(value)
+    ElseIf TypeOf value Is Decimal OrElse TypeOf value Is Double OrElse TypeOf value Is Single OrElse TypeOf value Is Integer OrElse TypeOf value Is Long OrElse TypeOf value Is Short Then
+      result.Numeric = Convert.ToDecimal(value, Globalization.CultureInfo.CurrentCulture)
+    End If
+    result.Data = GetDbValue(_dataType, Convert.ToString(value, Globalization.CultureInfo.CurrentCulture))
+    Return result
+  End Function
+
   Public Shared Function GetObjValue(ByVal _dataType As String, ByVal value As FieldValue, ByVal fieldID As Guid) As Object
     ' A date takes precedence over a number, and a number over the raw text.
     If value.Date IsNot Nothing Then

@@ -244,7 +244,7 @@ Inherits CslaBusinessBase(Of UserTeam)
 
 #Region "IHasName Members"
 
-    Private ReadOnly Property Name() As System.String Implements IHasName.Name
+    Public ReadOnly Property Name() As System.String Implements IHasName.Name
         Get
             Return _userTeam
         End Get

@@ -97,6 +97,9 @@ Partial Public Class Users
         End Using
     End Sub
 
+    ' Id of the stored option holding the mode (no stored id was given; a new one).
+    Private Shared ReadOnly USERSECURITYMODE_PROPID As New Guid("0B666BD0-05AC-4381-9BE4-5B72B24010B8")
+
     Public Shared Property UserSecurityMode() As UserSecurityMode
         Get
             ' Falls back to mode 0 when the option holds no number.
@@ -120,7 +123,7 @@ Partial Public Class Users
         End Set
     End Property
 
-    Private Sub Fetch(ByVal dr As Csla.Data.SafeDataReader, ByVal permissions As DataLayer.TObjectPermissions())
+    Private Overloads Sub Fetch(ByVal dr As Csla.Data.SafeDataReader, ByVal permissions As DataLayer.TObjectPermissions())
         ' prepare the object for fast loading if desired
         Me.StartFetch()
         ' populate the object with the data

@@ -7,6 +7,8 @@ namespace WellaBex.BusinessLayer
     {
         None = 0,
         Visible = 1,
+        // Seeing the module's data; Settings.UserHasAccessTo reads it under this name.
+        Read = Visible,
         Create = 4,
         Append = Create,
         Edit = 8,

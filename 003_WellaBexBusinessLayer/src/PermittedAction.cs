@@ -25,6 +25,7 @@ namespace WellaBex.BusinessLayer
         public static readonly PermittedAction PERMISSION_MODULE_ACTION_ARG_PRINT = new PermittedAction(new Guid("240593E6-1E62-4D1D-8BA5-4639E91F9882"));                       //Print
         public static readonly PermittedAction PERMISSION_MODULE_ACTION_ARG_EXCELREPORT = new PermittedAction(new Guid("CE9BDF2C-959E-414F-87B3-2E77B70B5814"));                  //Excel Report
         public static readonly PermittedAction PERMISSION_MODULE_ACTION_ARG_ACCOUNTOWNERMANAGER = new PermittedAction(new Guid("9E0F449E-D775-4516-852A-2514B8E20240"));          //Account Owner Manager
+        public static readonly PermittedAction PERMISSION_MODULE_ACTION_ARG_SUPER_USER = new PermittedAction(new Guid("F56A2A3F-847B-4C66-8532-10B97F34CC4B"));                   //Supervise users and groups (read by BusinessLayer User)
 
         #endregion
 

@@ -154,6 +154,15 @@ namespace WellaBex.CommonData
         }
 
         /// <summary>
+        /// The name of a business object class in words, for messages: "ChangeDriver" gives "Change Driver".
+        /// </summary>
+        public static string GetFriendlyName(Type type)
+        {
+            if (type == null) return string.Empty;
+            return System.Text.RegularExpressions.Regex.Replace(type.Name, "(?<=[a-z0-9])(?=[A-Z])", " ");
+        }
+
+        /// <summary>
         /// True only for Guid.Empty, which means Unknown or an uninitialized value.
         /// </summary>
         public Boolean IsEmpty

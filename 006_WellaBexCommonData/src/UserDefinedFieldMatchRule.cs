@@ -13,6 +13,13 @@ namespace WellaBex.CommonData
         TextFull,
         GuidMultiline,
         DateTime,
-        Number
+        Number,
+
+        // The names the BusinessLayer reads (UserFieldsHelper.DatabaseFieldMatchRule).
+        Exact = TextFull,
+        Contains = TextPartial,
+        ContainsAny = GuidMultiline,
+        NumericRange = Number,
+        Date = DateTime
     }
 }

@@ -73,6 +73,12 @@ Public Class DataSyncHelper
         End If
     End Sub
 
+    Public Shared Sub RegisterDelete(ByVal type As Type, ByVal id As Integer)
+        If Enabled Then
+            RegisterOperation(GetTableName(type), id, DataOperation.Delete, Nothing)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Upserts are recorded as updates.
     ''' </summary>

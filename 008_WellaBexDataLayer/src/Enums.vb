@@ -20,11 +20,15 @@ Public Enum ContactField
     PhoneExt
     Email
     Salutation
+    ' The contact's formatted name, as the contact list sorts it.
+    FormatedInternal = ContactName
 End Enum
 
 Public Enum ActivitiesSelectMode
     None
     WithContactDetails
+    ' Tasks.FetchActivities reads the plain select under this name (meetings are tasks, not activities).
+    SkipMeetings = None
 End Enum
 
 Public Enum ActivityMode
@@ -36,11 +40,19 @@ Public Enum ActivityMode
     SotdayToLater = TodayAndFuture
     Future = TodayAndFuture
     Earlier = Completed
+    ' The names the task lists (Tasks.FetchAll) read the views under.
+    TodayActivities = Today
+    TodayFutureActivities = TodayAndFuture
+    CompletedActivities = Completed
 End Enum
 
 Public Enum TaskSelectMode
     None
     WithContactDetails
+    ' The names the task lists read the plain select under (the task rows without contact details).
+    UnchangedDataAllUsersAllTasks = None
+    CreateMode = None
+    AttendanceMode = None
 End Enum
 
 ''' <summary>
@@ -62,6 +74,23 @@ Public Enum GetRecordsMode As Integer
     ShortVersion = 1
     ExistsWithKeyFields = 2
     ExistsOnly = 3
+    ' The names the business objects read the modes under.
+    Full = FullRecord
+    BasicInfo = ShortVersion
+    AllForeignKeys = ExistsWithKeyFields
+    MasterAttributes = ExistsWithKeyFields
+    None = ExistsOnly
+    IDsOnly = ExistsOnly
+    Audit = ExistsOnly
+    Exists = ExistsOnly
+    [Default] = FullRecord
+    ' Contact notes: Activities reads only the note id (as ExistsOnly selects it), List the id, owner
+    ' and key (as ExistsWithKeyFields selects them).
+    Activities = ExistsOnly
+    ' Activity and Branch read only their id in these modes.
+    IdOnly = ExistsOnly
+    BranchConstruct = ExistsOnly
+    List = ExistsWithKeyFields
 End Enum
 
 ''' <summary>
@@ -87,6 +116,8 @@ End Enum
 Public Enum AddressFormatVersion
     Version0
     Version1
+    ' The version written today.
+    Current = Version1
 End Enum
 
 ''' <summary>

@@ -4,6 +4,8 @@ Imports System.Data.Common
 Public NotInheritable Class TActivityType
     Implements IHasId
 
+    Public Const TABLE_NAME As String = "ActivityTypes"
+
     ''' <summary>
     ''' Fixed ids, the same on every run, unlike ids produced by Insert.
     ''' </summary>

@@ -4,9 +4,9 @@ Imports System.Data
 ''' Campaigns table, read with its extension columns from Campaigns_Ext.
 ''' </summary>
 <Serializable()> _
-Public NotInheritable Class TCampaigns
+Partial Public NotInheritable Class TCampaigns
 
-    Private Sub New()
+    Public Sub New()
     End Sub
 
     Private Const SQL_SELECT As String = "SELECT c.*, cx.* From Campaigns c left join Campaigns_Ext cx on c.CampaignID=cx.Ext_CampaignID"

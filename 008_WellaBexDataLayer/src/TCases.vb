@@ -4,9 +4,9 @@ Imports System.Data
 ''' Cases table, read with its extension columns from Cases_Ext.
 ''' </summary>
 <Serializable()> _
-Public NotInheritable Class TCases
+Partial Public NotInheritable Class TCases
 
-    Private Sub New()
+    Public Sub New()
     End Sub
 
     Private Const SQL_SELECT As String = "SELECT c.*, cx.* From Cases c left join Cases_Ext cx on c.CaseID=cx.Ext_CaseID"

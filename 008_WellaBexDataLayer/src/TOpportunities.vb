@@ -385,6 +385,28 @@ Public NotInheritable Class TOpportunities
         Return r
     End Function
 
+    ''' <summary>
+    ''' The opportunities entered in the range of criteria (all of them without criteria), full
+    ''' records.
+    ''' </summary>
+    Public Shared Function SelectOpps(ByVal criteria As OpportunitiesCriteria?) As ExclusiveDataReader
+        Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
+            Dim sqlWhere As String = ""
+            If criteria.HasValue AndAlso criteria.Value.DateFrom.HasValue Then
+                cmd.AddParameter("@i_dateFrom", criteria.Value.DateFrom.Value)
+                sqlWhere = "Opportunities.EnteredDate>=@i_dateFrom"
+            End If
+            If criteria.HasValue AndAlso criteria.Value.DateToExclusive.HasValue Then
+                If sqlWhere.Length > 0 Then sqlWhere &= " AND "
+                cmd.AddParameter("@i_dateTo", criteria.Value.DateToExclusive.Value)
+                sqlWhere &= "Opportunities.EnteredDate<@i_dateTo"
+            End If
+            Dim sql As String = GetSqlSelect(FillRecordParameters.Full)
+            If sqlWhere.Length > 0 Then sql &= " WHERE " & sqlWhere
+            Return cmd.ExecuteReader(sql)
+        End Using
+    End Function
+
     Public Shared Function SelectAllByAccount(ByVal accountId As Guid, ByVal fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim r As ExclusiveDataReader
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)

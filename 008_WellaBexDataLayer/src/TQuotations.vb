@@ -4,6 +4,7 @@ Imports WellaBex.DAL.Sql
 ''' both as QuotationId and through IHasId.
 ''' </summary>
 Public NotInheritable Class TQuotations
+    Inherits CloneTableBase
     Implements IHasId
 
     Private _commonData As WellaBex.CommonData.CDocument
@@ -41,7 +42,7 @@ Public NotInheritable Class TQuotations
     ''' </summary>
     Private Shared ReadOnly SQL_SELECT_BASE As String = "SELECT q.*,qx.*, %SELECT% " & TContacts.GetSqlForFullName("c", "ContactName", "Contact") & ",c.OwnerId as ContactOwnerId,c.Email as ContactEmail, c.Phone as ContactPhone, c.Fax as ContactFax, a.Name as AccountName, a.OwnerId as AccountOwnerId From [Quotations] q left join Quotations_Ext qx on q.QuotationID=qx.Ext_QuotationID left join Contacts c on q.ContactId=c.ContactId left join Accounts a on q.AccountId=a.AccountId "
 
-    Public Property CommonData() As WellaBex.CommonData.CDocument
+    Public Overrides Property CommonData() As WellaBex.CommonData.CDocument
         Get
             ' Created on first access so that QuotationId and QuoteNumber never dereference a null
             ' document.

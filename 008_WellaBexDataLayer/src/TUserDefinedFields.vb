@@ -21,6 +21,16 @@ Public NotInheritable Class TUserDefinedFields
     End Function
 
 
+    Public Shared Function Delete(ByVal fieldId As Integer) As Boolean
+        Dim _result As Boolean = False
+        Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
+            command.AddParameter("@i_FieldId", fieldId)
+            command.ExecuteNonQuery("DELETE FROM [UserDefinedFields] WHERE [UserDefinedFieldId]=@i_FieldId", CommandType.Text, _result)
+        End Using
+        DataSyncHelper.RegisterDelete(GetType(TUserDefinedFields), fieldId)
+        Return _result
+    End Function
+
     Public Function Update(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
         Dim _result As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)

@@ -245,7 +245,7 @@ Public Class frmOutlookFileMessageConfirm
         If contacts IsNot Nothing Then
             Me.contactComboItems.Clear()
             Me.cmbExistingContacts.Items.Clear()
-            For Each contact In contacts
+            For Each contact As IActivityContainer In contacts
                 If contact IsNot Nothing Then
                     Dim contactStr = GetText(contact)
                     If Not String.IsNullOrEmpty(contactStr) Then

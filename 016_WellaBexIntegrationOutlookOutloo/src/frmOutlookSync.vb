@@ -54,9 +54,9 @@ Public Class frmOutlookSync
         chkImportNewTasks.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.TaskID, AccessPermissionLevels.Create)
         chkImportNewMeetingsFromOutlook.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.ActivityID, AccessPermissionLevels.Create)
 
-        chkFromOutlookUpdateContacts.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.ContactID, AccessPermissionLevels.Modify)
-        chkFromOutlookUpdateMeetings.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.ActivityID, AccessPermissionLevels.Modify)
-        chkFromOutlookUpdateTasks.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.TaskID, AccessPermissionLevels.Modify)
+        chkFromOutlookUpdateContacts.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.ContactID, AccessPermissionLevels.Edit)
+        chkFromOutlookUpdateMeetings.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.ActivityID, AccessPermissionLevels.Edit)
+        chkFromOutlookUpdateTasks.Enabled = SecurityManager.HasAccessToModule(ObjectTypeID.TaskID, AccessPermissionLevels.Edit)
 
     End Sub
 
@@ -95,7 +95,7 @@ Public Class frmOutlookSync
     ''' </summary>
     Private Shared Sub DisableWhenProhibited(ByVal typeId As ObjectTypeID, ByVal chkImport As CheckBox, ByVal chkUpdate As CheckBox, ByVal chkDelete As CheckBox)
         DisableWhenProhibited(chkImport, SecurityManager.HasAccessToModule(typeId, AccessPermissionLevels.Create))
-        DisableWhenProhibited(chkUpdate, SecurityManager.HasAccessToModule(typeId, AccessPermissionLevels.Modify))
+        DisableWhenProhibited(chkUpdate, SecurityManager.HasAccessToModule(typeId, AccessPermissionLevels.Edit))
         DisableWhenProhibited(chkDelete, False)
     End Sub
     ''' <summary>
@@ -516,7 +516,7 @@ Public Class frmOutlookSync
             End If
         Else
             GCF.LogService.Log(ex, "Outlook sync form")
-            ReportProgress(GCF.LogService.GetExceptionMessage(ex), TraceLevel.Error)
+            ReportProgress(GCF.LogService.GetExceptionMessage(ex, ExceptionContext.UserMessage), TraceLevel.Error)
             Me.SetIsSuspended(True)
             showForm = True
         End If
@@ -761,7 +761,7 @@ Public Class frmOutlookSync
     ''' <summary>
     ''' Auto-close is hidden and cleared whenever auto-sync is switched either way.
     ''' </summary>
-    Public Sub SetAutoSyncEnabled(ByVal enable As Boolean)
+    Public Sub SetAutoSyncEnabled(ByVal enable As Boolean) Implements IOutlookSyncFormDialog.SetAutoSyncEnabled
         tmrAutoSync.Enabled = enable
         _autoSyncEnabledDefault = enable
         chkAutoClose.Visible = False

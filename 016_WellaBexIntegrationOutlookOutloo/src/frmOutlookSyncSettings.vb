@@ -9,7 +9,7 @@ Public Class frmOutlookSyncSettings
             ' argument makes the completion handler save and close.
             RunCheckApiKey(True)
         ElseIf Me.optionConnectionOffline.Checked Then
-            SaveAndClose(ServerConnectionMode.Local)
+            SaveAndClose(ServerConnectionMode.Offline)
         Else
             ' With neither option checked, the other settings are saved and the connection mode is
             ' left unchanged.
@@ -40,7 +40,7 @@ Public Class frmOutlookSyncSettings
         Me.numSyncInterval.Value = My.Settings.OutlookSyncIntervalMin
 
         Select Case ServerConnectivityDataProvider.CurrentConnectionMode
-            Case ServerConnectionMode.Local
+            Case ServerConnectionMode.Offline
                 Me.optionConnectionOffline.Checked = True
             Case ServerConnectionMode.Live
                 Me.optionConnectionLive.Checked = True

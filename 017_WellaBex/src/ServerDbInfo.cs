@@ -33,5 +33,10 @@ namespace WellaBex
         {
             get { return ServerCredentials.User; }
         }
+
+        public IUserPassword Password
+        {
+            get { return ServerCredentials.Password; }
+        }
     }
 }

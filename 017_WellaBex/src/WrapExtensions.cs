@@ -74,7 +74,7 @@ namespace WellaBex
         public static StreamHolder WrapStream<T>(this T source)
             where T : Stream
         {
-            return new StreamHolder(source);
+            return source == null ? null : new StreamHolder(source);
         }
         
         public static DisposableHolder<T> Wrap<T>(this T source)

@@ -469,6 +469,20 @@ internal Dictionary<Type, XmlDataManager<TrackObject>> TrackManagers { get { ret
         public DirectoryInfo CryptoKeysRootPath { get { return GetPathFromFilesFolder("CryptoKeys"); } }
 
         /// <summary>
+        /// The files in folder whose names match fileMask followed by extension (such as "*" and ".key"),
+        /// in name order; at most maxCount of them, all when maxCount is negative. A missing folder gives none.
+        /// </summary>
+        public IEnumerable<LocalFileInfo> GetLocalFiles(int maxCount, string fileMask, string folder, string extension)
+        {
+            if (string.IsNullOrEmpty(folder) || !Directory.Exists(folder))
+                return new LocalFileInfo[0];
+            var files = Directory.GetFiles(folder, (fileMask ?? "*") + (extension ?? ""))
+                .OrderBy(f => f, StringComparer.OrdinalIgnoreCase)
+                .Select(f => new LocalFileInfo { FilePath = f });
+            return maxCount < 0 ? files.ToList() : files.Take(maxCount).ToList();
+        }
+
+        /// <summary>
         /// Temporary storage of upload attachment (or other large 
         /// binary files).
         /// </summary>

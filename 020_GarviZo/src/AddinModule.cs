@@ -12,7 +12,6 @@ using WellaBex.Integration.Outlook;
 using WellaBex.Integration.Outlook.OutlookSync;
 using GarviZo.Clarity;
 using Microsoft.Win32;
-using Office = Microsoft.Office.Core;
 using Outlook = Microsoft.Office.Interop.Outlook;
 using ServiceModel = System.ServiceModel;
 
@@ -64,9 +63,9 @@ namespace GarviZo
 					if (mailItem != null) {
 						FileOnSend_Set(mailItem, pressed);
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+					WellaBex.Marshal.ReleaseComObject(item);
 				}
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(inspector);
+				WellaBex.Marshal.ReleaseComObject(inspector);
 			}
 		}
 
@@ -89,11 +88,11 @@ namespace GarviZo
 							res = true;
 						}
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(p);
+					WellaBex.Marshal.ReleaseComObject(p);
 					if (res.HasValue)
 						break;
 				}
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(props);
+				WellaBex.Marshal.ReleaseComObject(props);
 			}
 			return res ?? false;
 		}
@@ -127,7 +126,7 @@ namespace GarviZo
 						p.Value = setSaveAs;
 						setSaveAs = null;
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(p);
+					WellaBex.Marshal.ReleaseComObject(p);
 					// When clearing, the first match ends the scan. When setting, the scan
 					// continues until the save-as property has also been found, or the list ends.
 					if (itemProcessed && (!pressed || setSaveAs == null))
@@ -137,7 +136,7 @@ namespace GarviZo
 					if (pressed) {
 						Outlook.UserProperty np = props.Add(PROP_FILE_TO_CS, Outlook.OlUserPropertyType.olNumber);
 						np.Value = 1;
-						System.Runtime.InteropServices.Marshal.ReleaseComObject(np);
+						WellaBex.Marshal.ReleaseComObject(np);
 					}
 				}
 				// A non-null value here means no existing save-as property was found, so one is
@@ -145,9 +144,9 @@ namespace GarviZo
 				if (setSaveAs != null) {
 					Outlook.UserProperty np = props.Add(PROP_FILE_TO_CS_AS, Outlook.OlUserPropertyType.olText);
 					np.Value = setSaveAs;
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(np);
+					WellaBex.Marshal.ReleaseComObject(np);
 				}
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(props);
+				WellaBex.Marshal.ReleaseComObject(props);
 				MapiHelper.ResetTnef(item);
 				// Only an item without an EntryID, which has never been saved, is saved here. This
 				// writes the new properties to the store.
@@ -188,13 +187,13 @@ namespace GarviZo
 								r.ResolveAll();
 							} catch {
 							}
-							System.Runtime.InteropServices.Marshal.ReleaseComObject(r);
+							WellaBex.Marshal.ReleaseComObject(r);
 							saveToClarityProvider.AddInfo(mailItem);
 							mailItem.Save();
 						}
-						System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+						WellaBex.Marshal.ReleaseComObject(item);
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(inspector);
+					WellaBex.Marshal.ReleaseComObject(inspector);
 				}
 			} else {
 				// The explorer is released straight away because only its Selection is needed.
@@ -202,7 +201,7 @@ namespace GarviZo
 				// rest are still added.
 				Outlook.Explorer explorer = this.OutlookApp.ActiveExplorer();
 				Outlook.Selection selection = explorer.Selection;
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(explorer);
+				WellaBex.Marshal.ReleaseComObject(explorer);
 				int len = selection.Count;
 				for (int j = 1; j <= len; j++) {
 					object item = selection.Item(j);
@@ -214,9 +213,9 @@ namespace GarviZo
 							GCF.LogService.Log(ex, "");
 						}
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+					WellaBex.Marshal.ReleaseComObject(item);
 				}
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(selection);
+				WellaBex.Marshal.ReleaseComObject(selection);
 			}
 		}
 
@@ -597,7 +596,7 @@ namespace GarviZo
 		private SaveToClarityProviderFactory SaveToClarityProviderFactory {
 			get {
 				if (_saveToClarityProviderFactory == null) {
-					GCF.GetService(out _saveToClarityProviderFactory);
+					WellaBex.GCF.GetService(out _saveToClarityProviderFactory);
 					_saveToClarityProviderFactory.OutlookApplication = this.OutlookApp;
 				}
 				return _saveToClarityProviderFactory;
@@ -625,7 +624,7 @@ namespace GarviZo
 					if (saveProvider.Count > 0) {
 						try {
 							IConvertOutlookMessageToActivityWorkerUIProvider provider;
-							GCF.GetService(out provider);
+							WellaBex.GCF.GetService(out provider);
 							// With AutoInstall on, creating a Form installs a
 							// WindowsFormsSynchronizationContext on this thread.
 							// SynchronizationContext.Current is then non-null when it is passed to
@@ -638,7 +637,7 @@ namespace GarviZo
 									SynchronizationContext = SynchronizationContext.Current,
 								};
 								if (wnd != null) {
-									System.Runtime.InteropServices.Marshal.ReleaseComObject(wnd);
+									WellaBex.Marshal.ReleaseComObject(wnd);
 								}
 								provider.InitializeUiThread(args);
 							}
@@ -767,7 +766,7 @@ namespace GarviZo
 				GCF.LogService.Log(ex, "");
 			} finally {
 				if (item != null) {
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+					WellaBex.Marshal.ReleaseComObject(item);
 				}
 			}
 		}
@@ -791,7 +790,7 @@ namespace GarviZo
 				GCF.LogService.Log(ex, "");
 			} finally {
 				if (item != null) {
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+					WellaBex.Marshal.ReleaseComObject(item);
 				}
 			}
 		}
@@ -814,7 +813,7 @@ namespace GarviZo
 				var w = new WindowOwner {
 					Hwnd = this.GetOutlookWindowHandle(wnd),
 				};
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(wnd);
+				WellaBex.Marshal.ReleaseComObject(wnd);
 				return w;
 			}
 		}
@@ -885,7 +884,7 @@ namespace GarviZo
 			} catch (Exception) {
 			}
 			try {
-				GCF.NotificationService = new WellaBex.Integration.Outlook.OutlookSync.OutlookNotificationService();
+				WellaBex.GCF.NotificationService = new WellaBex.Integration.Outlook.OutlookSync.OutlookNotificationService();
 			} catch {
 			}
 			// Safe mode is applied before any Outlook event can fire.
@@ -988,7 +987,7 @@ namespace GarviZo
 					if (it != null) {
 						FileOnSend_Set(it, pressed);
 					}
-					System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+					WellaBex.Marshal.ReleaseComObject(item);
 				}
 			}
 		}
@@ -1084,16 +1083,16 @@ namespace GarviZo
 				item = selection.Item(1);
 				entryId = (string)ComHelper.GetProperty(item, "EntryID");
 			}
-			System.Runtime.InteropServices.Marshal.ReleaseComObject(selection);
+			WellaBex.Marshal.ReleaseComObject(selection);
 			if (entryId != null) {
 				ComHelper.RunMethod(explorer, "RemoveFromSelection", new object[] { item });
 				this.wrk.TestRedemption(entryId);
 				ComHelper.RunMethod(explorer, "AddToSelection", new object[] { item });
 			}
 			if (item != null) {
-				System.Runtime.InteropServices.Marshal.ReleaseComObject(item);
+				WellaBex.Marshal.ReleaseComObject(item);
 			}
-			System.Runtime.InteropServices.Marshal.ReleaseComObject(explorer);
+			WellaBex.Marshal.ReleaseComObject(explorer);
 		}
 
 		private class AppInfo : IApplicationInfo

@@ -5,6 +5,9 @@ Public Enum FillExtraTableMode
     DoNotFill = 0
     Fill = 1
     FillIfExists = 2
+    ''' <summary>Set by BusinessLayer's SyncAgentFactory with native custom fields (their columns are in the
+    ''' main table). EnsureTable has no case for it, so no _ext table is read, as with DoNotFill.</summary>
+    ByDescriptors = 3
 End Enum
 Public Interface IClaritySyncProvider
     Property FirstSync As Boolean

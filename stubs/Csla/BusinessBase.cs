@@ -19,5 +19,15 @@ namespace Csla
             if (IsDirty) DataPortalUpdate();
             return (T)this;
         }
+
+        /// <summary>Raised by OnSaved once the object has been saved (or its save failed).</summary>
+        [field: NonSerialized]
+        public event EventHandler<Core.SavedEventArgs> Saved;
+
+        /// <summary>Raises Saved with the saved object, the error of a failed save (or null) and the caller's state.</summary>
+        protected virtual void OnSaved(T newObject, Exception e, object userState)
+        {
+            Saved?.Invoke(this, new Core.SavedEventArgs(newObject, e, userState));
+        }
     }
 }

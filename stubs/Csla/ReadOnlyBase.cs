@@ -7,6 +7,18 @@ namespace Csla
     [Serializable]
     public abstract class ReadOnlyBase<T> where T : ReadOnlyBase<T>
     {
+        /// <summary>A deep copy of the object (through binary serialization).</summary>
+        public virtual T Clone()
+        {
+            using (var buffer = new System.IO.MemoryStream())
+            {
+                var formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
+                formatter.Serialize(buffer, this);
+                buffer.Position = 0;
+                return (T)formatter.Deserialize(buffer);
+            }
+        }
+
         /// <summary>The object's id, used by ToString.</summary>
         protected virtual object GetIdValue()
         {

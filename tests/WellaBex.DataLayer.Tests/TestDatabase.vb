@@ -222,6 +222,12 @@ Friend NotInheritable Class FakeDbFactory
         End Get
     End Property
 
+    Public ReadOnly Property LargeTextDataTypeName As String Implements IDbFactory.LargeTextDataTypeName
+        Get
+            Return "[nvarchar](max)"
+        End Get
+    End Property
+
     Public ReadOnly Property SupportsViews As Boolean Implements IDbFactory.SupportsViews
         Get
             Return True

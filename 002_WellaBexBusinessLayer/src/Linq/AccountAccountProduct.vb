@@ -19,6 +19,7 @@ Partial Public Class AccountAccountProduct
 	Private _LastEditDate As System.Nullable(Of Date)
 	
 	Private _CreationDate As System.Nullable(Of Date)
+	Private _AccountsView As System.Data.Linq.EntityRef(Of AccountsView)
 	
 	Public Sub New()
 		MyBase.New

@@ -30,6 +30,7 @@ Partial Public Class AccountDetailData
 	Private _CreationDate As System.Nullable(Of Date)
 	
 	Private _DetailsStamp As System.Nullable(Of Date)
+	Private _AccountsView As System.Data.Linq.EntityRef(Of AccountsView)
 
 	Public Sub New()
         MyBase.New

@@ -687,7 +687,7 @@ Namespace Linq
 		End Sub
 
 		<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_AccountId", DbType:="UniqueIdentifier NOT NULL", IsPrimaryKey:=true)>  _
-		Public Property AccountId() As Guid
+		Public Property AccountId() As Guid Implements WellaBex.CommonData.IAccountRefObject.AccountId
 			Get
 				Return Me._AccountId
 			End Get

@@ -5,7 +5,6 @@ Imports WellaBex.CommonData.Objects
 Imports WellaBex.BusinessLayer.ServiceBrokers
 
 Namespace Linq
-<Global.System.Data.Linq.Mapping.DatabaseAttribute(Name:="D:\Users\DevUser\AppData\Local\WellaBex\Databases\acmebeta.mdf")>  _
 Partial Public Class ClarityGridDataContext
 	Inherits Global.System.Data.Linq.DataContext
 	

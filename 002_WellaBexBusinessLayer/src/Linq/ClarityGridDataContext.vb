@@ -166,8 +166,8 @@ Namespace Linq
                 Dim ret As String = match.Value
 
                 ' Check if the parameter is applied on a custom field.
-                Dim fields As Group = match.Groups("f")
-				Dim alias_table As Group = match.Groups("t")
+                Dim fields As System.Text.RegularExpressions.Group = match.Groups("f")
+				Dim alias_table As System.Text.RegularExpressions.Group = match.Groups("t")
 
 				' This pattern has no repeated groups, so t and f hold one capture each and the
 				' loop runs once, for index 0.
@@ -301,8 +301,8 @@ Namespace Linq
                 Dim ret As String = match.Value
 
                 ' Check if the parameter is applied on a custom field.
-                Dim fields As Group = match.Groups("f")
-                Dim alias_table As Group = match.Groups("t")
+                Dim fields As System.Text.RegularExpressions.Group = match.Groups("f")
+                Dim alias_table As System.Text.RegularExpressions.Group = match.Groups("t")
 
                 Dim max As Integer = Math.Min(alias_table.Captures.Count, fields.Captures.Count)
 

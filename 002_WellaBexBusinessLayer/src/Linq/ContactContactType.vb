@@ -23,6 +23,7 @@ Namespace Linq
         Private _LastEditDate As Nullable(Of DateTime)
         
         Private _CreationDate As Nullable(Of DateTime)
+        Private _ContactsView As EntityRef(Of ContactsView)
         
         Public Sub New()
             MyBase.New

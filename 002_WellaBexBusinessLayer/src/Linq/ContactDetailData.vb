@@ -36,6 +36,7 @@ Namespace Linq
         Private _CreationDate As Nullable(Of DateTime)
         
         Private _DetailsStamp As Nullable(Of DateTime)
+        Private _ContactsView As EntityRef(Of ContactsView)
         
         Public Sub New()
             MyBase.New

@@ -17,7 +17,7 @@ Namespace Linq
 Public Class ContactsView
     Implements IContactRefObject, IHasId, INotifyPropertyChanging, INotifyPropertyChanged, IHasBusinessObject
 
-    Public ReadOnly Property AccName() As String Implements IContactRefObject.AccName
+    Public ReadOnly Property AccName() As String
         Get
             ' AccName comes from the cached contact, not from this row's AccountName column. The
             ' two are read from different places, and nothing here keeps them in step.
@@ -27,7 +27,7 @@ Public Class ContactsView
 
     Public ReadOnly Property Contact() As String
         Get
-            Return EnsureContact.va
+            Return EnsureContact.FullName
         End Get
     End Property
 
@@ -43,14 +43,14 @@ Public Class ContactsView
     ''' Both CreationLocal and LastModifiedLocal come from the cached contact. This row's own
     ''' nullable CreationDate and LastEditDate columns are not consulted.
     ''' </summary>
-    Public ReadOnly Property CreationLocal() As Date Implements IContactRefObject.CreationLocal
+    Public ReadOnly Property CreationLocal() As Date
         Get
             ' NOTE: cannot return static CreationDate php/sql value as it'd trigger views update
             Return EnsureContact.CreationDate
         End Get
     End Property
 
-    Public ReadOnly Property LastModifiedLocal() As Date Implements IContactRefObject.LastModifiedLocal
+    Public ReadOnly Property LastModifiedLocal() As Date
         Get
             ' NOTE: cannot return static LastEditDate php/sql value as it'd trigger views update
             Return EnsureContact.LastEditDate
@@ -126,7 +126,7 @@ Public Class ContactsView
     ''' This comes from the cached contact and is separate from DbDetailDatas, which is loaded with
     ''' this row.
     ''' </summary>
-    Public ReadOnly Property ReflectedDetailDatas() As IDescriptors Implements IContactRefObject.ReflectedDetailDatas
+    Public ReadOnly Property ReflectedDetailDatas() As IDescriptors
         Get
             Return EnsureContact.ReflectedDetailDatas
         End Get
@@ -558,7 +558,7 @@ Public Class ContactsView
     ''' when it loads a row. Code outside this class cannot change the key.
     ''' </summary>
     <Column(Storage:="_ContactId", DbType:="UniqueIdentifier NOT NULL", IsPrimaryKey:=True, UpdateCheck:=UpdateCheck.Never)>
-    Public ReadOnly Property ContactId() As Guid
+    Public ReadOnly Property ContactId() As Guid Implements IContactRefObject.ContactId
         Get
             Return Me._ContactId
         End Get

@@ -51,6 +51,8 @@ Namespace Linq
         Private _ZipCode As String
         
         Private _CountryName As String
+        Private _Contact As EntityRef(Of ContactsView)
+        Private _AccountsView As EntityRef(Of AccountsView)
         
         Public Sub New()
             MyBase.New

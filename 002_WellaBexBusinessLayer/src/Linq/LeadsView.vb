@@ -75,7 +75,7 @@ Namespace Linq
 		''' an entity it already tracks, so set this only on a row that is not yet attached.
 		''' </summary>
 		<Column(Storage:="_LeadID", DbType:="UniqueIdentifier NOT NULL", IsPrimaryKey:=True)>
-		Public Property LeadID As Guid
+		Public Property LeadID As Guid Implements ILeadSubObject.LeadID
 			Get
 				Return Me._LeadID
 			End Get
@@ -500,7 +500,7 @@ Namespace Linq
 		End Property
 
 		<Column(Storage:="_LastEditDate", DbType:="DateTime NOT NULL")>
-		Public Property LastEditDate As DateTime
+		Public Property LastEditDate As DateTime Implements ILead.LastEditDate
 			Get
 				Return Me._LastEditDate
 			End Get
@@ -4776,7 +4776,7 @@ Namespace Linq
 		'''   This ID could be used to reference the Advertising Campaign, Referrer, Industry,
 		'''   Web Site or other level of origination in which this content was generated.
 		''' </remarks>
-		Private Property IHasLeadSource_LeadSourceID() As Guid Implements WellaBex.IHasLeadSource.LeadSourceID
+		Private Property IHasLeadSource_LeadSourceID() As Guid Implements IHasLeadSource.LeadSourceID
 			Get
 				' With no lead source set this returns the default Guid, while the setter below
 				' always stores a value. A read followed by a write through IHasLeadSource

@@ -7,7 +7,10 @@ namespace WellaBex.CommonData.DataManagement
     {
         Edit,
         Own = Edit,
+        SameUser = Edit,
         None = Edit,
+        // Write ownership (the right to change the object), as Settings.OkToDelete reads it.
+        Write = Edit,
         Delete,
         Shared = Delete,
         CanCreateChildObjects,

@@ -58,6 +58,8 @@ namespace WellaBex.DataLayer
         /// CreateViewSql and ExecuteCreateView are only meaningful when this is true.
         /// </summary>
         bool SupportsViews { get; }
+        /// <summary>SQL type name used for unbounded text columns (e.g. "[nvarchar](max)").</summary>
+        string LargeTextDataTypeName { get; }
         string CreateViewSql(string parentTable, string viewName, string extensionType, string primaryKeyFieldName, string addFields, string extraJoin, string extraWhere);
         string ExecuteCreateView(string viewName, string sqlDefinition);
         void SetTimeout(DbCommand cmd, TimeSpan timeSpan);

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.ServiceModel;
 using System.ServiceModel.Channels;
 
@@ -15,6 +16,32 @@ namespace WellaBex.WCF
     {
         public const string SettingsChapter = "WCF";
         private const int DefaultHttpPort = 8733;
+
+        /// <summary>The operation timeout of a client of a large service (the timeouts CreateBinding sets when large).</summary>
+        public static readonly TimeSpan DefaultTimeout = TimeSpan.FromMinutes(30);
+
+        private readonly string[] relUrls;
+
+        /// <summary>A helper for the clients of the services at relUrls (tried in this order).</summary>
+        public WcfHelper(params string[] relUrls)
+        {
+            this.relUrls = relUrls ?? new string[0];
+        }
+
+        /// <summary>
+        /// Address and binding (large) of the endpoint of the contract whose WCF name is contractName, for each
+        /// relUrl given to the constructor, in that order.
+        /// </summary>
+        public IEnumerable<KeyValuePair<EndpointAddress, Binding>> CreateClientParameters(string contractName)
+        {
+            if (string.IsNullOrEmpty(contractName)) throw new ArgumentNullException("contractName");
+            var endpointType = EndpointType;
+            foreach (var relUrl in relUrls)
+            {
+                var address = new EndpointAddress(new Uri(GetBaseAddress(endpointType, relUrl), relUrl.TrimEnd('/') + "/" + contractName));
+                yield return new KeyValuePair<EndpointAddress, Binding>(address, CreateBinding(endpointType, true));
+            }
+        }
 
         /// <summary>The address of the Outlook manager of a mode, relative to the base address.</summary>
         public static string OutlookManagerRelUrl(OutlookManagerMode mode)

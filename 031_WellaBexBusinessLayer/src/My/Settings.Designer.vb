@@ -43,6 +43,181 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("60")> _
+        Public Property BackgroundGridQueryTimeoutSec() As Integer
+            Get
+                Return CType(Me("BackgroundGridQueryTimeoutSec"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("BackgroundGridQueryTimeoutSec") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("0")> _
+        Public Property DbLocationMode() As Integer
+            Get
+                Return CType(Me("DbLocationMode"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("DbLocationMode") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("60")> _
+        Public Property OutlookSyncCalendarBack() As Integer
+            Get
+                Return CType(Me("OutlookSyncCalendarBack"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("OutlookSyncCalendarBack") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("60")> _
+        Public Property OutlookSyncCalendarForward() As Integer
+            Get
+                Return CType(Me("OutlookSyncCalendarForward"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("OutlookSyncCalendarForward") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("60")> _
+        Public Property OutlookSyncTaskBack() As Integer
+            Get
+                Return CType(Me("OutlookSyncTaskBack"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("OutlookSyncTaskBack") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("60")> _
+        Public Property OutlookSyncTaskForward() As Integer
+            Get
+                Return CType(Me("OutlookSyncTaskForward"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("OutlookSyncTaskForward") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property SyncAuto() As Boolean
+            Get
+                Return CType(Me("SyncAuto"), Boolean)
+            End Get
+            Set(ByVal value As Boolean)
+                Me("SyncAuto") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("30")> _
+        Public Property SyncAutoInterval() As Integer
+            Get
+                Return CType(Me("SyncAutoInterval"), Integer)
+            End Get
+            Set(ByVal value As Integer)
+                Me("SyncAutoInterval") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property SyncBack() As Boolean
+            Get
+                Return CType(Me("SyncBack"), Boolean)
+            End Get
+            Set(ByVal value As Boolean)
+                Me("SyncBack") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property SyncBackProgress() As Boolean
+            Get
+                Return CType(Me("SyncBackProgress"), Boolean)
+            End Get
+            Set(ByVal value As Boolean)
+                Me("SyncBackProgress") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property SyncOnClose() As Boolean
+            Get
+                Return CType(Me("SyncOnClose"), Boolean)
+            End Get
+            Set(ByVal value As Boolean)
+                Me("SyncOnClose") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("False")> _
+        Public Property SyncStatistic() As Boolean
+            Get
+                Return CType(Me("SyncStatistic"), Boolean)
+            End Get
+            Set(ByVal value As Boolean)
+                Me("SyncStatistic") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("00:00:00")> _
+        Public Property WorkDayStarts() As Global.System.TimeSpan
+            Get
+                Return CType(Me("WorkDayStarts"), Global.System.TimeSpan)
+            End Get
+            Set(ByVal value As Global.System.TimeSpan)
+                Me("WorkDayStarts") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("00:00:00")> _
+        Public Property WorkDayEnds() As Global.System.TimeSpan
+            Get
+                Return CType(Me("WorkDayEnds"), Global.System.TimeSpan)
+            End Get
+            Set(ByVal value As Global.System.TimeSpan)
+                Me("WorkDayEnds") = value
+            End Set
+        End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("00:00:00")> _
+        Public Property WorkMeetingDuration() As Global.System.TimeSpan
+            Get
+                Return CType(Me("WorkMeetingDuration"), Global.System.TimeSpan)
+            End Get
+            Set(ByVal value As Global.System.TimeSpan)
+                Me("WorkMeetingDuration") = value
+            End Set
+        End Property
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString), _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=.\SQLEXPRESS;AttachDbFilename=D:\Users\Stan\AppData\Local\WellaBex\Databases\acmebeta.mdf;Integrated Security=True;User Instance=True")> _
+        Public ReadOnly Property D__Users_Stan_AppData_Local_WellaBex_Databases_acmebeta_mdfConnectionString() As String
+            Get
+                Return CType(Me("D__Users_Stan_AppData_Local_WellaBex_Databases_acmebeta_mdfConnectionString"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -1,0 +1,6 @@
+''' <summary>
+''' A document that carries the name of its contact.
+''' </summary>
+Public Interface IContactNameDto
+	ReadOnly Property Contact As ContactName
+End Interface
