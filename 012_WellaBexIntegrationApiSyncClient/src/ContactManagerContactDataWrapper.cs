@@ -5,6 +5,7 @@ using WellaBex.CommonData.CacheControl;
 using WellaBex.Integration.ApiSyncClient.ApiObjects;
 using WellaBex.Integration.Outlook.OutlookSync;
 using WellaBex.BusinessLayer;
+using ILeadRefObject = WellaBex.CommonData.ILeadRefObject;
 
 namespace WellaBex.Integration.ApiSyncClient
 {
@@ -222,21 +223,21 @@ namespace WellaBex.Integration.ApiSyncClient
         public SetCoordResult SetExtraCoord(Guid coordId, string value, bool emptyOnly)
         {
             var coord = GetCoord(coordId, true);
-            // With emptyOnly, an existing non-empty value is kept and NoChange is returned.
+            // With emptyOnly, an existing non-empty value is kept and NotSet is returned.
             if (!emptyOnly || string.IsNullOrEmpty(coord.Coord))
             {
                 coord.Coord = value;
                 return GetSetCoordResult(coord);
             }
-            return SetCoordResult.NoChange;
+            return SetCoordResult.NotSet;
         }
 
         /// <summary>
-        /// Returns Modified whatever the coord holds.
+        /// Returns CoordinatesSet whatever the coord holds.
         /// </summary>
         private static SetCoordResult GetSetCoordResult(ApiCoord coord)
         {
-            return SetCoordResult.Modified;
+            return SetCoordResult.CoordinatesSet;
         }
 
         public string GetExtraCoord(Guid coordId)
@@ -246,8 +247,8 @@ namespace WellaBex.Integration.ApiSyncClient
         }
 
         /// <summary>
-        /// The option is read from the API once and then cached permanently as a bool. A missing
-        /// number counts as 0, which is false.
+        /// The option is read from the API once and then cached for the session as a bool. A
+        /// missing number counts as 0, which is false.
         /// </summary>
         public bool HasExtraCooords
         {
@@ -264,7 +265,7 @@ namespace WellaBex.Integration.ApiSyncClient
                 var requestOptionWorker = new ApiSyncWorkerBase<ApiOption>("options", "");
                 // Multicoords is enabled whenever the option's number is any non-zero value.
                 var result = requestOptionWorker.LoadFromDatabase(OptionConstants.Multicoords).ValueNumber.GetValueOrDefault(0f) != 0f;
-                cache.SetCache(result, cacheKey, CacheName, CacheLevel.Permanent);
+                cache.SetCache(result, cacheKey, CacheName, CacheLevel.Global);
                 return result;
             }
         }

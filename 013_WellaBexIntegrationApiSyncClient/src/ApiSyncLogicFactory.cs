@@ -96,7 +96,7 @@ namespace WellaBex.Integration.ApiSyncClient
                     auditListener = new DummyTraceListener();
             }
 
-            ApiSyncLogic syncLogic = ApiSyncLogic.Create(auditListener, _syncContext, new WellaBex.Integration.Outlook.OutlookSync.SyncParametersBySettings());
+            ApiSyncLogic syncLogic = ApiSyncLogic.Create(auditListener, _syncContext, new WellaBex.Integration.Outlook.OutlookSync.SyncParametersBySettings(), null);
             var temp = new WellaBex.Integration.Outlook.OutlookSync.DataContracts.OutlookSyncContextInfo();
             // Unlike the log folder, this folder has no fallback: a failure to create it
             // propagates out of Create.
@@ -191,10 +191,10 @@ namespace WellaBex.Integration.ApiSyncClient
                     {
                         serverConnectivityData = null;
                     }
-                    // True only in LocalApi mode with a non-empty API key and database name and a
+                    // True only in Live (API) mode with a non-empty API key and database name and a
                     // non-null base URI; any other mode gives false.
                     return serverConnectivityData != null &&
-                           serverConnectivityData.ConnectionMode == ServerConnectionMode.LocalApi &&
+                           serverConnectivityData.ConnectionMode == ServerConnectionMode.Live &&
                            !string.IsNullOrEmpty(serverConnectivityData.ApiKey) &&
                            serverConnectivityData.BaseUri != null &&
                            !string.IsNullOrEmpty(serverConnectivityData.DatabaseName);

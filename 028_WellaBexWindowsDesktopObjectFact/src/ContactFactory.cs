@@ -127,7 +127,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories
 		{
 			Contact c = Contact.GetContact(id);
 
-			if (c != null && c.ID == id)
+			if (c != null && c.Id == id)
 			{
 				c.Delete();
 			}

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel.Composition;
 using System.Linq;
 using WellaBex.BusinessLayer;
-using WellaBex.BusinessLayer.ExtendedFields;
 using WellaBex.CommonData;
 using WellaBex.CommonData.DataFactory;
 using WellaBex.DAL;

@@ -59,7 +59,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories
             BO.Lead contact = BO.Lead.GetLead(id);
             // Deletes only when the loaded lead carries the requested id, so a lookup that returns
             // some other lead deletes nothing.
-            if (contact != null && contact.ID == id)
+            if (contact != null && contact.Id == id)
                 contact.Delete();
         }
     }

@@ -39,7 +39,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories
             BO.NamedObject no = BO.NamedObject.GetNamedObject(id);
             // A missing object is wrapped as null common data, so Load still returns a wrapper
             // whose unwrapped value is null.
-            return (no == null ? null : no.ToCommonData()).WrapCommon(no);
+            return (no == null ? null : no.ToCommonData()).WrapCommon(no as IHasAuditInfo);
         }
 
         public IObjectWrapper<CNamedObject> CreateStub(Guid id)

@@ -58,7 +58,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories
             }
             else
             {
-                return contact.OwnerID;
+                return contact.OwnerId;
             }
         }
 

@@ -78,9 +78,9 @@ namespace WellaBex.Windows.Desktop.ObjectFactories
 
         public IObjectWrapper<CUser> LoadFromDataRecord(IDataRecord record)
         {
-            // Only Basic mode fields are filled, so the other user fields are not loaded from the
+            // Only the main fields are filled, so the other user fields are not loaded from the
             // record.
-            var user = User.FromDataRecord(record, UserRecordMode.Basic);
+            var user = User.FromDataRecord(record, UserRecordMode.MainFields);
             return user.ToCommonData().WrapCommon(user);
 
         }

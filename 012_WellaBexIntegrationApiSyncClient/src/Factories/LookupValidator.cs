@@ -18,10 +18,10 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
             Guid typeId;
             switch (type)
             {
-                case LookupType.Prefix:
+                case LookupType.ContactNamePrefix:
                     typeId = ObjectTypeID.ContactPrefixes;
                     break;
-                case LookupType.Suffix:
+                case LookupType.ContactNameSuffix:
                     typeId = ObjectTypeID.ContactSuffixes;
                     break;
                 default:

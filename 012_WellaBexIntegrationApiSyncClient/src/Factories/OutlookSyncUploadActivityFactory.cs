@@ -9,13 +9,9 @@ using System.Text.RegularExpressions;
 using GCF;
 using WellaBex.CommonData;
 using WellaBex.CommonData.DataFactory;
-using WellaBex.CommonData.MetaData;
-using WellaBex.CommonData.MetaData.Objects;
-using WellaBex.IntegrationServices.DataContracts.Mappings;
 using WellaBex.Integration.ApiSyncClient.ApiObjects;
 using WellaBex.Integration.Outlook.OutlookSync;
 using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
-using WellaBex.Integration.Outlook.OutlookSync.Objects;
 
 namespace WellaBex.Integration.ApiSyncClient.Factories
 {
@@ -377,7 +373,7 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 			// never overrides a different stored address.
 			if (!string.IsNullOrWhiteSpace(mailAddress) && sb.Length > 0)
 			{
-				sb.Append(ApiReader.BuildFilter("and (Email eq null or Email eq '')"));
+				sb.Append(ApiReader.BuildFilter(" and (Email eq null or Email eq '')"));
 			}
 
 			var query1 = filters1 ?? "";
@@ -389,7 +385,7 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 					// Yields, for example, "Email eq 'a' or (FirstName eq 'B' and ...)", wrapping
 					// the name clause so it binds as one alternative.
 					query1 += " or (";
-					query2 += "or (";
+					query2 += " or (";
 					sb.Append(')');
 				}
 				var subFiltersString = sb.ToString();

@@ -1,7 +1,7 @@
 using System;
+using System.Linq;
 using WellaBex.CommonData;
 using WellaBex.CommonData.DataFactory;
-using WellaBex.CommonData.MetaData;
 
 namespace WellaBex.Integration.ApiSyncClient.Factories
 {
@@ -27,6 +27,41 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 				return user.CommonData.WrapCommon();
 			}
 			return null;
+		}
+
+		/// <summary>
+		/// The first user with this user name, or null.
+		/// </summary>
+		public IObjectWrapper<CUser> LoadByUserName(string name)
+		{
+			var user = worker.Query(ApiReader.BuildFilter("UserName eq {0}", name)).FirstOrDefault();
+			return user == null ? null : user.CommonData.WrapCommon();
+		}
+
+		public IObjectWrapper<CUser> CreateStub(Guid id)
+		{
+			return new CUser { Id = id }.WrapCommon();
+		}
+
+		/// <summary>
+		/// The web service hands out no data records.
+		/// </summary>
+		public IObjectWrapper<CUser> LoadFromDataRecord(System.Data.IDataRecord record)
+		{
+			throw new NotSupportedException();
+		}
+
+		/// <summary>
+		/// Users are not written through the web service.
+		/// </summary>
+		public ValidationResult Save(IObjectWrapper<CUser> value)
+		{
+			throw new NotSupportedException();
+		}
+
+		public ValidationResult Insert(IObjectWrapper<CUser> value)
+		{
+			throw new NotSupportedException();
 		}
 	}
 }

@@ -65,7 +65,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
 			if (fields != null)
 				foreach (IExtendedField field in fields)
 				{
-					AccountDetailData fl = account.DetailDatas.FirstOrDefault(f => f.DetailFieldId == field.FieldInfo.FieldId);
+					AccountDetailData fl = account.DetailDatas.FirstOrDefault(f => f.FieldId == field.FieldInfo.FieldId);
 					if (fl != null)
 						fl.ImportValue(field.Value);
 				}
@@ -108,11 +108,11 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
 				coord.DefaultAddress = new ContactAddress(address);
 				// Index 1 is reported separately so callers can tell that the first coord changed.
 				if (coord.Idx == 1)
-					return SetCoordResult.SucceededAndCoord1;
-				return SetCoordResult.Succeeded;
+					return SetCoordResult.SetAsPrimary;
+				return SetCoordResult.SetAsNonPrimary;
 			}
 
-			return SetCoordResult.Failed;
+			return SetCoordResult.NotSet;
 		}
 
 		public SetCoordResult SetExtraCoord(Guid coordId, string value, bool onlyIfEmpty)
@@ -126,11 +126,11 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
 			{
 				coord.Coord = value;
 				if (coord.Idx == 1)
-					return SetCoordResult.SucceededAndCoord1;
-				return SetCoordResult.Succeeded;
+					return SetCoordResult.SetAsPrimary;
+				return SetCoordResult.SetAsNonPrimary;
 			}
 
-			return SetCoordResult.Failed;
+			return SetCoordResult.NotSet;
 		}
 
 		public string GetExtraCoord(Guid coordId)

@@ -41,11 +41,11 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
 
                         // A coordinate whose Idx is 1 is reported as the default one; any other
                         // index is reported as extended.
-                        return (c.Idx == 1) ? BO.SetCoordResult.UpdatedDefault : BO.SetCoordResult.UpdatedExtended;
+                        return (c.Idx == 1) ? BO.SetCoordResult.SetAsPrimary : BO.SetCoordResult.SetAsNonPrimary;
                     }
                 }
             }
-            return BO.SetCoordResult.NoUpdate;
+            return BO.SetCoordResult.NotSet;
         }
        
         public bool HasExtraCooords
@@ -68,10 +68,10 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
                     if (c.IsDirty)
                       c.SaveObject();
 
-                    return (c.Idx == 1) ? BO.SetCoordResult.UpdatedDefault : BO.SetCoordResult.UpdatedExtended;
+                    return (c.Idx == 1) ? BO.SetCoordResult.SetAsPrimary : BO.SetCoordResult.SetAsNonPrimary;
                 }
             }
-            return BO.SetCoordResult.NoUpdate;
+            return BO.SetCoordResult.NotSet;
         }
 
         public CD.IExtendedField FindExtendedField(string name)
@@ -195,7 +195,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
                 {
                     // Incoming fields are matched by field id; a field with no matching detail on
                     // the contact is skipped silently.
-                    BO.ContactDetailData detail = cx.DetailDatas.FirstOrDefault(f => f.DetailFieldId == field.FieldInfo.FieldId);
+                    BO.ContactDetailData detail = cx.DetailDatas.FirstOrDefault(f => f.FieldId == field.FieldInfo.FieldId);
                     if(detail != null)
                       detail.ImportValue(field.Value);
                 }

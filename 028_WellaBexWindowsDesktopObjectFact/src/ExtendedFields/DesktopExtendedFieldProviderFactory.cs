@@ -1,8 +1,6 @@
 using WellaBex.BusinessLayer;
 using WellaBex.CommonData;
 using System.Runtime.CompilerServices;
-using WellaBex.Windows.Desktop.ObjectFactories.CustomFields;
-using WellaBex.Windows.Desktop.ObjectFactories.CustomFieldsets;
 
 namespace WellaBex.Windows.Desktop.ObjectFactories.ExtendedFields
 {

@@ -1,7 +1,6 @@
 using WellaBex.BusinessLayer;
 
 using out_ = WellaBex.Integration.Outlook.OutlookSync;
-using S = WellaBex.IntegrationServices;
 using P = WellaBex.Plugins;
 
 namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins

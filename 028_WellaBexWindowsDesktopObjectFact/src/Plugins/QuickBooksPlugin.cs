@@ -1,24 +1,17 @@
 using System;
 using WellaBex.Plugins;
-using GCF.Data;
 using GCF;
 using System.Data;
-using GCF.Services;
-using GCF.Core;
 using System.Collections.Generic;
 using WellaBex.BusinessLayer;
-using WellaBex.CommonData.ReplicationData;
-using GCF.ApplicationAbstractions;
-using GCF.Threading;
 using System.IO;
 using System.Windows.Forms;
 using System.Diagnostics;
+using Process = System.Diagnostics.Process;
 using Microsoft.Win32;
 using WellaBex.Wcf;
 using WellaBex.CommonData;
-using WellaBex.CommonData.Objects;
 using WellaBex.Tools;
-using Wellabex.ServiceFrameworkTesting;
 using WellaBex.LocalDb;
 
 namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins

@@ -1,7 +1,6 @@
 using System;
 using WellaBex.Plugins;
 using Microsoft.Win32;
-using GCF.Services;
 using System.Globalization;
 using WellaBex.BusinessLayer;
 using WellaBex.CommonData;

@@ -31,7 +31,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Validators
                     {
                         if (validationParameters.ObjectType.ObjectTypeId == ObjectTypeID.QuotationID)
                         {
-                            string defaultGeneratedNumber = UserFieldsHelper.GetUserDefinedValueWithDefault(UserDefinedFieldId.QuotationNumberGenerationFormat);
+                            string defaultGeneratedNumber = UserFieldsHelper.GetUserDefinedValueWithDefault(UserDefinedFieldId.Quotes_Number);
                             if (defaultGeneratedNumber == fieldValue)
                             {
                                 // we assume that if generated field value was used that no other
@@ -40,10 +40,9 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Validators
 
                             }
 
-                            // Deleted quotations are included, so a number cannot be reused even
-                            // after its quotation is deleted. Every matching row is read, not just
-                            // the first.
-                            using (var preader = TQuotations.SelectOne(fieldValue, null, Guid.Empty, new FillRecordParameters { Mode = GetRecordsMode.IncludeDeleted, TopOneOnly = false }))
+                            // Only the ids are selected, and every matching row is read, not
+                            // just the first.
+                            using (var preader = TQuotations.SelectOne(fieldValue, null, Guid.Empty, new FillRecordParameters { Mode = GetRecordsMode.ExistsOnly, TopOneOnly = false }))
                             {
                                 int dataordinal = preader.Reader.GetOrdinal(FieldNames.Quotations.QuotationId);
                                 while (preader.Reader.Read())
@@ -60,7 +59,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Validators
                         }
                         else if (validationParameters.ObjectType.ObjectTypeId == ObjectTypeID.SaleID)
                         {
-                            string defaultGeneratedNumber = UserFieldsHelper.GetUserDefinedValueWithDefault(UserDefinedFieldId.OrderNumberGenerationFormat);
+                            string defaultGeneratedNumber = UserFieldsHelper.GetUserDefinedValueWithDefault(UserDefinedFieldId.Sale);
                             if (defaultGeneratedNumber == fieldValue)
                             {
                                 // we assume that if generated field value was used that no other
@@ -69,8 +68,8 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Validators
 
                             }
 
-                            // Orders are looked up with the default parameters, without the
-                            // include-deleted mode used for quotations above.
+                            // Orders are looked up with the default parameters, not the
+                            // ids-only mode used for quotations above.
                             using (var ordersReader = TOrders.SelectOne(fieldValue, null, Guid.Empty))
                             {
                                 int dataordinal = ordersReader.Reader.GetOrdinal(FieldNames.Orders.OrderId);

@@ -25,9 +25,9 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Validators
         {
             switch (type)
             {
-                case LookupType.ContactPrefix:
+                case LookupType.ContactNamePrefix:
                     return ObjectTypeID.ContactPrefixes;
-                case LookupType.ContactSuffix:
+                case LookupType.ContactNameSuffix:
                     return ObjectTypeID.ContactSuffixes;
             }
 
