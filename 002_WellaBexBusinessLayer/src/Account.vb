@@ -22,6 +22,7 @@ Partial Public Class Account
     Implements IObjectMoniker
     Implements INoteContainer
     Implements IContactTasksContainer
+    Implements ISerializedTo(Of AccountFullInfo)
 
     Protected Overrides Function CoreConvert() As Account
         Return Me
@@ -2441,7 +2442,7 @@ Partial Public Class Account
 
 #Region " Serialization "
 
-    Public Function GetSerializedInfo() As AccountFullInfo
+    Public Function GetSerializedInfo() As AccountFullInfo Implements ISerializedTo(Of AccountFullInfo).GetSerializedInfo
         Dim ret As New AccountFullInfo()
         ret.Info = _info
 
@@ -2462,6 +2463,10 @@ Partial Public Class Account
         ' Types/Products
         ret.ProductIds = Me.AccountProducts.Select(Function(x) x.AccountProductId).ToArray()
         ret.TypeIds = Me.AccountTypes.Select(Function(x) x.AccountTypeId).ToArray()
+        ' Coords, as for a contact: only those holding a value, and only when coords are supported.
+        If GlobalCache.Instance.CoordsSupported Then
+            ret.Coords = Me.Coords.Where(Function(x) x.HasValue).Select(Function(x) New ContactCoordInfo(x)).ToArray()
+        End If
         ' Details
         ret.DetailDatas = Me.DetailDatas
         Return ret
@@ -2524,11 +2529,11 @@ Partial Public Class Account
         End Get
     End Property
 
-    Private Function GetActivities() As IBusinessCollection(Of Activity)
+    Private Function GetActivities() As IBusinessCollection(Of Activity) Implements IContactTasksContainer.GetActivities
         Return Nothing
     End Function
 
-    Private Function GetTasks() As Tasks
+    Private Function GetTasks() As Tasks Implements IContactTasksContainer.GetTasks
         Return Nothing
     End Function
 

@@ -26,6 +26,13 @@ Public Class AccountDetailFieldInfo
     End Property
 
     Private _name As String = String.Empty
+    ''' <summary>The field's id under the name the field editors and views read (same as Id).</summary>
+    Public ReadOnly Property DetailFieldId() As Guid
+        Get
+            Return _accountDetailFieldId
+        End Get
+    End Property
+
     Public ReadOnly Property Name() As String Implements CommonData.IDescriptorInfo.Name
         Get
             Return _name

@@ -9,4 +9,6 @@ Partial Public Structure AccountFullInfo
     Public ProductIds As Guid()
     Public TypeIds As Guid()
     Public DetailDatas As AccountDetailDatas
+    ''' <summary>The account's coords that hold a value (only where coords are supported), as the account search reads them.</summary>
+    Public Coords As ContactCoordInfo()
 End Structure

@@ -63,7 +63,7 @@ Public Class AccountOptionData
             Return _fieldType
         End Get
     End Property
-    Public ReadOnly Property FieldFormat() As String
+    Public ReadOnly Property FieldFormat() As String Implements ILegacyDetailData.FieldFormat
         Get
             Return _fieldFormat
         End Get
@@ -73,7 +73,7 @@ Public Class AccountOptionData
     ''' splits the text and empty lines are dropped. For example, "A" CRLF "B" LF LF "C" gives "",
     ''' "A", "B", "C".
     ''' </summary>
-    Public ReadOnly Property FieldDropDownValues() As List(Of String)
+    Public ReadOnly Property FieldDropDownValues() As List(Of String) Implements ILegacyDetailData.FieldDropDownValues
         Get
             Dim result As New List(Of String)
             result.Add("")

@@ -17,6 +17,13 @@ Public Class AccountTabInfo
     End Property
     Private _tabId As Guid = Guid.Empty
 
+    ''' <summary>The tab's id under the name the tab editors read (same as Id).</summary>
+    Public ReadOnly Property TabId() As Guid
+        Get
+            Return _tabId
+        End Get
+    End Property
+
     Public ReadOnly Property Name() As String Implements IHasName.Name
         Get
             Return _name

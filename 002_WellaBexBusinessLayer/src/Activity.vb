@@ -130,6 +130,15 @@ Partial Public NotInheritable Class Activity
         End Get
     End Property
 
+    ''' <summary>
+    ''' Creation (kept in UTC) in local time, as the activity form shows it.
+    ''' </summary>
+    Public ReadOnly Property CreationLocal() As Date
+        Get
+            Return Creation.ToLocalTime()
+        End Get
+    End Property
+
     Public Overrides Property LastEdit() As DateTime
         Get
             ' An activity that has never been edited reports its creation time as its last edit.
@@ -164,6 +173,18 @@ Partial Public NotInheritable Class Activity
                 ' under that name; renaming one without the other stops the rule from running.
                 PropertyHasChanged("Description")
             End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The subject under the name its rule and change notice use, as the screens read it (same as Name).
+    ''' </summary>
+    Public Property Description() As String
+        Get
+            Return Name
+        End Get
+        Set(ByVal value As String)
+            Name = value
         End Set
     End Property
 

@@ -352,7 +352,7 @@ Partial Public NotInheritable Class Campaign
   End Property
 
   Private _detailDatas As ObjectDetailDatas = Nothing
-  Public ReadOnly Property DetailDatas() As ObjectDetailDatas
+  Public ReadOnly Property DetailDatas() As ObjectDetailDatas Implements IHasDetailDatas.DetailDatas
     Get
       ' if it isn't loaded yet, load now
       If _detailDatas Is Nothing Then

@@ -301,7 +301,7 @@ Public NotInheritable Class CaseGeneral
 #Region " Children Objects "
 
     Private _detailDatas As ObjectDetailDatas = Nothing
-    Public ReadOnly Property DetailDatas() As ObjectDetailDatas
+    Public ReadOnly Property DetailDatas() As ObjectDetailDatas Implements IHasDetailDatas.DetailDatas
         Get
             ' Detail data loads on first access. Reading this property can therefore hit the cache
             ' or the database.

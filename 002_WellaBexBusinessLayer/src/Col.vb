@@ -24,6 +24,18 @@ Public Class Col
         Return String.Format("{0}_{1}", Me.Id, Me.XmlFieldID)
     End Function
 
+    ''' <summary>
+    ''' Reads a key made by GetGridExColumnKey back into a Col: Id before the first "_", FieldID after it
+    ''' (Guid.Empty when that part is empty). The name is not part of the key.
+    ''' </summary>
+    Public Shared Function DeserializeKey(ByVal key As String) As Col
+        Dim parts As String() = key.Split(New Char() {"_"c}, 2)
+        Dim result As New Col()
+        result.Id = Integer.Parse(parts(0))
+        If parts.Length > 1 AndAlso parts(1).Length > 0 Then result.FieldID = New Guid(parts(1))
+        Return result
+    End Function
+
     <XmlAttribute("a")> Public Property Id() As Integer
         Get
             Return _id

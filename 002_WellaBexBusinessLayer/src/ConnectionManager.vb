@@ -16,7 +16,7 @@ Imports WellaBex.BusinessLayer.Properties
 Public Class ConnectionManager
     Implements IDbConnectionInfoProvider
 
-    Private Shared _instance As ConnectionManager
+    Private Shared _instance As New ConnectionManager
 
     ''' <summary>
     ''' Stops the engine before the file is moved or deleted and starts it again afterwards. Returns
@@ -488,6 +488,8 @@ Public Class ConnectionManager
 
     Public Shared ReadOnly Property BatchAccumulator() As BatchAccumulator
         Get
+            ' The data layer keeps the accumulator; the business layer gives it its first one.
+            If DatabaseHelper.BatchAccumulator Is Nothing Then DatabaseHelper.BatchAccumulator = New BatchAccumulator()
             Return DatabaseHelper.BatchAccumulator
         End Get
     End Property

@@ -18,7 +18,7 @@ Imports Csla.Data
 <CommonData.ObjectType(CommonData.KnownObjectType.Contact)>
 Partial Public NotInheritable Class Contact
     Inherits WellaBex.BusinessLayer.ClarityObjectCsla(Of Contact)
-    Implements WellaBex.CommonData.IContactRefObject, WellaBex.CommonData.IAccountRefObject, WellaBex.BusinessLayer.IContactNameData, WellaBex.BusinessLayer.IContactObject, WellaBex.BusinessLayer.IContactTasksContainer, WellaBex.BusinessLayer.IAddressLines, WellaBex.BusinessLayer.IHasContactName, WellaBex.BusinessLayer.IContactInfo, WellaBex.BusinessLayer.ILeadRefObject, WellaBex.CommonData.IHasOwner, WellaBex.IDetailData, WellaBex.BusinessLayer.INoteContainer, WellaBex.BusinessLayer.IInitializableWithAccountAndContact
+    Implements WellaBex.CommonData.IContactRefObject, WellaBex.CommonData.IAccountRefObject, WellaBex.BusinessLayer.IContactNameData, WellaBex.BusinessLayer.IContactObject, WellaBex.BusinessLayer.IContactTasksContainer, WellaBex.BusinessLayer.IAddressLines, WellaBex.BusinessLayer.IHasContactName, WellaBex.BusinessLayer.IContactInfo, WellaBex.BusinessLayer.ILeadRefObject, WellaBex.CommonData.IHasOwner, WellaBex.IDetailData, WellaBex.BusinessLayer.INoteContainer, WellaBex.BusinessLayer.IInitializableWithAccountAndContact, ISerializedTo(Of ContactFullInfo)
 
 #Region " Business Methods "
 
@@ -26,7 +26,7 @@ Partial Public NotInheritable Class Contact
     ''' With setNew Nothing, IsNew decides. True passes 7 as the force flags, false passes none. No
     ''' overwrite check is supplied.
     ''' </summary>
-    Public Overloads Function SetAccount(ByVal accountId As Guid, ByVal setNew As Boolean?) As ContactUpdatedFlags
+    Public Overloads Function SetAccount(ByVal accountId As Guid, Optional ByVal setNew As Boolean? = Nothing) As ContactUpdatedFlags
         Return Me.SetAccount(accountId, CType(If(setNew.GetValueOrDefault(IsNew), 7, 0), ContactUpdatedFlags), Nothing)
     End Function
 
@@ -561,7 +561,7 @@ Partial Public NotInheritable Class Contact
         Return ManageDataFailureReason.Success
     End Function
 
-    Public Function GetSerializedInfo() As ContactFullInfo
+    Public Function GetSerializedInfo() As ContactFullInfo Implements ISerializedTo(Of ContactFullInfo).GetSerializedInfo
         Dim result As New ContactFullInfo With {.CoreInfo = Me._info, .AccName = Me.AccountName, _
                 .DetailDatas = Me.DetailDatas, _
                       .Types = Me.ContactTypes1.Select(Function(x) x.ContactTypeId).ToArray(), .Products = Me.ContactTypes2.Select(Function(x) x.ContactProductId).ToArray()}
@@ -1284,6 +1284,25 @@ Partial Public NotInheritable Class Contact
         End Set
     End Property
 
+    ''' <summary>The first and second address lines under the names the screens and bindings use (Address1/Address2).</summary>
+    Public Property Address1() As String
+        Get
+            Return Line1
+        End Get
+        Set(ByVal value As String)
+            Line1 = value
+        End Set
+    End Property
+
+    Public Property Address2() As String
+        Get
+            Return Line2
+        End Get
+        Set(ByVal value As String)
+            Line2 = value
+        End Set
+    End Property
+
     Private Function GetAddressCoord(ByVal autoCreate As Boolean) As Coord
         Return GetCoord(CType(WellaBex.BusinessLayer.Coords.ContactAddressTypeID, Guid), 1, WellaBex.BusinessLayer.Coords.CoordTypeID_ContactBusinessAddress, autoCreate)
     End Function
@@ -1547,7 +1566,7 @@ Partial Public NotInheritable Class Contact
         Return FetchNotes(ContactId, FillRecordParameters.ExistsWithKeyFields).Any()
     End Function
 
-    Public Function GetActivities() As IBusinessCollection(Of Activity)
+    Public Function GetActivities() As IBusinessCollection(Of Activity) Implements IContactTasksContainer.GetActivities
         ActivityLoader.EnsureLoadInSync()
         Return Me.Activities
     End Function
@@ -1601,7 +1620,7 @@ Partial Public NotInheritable Class Contact
         End Get
     End Property
 
-    Public Function GetTasks() As Tasks
+    Public Function GetTasks() As Tasks Implements IContactTasksContainer.GetTasks
         TaskLoader.EnsureLoadInSync()
         Return Me.Tasks
     End Function

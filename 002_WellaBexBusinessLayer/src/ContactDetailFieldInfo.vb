@@ -30,6 +30,13 @@ Public Class ContactDetailFieldInfo
         End Get
     End Property
 
+    ''' <summary>The field's id under the name the field editors and views read (same as Id).</summary>
+    Public ReadOnly Property DetailFieldId() As Guid
+        Get
+            Return _contactDetailFieldId
+        End Get
+    End Property
+
     Public ReadOnly Property Name() As String Implements WellaBex.CommonData.IDescriptorInfo.Name
         Get
             Return _name

@@ -73,7 +73,7 @@ Public Class ContactOptionData
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property FieldFormat() As String
+    Public ReadOnly Property FieldFormat() As String Implements ILegacyDetailData.FieldFormat
         Get
             Return _fieldFormat
         End Get
@@ -83,7 +83,7 @@ Public Class ContactOptionData
     ''' The list is rebuilt from the stored text on every read, including each Data or
     ''' FormatedData read of a drop-down field.
     ''' </summary>
-    Public ReadOnly Property FieldDropDownValues() As List(Of String)
+    Public ReadOnly Property FieldDropDownValues() As List(Of String) Implements ILegacyDetailData.FieldDropDownValues
         Get
             Dim list As New List(Of String)
             ' The leading "" means an empty value always counts as a valid choice.

@@ -19,6 +19,13 @@ Public Class ContactTabInfo
     End Property
 
     Private _name As String = String.Empty
+    ''' <summary>The tab's id under the name the tab editors read (same as Id).</summary>
+    Public ReadOnly Property TabId() As Guid
+        Get
+            Return _tabId
+        End Get
+    End Property
+
     Public ReadOnly Property Name() As String Implements WellaBex.IHasName.Name
         Get
             Return _name

@@ -15,6 +15,14 @@ Partial Public Class Contacts
         ''' Only contacts that have an e-mail address.
         ''' </summary>
         Public Property RequireEmail As Boolean
+        ''' <summary>
+        ''' Contacts of these leads also match (the contacts of the leads picked in another view).
+        ''' </summary>
+        Public Property LeadIds As HashSet(Of Guid)
+        ''' <summary>
+        ''' Contacts of these accounts also match (the contacts of the accounts picked in another view).
+        ''' </summary>
+        Public Property AccountIds As HashSet(Of Guid)
     End Class
 
     Partial Private Class AdvancedFindCriteria

@@ -168,11 +168,11 @@ Imports WellaBex.CommonData
     End Property
 
     ''' <summary>
-    ''' Stored as a numeric option: any non-zero value reads as True, and writing stores 1 or 0.
+    ''' Stored as a numeric option: any non-zero value reads as True (no option as False), and writing stores 1 or 0.
     ''' </summary>
     Public Shared Property Supported() As Boolean
         Get
-            Return GlobalCache.Instance.GetOption(OptionConstants.Multicoords).ValueNumber <> 0
+            Return GlobalCache.Instance.GetOption(OptionConstants.Multicoords).ValueNumber.GetValueOrDefault() <> 0
         End Get
         Set(ByVal value As Boolean)
             Dim tOption = New DataLayer.TOption()

@@ -44,4 +44,15 @@ Public Structure CountryInfo
 	Public Overrides Function ToString() As String
 		Return Name
 	End Function
+
+	''' <summary>
+	''' Two country infos are the same country when their codes match (the name is only its caption).
+	''' </summary>
+	Public Shared Operator =(ByVal a As CountryInfo, ByVal b As CountryInfo) As Boolean
+		Return String.Equals(If(a.Code, ""), If(b.Code, ""), StringComparison.OrdinalIgnoreCase)
+	End Operator
+
+	Public Shared Operator <>(ByVal a As CountryInfo, ByVal b As CountryInfo) As Boolean
+		Return Not a = b
+	End Operator
 End Structure

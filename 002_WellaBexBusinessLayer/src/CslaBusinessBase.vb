@@ -355,6 +355,16 @@ End Class
 
     End Sub
 
+    ''' <summary>
+    ''' Commits every open edit level (one ApplyEdit per BeginEdit) and saves the object on its own.
+    ''' </summary>
+    Public Sub AcceptAndSave()
+        While Me.EditLevel > 0
+            ApplyEdit()
+        End While
+        SaveObject()
+    End Sub
+
     Public Property IgnoreBindingErrors As Boolean Implements ICslaTransition.IgnoreBindingErrors
 
     <NonSerialized()> Private _propertyChangedError As Boolean

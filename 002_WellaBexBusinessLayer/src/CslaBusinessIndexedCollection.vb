@@ -142,6 +142,20 @@
     End Function
 
     ''' <summary>
+    ''' Returns the item listed under id, first refreshed from obj when obj is another copy of it;
+    ''' Nothing when the id is not indexed.
+    ''' </summary>
+    Public Function RequestUpdateContentViewOnUpdate(ByVal id As System.Guid, ByVal obj As Object) As C
+        Dim item As C = Me.Find(id)
+        If item Is Nothing Then Return Nothing
+        Dim source As C = TryCast(obj, C)
+        If source IsNot Nothing AndAlso source IsNot item AndAlso source.Id = id Then
+            item.Refresh(source)
+        End If
+        Return item
+    End Function
+
+    ''' <summary>
     ''' Indexes the item under its display text, so Find(text) finds it; an item without text is
     ''' not indexed by name.
     ''' </summary>

@@ -34,7 +34,7 @@ Imports Csla.Validation
         End Get
     End Property
 
-    Public Property Name As String
+    Public Property DecisionRole As String
         Get
             Return _decisionRole
         End Get
@@ -213,7 +213,7 @@ Imports Csla.Validation
 
     Private ReadOnly Property IHasName_Name As String Implements IHasName.Name
         Get
-            Return Name
+            Return DecisionRole
         End Get
     End Property
 

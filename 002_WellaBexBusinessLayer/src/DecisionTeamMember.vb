@@ -113,7 +113,7 @@ Public Class DecisionTeamMember
             If _role Is Nothing Then
                 Return ""
             Else
-                Return _role.Name
+                Return _role.DecisionRole
             End If
         End Get
     End Property

@@ -26,7 +26,7 @@ Partial Public MustInherit Class DetailDataBase(Of T As {Csla.BusinessBase(Of T)
 
     Public MustOverride ReadOnly Property FieldType() As String Implements IBusinessDetailData.FieldType, IDescriptorInfo.DataType, ILegacyDetailData.FieldType
 
-    Public MustOverride ReadOnly Property FieldFormat() As String Implements IBusinessDetailData.FieldFormat, IDescriptorInfo.DataFormat
+    Public MustOverride ReadOnly Property FieldFormat() As String Implements IBusinessDetailData.FieldFormat, IDescriptorInfo.DataFormat, ILegacyDetailData.FieldFormat
 
     Public MustOverride ReadOnly Property SortOrder() As Integer Implements ICustomFieldDescriptor.SortOrder
 

@@ -78,6 +78,23 @@ Partial Public MustInherit Class DetailDataBase(Of T As {Csla.BusinessBase(Of T)
         End Set
     End Property
 
+    ''' <summary>The value under the name the screens read and set (same as Value).</summary>
+    Public Property FieldValue() As FieldValue
+        Get
+            Return Value
+        End Get
+        Set(ByVal newValue As FieldValue)
+            Value = newValue
+        End Set
+    End Property
+
+    ''' <summary>The id of the detail field this value belongs to (same as FieldId), as the screens match details across objects.</summary>
+    Public ReadOnly Property DetailFieldId() As Guid
+        Get
+            Return FieldId
+        End Get
+    End Property
+
     Public Property DateData() As Date?
         Get
             Return _fieldData.Date
@@ -257,7 +274,7 @@ Partial Public MustInherit Class DetailDataBase(Of T As {Csla.BusinessBase(Of T)
     Protected Overridable Sub OnFieldDataChanged()
     End Sub
 
-    Public ReadOnly Property FieldDropDownValues() As List(Of String)
+    Public ReadOnly Property FieldDropDownValues() As List(Of String) Implements ILegacyDetailData.FieldDropDownValues
         Get
             Dim values As New List(Of String)
             ' The leading "" gives drop-downs a blank choice.

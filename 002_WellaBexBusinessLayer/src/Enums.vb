@@ -10,6 +10,15 @@ End Enum
 Public Enum CheckObjectStateMode
 	OkIfLoading = 0
 	LoadInSync = 1
+	''' <summary>
+	''' Check before adding a copy: only what is already loaded is checked, no database read.
+	''' </summary>
+	Add = OkIfLoading
+	''' <summary>
+	''' The names MainForm passes: Interactive before really deleting (loads what it needs), Default to enable a command.
+	''' </summary>
+	Interactive = LoadInSync
+	[Default] = OkIfLoading
 End Enum
 
 Public Enum ConnectorMode
@@ -62,6 +71,12 @@ Public Enum ContactDataMode
 	''' Load all possible data for the contact
 	''' </summary>
 	FullInfo
+	''' <summary>
+	''' The names the Application's forms pass: a contact shown as a label needs only the basic fields.
+	''' </summary>
+	Normal = BasicFieldsOnly
+	Lead = BasicFieldsOnly
+	Full = FullInfo
 End Enum
 
 Public Enum CustomFieldType
@@ -84,6 +99,24 @@ Public Enum DataTypes
 	HierarchicalMultiSelect = 7
 	ForeignID = 8
 	Link = 9
+	''' <summary>
+	''' The names the Application's field editor (FieldValueControl) reads for the kinds above; Email is a text field
+	''' edited as plain text.
+	''' </summary>
+	[String] = Text
+	[Date] = DateTime
+	Percentage = Percent
+	StringCombo = DropDown
+	StringComboMulti = DropDownMultiSelect
+	StringHierarchy = HierarchicalMultiSelect
+	StringHyperlink = Link
+	Email = 10
+	''' <summary>
+	''' The names the optional-fields tab (OptionDataTabPageControl) reads; a whole number is its own kind.
+	''' </summary>
+	TextLine = Text
+	DateOnly = DateTime
+	NumberInteger = 11
 End Enum
 
 ''' <summary>

@@ -4,9 +4,9 @@ Partial Public Structure AccountFullInfo
     ''' <summary>Returns <c>True</c>, if the criteria is empty.</summary>
     Public ReadOnly Property IsEmpty() As Boolean
         Get
-            ' Empty only when Info equals a default AccountClassInfo and both id lists are
+            ' Empty only when Info equals a default AccountClassInfo and both id lists and the coords are
             ' Nothing. An empty but non-Nothing list counts as a criterion.
-            If Not Info.Equals(New AccountClassInfo) OrElse ProductIds IsNot Nothing OrElse TypeIds IsNot Nothing Then Return False
+            If Not Info.Equals(New AccountClassInfo) OrElse ProductIds IsNot Nothing OrElse TypeIds IsNot Nothing OrElse Coords IsNot Nothing Then Return False
             Return True
         End Get
     End Property

@@ -27,6 +27,21 @@ Public Class FindContactsCriteria
         End Set
     End Property
 
+    ''' <summary>
+    ''' True once a contact template is assigned, so that its per-field filters apply; the contact lookup sets it
+    ''' False for a plain search, whose template then only carries the types and products.
+    ''' </summary>
+    Public Property ContactSet() As Boolean
+        Get
+            If _contactSet.HasValue Then Return _contactSet.Value
+            Return MyBase.LookupCriteriaSerializeableObject IsNot Nothing
+        End Get
+        Set(ByVal value As Boolean)
+            _contactSet = value
+        End Set
+    End Property
+    Private _contactSet As Boolean?
+
     Public ReadOnly Property ListObject() As Contacts.ContactsListCrit
         Get
             Return Me

@@ -823,6 +823,34 @@ Public Class GlobalCache
     Private cacheUserList As UserList
     Private cacheUserListOwned() As UserInfo
 
+    ''' <summary>
+    ''' The users whose records the current user may see as owner (ConnectionManager.GetAvailableUsers): all users
+    ''' when there is no restriction. Kept for the life of the instance.
+    ''' </summary>
+    Public Function GetUserListOwned() As UserInfo()
+        If cacheUserListOwned Is Nothing Then
+            Dim available As HashSet(Of Guid) = ConnectionManager.GetAvailableUsers()
+            cacheUserListOwned = GetUserListFull.Where(Function(u) available Is Nothing OrElse available.Contains(u.Id)).ToArray()
+        End If
+        Return cacheUserListOwned
+    End Function
+
+    ''' <summary>
+    ''' The users of one sales region (GetSaleRegions); Guid.Empty gives the users of no region. In legacy security mode
+    ''' the user's SalesRegionID decides, otherwise the region is a user group and its members (nested groups too) count.
+    ''' </summary>
+    Public Function GetSalesUsers(ByVal regionId As Guid) As IEnumerable(Of UserInfo)
+        If Users.UserSecurityMode = UserSecurityMode.Legacy Then
+            Return GetUserListFull.Where(Function(u) u.SalesRegionID = regionId)
+        End If
+        If regionId = Guid.Empty Then
+            Dim inRegions As Guid() = GetUserIdsByGroups(GetSaleRegions.Select(Function(r) r.Id))
+            Return GetUserListFull.Where(Function(u) Not inRegions.Contains(u.Id))
+        End If
+        Dim members As Guid() = GetUserIdsByGroup(regionId)
+        Return GetUserListFull.Where(Function(u) members.Contains(u.Id))
+    End Function
+
     Private cacheProductInfo As New Dictionary(Of Guid, ProductInfo)
 
     ''' <summary>
@@ -989,6 +1017,7 @@ Public Class GlobalCache
 
     Public Sub ClearUserList()
         cacheUserList = Nothing
+        cacheUserListOwned = Nothing
     End Sub
 
     Public Function GetUserListFull() As UserList

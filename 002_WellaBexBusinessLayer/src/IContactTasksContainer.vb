@@ -19,4 +19,14 @@ Public Interface  IContactTasksContainer
 		''' </summary>
 		ReadOnly Property AllActivities As IList(Of Object)
 
+		''' <summary>
+		''' the tasks of the container (Nothing where it keeps none)
+		''' </summary>
+		Function GetTasks() As Tasks
+
+		''' <summary>
+		''' the activities of the container (Nothing where it keeps none)
+		''' </summary>
+		Function GetActivities() As IBusinessCollection(Of Activity)
+
 End Interface

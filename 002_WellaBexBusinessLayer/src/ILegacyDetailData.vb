@@ -13,4 +13,9 @@ Public Interface ILegacyDetailData
 	''' </summary>
 	ReadOnly Property FieldName As String
 	ReadOnly Property FieldType As String
+	''' <summary>
+	''' The display format of the value and, for a drop-down field, its choices (the optional-fields tab reads them).
+	''' </summary>
+	ReadOnly Property FieldFormat As String
+	ReadOnly Property FieldDropDownValues As List(Of String)
 End Interface

@@ -706,6 +706,18 @@ Partial Public Class Lead
         End Get
     End Property
 
+    ''' <summary>
+    ''' The owner (the assigned employee) under the name the screens and bindings use; same as OwnerId.
+    ''' </summary>
+    Public Property EmployeeID() As Guid
+        Get
+            Return OwnerId
+        End Get
+        Set(ByVal value As Guid)
+            OwnerId = value
+        End Set
+    End Property
+
     Public Property OwnerId() As Guid Implements WellaBex.CommonData.IHasOwner.OwnerId
         Get
             ' A bound contact's owner overrides the stored owner.
@@ -979,7 +991,7 @@ Partial Public Class Lead
     ''' <summary>
     ''' Property collection of detail data objects
     ''' </summary>
-    Public ReadOnly Property DetailDatas() As ObjectDetailDatas
+    Public ReadOnly Property DetailDatas() As ObjectDetailDatas Implements IHasDetailDatas.DetailDatas
         Get
             ' Loaded on first access. Until then, IsValid and IsDirty ignore custom fields.
             If _detailDatas Is Nothing Then

@@ -11,7 +11,7 @@ Imports CS = WellaBex.CommonData
 <Serializable()> _
 Public NotInheritable Class Lead
     Inherits ClarityObjectCsla(Of Lead)
-    Implements WellaBex.IDetailData, ILead, IObjectMoniker, IObjectAttachmentsContainer, IContactTasksContainer, IContactInfo, ILeadRefObject, WellaBex.CommonData.IContactRefObject, IOwnerDocument, WellaBex.CommonData.IHasOwner, IHasDetailDatas
+    Implements WellaBex.IDetailData, ILead, IObjectMoniker, IObjectAttachmentsContainer, IContactTasksContainer, IContactInfo, ILeadRefObject, WellaBex.CommonData.IContactRefObject, IOwnerDocument, WellaBex.CommonData.IHasOwner, IHasDetailDatas, ISerializedTo(Of LeadInfo)
 
     Public Overrides Function ToCommonObject() As Object
         Return _innerObj.CommonObject
@@ -236,7 +236,7 @@ Public NotInheritable Class Lead
     ''' <summary>
     ''' Gets tasks linked to this object.
     ''' </summary>
-    Public Function GetTasks() As Tasks
+    Public Function GetTasks() As Tasks Implements IContactTasksContainer.GetTasks
         If _tasks Is Nothing Then
             _tasks = GetTasks(DataLayer.FillRecordParameters.Full)
         End If
@@ -261,7 +261,7 @@ Public NotInheritable Class Lead
         End Get
     End Property
 
-    Public Function GetActivities() As IBusinessCollection(Of Activity)
+    Public Function GetActivities() As IBusinessCollection(Of Activity) Implements IContactTasksContainer.GetActivities
         ActivityLoader.EnsureLoadInSync()
         Return Me.Activities
     End Function
@@ -292,6 +292,34 @@ Public NotInheritable Class Lead
             If refAccountName IsNot Nothing AndAlso refAccountName.Id = Guid.Empty Then refAccountName = Nothing
         End If
         Return refAccountName
+    End Function
+
+    ''' <summary>
+    ''' Converts the lead into a new contact owned by ownerId: the account comes from EnsureAccount (found
+    ''' by company name or created), the contact takes the lead's name, phones, e-mail, address and custom
+    ''' field values and refers back to the lead, and the lead is bound to it (ContactID), which shows it
+    ''' as converted. The contact is saved; the lead is left for the caller to save.
+    ''' </summary>
+    Public Function CreateContact(ByVal ownerId As Guid) As Contact
+        Dim account As Account = EnsureAccount(ownerId)
+        Dim newContact As Contact = If(account IsNot Nothing, Contact.NewContactByAccountID(account.AccountId), Contact.NewContact())
+        newContact.ContactName = Me.ContactName
+        newContact.Salutation = Me.Salutation
+        newContact.Title = Me.Title
+        newContact.Phone = Me.Phone
+        newContact.PhoneExt = Me.PhoneExt
+        newContact.Mobile = Me.Mobile
+        newContact.Fax = Me.Fax
+        newContact.Email = Me.Email
+        newContact.DefaultAddress = Me.DefaultAddress
+        newContact.OwnerId = ownerId
+        newContact.SetLead(Me)
+        newContact = newContact.Save()
+        ' As for the account: the custom field values are imported once the contact exists.
+        newContact.DetailDatas.Import(Me.DetailDatas)
+        newContact.SaveObject()
+        Me.ContactID = newContact.ContactId
+        Return newContact
     End Function
 
     ''' <summary>
@@ -419,7 +447,7 @@ Public NotInheritable Class Lead
         Me.FetchObject(reader, Nothing, extFields)
     End Sub
 
-    Public Shared Function NewLead(ByVal mode As NewObjectMode) As Lead
+    Public Shared Function NewLead(Optional ByVal mode As NewObjectMode = NewObjectMode.Normal) As Lead
         Dim criteria As Criteria = New Criteria(Guid.Empty)
         criteria.ObjectMode = mode
         ' Runs locally because of the RunLocal attribute on DataPortal_Create.
@@ -813,7 +841,7 @@ Public NotInheritable Class Lead
 #Region "ILead Members"
 
 
-    Public Function GetSerializedInfo() As LeadInfo
+    Public Function GetSerializedInfo() As LeadInfo Implements ISerializedTo(Of LeadInfo).GetSerializedInfo
         Dim rv As New LeadInfo
         rv.LeadID = Me.LeadID
         rv.Address = Me.DefaultAddress

@@ -111,6 +111,29 @@ Public Class ObjectAttachments
         Return ObjectAttachment.NewObjectAttachment(_sourceObjectID, _sourceObjectTypeID, True)
     End Function
 
+    ''' <summary>
+    ''' Gives target the attachments of this list (as an edit form passes the attachments it showed on to the record
+    ''' it saves): each one that target's own list lacks (same title and path) is added there as a new attachment of
+    ''' target, and a file of it already in the local cache is queued for upload under the new attachment. Copying a
+    ''' list onto its own owner changes nothing.
+    ''' </summary>
+    Public Sub CopyTo(ByVal target As IObjectAttachmentsContainer)
+        Dim dest As ObjectAttachments = target.GetAttachments()
+        If dest Is Nothing OrElse dest Is Me Then Return
+        For Each item As ObjectAttachment In Me.ToArray()
+            Dim source As ObjectAttachment = item
+            If dest.Any(Function(x) x.Title = source.Title AndAlso x.Path = source.Path) Then Continue For
+            Dim copy As ObjectAttachment = DirectCast(dest.AddNew(), ObjectAttachment)
+            copy.Title = source.Title
+            copy.Path = source.Path
+            copy.Note = source.Note
+            Dim cached As String = AttachmentsHelper.GetPathToFile(source.AttachmentID, AttachmentType.VariousObject, source.Path)
+            If IO.File.Exists(cached) Then
+                AttachmentsHelper.Save(copy.AttachmentID, AttachmentType.VariousObject, New IO.FileInfo(cached))
+            End If
+        Next
+    End Sub
+
 #End Region
 
 #Region "Factory Methods"

@@ -746,6 +746,15 @@ Partial Public NotInheritable Class Opportunity
         End Get
     End Property
 
+    ''' <summary>
+    ''' The texts of the opportunity's notes, one per line, as a converted sale or quotation takes them.
+    ''' </summary>
+    Public ReadOnly Property NotesAsText() As String
+        Get
+            Return String.Join(Environment.NewLine, (From n As OpportunityNote In Notes Where Not String.IsNullOrEmpty(n.Note) Select n.Note).ToArray())
+        End Get
+    End Property
+
     Public Function NotesHasData() As Boolean Implements BO.IOpportunity.NotesHasData
         Return Me.Notes.Any()
     End Function
@@ -2195,7 +2204,7 @@ Partial Public NotInheritable Class Opportunity
         Return Me.AllActivities.Any
     End Function
 
-    Public Function GetActivities() As IBusinessCollection(Of Activity) Implements BO.IOpportunity.GetActivities
+    Public Function GetActivities() As IBusinessCollection(Of Activity) Implements BO.IOpportunity.GetActivities, IContactTasksContainer.GetActivities
         Return Nothing
     End Function
     Public Overrides Function RefreshSubObject(ByVal sourceObject As Object) As Boolean
@@ -2211,7 +2220,7 @@ Partial Public NotInheritable Class Opportunity
     Private _tasks As Tasks
 
 
-    Public Function GetTasks() As Global.WellaBex.BusinessLayer.Tasks Implements Global.WellaBex.BusinessLayer.BusinessObjects.IOpportunity.GetTasks
+    Public Function GetTasks() As Global.WellaBex.BusinessLayer.Tasks Implements Global.WellaBex.BusinessLayer.BusinessObjects.IOpportunity.GetTasks, IContactTasksContainer.GetTasks
         If Me._tasks Is Nothing Then
             Me._tasks = Me.GetTasks(FillRecordParameters.Full)
         End If

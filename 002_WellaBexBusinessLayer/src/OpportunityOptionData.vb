@@ -102,13 +102,13 @@ Public Class OpportunityOptionData
         End Get
     End Property
 
-    Public ReadOnly Property FieldFormat() As String Implements IBusinessDetailData.FieldFormat
+    Public ReadOnly Property FieldFormat() As String Implements IBusinessDetailData.FieldFormat, ILegacyDetailData.FieldFormat
         Get
             Return _fieldFormat
         End Get
     End Property
 
-    Public ReadOnly Property FieldDropDownValues() As List(Of String) Implements IBusinessDetailData.FieldDropDownValues
+    Public ReadOnly Property FieldDropDownValues() As List(Of String) Implements IBusinessDetailData.FieldDropDownValues, ILegacyDetailData.FieldDropDownValues
         Get
             Dim result As New List(Of String)
             ' The empty first entry keeps a blank choice valid for every drop-down. Data and

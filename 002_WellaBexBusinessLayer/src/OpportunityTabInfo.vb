@@ -19,6 +19,13 @@ Public Class OpportunityTabInfo
         End Get
     End Property
 
+    ''' <summary>The tab's id under the name the tab editors read (same as Id).</summary>
+    Public ReadOnly Property TabId() As Guid
+        Get
+            Return _tabId
+        End Get
+    End Property
+
     Private _name As String = String.Empty
     ReadOnly Property Name() As String Implements IHasName.Name
         Get

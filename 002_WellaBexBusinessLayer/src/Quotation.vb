@@ -687,6 +687,15 @@ Partial Public NotInheritable Class Quotation
     End Get
   End Property
 
+  ''' <summary>
+  ''' The quotation's total (Amount) under the name its change notices and the report form use.
+  ''' </summary>
+  Public ReadOnly Property Total As Decimal
+    Get
+      Return Me.Amount
+    End Get
+  End Property
+
 #End Region
 
 #Region " Insert additional properties pairs linked to other objects here "

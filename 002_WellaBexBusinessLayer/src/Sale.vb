@@ -550,6 +550,18 @@ Partial Public NotInheritable Class Sale
         End Set
     End Property
 
+    ''' <summary>
+    ''' The order's sales rep (its owner, OwnerId) under the name the Application's sales views read.
+    ''' </summary>
+    Public Property SaleRepID() As Guid
+        Get
+            Return OwnerId
+        End Get
+        Set(ByVal Value As Guid)
+            OwnerId = Value
+        End Set
+    End Property
+
     Public ReadOnly Property EffectiveOwnerID() As Guid
         Get
             ' The owner falls back from the sales rep to the contact's owner, then to the
@@ -832,7 +844,7 @@ Partial Public NotInheritable Class Sale
 
 #End Region
 
-    Public ReadOnly Property DetailDatas() As ObjectDetailDatas
+    Public ReadOnly Property DetailDatas() As ObjectDetailDatas Implements IHasDetailDatas.DetailDatas
         Get
             If _detailDatas Is Nothing Then
                 FetchDetailDatas(Nothing)

@@ -278,12 +278,12 @@ Public Class Settings
         Return SessionSecurityManager.Permissions.CheckPermission(id)
     End Function
 
-    Public Shared Function IsOwner(ByVal campaignObj As Campaign, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
+    Public Shared Function IsOwner(ByVal campaignObj As Campaign, Optional ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode = WellaBex.CommonData.DataManagement.OwnershipMode.Edit) As Boolean
         Return IsOwnerOfDocument(campaignObj, CommonData.ObjectTypeID.CampaignID, mode)
     End Function
 
 
-    Public Shared Function IsOwner(ByVal leadObj As Lead, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
+    Public Shared Function IsOwner(ByVal leadObj As Lead, Optional ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode = WellaBex.CommonData.DataManagement.OwnershipMode.Edit) As Boolean
         ' Lead managers own every lead in every mode, so the document ownership check runs
         ' only for other users.
         If HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_LEADMANAGER) Then
@@ -295,7 +295,7 @@ Public Class Settings
         Return SessionOwnershipManager.IsOwner(obj, type, mode).Success
     End Function
 
-    Public Shared Function IsOwner(ByVal contactObj As Contact, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
+    Public Shared Function IsOwner(ByVal contactObj As Contact, Optional ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode = WellaBex.CommonData.DataManagement.OwnershipMode.Edit) As Boolean
         ' Contacts and accounts use dedicated ownership calls, and the result must equal
         ' Success exactly.
         Dim ownershipResult As CheckCanPerformAttemptResult = SessionOwnershipManager().IsOwnerOfContact(contactObj, mode)

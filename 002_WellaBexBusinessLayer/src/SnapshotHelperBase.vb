@@ -516,7 +516,7 @@ Public MustInherit Class SnapshotHelperBase(Of T As SnapshotHelperBase(Of T))
 
     End Sub
 
-    Public Event Disposed As EventHandler
+    Public Event Disposed As EventHandler Implements ILongRunningStatus.Disposed
     ''' <summary>
     ''' Errors while releasing the lock are swallowed, so the flag is still set and the Disposed
     ''' event still fires. Later calls do nothing. The event is raised only on explicit disposal.

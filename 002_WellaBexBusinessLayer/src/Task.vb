@@ -753,6 +753,18 @@ Partial Public NotInheritable Class Task
     End Property
     Private _completeDate As Date
 
+    ''' <summary>
+    ''' The completion date under the name activities and the screens use (same as CompleteDate).
+    ''' </summary>
+    Public Property CompletedDate() As Date
+        Get
+            Return CompleteDate
+        End Get
+        Set(ByVal value As Date)
+            CompleteDate = value
+        End Set
+    End Property
+
     Public ReadOnly Property CompletedDateNullable() As Date?
         Get
             If IsMeeting Then
@@ -827,6 +839,36 @@ Partial Public NotInheritable Class Task
         End Set
     End Property
     Private _activityTypeId As Guid
+
+    ''' <summary>
+    ''' ActivityTypeGuid and OwnerId under the names the Application's task form and calendar read.
+    ''' </summary>
+    Public Property ActivityTypeIdGuid() As Guid
+        Get
+            Return ActivityTypeGuid
+        End Get
+        Set(ByVal value As Guid)
+            ActivityTypeGuid = value
+        End Set
+    End Property
+
+    Public Property AssignedToId() As Guid
+        Get
+            Return OwnerId
+        End Get
+        Set(ByVal value As Guid)
+            OwnerId = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Creation (kept in UTC) in local time, as the task form shows it.
+    ''' </summary>
+    Public ReadOnly Property CreationLocal() As Date
+        Get
+            Return Creation.ToLocalTime()
+        End Get
+    End Property
     ''' <summary>
     ''' The activity type of _activityTypeId, looked up on first use.
     ''' </summary>

@@ -218,6 +218,13 @@ Public Class UserInfo
 		End Get
 	End Property
 
+	''' <summary>The user's id under the name the screens read (same as Id).</summary>
+	Public ReadOnly Property UserId() As Guid
+		Get
+			Return _userId
+		End Get
+	End Property
+
 	Public ReadOnly Property UserName() As [String]
 		Get
 			Return _userName

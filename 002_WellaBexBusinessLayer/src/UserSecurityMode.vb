@@ -4,4 +4,9 @@ Public Enum UserSecurityMode
 	''' </summary>
 	Legacy = 0
 	GroupDriven = 1
+	''' <summary>
+	''' The names the user editor (UserDataControl) reads.
+	''' </summary>
+	Team = Legacy
+	Group = GroupDriven
 End Enum

@@ -28,6 +28,10 @@ namespace WellaBex.BusinessLayer
         [EnumMember]
         Campaign,
         [EnumMember]
-        SupportCase
+        SupportCase,
+        // The names the Application's case and opportunity views pass (no EnumMember: not sent over the wire).
+        Case = SupportCase,
+        CaseGeneral = SupportCase,
+        Opportunities = Opportunity
     }
 }

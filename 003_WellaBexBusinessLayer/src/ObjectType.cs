@@ -12,6 +12,8 @@ namespace WellaBex.BusinessLayer
         Opportunity,
         Task,
         Activity,
-        Report
+        Report,
+        // The contacts view names its kind so.
+        Contacts = Contact
     }
 }

@@ -13,6 +13,10 @@ namespace WellaBex.CommonData
         Unknown = Disabled,
         None = Disabled,
         /// <summary>
+        /// Sharing is the account form's plain check box (no extra shared permission check).
+        /// </summary>
+        UseShareCheckBox = Disabled,
+        /// <summary>
         /// Creator can Full, others have Read-only
         /// </summary>
         Always = 1,

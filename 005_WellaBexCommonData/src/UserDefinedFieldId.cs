@@ -55,6 +55,61 @@ namespace WellaBex.CommonData
         /// Second task category type field.
         /// </summary>
         TaskCategory2 = 32,
+        /// <summary>
+        /// The task category fields under the names the Application's task form and views read.
+        /// </summary>
+        ActivityCategory1 = TaskCategory1,
+        ActivityCategory2 = TaskCategory2,
+        ActivityCat1 = TaskCategory1,
+        ActivityCat2 = TaskCategory2,
+        Activity_Category1 = TaskCategory1,
+        Activity_Category2 = TaskCategory2,
+
+        // Type fields under the names the Application's column lists and lookup read.
+        /// <summary>
+        /// The account type fields as the account column list names them.
+        /// </summary>
+        AccountCustom1 = AccountType1,
+        AccountCustom2 = AccountType2,
+        /// <summary>
+        /// The contact type fields as the contact column list names them.
+        /// </summary>
+        ContactCustom1 = ContactType1,
+        ContactCustom2 = ContactType2,
+        /// <summary>
+        /// The contact types and products captions of the contact lookup.
+        /// </summary>
+        ContactType = ContactType1,
+        Product = ContactType2,
+        /// <summary>
+        /// No defined field (an editor without a user-defined caption).
+        /// </summary>
+        NA = None,
+        /// <summary>
+        /// The account type fields as the account forms, lookup, detail list and reports name them.
+        /// </summary>
+        UserFieldAccount1 = AccountType1,
+        UserFieldAccount2 = AccountType2,
+        Account1 = AccountType1,
+        Account2 = AccountType2,
+        AccountTypes1 = AccountType1,
+        AccountTypes2 = AccountType2,
+        Custom1 = AccountType1,
+        Custom2 = AccountType2,
+        /// <summary>
+        /// The contact type fields as the contact grids and reports name them.
+        /// </summary>
+        ContactTypes1 = ContactType1,
+        ContactTypes2 = ContactType2,
+        ContactType1FieldId = ContactType1,
+        ContactType2FieldId = ContactType2,
+        Type1 = ContactType1,
+        Type2 = ContactType2,
+        /// <summary>
+        /// The task category captions of the activity reports.
+        /// </summary>
+        ActivityItem1Caption = TaskCategory1,
+        ActivityItem2Caption = TaskCategory2,
         
         // Quotation.
         /// <summary>
@@ -95,6 +150,10 @@ namespace WellaBex.CommonData
         /// The contact combo sorting field.
         /// </summary>
         ContactSort = ContactComboSorting,
+        /// <summary>
+        /// The contact combo sorting field as the account settings editor names it.
+        /// </summary>
+        ContactSorting = ContactComboSorting,
 
         /// <summary>
         /// Shared Permission mode

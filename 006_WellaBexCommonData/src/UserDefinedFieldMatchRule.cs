@@ -20,6 +20,15 @@ namespace WellaBex.CommonData
         Contains = TextPartial,
         ContainsAny = GuidMultiline,
         NumericRange = Number,
-        Date = DateTime
+        Date = DateTime,
+
+        // The names the Application's grid filters read. A ContainsAny value is a newline-separated list, of which
+        // at least one entry must match; a Contains search is split on commas, each token to be found.
+        MatchAtLeastOne = ContainsAny,
+        MatchTokenWordAfterField = ContainsAny,
+        MatchRule_Overwrite = ContainsAny,
+        MatchAllExactly = Contains,
+        MatchTokenCSV = Contains,
+        MatchRule_Union = Contains
     }
 }

@@ -123,14 +123,14 @@ Public Class DataSyncHelper
     End Function
 
     ''' <summary>
-    ''' The service is resolved lazily and then kept. The Catch rethrows, so resolution errors
-    ''' surface through Enabled and every Register call.
+    ''' The service is resolved lazily and then kept; with none registered it stays Nothing (as the
+    ''' sync provider and the update check treat it) and the upload counts as disabled.
     ''' </summary>
     Private Shared ReadOnly Property UploadService As IDbUploadPacketService
         Get
             If _uploadService Is Nothing Then
                 Try
-                    WellaBex.GCF.GetService(_uploadService)
+                    WellaBex.GCF.GetService(_uploadService, True)
                 Catch
                     Throw
                 End Try
@@ -140,7 +140,7 @@ Public Class DataSyncHelper
     End Property
     Public Shared ReadOnly Property Enabled As Boolean
         Get
-            Return UploadService.Enabled
+            Return UploadService IsNot Nothing AndAlso UploadService.Enabled
         End Get
     End Property
 

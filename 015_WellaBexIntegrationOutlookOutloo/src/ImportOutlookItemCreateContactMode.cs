@@ -10,6 +10,10 @@ namespace WellaBex.Integration.Outlook.OutlookSync
 			/// <summary>
 			/// Asks the user each time.
 			/// </summary>
-			AskUser
+			AskUser,
+			/// <summary>
+			/// No contact is created (the name the main program's service uses).
+			/// </summary>
+			None = AlwaysSkip
 		}
 }

@@ -8,4 +8,10 @@ Public Interface IOutlookSyncFormDialog
     Function DoRun() As Boolean
     ReadOnly Property IsRunning As Boolean
     Sub SetAutoSyncEnabled(ByVal enable As Boolean)
+    ''' <summary>
+    ''' Shows the form over host (autoRun: starts the sync, the form staying hidden unless needed); the main
+    ''' window's Outlook sync command and its timer call it.
+    ''' </summary>
+    Sub DoShow(ByVal host As IWin32Window, ByVal autoRun As Boolean)
+    ReadOnly Property IsSuspended As Boolean
 End Interface

@@ -142,7 +142,7 @@ Public Class frmOutlookSync
         End Try
     End Sub
 
-    Public Sub DoShow(ByVal host As IWin32Window, ByVal autoRun As Boolean)
+    Public Sub DoShow(ByVal host As IWin32Window, ByVal autoRun As Boolean) Implements IOutlookSyncFormDialog.DoShow
         Dim showMe As Boolean = True
         ' When an auto-run starts, the form is created but stays hidden. It is only shown if the
         ' run could not start.
@@ -747,7 +747,7 @@ Public Class frmOutlookSync
         lblAutoSyncSuspended.Visible = value AndAlso My.MySettings.Default.OulookSyncAutoStart
     End Sub
 
-    Public ReadOnly Property IsSuspended() As Boolean
+    Public ReadOnly Property IsSuspended() As Boolean Implements IOutlookSyncFormDialog.IsSuspended
         Get
             Return _isSuspended
         End Get

@@ -1,3 +1,5 @@
+using System;
+
 namespace WellaBex
 {
     /// <summary>
@@ -6,5 +8,10 @@ namespace WellaBex
     public interface ILongRunningStatus
     {
         string GetCurrentState(ref int percentCompleted);
+
+        /// <summary>
+        /// Raised when the job is disposed; the status bar entry showing it then goes too.
+        /// </summary>
+        event EventHandler Disposed;
     }
 }

@@ -319,6 +319,18 @@ namespace WellaBex
                                                     expression1.Parameters);
         }
 
+        // VB callers name the element type, as in query.And(Of AccountsView)(Function(x) ...): with the receiver
+        // taken as a LambdaExpression, T is not fixed by it and may be given. The receiver must be a predicate on T.
+        public static Expression<Func<T, bool>> Or<T>(this LambdaExpression expression1, Expression<Func<T, bool>> expression2)
+        {
+            return Or((Expression<Func<T, bool>>)expression1, expression2);
+        }
+
+        public static Expression<Func<T, bool>> And<T>(this LambdaExpression expression1, Expression<Func<T, bool>> expression2)
+        {
+            return And((Expression<Func<T, bool>>)expression1, expression2);
+        }
+
         public static Expression<Func<T, bool>> And<T>
             (this Expression<Func<T, bool>> expression1,
              Expression<Func<T, bool>> expression2)

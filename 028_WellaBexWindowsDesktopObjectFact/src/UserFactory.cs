@@ -78,9 +78,10 @@ namespace WellaBex.Windows.Desktop.ObjectFactories
 
         public IObjectWrapper<CUser> LoadFromDataRecord(IDataRecord record)
         {
-            // Only the main fields are filled, so the other user fields are not loaded from the
+            // Only the password and activity fields are filled (the log-on check reads UserId,
+            // Password, Profile and IsInactive), so the other user fields are not loaded from the
             // record.
-            var user = User.FromDataRecord(record, UserRecordMode.MainFields);
+            var user = User.FromDataRecord(record, UserRecordMode.PasswordAndActivity);
             return user.ToCommonData().WrapCommon(user);
 
         }

@@ -230,6 +230,8 @@ namespace DevExpress.XtraGrid.Views.Base
         protected virtual void OnGridControlChanged(GridControl old) { }
         public void BeginInit() { }
         public virtual void EndInit() { }
+        /// <summary>Makes the view finish its initialization; the stand-in loads its rows as soon as the data source is set, so nothing is left pending.</summary>
+        public void CheckLoaded() { }
     }
 
     public abstract partial class ColumnView : BaseView

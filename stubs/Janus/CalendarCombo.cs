@@ -14,6 +14,8 @@ namespace Janus.Windows.CalendarCombo
         public string Name { get; set; }
         public DateTime FirstMonth { get; set; }
         public VisualStyle VisualStyle { get; set; }
+        /// <summary>Whether the month calendar is offered for picking a date (False for formats without a date part).</summary>
+        public bool Enabled { get; set; } = true;
     }
 
     public class CalendarCombo : DateTimePicker

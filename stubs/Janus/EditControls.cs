@@ -67,7 +67,8 @@ namespace Janus.Windows.EditControls
         private FrameStyle frameStyle = FrameStyle.Default;
         public FrameStyle FrameStyle { get => frameStyle; set { frameStyle = value; Invalidate(); } }
         public BackgroundStyle BackgroundStyle { get; set; }
-        public Point TextOffset { get; set; }
+        /// <summary>How far the caption is indented from the frame's left, in pixels.</summary>
+        public int TextOffset { get; set; }
         public VisualStyle VisualStyle { get; set; }
         [Browsable(true), EditorBrowsable(EditorBrowsableState.Always)]
         public override string Text { get => base.Text; set { base.Text = value; Invalidate(); } }
@@ -152,6 +153,8 @@ namespace Janus.Windows.EditControls
         public UIComboBoxItem Add(object value) => Add(value as UIComboBoxItem ?? new UIComboBoxItem(value));
         public UIComboBoxItem Add(string text, object value) => Add(new UIComboBoxItem(text, value));
         public void AddRange(UIComboBoxItem[] items) { foreach (var i in items) Add(i); }
+        /// <summary>Whether an item shows this text.</summary>
+        public bool Contains(string text) => this.Any(i => i.Text == text);
         /// <summary>Puts the items in order of their text.</summary>
         public void Sort()
         {

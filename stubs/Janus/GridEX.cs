@@ -75,6 +75,8 @@ namespace Janus.Windows.GridEX
 
         public event EventHandler SelectionChanged, CurrentCellChanged, RowCountChanged, SortKeysChanged, FilterApplied, FieldChooserClosed, LayoutLoad, RecordUpdated, RecordsDeleted, CurrentLayoutChanged;
         public event CancelEventHandler ApplyingFilter, DeletingRecords;
+        /// <summary>Raised before an edited record is committed; cancelling it puts the cell's old value back.</summary>
+        public event CancelEventHandler UpdatingRecord;
         public event RowLoadEventHandler LoadingRow, FormattingRow;
         public event RowActionEventHandler RowDoubleClick;
         public event ColumnActionEventHandler CellUpdated, CellValueChanged, ColumnMoved, ColumnVisibleChanged, LinkClicked, ColumnButtonClick, ColumnHeaderClick;
@@ -401,6 +403,9 @@ namespace Janus.Windows.GridEX
             SetCellValue(cell, args.Value);
             CellValueChanged?.Invoke(this, new ColumnActionEventArgs(c));
             CellUpdated?.Invoke(this, new ColumnActionEventArgs(c));
+            var record = new CancelEventArgs();
+            UpdatingRecord?.Invoke(this, record);
+            if (record.Cancel) { SetCellValue(cell, old); return; }
             RecordUpdated?.Invoke(this, EventArgs.Empty);
         }
 

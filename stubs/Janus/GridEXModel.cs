@@ -123,6 +123,7 @@ namespace Janus.Windows.GridEX
         public GridEXColumn Add() { var c = new GridEXColumn("Column" + Count); Add(c); return c; }
         public GridEXColumn Add(string key) { var c = new GridEXColumn(key) { DataMember = key }; Add(c); return c; }
         public GridEXColumn Add(string key, ColumnType type) { var c = new GridEXColumn(key, type) { DataMember = key }; Add(c); return c; }
+        public GridEXColumn Add(string key, ColumnType type, EditType editType) { var c = new GridEXColumn(key, type, editType) { DataMember = key }; Add(c); return c; }
         public void AddRange(GridEXColumn[] columns) { foreach (var c in columns) Add(c); }
         public bool Remove(string key) => Find(key) is GridEXColumn c && Remove(c);
         public GridEXColumn GetColumnInPosition(int position) => this.Where(c => c.Visible).OrderBy(c => c.Position).ElementAtOrDefault(position);
@@ -150,6 +151,8 @@ namespace Janus.Windows.GridEX
         internal GridEXSortKeyCollection(GridEXTable table) { this.table = table; }
         public GridEXSortKey Add(GridEXColumn column, SortOrder order) { var k = new GridEXSortKey(column, order); Add(k); return k; }
         public GridEXSortKey Add(GridEXColumn column) => Add(column, SortOrder.Ascending);
+        /// <summary>The sort key on the column of that key; null when the table is not sorted by it.</summary>
+        public GridEXSortKey this[string columnKey] => this.FirstOrDefault(k => string.Equals(k.Column?.Key ?? k.ColumnKey, columnKey, StringComparison.OrdinalIgnoreCase));
         public GridEXSortKey Add(string columnKey, SortOrder order) => Add(table.Columns[columnKey], order);
         public void AddRange(GridEXSortKey[] keys) { foreach (var k in keys) Add(k); }
         protected override void InsertItem(int index, GridEXSortKey item)
@@ -414,7 +417,7 @@ namespace Janus.Windows.GridEX
         public bool Selected => Grid.IsSelected(this);
         public bool IsChecked { get; set; }
         public RowCheckState CheckState { get => IsChecked ? RowCheckState.Checked : RowCheckState.Unchecked; set => IsChecked = value == RowCheckState.Checked; }
-        public GridEXRow[] Children => new GridEXRow[0];
+        public int Children => GetChildRows().Length;
         public GridEXRow Parent => null;
 
         public void BeginEdit() => (DataRow as IEditableObject)?.BeginEdit();
@@ -488,11 +491,24 @@ namespace Janus.Windows.GridEX
         public JanusLayoutReferenceCollection LayoutReferences { get; } = new JanusLayoutReferenceCollection();
         internal GridEX Grid { get; set; }
 
-        public static GridEXLayout FromXMLString(string xml) => new GridEXLayout { LayoutString = xml };
+        public static GridEXLayout FromXMLString(string xml) => new GridEXLayout { LayoutString = xml, Key = (string)Parse(xml)?.Attribute("Key") };
         public string GetXmlString() => LayoutString;
         public void Apply() { if (Grid != null) Grid.CurrentLayout = this; }
         public void Save() { if (Grid != null) LayoutString = Write(Grid.RootTable); }
         public void Update() => Save();
+        /// <summary>Writes the layout with its key to writer, as FromXMLString reads it back.</summary>
+        public void Save(System.Xml.XmlWriter writer)
+        {
+            Save();
+            var e = Parse(LayoutString) ?? new XElement("GridEXLayout");
+            e.SetAttributeValue("Key", Key);
+            e.WriteTo(writer);
+        }
+
+        private static XElement Parse(string xml)
+        {
+            try { return XElement.Parse(xml ?? ""); } catch (System.Xml.XmlException) { return null; }
+        }
 
         internal static string Write(GridEXTable table) =>
             new XElement("GridEXLayout",

@@ -16,7 +16,7 @@ Namespace Linq
             Return EnsureAccount()
         End Function
 
-        Public ReadOnly Property HasLoadedBusinessObject As Boolean
+        Public ReadOnly Property HasLoadedBusinessObject As Boolean Implements IHasBusinessObject.HasLoadedBusinessObject
             Get
                 ' Asks the cache only and never calls EnsureAccount, so checking this does not
                 ' fetch the Account.

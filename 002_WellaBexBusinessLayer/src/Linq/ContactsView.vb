@@ -147,7 +147,7 @@ Public Class ContactsView
         Return Me.EnsureContact
     End Function
 
-    Public ReadOnly Property HasLoadedBusinessObject() As Boolean
+    Public ReadOnly Property HasLoadedBusinessObject() As Boolean Implements IHasBusinessObject.HasLoadedBusinessObject
         Get
             ' This asks the cache only whether it already holds an entry for this row. It does not
             ' go through EnsureContact, so checking it first avoids triggering a load.

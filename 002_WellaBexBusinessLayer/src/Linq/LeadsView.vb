@@ -4713,7 +4713,7 @@ Namespace Linq
 		''' </summary>
 		''' <returns>Returns True after the Lead has been Fetched</returns>
 		''' <remarks>Different than IsNew, this method indicates that an actual Fetch for this Lead has been made.</remarks>
-		Public ReadOnly Property HasLoadedBusinessObject As Boolean
+		Public ReadOnly Property HasLoadedBusinessObject As Boolean Implements IHasBusinessObject.HasLoadedBusinessObject
 			Get
 				' Unlike the delegated members, this does not go through EnsureLead. It only asks
 				' the cache whether it already holds the Lead for this row.

@@ -91,7 +91,7 @@ Namespace Linq
         ''' This only asks the cache and does not fetch, whereas GetBusinessObject calls the Fetch
         ''' methods.
         ''' </summary>
-        Public ReadOnly Property HasLoadedBusinessObject() As Boolean
+        Public ReadOnly Property HasLoadedBusinessObject() As Boolean Implements IHasBusinessObject.HasLoadedBusinessObject
             Get
                 Return GlobalCache.Instance.HasCachedObject(Me)
             End Get

@@ -21,7 +21,6 @@ namespace WellaBex.Integration.Outlook.OutlookSync.DataContracts
         /// </summary>
         public FileData(WellaBex.CommonData.ImageData data)
         {
-            if (data == null) throw new ArgumentNullException("data");
             FileName = string.IsNullOrEmpty(data.FilePath) ? data.FileName : data.FilePath;
             FileBytes = string.IsNullOrEmpty(data.FilePath) ? data.FileBytes : null;
         }

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ServiceModel;
 using System.ServiceModel.Channels;
+using Microsoft.Win32;
 
 namespace WellaBex.WCF
 {
@@ -41,6 +42,16 @@ namespace WellaBex.WCF
                 var address = new EndpointAddress(new Uri(GetBaseAddress(endpointType, relUrl), relUrl.TrimEnd('/') + "/" + contractName));
                 yield return new KeyValuePair<EndpointAddress, Binding>(address, CreateBinding(endpointType, true));
             }
+        }
+
+        /// <summary>
+        /// The registry key of the WCF settings, HKCU\Software\WellaBex\WCF (where GCF.Settings reads the chapter WCF), as the
+        /// hosting dialog edits it; null when it does not exist and create is false.
+        /// </summary>
+        public static RegistryKey OpenKey(bool writable, bool create = false)
+        {
+            const string path = @"Software\WellaBex\" + SettingsChapter;
+            return create ? Registry.CurrentUser.CreateSubKey(path) : Registry.CurrentUser.OpenSubKey(path, writable);
         }
 
         /// <summary>The address of the Outlook manager of a mode, relative to the base address.</summary>
