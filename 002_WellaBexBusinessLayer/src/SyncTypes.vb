@@ -40,6 +40,28 @@ Public Class SyncBackstageInformation
     Public RefreshCampaigns As New HashSet(Of Guid)
     Public RefreshCases As New HashSet(Of Guid)
     Public RefreshHFields As New HashSet(Of Guid)
+
+    ''' <summary>
+    ''' Brings the local snapshots up to date with what the sync downloaded: a set left Nothing rebuilds its
+    ''' snapshot whole, a set of ids refreshes those records, and an empty set leaves the snapshot alone.
+    ''' </summary>
+    Public Sub Recreate()
+        Refresh(Of AccountsSnapshotHelper)(RefreshAccounts)
+        Refresh(Of ContactsSnapshotHelper)(RefreshContacts)
+        Refresh(Of QuotationsSnapshotHelper)(RefreshQuotations)
+        Refresh(Of OpportunitiesSnapshotHelper)(RefreshOpps)
+        Refresh(Of SalesSnapshotHelper)(RefreshSales)
+        Refresh(Of LeadSnapshotHelper)(RefreshLeads)
+        Refresh(Of CampaignSnapshotHelper)(RefreshCampaigns)
+        Refresh(Of CaseSnapshotHelper)(RefreshCases)
+    End Sub
+
+    Private Shared Sub Refresh(Of T As {SnapshotHelperBase(Of T), New})(ByVal ids As HashSet(Of Guid))
+        If ids IsNot Nothing AndAlso ids.Count = 0 Then Return
+        Using helper As New T
+            helper.DoWork(DirectCast(ids, IEnumerable(Of Guid)))
+        End Using
+    End Sub
 End Class
 
 
