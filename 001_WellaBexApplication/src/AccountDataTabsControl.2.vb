@@ -2,7 +2,7 @@ Imports WellaBex.BusinessLayer.BusinessObjects
 Imports WellaBex.WinControls.Integration.EntityBinder
 Imports System.Collections.Generic
 Imports Janus.Windows.UI.Tab
-Public Class AccountDataTabsControl
+Partial Public Class AccountDataTabsControl
 
 #Region " Private Members "
 

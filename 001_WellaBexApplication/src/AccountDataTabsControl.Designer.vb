@@ -203,7 +203,7 @@ Partial Class AccountDataTabsControl
         Me.NotesDataTabPageControl1.Enabled = False
         Me.NotesDataTabPageControl1.Location = New System.Drawing.Point(3, 3)
         Me.NotesDataTabPageControl1.Name = "NotesDataTabPageControl1"
-        Me.NotesDataTabPageControl1.NoteType = WellaBex.BusinessLayer.NoteType.AccountNote
+        Me.NotesDataTabPageControl1.NoteType = WellaBex.Application.NoteType.AccountNote
         Me.NotesDataTabPageControl1.Size = New System.Drawing.Size(267, 155)
         Me.NotesDataTabPageControl1.TabIndex = 0
         '

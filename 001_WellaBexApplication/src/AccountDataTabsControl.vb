@@ -4,7 +4,7 @@ Imports WellaBex.CommonData
 ''' <summary>
 ''' Summary description for AccountDataTabsControl.
 ''' </summary>
-Public Class AccountDataTabsControl
+Partial Public Class AccountDataTabsControl
     Inherits DataTabsControl
 
     ''' <summary>
@@ -30,30 +30,6 @@ Public Class AccountDataTabsControl
 
     End Sub
 #Region "Overrides"
-
-    ''' <summary>
-    ''' The type argument is ignored. Only designer-built page controls are yielded, and the lazily
-    ''' created relationships and sales controls are not.
-    ''' </summary>
-    Protected Overrides Iterator Function EnumeratePageControls(ByVal type As PageControlType) As IEnumerable(Of DataTabPageControl)
-        Yield Me.ContactsDataTabPageControl1
-        Yield Me.AccountSubsDataTabPageControl1
-        Yield Me.OpportunitiesDataTabPageControl1
-        Yield Me.OptionDataTabPageControl1
-        Yield Me.ActivitiesDataTabPageControl1
-        Yield Me.NotesDataTabPageControl1
-        Yield Me.QuotationsDataTabPageControl1
-        Yield Me.AttachmentsDataTabPageControl1
-        Yield Me.BranchesDataTabPageControl1
-
-    End Function
-
-    Protected Overrides Iterator Function EnumerateDynamicPages() As IEnumerable(Of Janus.Windows.UI.Tab.UITabPage)
-        Yield Me.salesTabPage
-        Yield Me.relationshipsTabPage
-        Yield Me.activitiesTabPage
-
-    End Function
 
     Protected Overrides Sub BindDataTabs()
         MyBase.BindDataTabs()

@@ -142,7 +142,7 @@ Public Class AccountsDataForm
     End Sub
 
     Protected Overrides Function CanEditCurrentItem() As Boolean
-        Dim curAcc As Account = If(WellaBexApp.HasAccessToModule(ObjectTypeID.AccountID, BusinessLayer.AccessPermissionLevels.Edit), TryCast(CurrentItem, Account), Nothing)
+        Dim curAcc As BusinessLayer.Account = If(WellaBexApp.HasAccessToModule(ObjectTypeID.AccountID, BusinessLayer.AccessPermissionLevels.Edit), TryCast(CurrentItem, BusinessLayer.Account), Nothing)
         ' Requires edit access to the Account module. Then advanced search, a new record or
         ' ownership allows editing.
         If curAcc IsNot Nothing AndAlso (IsAdvancedSearch OrElse curAcc.IsNew OrElse WellaBexApp.IsOwner(curAcc)) Then

@@ -22,6 +22,20 @@ Public Class AccountsDataProvider
 #End Region
 
 
+    ''' <summary>
+    ''' isLinq: the provider feeds a LINQ query (DevX view) rather than a loaded list.
+    ''' </summary>
+    Public Sub New(ByVal isLinq As Boolean)
+        MyBase.New(New DataProviderArgs With {.IsLinq = isLinq})
+    End Sub
+
+    ''' <summary>
+    ''' The lookup object as the type FillCore has just tested it for.
+    ''' </summary>
+    Private Function GetLookupObj(Of TLookup)() As TLookup
+        Return DirectCast(Me.LookupObject, TLookup)
+    End Function
+
 #Region "Methods"
 
 #Region "Overriden"

@@ -27,7 +27,6 @@ Public Class AccountsDevXGridView
         cmdViewContacts.Visible = Janus.Windows.UI.InheritableBoolean.[True]
         cmdViewAccounts.Visible = Janus.Windows.UI.InheritableBoolean.[False]
         cmdViewSelected.Visible = Janus.Windows.UI.InheritableBoolean.[True]
-        AddHandler commandManager.CommandClick, AddressOf commandManager_CommandClick
     End Sub
 
 #Region "Context_AccountList report"
@@ -298,7 +297,7 @@ Public Class AccountsDevXGridView
             If info.LeadSourceID <> Guid.Empty Then
                 query = query.[And](Of AccountsView)(Function(x) x.LeadSourceID.HasValue AndAlso (x.LeadSourceID.Value = info.LeadSourceID))
             End If
-            Dim ownerId As Guid = info.OwnerId.GetValueOrDefault(Guid.Empty)
+            Dim ownerId As Guid = info.OwnerId
             ' Both Guid.Empty and NonExistingGuid mean no owner filter.
             If (ownerId <> Guid.Empty) AndAlso (ownerId <> BizUtils.NonExistingGuid) Then
                 query = query.[And](Of AccountsView)(Function(x) x.OwnerID = ownerId)

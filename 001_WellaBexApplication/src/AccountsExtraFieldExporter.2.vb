@@ -3,7 +3,7 @@ Imports DevExpress.XtraGrid.Columns
 ''' <summary>
 ''' Adds nothing to ExtraFieldExporterBase, so all behaviour is inherited.
 ''' </summary>
-Friend Class AccountsExtraFieldExporter
+Partial Friend Class AccountsExtraFieldExporter
     Inherits ExtraFieldExporterBase
 
 End Class

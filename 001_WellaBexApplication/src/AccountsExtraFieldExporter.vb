@@ -1,6 +1,6 @@
 Imports WellaBex.BusinessLayer
 
-Friend Class AccountsExtraFieldExporter
+Partial Friend Class AccountsExtraFieldExporter
   Inherits ExtraFieldExporterBase
 
   ''' <summary>

@@ -27,7 +27,7 @@ Public Class ActionPlansGridEXView
     End Property
 
     Friend Overrides Function GetDataEditForm() As DataForm
-        Dim frm As New ActionPlansDataForm(WellaBex.WinControls.Integration.DataFormMode.Edit)
+        Dim frm As New ActionPlansDataForm(DataFormMode.Edit)
         frm.Size = New Size(400, 250)
         frm.Text = "Edit Action Plans"
         Return frm
@@ -72,7 +72,7 @@ Public Class ActionPlansGridEXView
     End Function
 
     Private Shared Function DuplicateForm(ByVal source As ActionPlan) As DataForm
-        Dim frm As New ActionPlansDataForm(WellaBex.WinControls.Integration.DataFormMode.AddNew)
+        Dim frm As New ActionPlansDataForm(DataFormMode.AddNew)
         frm.Text = "Duplicate Action Plan"
         frm.DataSource = source
         Return frm

@@ -59,6 +59,35 @@ Public Class ActivityListReporting
         Return True
     End Function
 
+    ''' <summary>
+    ''' One row per activity between the From and To dates (the whole To day included). The account,
+    ''' phone and e-mail come from the activity's contact; a lead stands in for a missing account and
+    ''' contact (UpdateActivityInfo). Rows that IsActivityOk turns down are left out.
+    ''' </summary>
+    Friend Function GetDataInner() As List(Of ActivityInfo)
+        Dim result As New List(Of ActivityInfo)
+        For Each act As BusinessLayer.Activity In BusinessLayer.Activities.GetActivities(calendarFrom.Value.Date, calendarTo.Value.Date.AddDays(1))
+            Dim contact As IContactInfo = act.ContactInfo
+            Dim info As New ActivityInfo With {
+                .Account = If(contact Is Nothing, Nothing, contact.CompanyName),
+                .Contact = act.Contact,
+                .ActivityType = act.ActivityTypeName,
+                .Activity = act.Name,
+                .AssignedTo = act.OwnerName,
+                .Status = act.Status,
+                .CreatedDate = act.CreationLocal,
+                .DueDate = act.StartDate,
+                .CompleteDate = act.CompletedDate,
+                .SortKey = act.CompletedDate,
+                .Phone = If(contact Is Nothing, Nothing, contact.Phone),
+                .Email = If(contact Is Nothing, Nothing, contact.Email),
+                .Note = act.Notes}
+            UpdateActivityInfo(info, act)
+            If IsActivityOk(info) Then result.Add(info)
+        Next
+        Return result
+    End Function
+
     Public Sub LoadDataDateRange()
         Dim filter As List(Of ActivityInfo) = GetDataInner()
         SetDataSource(filter)

@@ -23,7 +23,7 @@ Imports WellaBex.BusinessLayer.Extensions
 
 Imports WellaBex.CommonData.Objects
 
-Public Class AddressBoxGeneric
+Partial Public Class AddressBoxGeneric
 
     Implements IHasDefaultAddress
 

@@ -1,7 +1,7 @@
 Imports WellaBex.BusinessLayer
 
 'Address box with zip / city / state / country
-Public Class AddressBoxGeneric
+Partial Public Class AddressBoxGeneric
     Implements IHasDefaultAddress
 
     ''' <summary>

@@ -1,4 +1,4 @@
-Public MustInherit Class ApplicationFolder(Of T As DataProvider(Of TItem), TItem As {BusinessLayer.ClarityObjectCsla(Of TItem), ICslaTransition})
+Public MustInherit Class ApplicationFolder(Of T As DataProvider(Of TItem), TItem As {BusinessLayer.ClarityObjectCsla(Of TItem), BusinessLayer.ICslaTransition})
     Inherits ApplicationFolder(Of T)
 
     Protected Sub New()

@@ -18,7 +18,7 @@ Public Class AttachmentsDataForm
         MyBase.AddBinding(Me.AttachmentDataControl1.txtTitle, "Text", "Title")
         MyBase.AddBinding(Me.AttachmentDataControl1.txtPath, "Text", "Path")
 
-        Dim item = TryCast(Me.CurrentItem, ICslaTransition)
+        Dim item = TryCast(Me.CurrentItem, BusinessLayer.ICslaTransition)
         ' Only new items may change their path; no current item, or one that is not
         ' ICslaTransition, counts as new.
         Me.AttachmentDataControl1.EnableChangePath = (item Is Nothing OrElse item.IsNew)

@@ -196,7 +196,7 @@ Public Class AttachmentsDataTabPageControl
             'show attachment dialog
             attachmentDataForm.DataSource = newItem
 
-            If attachmentDataForm.ShowDialog(Me.ParentForm) <> Windows.Forms.DialogResult.OK Then
+            If attachmentDataForm.ShowDialog(Me.ParentForm) <> System.Windows.Forms.DialogResult.OK Then
                 Exit Sub
             End If
             ' A dialog closed with OK but no file chosen adds nothing.
@@ -367,7 +367,7 @@ Public Class AttachmentsDataTabPageControl
             ' AddFiles.
             fileDialog.Multiselect = True
 
-            If fileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            If fileDialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 AddFiles(fileDialog.FileNames)
             End If
         End Using

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports Janus.Windows.UI.Tab
-Public Class CampaignDataTabsControl
+Partial Public Class CampaignDataTabsControl
 
     ''' <summary>
     ''' Page types other than these two yield an empty sequence.

@@ -4,7 +4,7 @@ Imports WellaBex.BusinessLayer.BusinessObjects
 Imports WellaBex.CommonData
 
 
-Public Class CampaignDataTabsControl
+Partial Public Class CampaignDataTabsControl
     Inherits DataTabsControl
 
     Private productsDataPageControl As DocumentItemsDataTabPageControl
@@ -17,23 +17,6 @@ Public Class CampaignDataTabsControl
 
     End Sub
 
-
-    ''' <summary>
-    ''' The type argument is ignored, so both controls are yielded whatever type is asked for.
-    ''' </summary>
-    Protected Overrides Iterator Function EnumeratePageControls(ByVal type As PageControlType) As System.Collections.Generic.IEnumerable(Of DataTabPageControl)
-
-        Yield CampaignAttachmentsDataTabPageControl1
-        Yield productsDataPageControl
-
-    End Function
-
-
-    Protected Overrides Iterator Function EnumerateDynamicPages() As System.Collections.Generic.IEnumerable(Of UITabPage)
-
-        Yield Me.historyTabPage
-
-    End Function
 
     Protected Overrides Sub BindDataTabs()
 

@@ -7,14 +7,13 @@ Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.BandedGrid
 Imports DevExpress.Utils
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Public Class CampaignsGridEXView
+Partial Public Class CampaignsGridEXView
     Inherits GridEXView
 
     ''' <summary>
     ''' Adds nothing to ExtraFieldExporterBase, so campaign exports use only the base behaviour.
     ''' </summary>
-    Public Class CampaignExtraFieldsExporter
+    Partial Public Class CampaignExtraFieldsExporter
         Inherits ExtraFieldExporterBase
 
 

@@ -192,7 +192,7 @@ Partial Public Class CampaignsGridEXView
 
 
     'Local Classes
-    Public Class CampaignExtraFieldsExporter
+    Partial Public Class CampaignExtraFieldsExporter
         Inherits ExtraFieldExporterBase
 
         '* accepts object returned by Me.GridEX.GetRow(intRow).DataRow;

@@ -3,7 +3,7 @@ Imports WellaBex.BusinessLayer
 Imports WellaBex.BusinessLayer.BusinessObjects
 Imports WellaBex.CommonData
 
-Public Class CaseDataTabsControl
+Partial Public Class CaseDataTabsControl
     Inherits DataTabsControl
 
     Private productsDataPageControl As DocumentItemsDataTabPageControl
@@ -16,20 +16,6 @@ Public Class CaseDataTabsControl
         InitializeComponent()
 
     End Sub
-
-    Protected Overrides Iterator Function EnumeratePageControls(ByVal type As PageControlType) As IEnumerable(Of DataTabPageControl)
-
-        Yield CaseAttachmentsDataTabPageControl1
-        Yield productsDataPageControl
-
-    End Function
-
-
-    Protected Overrides Iterator Function EnumerateDynamicPages() As System.Collections.Generic.IEnumerable(Of UITabPage)
-
-        Yield Me.historyTabPage
-
-    End Function
 
     Protected Overrides Sub BindDataTabs()
 

@@ -85,7 +85,7 @@ Public Class ClarityAppService
         If isDefault Then
             suffix = ""
         Else
-            Using curProc = Process.GetCurrentProcess
+            Using curProc = System.Diagnostics.Process.GetCurrentProcess
                 suffix = curProc.SessionId.ToString(Globalization.CultureInfo.InvariantCulture)
             End Using
         End If

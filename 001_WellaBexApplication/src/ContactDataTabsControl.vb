@@ -6,7 +6,7 @@
 ''' We usually don't support subclassing for tab container. But for custom tabs, this tab container
 ''' can be specialized per data-type.
 ''' </remarks>
-Public Class ContactDataTabsControl
+Partial Public Class ContactDataTabsControl
     Inherits DataTabsControl
 
     Private accountsRelControl As RelationshipDataPageControl
@@ -21,20 +21,6 @@ Public Class ContactDataTabsControl
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
-
-    Protected Overrides Function EnumeratePageControls(ByVal type As PageControlType) As System.Collections.Generic.IEnumerable(Of DataTabPageControl)
-
-        Return New DataTabPageControl() {ActivitiesDataTabPageControl1, AttachmentsDataTabPageControl1, OptionDataTabPageControl1, NotesDataTabPageControl1, OpportunitiesDataTabPageControl1, QuotationsDataTabPageControl1}
-
-    End Function
-
-    Protected Overrides Function EnumerateDynamicPages() As System.Collections.Generic.IEnumerable(Of Janus.Windows.UI.Tab.UITabPage)
-
-        ' These pages have no designer control. Their controls are created on first selection in
-        ' OnContentTabChanged.
-        Return New Janus.Windows.UI.Tab.UITabPage() {relationshipsTabPage, accountsTabPage, salesTabPage}
-
-    End Function
 
     Protected Overrides Sub BindDataTabs()
 
@@ -154,7 +140,7 @@ Public Class ContactDataTabsControl
         Next
 
         ' Now hide the invisible tabs.
-        For Each tab In invisibleTabs
+        For Each tab As Janus.Windows.UI.Tab.UITabPage In invisibleTabs
             tab.TabVisible = False
             ' Pages are removed after the loop because changing TabPages while enumerating it
             ' would throw.

@@ -53,7 +53,7 @@ Public Class ContactDetailControl
 	End Sub
 
 	Private Sub fvcAccountName_PropertyClicked(ByVal sender As Object, ByVal e As System.EventArgs)
-		Dim accountId As Guid = CType(WellaBex.Application.BindingDataSourceContext.Current, WellaBex.CommonData.IAccountRefObject).AccountId
+		Dim accountId As Guid = CType(Me.BindingDataSourceContext.Current, WellaBex.CommonData.IAccountRefObject).AccountId
 
 		' Guid.Empty means no linked account; the folder reloads only if EditAccount returns
 		' True.
@@ -68,7 +68,7 @@ Public Class ContactDetailControl
 
 	Private Sub UpdateLabel()
 		' Item(1) is the field key and Item(2) the label written for it.
-		For Each r As Data.DataRow In WellaBexApp.ConfigDataSet.ContactDetailsFields.Rows
+		For Each r As System.Data.DataRow In WellaBexApp.ConfigDataSet.ContactDetailsFields.Rows
 			If CStr(r.Item(1)) = "Types1" Then
 				' If reading the first label fails, the row keeps its old label.
 				Try

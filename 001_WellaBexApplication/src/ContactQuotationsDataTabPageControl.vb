@@ -69,7 +69,7 @@ Public Class ContactQuotationsDataTabPageControl
 
             End Try
             ' The lead link is set whenever the current item is a lead reference.
-            Dim ILR As ILeadRefObject = TryCast(currentObj, ILeadRefObject)
+            Dim ILR As BusinessLayer.ILeadRefObject = TryCast(currentObj, BusinessLayer.ILeadRefObject)
 
             If ILR IsNot Nothing Then
                 quote.SetLead(ILR)

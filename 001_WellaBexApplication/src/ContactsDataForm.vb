@@ -165,7 +165,7 @@ Public Class ContactsDataForm
             newAccount.Save()
             ''update Account dropdowns
             If WellaBexApp.MainForm.CurrentContentView IsNot Nothing Then
-                WellaBexApp.MainForm.CurrentContentView.UpdateDropDownColumns()
+                WellaBexApp.MainForm.CurrentContentView.UpdateDropDownColumns(True)
             End If
             ' Rebinds the account list so the new account can be selected on the contact.
             ContactMainDataControl1.cmbAccount.Rebind()

@@ -4,6 +4,13 @@ Imports WellaBex.CommonData
 Public Class ContactsDataProvider
   : Inherits DataProvider(Of Contact)
 
+  ''' <summary>
+  ''' isLinq: the provider feeds a LINQ query (DevX view) rather than a loaded list.
+  ''' </summary>
+  Public Sub New(ByVal isLinq As Boolean)
+    MyBase.New(New DataProviderArgs With {.IsLinq = isLinq})
+  End Sub
+
 #Region "Support extensions"
   Friend WithEvents mContacts As Contacts
 

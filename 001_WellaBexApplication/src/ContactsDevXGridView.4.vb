@@ -117,12 +117,12 @@ Partial Public Class ContactsDevXGridView
                 ElseIf .propId.Value = ContactsSnapshotHelper.PROPID_MULTITYPE_PRODUCTS Then
                     Return (From k In GlobalCache.Instance.GetContactProductList.AsSorted).ToArray
                 End If
-                Dim details = GlobalCache.Instance.GetContactDetailFieldList.FirstOrDefault(Function(k) k.Name.EqualsCaseInsensitive(GetFieldInfo(column).Name))
+                Dim details = GlobalCache.Instance.GetContactDetailFieldList.FirstOrDefault(Function(k) String.Equals(k.Name, GetFieldInfo(column).Name, StringComparison.OrdinalIgnoreCase))
                 If UserFieldsHelper.GetDatabaseFieldType(details) = DatabaseFieldType.FLD_DROP_DOWN Then
                     With New With {.namedObjects = GlobalCache.Instance.GetNamedObjectsAsHierarchy(details.DetailFieldId)}
-                        ' Drop-down fields offer the FullName strings of the hierarchy, not the
+                        ' Drop-down fields offer the full paths ("A/B/C") of the hierarchy, not the
                         ' objects.
-                        Return (From k In .namedObjects.AsSorted Select k.FullName).Cast(Of Object)().ToArray()
+                        Return (From k In .namedObjects.AsSorted Select String.Join(Of NamedObject)("/", .namedObjects.FindFullPath(k))).Cast(Of Object)().ToArray()
                     End With
                 ElseIf details IsNot Nothing AndAlso details.DropDownValueList IsNot Nothing Then
                     Return details.DropDownValueList.Cast(Of Object)().ToArray()
@@ -292,11 +292,11 @@ Partial Public Class ContactsDevXGridView
         Return Nothing
     End Function
 
-    Friend Shared Sub EnsureLoadInSync(contacts As IEnumerable(Of Contact))
+    Friend Overloads Shared Sub EnsureLoadInSync(contacts As IEnumerable(Of Contact))
         Contact.EnsureLoadInSync(contacts)
     End Sub
 
-    Friend Shared Sub EnsureLoadInSync(c As Contact)
+    Friend Overloads Shared Sub EnsureLoadInSync(c As Contact)
         c.ContactTypes1Loader.EnsureLoadInSync()
         c.ContactTypes2Loader.EnsureLoadInSync()
     End Sub

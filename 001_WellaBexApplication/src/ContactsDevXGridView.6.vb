@@ -311,15 +311,15 @@ Partial Public Class ContactsDevXGridView
 #End Region
   Public Overrides ReadOnly Property ObjectType() As ObjectType
     Get
-      Return WellaBex.Application.ObjectType.Contact
+      Return WellaBex.BusinessLayer.ObjectType.Contact
     End Get
   End Property
 
 
   Protected Overrides Sub OnGridCustomColumnSort(e As DevExpress.XtraGrid.Views.Base.CustomColumnSortEventArgs)
     Dim field = GetFieldInfo(e.Column)
-    ' Only extra-field columns get the GUID comparer; other columns keep the grid's sort.
-    If field.FieldType = WellaBex.WinControls.FieldType.ClarityExtraField Then
+    ' Only Guid-list columns (shown as FormattableGuids) get the GUID comparer; other columns keep the grid's sort.
+    If field.FieldType = DAL.DatabaseFieldTypes.GuidArray Then
       e.Result = fmtGuidComparer.Compare(e.Value1, e.Value2)
     End If
   End Sub

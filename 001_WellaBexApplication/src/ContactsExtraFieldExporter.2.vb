@@ -1,7 +1,7 @@
 Imports WellaBex.Core
 Imports WellaBex.BusinessLayer
 Imports WellaBex.BusinessLayer.Common
-Friend Class ContactsExtraFieldExporter
+Partial Friend Class ContactsExtraFieldExporter
     Inherits ExtraFieldExporterBase
 
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports WellaBex.BusinessLayer
 Imports Janus.Windows.GridEX
 
-Friend Class ContactsExtraFieldExporter
+Partial Friend Class ContactsExtraFieldExporter
   Inherits ExtraFieldExporterBase
 
   Public Overrides Iterator Function ExtraFields() As IEnumerable(Of GridColumnData)

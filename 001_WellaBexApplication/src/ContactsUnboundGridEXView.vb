@@ -3,7 +3,6 @@ Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports System.Linq
 Imports WellaBex.BusinessLayer
-Imports GCF = WellaBex.Windows.Desktop.ObjectFactories.CSLA.GcfControlFactory
 Imports Janus.Data
 Imports Janus.Windows.FilterEditor
 Imports Janus.Windows.GridEX

@@ -30,7 +30,7 @@ Partial Public Class ContentViewControl
     Inherits SafeUserControl
     Implements IContentControl, IObjectControlHost
 
-    Protected Overridable ReadOnly Property SupportsLoadInSync() As Boolean
+    Protected Overridable ReadOnly Property SupportsLoadInSync() As Boolean Implements IObjectControlHost.SupportsLoadInSync
         Get
             Return True
         End Get
@@ -105,6 +105,36 @@ Partial Public Class ContentViewControl
     End Property
 
 #Region " Helper functions for derived classes "
+
+    ''' <summary>
+    ''' The view's grid as an adapter (export, duplication, view-contacts commands); each grid view
+    ''' overrides it. A view without a grid has none.
+    ''' </summary>
+    Protected Overridable Function GetGridAdapter() As IGridAdapter
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Duplicates the object of each selected row of grid: createFunction makes the copy and the form
+    ''' from createForm edits it. Only copies whose form closes with OK count. Returns their ids.
+    ''' </summary>
+    Public Function DuplicateWithUi(Of T As {ClarityObjectCsla(Of T), IClaritySaveable, IHasId})(ByVal grid As IGridAdapter, ByVal createFunction As Converter(Of T, T), ByVal createForm As Converter(Of T, Form)) As Guid()
+        Dim created As New List(Of Guid)
+        If grid Is Nothing Then Return created.ToArray()
+        For Each row As IGridRowAdapter In grid.GetSelectedRows().ToArray()
+            ' A LINQ row stands for its business object.
+            Dim source As T = TryCast(row.DataObject, T)
+            Dim hobo As BusinessLayer.IHasBusinessObject = TryCast(row.DataObject, BusinessLayer.IHasBusinessObject)
+            If source Is Nothing AndAlso hobo IsNot Nothing Then source = TryCast(hobo.GetBusinessObject(), T)
+            If source Is Nothing Then Continue For
+            Dim copy As T = createFunction(source)
+            If copy Is Nothing Then Continue For
+            Using frm As Form = createForm(copy)
+                If frm.ShowDialog(Me.ParentForm) = DialogResult.OK Then created.Add(copy.Id)
+            End Using
+        Next
+        Return created.ToArray()
+    End Function
 
     Public Function DuplicateWithUi(Of T As {ClarityObjectCsla(Of T), IClaritySaveable, IHasId})(ByVal createFunction As Converter(Of T, T), ByVal createForm As Converter(Of T, Form)) As Guid()
         Return DuplicateWithUi(Of T)(GetGridAdapter(), createFunction, createForm)
@@ -624,7 +654,7 @@ Partial Public Class ContentViewControl
     ''' Reads and writes a view's layout through three stores: a shared in-memory cache, the user
     ''' template in the database, and XML files in the layouts folder beside the executable.
     ''' </summary>
-    Protected Structure LayoutStreamInfo
+    Protected Partial Structure LayoutStreamInfo
 
         Private ReadOnly _parent As ContentViewControl
         Private ReadOnly db As LocalDb.LocalDatabase
@@ -908,6 +938,15 @@ Partial Public Class ContentViewControl
         End Set
     End Property
 
+    ''' <summary>
+    ''' The row test for a filter object: a FolderFilter tests with Evaluate, a Predicate(Of Object) is
+    ''' used as it is. Any other object gives Nothing (not a filter this view can apply).
+    ''' </summary>
+    Protected Overridable Function FilterObjectValidate(ByVal filter As Object) As Predicate(Of Object)
+        If TypeOf filter Is FolderFilter Then Return AddressOf DirectCast(filter, FolderFilter).Evaluate
+        Return TryCast(filter, Predicate(Of Object))
+    End Function
+
     Protected Overridable Function GetFilteredDataSource(ByVal dObj As Object) As Object
         ' Only enumerable sources are filtered; anything else is returned as it is.
         If _filterObject IsNot Nothing AndAlso dObj IsNot Nothing AndAlso TypeOf dObj Is System.Collections.IEnumerable Then
@@ -1076,7 +1115,7 @@ Partial Public Class ContentViewControl
 
 #Region " CurrentItem "
 
-	Public Overridable ReadOnly Property CurrentItem() As Object
+	Public Overridable ReadOnly Property CurrentItem() As Object Implements IContentControl.CurrentItem
 		Get
 			Return Nothing
 		End Get
@@ -1509,7 +1548,7 @@ Partial Public Class ContentViewControl
 
 #Region " Extra Fields "
 
-    Protected Overridable ReadOnly Property ExtraFieldExporter() As IExtraFieldExporter
+    Protected Overridable ReadOnly Property ExtraFieldExporter() As IExtraFieldExporter Implements IObjectControlHost.ExtraFieldExporter
         Get
             Return New ExtraFieldExporterBase()
         End Get

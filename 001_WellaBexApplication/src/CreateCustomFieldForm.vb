@@ -54,7 +54,7 @@ Public Class CreateCustomFieldForm
                 Me.rootHierarchyID = field.Id
             End If
             CollectNodes(Me.rootHierarchyID, treeViewValues.Nodes, d)
-            Dim o As New NamedObject
+            Dim o As NamedObject = NamedObject.NewNamedObject()
             For Each item In d.Values
                 item.SaveObject()
             Next

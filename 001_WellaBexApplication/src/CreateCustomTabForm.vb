@@ -64,7 +64,7 @@ Public Class CreateCustomTabForm
 
         If NameValidator.Validate() = False Then
             ' btnOk carries DialogResult OK, so resetting it keeps the dialog open.
-            Me.DialogResult = Windows.Forms.DialogResult.None
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         End If
 
@@ -123,7 +123,7 @@ Public Class CreateCustomTabForm
 
         Using newItem As CreateSimpleItemForm = CreateSimpleItemForm()
             newItem.Text = "New Column"
-            If newItem.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            If newItem.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 ' _tab is late bound, and Column2 holds the last column order as a numeric string.
                 ' Integer.Parse throws if it is not numeric. For example, "3" gives the new column
                 ' order 4 and then stores "4".
@@ -147,7 +147,7 @@ Public Class CreateCustomTabForm
             newItem.NameValidator.ValueId = col.FieldID
             newItem.Text = "Edit Column"
             newItem.txtName.Text = col.Name
-            If newItem.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            If newItem.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 col.Name = newItem.txtName.Text
                 UpdateColumnBinding()
             End If

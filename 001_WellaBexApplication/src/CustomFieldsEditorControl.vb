@@ -202,7 +202,7 @@ Public Class ConfiguratorOrderedHandler
             If detail Is Nothing Then Return
             If detail.Enabled <> enable Then
                 detail.Enabled = enable
-                detail.SaveObject()
+                DirectCast(detail, BusinessLayer.IClaritySaveable).SaveObject()
             End If
         Next
 
@@ -246,7 +246,7 @@ Public Class ConfiguratorOrderedHandler
             index = index + 1
             If detail.Order <> index Then
                 detail.Order = index
-                detail.SaveObject()
+                DirectCast(detail, BusinessLayer.IClaritySaveable).SaveObject()
             End If
         Next
 

@@ -168,7 +168,7 @@ Partial Public Class CustomTabPageControl
         End Using
     End Sub
 
-    Friend Overrides Function GetNewItem() As ICslaTransition
+    Friend Overrides Function GetNewItem() As BusinessLayer.ICslaTransition
         Return Me.GetNewItemPrivate()
     End Function
 

@@ -7,14 +7,13 @@ Imports WellaBex.BusinessLayer
 ''' <summary>
 '''     Dash base view
 ''' </summary>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class DashView
     Inherits ContentViewControl
 
     ''' <summary>
     ''' Gets the dash chart for the dash
     ''' </summary>
-    Private ReadOnly Iterator Property DashChartsInfo As IEnumerable(Of DashViewInfo)
+    Private ReadOnly Iterator Property AllDashViews As IEnumerable(Of DashViewInfo)
         Get
             ' Slots are yielded in a fixed order, one to four, each pairing a check box, a chart
             ' and the file name for its layout. Every enumeration builds new DashViewInfo objects,
@@ -38,7 +37,6 @@ Partial Public Class DashView
         End Get
     End Property
 
-    <Serializable()> _
     Partial Private Structure QueryInfo
         ''' <summary>
         ''' Yields all eight query sets in a fixed order, with Accounts first and Leads last.

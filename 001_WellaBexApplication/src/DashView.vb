@@ -5,7 +5,7 @@ Imports DevExpress.XtraCharts.Wizard
 Imports System.ComponentModel.Design
 Imports System.Globalization
 
-Public Class DashView
+Partial Public Class DashView
 
 #Region "Fields"
     Const _tableNameSales As String = "Sales"
@@ -1262,7 +1262,7 @@ Public Class DashView
         ''' <summary>
         ''' Returns if the fields contains the field, or null if the field list is not set up
         ''' </summary>
-        Public Function HasField(fieldName As String) As Boolean?
+        Public Function HasField(fieldName As String) As Boolean? Implements IReportingParameters.HasField
             ' Nothing means no field list was built, so callers take every field; otherwise
             ' membership ignores case.
             Dim flds = RequestedFields
@@ -1275,7 +1275,7 @@ Public Class DashView
     End Structure
 
     <Serializable()> _
-    Private Structure QueryInfo
+    Partial Private Structure QueryInfo
         Public Property Accounts As QueryParameter
         Public Property Contacts As QueryParameter
         Public Property Opportunities As QueryParameter

@@ -573,6 +573,12 @@ Partial Public Class DataForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Turns the form's own data controls on or off; each data form overrides it for its controls.
+    ''' </summary>
+    Protected Overridable Sub UpdateEditable(ByVal isEditable As Boolean)
+    End Sub
+
     Protected Overridable Function CanEditCurrentItem() As Boolean
         Return True
     End Function
@@ -988,7 +994,7 @@ Partial Public Class DataForm
         End Get
     End Property
 
-    Public Overridable ReadOnly Property CurrentItem() As Object
+    Public Overridable ReadOnly Property CurrentItem() As Object Implements IContentControl.CurrentItem
         Get
             Try
                 Dim b As BindingManagerBase = Me.BindingDataSourceContext

@@ -27,7 +27,7 @@ Public MustInherit Class DataProvider : Implements IDisposable
         Return Linq.ClarityGridDataContext.CreateWrapped
     End Function
 
-    Public Overridable Function CreateDataQuery(source As IDisposable) As Linq.IQueryable
+    Public Overridable Function CreateDataQuery(source As IDisposable) As System.Linq.IQueryable
         Return Nothing
     End Function
 
@@ -226,7 +226,19 @@ Public MustInherit Class DataProvider(Of T As {ClarityObjectCsla(Of T), ICslaTra
     End Property
     Protected MustOverride ReadOnly Property DataObjectCollection() As System.ComponentModel.BindingList(Of T)
 
-    Protected MustOverride Sub AddCore(ByVal item As T)
+    Protected MustOverride Sub AddCore(ByVal item As T)    ''' <summary>
+    ''' Adds a new item through AddCore under the cross-thread database lock. Errors are shown.
+    ''' </summary>
+    Public Sub Add(ByVal item As T)
+        Try
+            Using ConnectionManager.DatabaseHelperInstance.LockCrossThreads()
+                AddCore(item)
+            End Using
+        Catch ex As Exception
+            GCF.LogService.ShowEx(ex, "Unable to add")
+        End Try
+    End Sub
+
 #End Region
 
     Public Sub New()

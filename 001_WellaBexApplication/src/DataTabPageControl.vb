@@ -161,7 +161,7 @@ Public Class DataTabPageControl
       state = ControlEnableState.NoData
       ' Timer1 re-reads the binding every second until the data stops loading.
       Timer1.Start()
-    ElseIf Settings.DetectIsOwner(UIUtils.GetCurrentContentItem(Me), OwnershipMode.Read) Then
+    ElseIf BusinessLayer.Settings.DetectIsOwner(UIUtils.GetCurrentContentItem(Me), OwnershipMode.Edit) Then
       state = ControlEnableState.FullAccessEnabled
     Else
       state = ControlEnableState.NoAccessToParent
@@ -293,8 +293,8 @@ Public Class DataTabPageControl
       state = ControlEnableState.NoData
     ElseIf IsLoading(mDataSource) Then
       state = ControlEnableState.NoData
-    ElseIf (OwnObjectTypeID = Guid.Empty OrElse WellaBexApp.HasAccessToModule(OwnObjectTypeID, AccessPermissionLevels.Update)) _
-      AndAlso (ParentObjectTypeID = Guid.Empty OrElse WellaBexApp.HasAccessToModule(ParentObjectTypeID, AccessPermissionLevels.Update)) Then
+    ElseIf (OwnObjectTypeID = Guid.Empty OrElse WellaBexApp.HasAccessToModule(OwnObjectTypeID, AccessPermissionLevels.Edit)) _
+      AndAlso (ParentObjectTypeID = Guid.Empty OrElse WellaBexApp.HasAccessToModule(ParentObjectTypeID, AccessPermissionLevels.Edit)) Then
       state = ControlEnableState.FullAccessEnabled
     Else : state = ControlEnableState.NoAccessToParent : End If
     SetControlEnabled(state)
@@ -320,7 +320,7 @@ Public Class DataTabPageControl
     If GridEX Is Nothing Then Return False
     If GridEX.SelectedItems.Count <= 0 Then Return False
     If DataSource Is Nothing Then Return False
-    If Not CheckOwnAccess(AccessPermissionLevels.Update) Then Return False
+    If Not CheckOwnAccess(AccessPermissionLevels.Edit) Then Return False
     Dim edited As Boolean = Me.EditInternal()
     If edited Then
       Me.EnableTabPage()
@@ -358,7 +358,7 @@ Public Class DataTabPageControl
     ' decides, whatever level was asked for.
     If OwnObjectTypeID = ObjectTypeID.Unknown Then Return True
     If CheckObjectAccessParameters.CheckOwner Then
-      Return WellaBexApp.HasAccessToModule(ParentObjectTypeID, AccessPermissionLevels.Update)
+      Return WellaBexApp.HasAccessToModule(ParentObjectTypeID, AccessPermissionLevels.Edit)
     End If
     Return WellaBexApp.HasAccessToModule(OwnObjectTypeID, level)
   End Function
@@ -483,7 +483,7 @@ Public Class DataTabPageControl
     End If
     ' In owner mode the user must also own the current content item.
     If CheckObjectAccessParameters.CheckOwner _
-      AndAlso Not Settings.DetectIsOwner(UIUtils.GetCurrentContentItem(Me), OwnershipMode.Read) Then
+      AndAlso Not BusinessLayer.Settings.DetectIsOwner(UIUtils.GetCurrentContentItem(Me), OwnershipMode.Edit) Then
       If Not silent Then
         WellaBexApp.ShowWarning("You do not have right to edit selected object")
       End If
@@ -500,7 +500,7 @@ Public Class DataTabPageControl
     Dim p As Control = Parent
     Do While p IsNot Nothing
       Dim dtc As DataTabsControl = TryCast(p, DataTabsControl)
-      If dtc IsNot Nothing Then Return dtc.LockRunHasData(Me)
+      If dtc IsNot Nothing Then Return dtc.LockRunHasData({Me})
       p = p.Parent
     Loop
     Return Nothing
@@ -700,9 +700,9 @@ Public Class DataTabPageControl
             If TypeOf (obj) Is WellaBex.BusinessLayer.IObjectAttachmentsContainer Then
               Dim attachments As WellaBex.BusinessLayer.ObjectAttachments = CType(e.Row.DataRow, WellaBex.BusinessLayer.IObjectAttachmentsContainer).GetAttachments
               If attachments.Any Then
-                Dim attachment As WellaBex.BusinessLayer.ObjectAttachment = attachments.DefaultAttachment
+                Dim attachment As WellaBex.BusinessLayer.ObjectAttachment = attachments.FirstOrDefault()
                 If attachment IsNot Nothing Then
-                  WellaBex.Application.ActionHelper.OpenAttachmentFile(attachment.AttachmentID, WellaBex.BusinessLayer.AttachmentType.MailItem, attachment.Path, False, Me.ParentForm)
+                  WellaBex.Application.ActionHelper.OpenAttachmentFile(attachment.AttachmentID, WellaBex.BusinessLayer.AttachmentType.VariousObject, attachment.Path, False, Me.ParentForm)
                   Exit Sub
                 End If
               End If
@@ -752,11 +752,11 @@ Public Class DataTabPageControl
 
   Private Sub btnExport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExport.Click
     Try
-      Dim export = New WellaBex.WinControls.DataExportModule()
+      Dim export = New DataExportModule()
       export.TableName = "export"
       export.MaxRows = -1
       export.ExportAllRows = True
-      Using myTable As System.Data.DataTable = export.GetXlsExportTable(New WellaBex.WinControls.JanusGridAdapter(GridEX))
+      Using myTable As System.Data.DataTable = export.GetXlsExportTable(New JanusGridAdapter(GridEX))
         ' Excel export is offered only when the table has rows.
         If Not Microsoft.VisualBasic.IsNothing(myTable) AndAlso myTable.Rows.Count > 0 Then
           WellaBex.Application.ActionHelper.ExportToXls(myTable, Me.ParentForm)

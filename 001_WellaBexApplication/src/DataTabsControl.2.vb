@@ -7,7 +7,7 @@ Imports WellaBex.WinControls.Integration.EntityBinder
 Imports System.Windows.Forms.Binding
 Imports WellaBex.WinControls.JanusControls
 
-Public Class DataTabsControl
+Partial Public Class DataTabsControl
 
 #Region " Private Members "
 

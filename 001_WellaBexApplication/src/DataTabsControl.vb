@@ -3,7 +3,7 @@ Imports WellaBex.BusinessLayer
 ''' <summary>
 ''' Base control to be re-used by tab container screens
 ''' </summary>
-Public Class DataTabsControl
+Partial Public Class DataTabsControl
 
     Private initializationCompleted As Boolean
     Private mDataSource As Object
@@ -737,12 +737,6 @@ Public Class DataTabsControl
         BoundAlways
         BoundDynamically
     End Enum
-
-    Protected Overridable Iterator Function EnumeratePageControls(type As PageControlType) As IEnumerable(Of DataTabPageControl)
-    End Function
-
-    Protected Overridable Iterator Function EnumerateDynamicPages() As IEnumerable(Of Janus.Windows.UI.Tab.UITabPage)
-    End Function
 
     Public Sub BindCustomTabs()
         If DataSource Is Nothing Then

@@ -257,13 +257,13 @@ Public Class DictionaryEditorForm
                     Dim ctrl As New NamedObjectsEditorControl
                     ctrl.ObjectTypeID = ObjectTypeID.ActivityCat1
                     ctrl.ObjectTypeCaption = Me.lblCaption.Text
-                    ctrl.DisplayNameUDFID = UserDefinedFieldId.ActivityCat1_DisplayName
+                    ctrl.DisplayNameUDFID = UserDefinedFieldId.TaskCategory1
                     c = ctrl
                 Case "ActivityCat2"
                     Dim ctrl As New NamedObjectsEditorControl
                     ctrl.ObjectTypeID = ObjectTypeID.ActivityCat2
                     ctrl.ObjectTypeCaption = Me.lblCaption.Text
-                    ctrl.DisplayNameUDFID = UserDefinedFieldId.ActivityCat2_DisplayName
+                    ctrl.DisplayNameUDFID = UserDefinedFieldId.TaskCategory2
                     c = ctrl
                 Case "Leads", "LeadsDetailFields"
                     Dim ctrl As New ObjectDetailFieldsEditorControl

@@ -3,7 +3,7 @@ Imports DevExpress.Compression
 Imports DevExpress.XtraSpellChecker
 Imports System.Threading
 
-Public Class DictionaryManager
+Partial Public Class DictionaryManager
 
     Public Shared Function Create() As DictionaryManager
 

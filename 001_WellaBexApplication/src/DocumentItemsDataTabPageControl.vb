@@ -206,7 +206,7 @@ Public Class DocumentItemsDataTabPageControl
             f.ShowPriceLevels = True
             f.CurrentPriceLevelId = currentPriceLevelId
 
-            If f.ShowDialog(Me.ParentForm) = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog(Me.ParentForm) = System.Windows.Forms.DialogResult.OK Then
                 currentPriceLevelId = f.CurrentPriceLevelId
 
                 Dim obj As IDocumentObject
@@ -477,7 +477,7 @@ Public Class DocumentItemsDataTabPageControl
                 item = TryCast(GridEX.CurrentRow.DataRow, DocumentItem)
                 ' UnitQty is editable only in ByUnit mode. A row with no DocumentItem behind
                 ' it is never editable here.
-                If item Is Nothing OrElse item.UnitQtyModeId <> UnitQtyMode.ByUnit Then
+                If item Is Nothing OrElse item.UnitQtyModeId <> UnitQtyMode.UseTime Then
                     e.Cancel = True
                 Else
                     e.Cancel = False

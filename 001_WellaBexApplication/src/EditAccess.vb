@@ -213,9 +213,9 @@ Public Class EditAccess
                 Select Case DefaultMode
                     Case EditAccessDefaultMode.NoDefault
                         'nop
-                    Case EditAccessDefaultMode.Deny
+                    Case EditAccessDefaultMode.AllowNone
                         perm = False
-                    Case EditAccessDefaultMode.Allow
+                    Case EditAccessDefaultMode.AllowAll
                         perm = True
                     Case Else
                         ' Any other default mode grants access only to the user ID held by

@@ -22,7 +22,7 @@ Partial Public Structure EmailAddress
     ''' The display name is the contact name, with the company in brackets when one is set, e.g.
     ''' "Name (Company)". With no source, the address is kept but Name stays Nothing.
     ''' </summary>
-    Public Sub New(source As IContactData, email As String, self As Boolean?)
+    Public Sub New(source As IContactData, email As String, Optional self As Boolean? = Nothing)
         Me.New()
         _Self = self
 

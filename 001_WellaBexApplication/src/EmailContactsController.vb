@@ -62,11 +62,11 @@ Public NotInheritable Class EmailContactsController
         ' When UseEmail is set, only the first contact is addressed, and it gets that address
         ' instead of its own. Otherwise each contact becomes one recipient.
         If Not String.IsNullOrEmpty(UseEmail) Then
-            dataForm.SetRecipients(New EmailAddress(_contacts.FirstOrDefault, UseEmail))
+            dataForm.SetRecipients({New EmailAddress(_contacts.FirstOrDefault, UseEmail)})
         Else
             ' Clears the recipients when Init has not supplied any contacts.
             If _contacts Is Nothing Then
-                dataForm.SetRecipients()
+                dataForm.SetRecipients(New EmailAddress() {})
             Else
                 dataForm.SetRecipients(_contacts.Select(Function(a) New EmailAddress(a)))
             End If

@@ -212,7 +212,7 @@ Public Class EmailContactsDataForm
             Handles btnSaveTemplate.Click
         Try
             Using f As New SaveHtmlTemplateDialog()
-                If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                If f.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                     Try
                         Dim fileName As String = f.FileName
                         System.IO.File.WriteAllText(fileName, HtmlEditor1.HtmlText)
@@ -237,7 +237,7 @@ Public Class EmailContactsDataForm
     Private Sub btnOpenTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles btnOpenTemplate.Click
         Using f As New OpenHtmlTemplateDialog()
-            If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            If f.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 lastTemplate = f.HtmlTemplate
 
                 If lastTemplate IsNot Nothing Then
@@ -263,14 +263,14 @@ Public Class EmailContactsDataForm
             If WellaBexApp.Show(Me, _
                    "This command will clear all your text, do you want to continue?", _
                    MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) _
-                   <> Windows.Forms.DialogResult.OK Then
+                   <> System.Windows.Forms.DialogResult.OK Then
                 Exit Sub
             End If
         End If
 
         If WellaBexApp.Show(Me, _
                "This command will open Outlook message window and grab its text. Your text will be overwritten. Please answer OK to allow access to Outlook for one minute if asked for.", _
-               MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
+               MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
             Try
                 Dim html As String = BusinessLayer.OutlookRemoteManager.GetOutlookSignatureHtml
                 If Not String.IsNullOrEmpty(html) Then
@@ -306,7 +306,7 @@ Public Class EmailContactsDataForm
                 msg = "Clear your signature?"
                 html = ""
             End If
-            If WellaBexApp.Show(Me, msg, Me.Text, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
+            If WellaBexApp.Show(Me, msg, Me.Text, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
                 SetSignature(html)
                 WellaBexApp.Show(Me, "Signature saved", Me.Text, MessageBoxButtons.OK)
             End If

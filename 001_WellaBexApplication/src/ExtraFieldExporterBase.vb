@@ -2,7 +2,7 @@ Imports WellaBex.BusinessLayer
 Imports WellaBex.CommonData
 Imports System.Reflection
 
-Public Class ExtraFieldExporterBase
+Partial Public Class ExtraFieldExporterBase
     Implements IExtraFieldExporter
 
 #Region "Note related stuff"

@@ -144,6 +144,13 @@ Partial Public Class FieldListEditControl
 
     End Sub
 
+    ''' <summary>
+    ''' The detail fields the control edits; each object's control overrides it. A plain control has none.
+    ''' </summary>
+    Protected Overridable Function GetDetailFields() As CommonData.IDescriptorInfo()
+        Return New CommonData.IDescriptorInfo() {}
+    End Function
+
     Private _details() As CommonData.IDescriptorInfo
 
     <System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _

@@ -1,6 +1,6 @@
 Imports WellaBex.CommonData
 
-Public Class FieldNameValidator
+Partial Public Class FieldNameValidator
     Inherits System.ComponentModel.Component
 
     ''' <summary>

@@ -143,7 +143,7 @@ Public Class FieldValueControl
 
     End Sub
 
-    <ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Property FieldValue As FieldValue
         Get
             ' When the numeric or calendar control is active, only Numeric or Date is
@@ -185,7 +185,7 @@ Public Class FieldValueControl
         End Set
     End Property
 
-    <ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Property Value As String
         Get
             Select Case dataType

@@ -192,6 +192,12 @@ Public Class QueryField
     <XmlAttribute("name")>
     Public Name As String
 
+    ''' <summary>
+    ''' A hidden field keeps its definition or prefilled value and is not offered for editing.
+    ''' </summary>
+    <XmlAttribute("hidden")>
+    Public Hidden As Boolean
+
     <XmlAttribute("pName")>
     Public ParameterName As String
 

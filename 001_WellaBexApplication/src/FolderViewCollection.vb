@@ -44,6 +44,15 @@ Public Class FolderView
             Me.mLayoutName = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' The layout file names of the view, as ContentViewControl builds layout paths from them: its LayoutName.
+    ''' </summary>
+    Public ReadOnly Property Filenames() As String()
+        Get
+            Return New String() {mLayoutName}
+        End Get
+    End Property
 End Class
 
 ''' <summary>

@@ -14,14 +14,14 @@ Public Class GenericListReporting
 
         Public Property Sample As Boolean Implements IReportingParameters.Sample
 
-        Public Property HasActivityNotes As Boolean Implements IReportingParameters.HasActivityNotes
+        Public Property HasActivityNotes As Boolean
 
         ''' <summary>
         ''' Child-table overload. The child rows are fetched for the IDs in sourceTable. If the
         ''' child table is not referenced, the call is skipped and an empty table with the right
         ''' name is returned.
         ''' </summary>
-        Public Overloads Function GetDataTable(tableName As String, sourceTable As DataTable, action As Func(Of IEnumerable(Of Guid), IReportingParameters, DataTable)) As DataTable Implements IReportingParameters.GetDataTable
+        Public Overloads Function GetDataTable(tableName As String, sourceTable As DataTable, action As Func(Of IEnumerable(Of Guid), IReportingParameters, DataTable)) As DataTable
             If Not HasTable(tableName) Then Return New DataTable(tableName)
             Dim parentIDs As HashSet(Of Guid) = New HashSet(Of Guid)
             ' Uses the primary key when it is a single column. Otherwise it falls back to the
@@ -44,7 +44,7 @@ Public Class GenericListReporting
         ''' Unrelated tables are returned as an empty named table when the template does not use
         ''' them. This keeps every name present in the DataSet.
         ''' </summary>
-        Public Overloads Function GetDataTable(tableName As String, action As Func(Of IReportingParameters, DataTable)) As DataTable Implements IReportingParameters.GetDataTable
+        Public Overloads Function GetDataTable(tableName As String, action As Func(Of IReportingParameters, DataTable)) As DataTable
             If Not HasTable(tableName) Then Return New DataTable(tableName)
 
             Dim fullTable As DataTable = action(Me)

@@ -349,7 +349,7 @@ Public Structure JanusGridColumnAdapter
 		End Get
 	End Property
 	
-	Public ReadOnly Property Key As String
+	Public ReadOnly Property Key As String Implements IGridColumnAdapter.Key
 		Get
 			Return Me._col.Key
 		End Get
@@ -420,7 +420,7 @@ Public Structure JanusGridColumnAdapter
 	End Function
 End Structure
 
-Public Structure JanusGridAdapter
+Partial Public Structure JanusGridAdapter
 	Implements IGridAdapter
 
 	Sub New(grid As GridEX)
@@ -445,7 +445,7 @@ Public Structure JanusGridAdapter
 
 		' Yields visible columns in position order first, then the others when includeAll is set.
 		' Each column is added once, so Union drops nothing.
-		Return visibles.Union(Of IGridColumnAdapter)(invisibles)
+		Return visibles.Union(invisibles)
 	End Function
 
 	Public Function CreateExtraColumn(data As GridColumnData) As IGridColumnAdapter Implements IGridAdapter.CreateExtraColumn
@@ -456,24 +456,6 @@ Public Structure JanusGridAdapter
 		End If
 		col.Caption = data.Caption.Caption
 		Return col
-	End Function
-
-	Public Function GetAllRows() As IEnumerable(Of IGridRowAdapter) Implements IGridAdapter.GetAllRows
-
-		Dim a As New RowsAdapter()
-		a.Rows = Me._grid.GetRows().ToList()
-
-		Return a
-
-	End Function
-
-
-	Public Function GetSelectedRows() As IEnumerable(Of IGridRowAdapter) Implements IGridAdapter.GetSelectedRows
-		Dim grid = Me._grid
-		Dim a As RowsAdapter = New RowsAdapter()
-		' Entries with a negative RowIndex are dropped before GetRow.
-		a.Rows = grid.SelectedItems.Cast(Of GridEXSelectedItem)().[Where](Function(si) si.RowIndex >= 0).[Select](Function(si) grid.GetRow(si.RowIndex)).ToList()
-		Return a
 	End Function
 
 	Public Function IsExtraColumn(col As IGridColumnAdapter) As Boolean Implements IGridAdapter.IsExtraColumn

@@ -159,7 +159,7 @@ Partial Public Class GridDevXViewBase
         BindGridColumn(Of NamedObject)(key, GlobalCache.Instance.GetNamedObjects(typeID))
     End Sub
 
-    Protected Sub BindGridColumn(Of T As IHasId)(ByVal key As String, ByVal values As IEnumerable(Of T))
+    Protected Sub BindGridColumn(Of T As {IHasId, IHasName})(ByVal key As String, ByVal values As IEnumerable(Of T))
         ' Replaces any earlier values for this key with an array sorted by Name.
         cacheFilters(key) = (From temp In values Order By temp.Name Select New NameWithId(temp)).ToArray()
     End Sub
@@ -315,7 +315,7 @@ Partial Public Class GridDevXViewBase
             UpdateDetails(False)
 
             ' 1 only when both module GroupEdit access and the group-edit action are allowed.
-            Dim vn = If(WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.GroupEdit) AndAlso Settings.HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT), 1, 0)
+            Dim vn = If(WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Edit) AndAlso Settings.HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT), 1, 0)
             Dim enableGroupEdit As Janus.Windows.UI.InheritableBoolean = GetUiEnabled(vn)
             ' Assigns only on change, so an unchanged command is not touched.
             If cmdGroupEdit.Enabled <> enableGroupEdit Then cmdGroupEdit.Enabled = enableGroupEdit

@@ -119,10 +119,10 @@ Partial Public Class GridDevXViewBase
 
         If extCriteria IsNot Nothing Then
             Dim opt = New ExtendedConditions
-            ' Ascending and unsorted both map to Descending = False.
+            ' Ascending and unsorted both map to SortedAscending = True.
             opt.SortedColumns = extCriteria.Select(Function(gc) New WellaBex.BusinessLayer.SortedColumn With {
-                                                       .ColumnEndDataName = gc.Column.FieldName,
-                                                  .Descending = gc.SortOrder = DevExpress.Data.ColumnSortOrder.Descending}).ToArray
+                                                       .ColumnKey = gc.Column.FieldName,
+                                                  .SortedAscending = gc.SortOrder <> DevExpress.Data.ColumnSortOrder.Descending}).ToArray
             Return opt
         End If
 
@@ -363,7 +363,7 @@ Partial Public Class GridDevXViewBase
     End Property
 
     Protected Overridable Function OkToDelete(ByVal obj As Object) As Boolean
-        Return Settings.OkToDelete(obj)
+        Return BusinessLayer.Settings.OkToDelete(obj)
     End Function
 
     ''' <summary>
@@ -383,7 +383,7 @@ Partial Public Class GridDevXViewBase
             If objects IsNot Nothing AndAlso objects.Length > 0 Then
                 Dim limitTime As Date
                 ' The time budget is 30 seconds when blocking is allowed and 1 second otherwise.
-                If mode = CheckObjectStateMode.MayBlock Then
+                If mode = CheckObjectStateMode.LoadInSync Then
                     limitTime = Date.Now.AddSeconds(30)
                 Else
                     limitTime = Date.Now.AddSeconds(1)
@@ -399,7 +399,7 @@ Partial Public Class GridDevXViewBase
                         End If
                         If Date.Now > limitTime Then
                             Select Case mode
-                                Case CheckObjectStateMode.MayBlock
+                                Case CheckObjectStateMode.LoadInSync
                                     ' Shows progress as, for example, 250 of 1000 checked giving
                                     ' "250 out of 1,000 (25%)". Each OK extends the budget by one
                                     ' minute.
@@ -629,7 +629,7 @@ Partial Public Class GridDevXViewBase
                     UnselectAll()
                 Case cmdGroupEdit.Key
                     ' Group edit needs both module edit permission and the group-edit action.
-                    If WellaBexApp.HasAccessToModule(Me.ObjectTypeID, AccessPermissionLevels.Edit) AndAlso Settings.HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT) Then
+                    If WellaBexApp.HasAccessToModule(Me.ObjectTypeID, AccessPermissionLevels.Edit) AndAlso BusinessLayer.Settings.HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT) Then
                         Dim changed As Boolean
                         ' Edits are accumulated as one batch and committed when the Using block
                         ' ends. The view is reloaded only if something changed.

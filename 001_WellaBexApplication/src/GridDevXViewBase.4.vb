@@ -66,11 +66,6 @@ Partial Public Class GridDevXViewBase
         UpdateGridColumnsLayout()
     End Sub
 
-    Enum ColumnFormat
-        None
-        TimeOfDay
-    End Enum
-
     Protected Shared Sub SetFormat(ByVal column As GridColumn, ByVal customFormat As ColumnFormat)
         Select Case customFormat
             Case ColumnFormat.None
@@ -150,7 +145,7 @@ Partial Public Class GridDevXViewBase
                     If colValues Is Nothing Then
                         columnsToRemove.Add(column)
                     Else
-                        If fieldInfo.FieldInfo.FieldType = FieldType.Guid_Multichoice Then
+                        If fieldInfo.FieldInfo.FieldType = DAL.DatabaseFieldTypes.GuidArray Then
                             column.DisplayFormat.Format = New FormattableGuids.Formatter(colValues.OfType(Of FormattableGuids))
                             column.DisplayFormat.FormatType = DevExpress.Utils.FormatType.Custom
                         Else
@@ -159,12 +154,12 @@ Partial Public Class GridDevXViewBase
                     End If
                     ' BooleanUnbound keeps the default filter popup. Every other partial-match
                     ' type gets a checked list.
-                    If fieldInfo.FieldInfo.FieldType <> FieldType.BooleanUnbound Then
+                    If fieldInfo.FieldInfo.FieldType <> DAL.DatabaseFieldTypes.Boolean Then
                         column.OptionsFilter.FilterPopupMode = DevExpress.XtraGrid.Columns.FilterPopupMode.CheckedList
                     End If
                 End If
 
-                If fieldInfo.FieldInfo.FieldType = FieldType.UrlString Then
+                If fieldInfo.FieldInfo.FieldType = DAL.DatabaseFieldTypes.Link Then
                     MarkColumnAsClickable(column, ClickableMode.Url)
                 End If
             Next
@@ -357,7 +352,7 @@ Partial Public Class GridDevXViewBase
         Dim done = False
         ' Returning Nothing from a Boolean function yields False. The same applies when there is
         ' no business object.
-        If Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Modify) Then Return Nothing
+        If Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Edit) Then Return Nothing
         ' Pending changes are applied before the current item is read, so the dialog starts from
         ' stored state.
         DataProvider.ApplyChanges()
@@ -403,7 +398,7 @@ Partial Public Class GridDevXViewBase
         Focus()
     End Sub
 
-    Protected ReadOnly Property CurrentDataContext As Data.Linq.DataContext
+    Protected ReadOnly Property CurrentDataContext As System.Data.Linq.DataContext
         Get
             If _queryWrapper IsNot Nothing Then Return _queryWrapper.DataContext
             Return Nothing
@@ -438,7 +433,7 @@ Partial Public Class GridDevXViewBase
                                 ' InvalidOperationException and ArgumentException from Refresh are
                                 ' ignored. Any other failure is logged with the object's type and
                                 ' text, and the after-edit steps still run.
-                                ctx.Refresh(RefreshMode.OverwriteCurrentValues, linqObject)
+                                ctx.Refresh(System.Data.Linq.RefreshMode.OverwriteCurrentValues, linqObject)
                             Catch ex As InvalidOperationException
                                 'ignore this exception
                             Catch ex As ArgumentException
@@ -626,7 +621,7 @@ Partial Public Class GridDevXViewBase
 
     Private Sub GridEX_EditingCell(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.EditingCellEventArgs)
         ' Cell editing is cancelled without Modify permission on the module.
-        e.Cancel = Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Modify)
+        e.Cancel = Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Edit)
     End Sub
 
 
@@ -636,7 +631,7 @@ Partial Public Class GridDevXViewBase
 
 
     Private Sub GridEX_DeletingRecords(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        If DeleteSupported AndAlso CanDelete(CheckObjectStateMode.LockedAndLockedByOther).OK Then
+        If DeleteSupported AndAlso CanDelete(CheckObjectStateMode.LoadInSync).OK Then
             ' The grid's own deletion is always cancelled. When deletion is allowed, Delete() does
             ' the work.
             e.Cancel = True

@@ -51,7 +51,7 @@ Partial Public Class GridDevXViewBase
             objPtrLoader.ClearAborted()
 
             'Enumerate not loaded objects and enqueue them for loading.
-            Dim itms = From it In items Where Not it.IsBusinessObjectLoaded
+            Dim itms = From it In items Where it.HasUnloadedBusinessObject
             ' itms is a deferred query, so the loaded state is read once, while the loop runs.
             Dim cntNotLoaded As Integer = 0
             For Each it In itms
@@ -118,12 +118,11 @@ Partial Public Class GridDevXViewBase
         Return GetSelectedObjects(silent, TimeSpan.Zero)
     End Function
 
-    Public Function GetSelectedObjects(ByVal silent As Boolean, ByVal timeout As TimeSpan) As Object() _
-        Implements IDragDropObjectsProvider.GetSelectedObjects
+    Public Function GetSelectedObjects(ByVal silent As Boolean, ByVal timeout As TimeSpan) As Object()
         Return LoadSelectedObjects(silent, timeout)
     End Function
 
-    Public Overridable ReadOnly Property ObjectType() As Business.ObjectType _
+    Public Overridable ReadOnly Property ObjectType() As BusinessLayer.ObjectType _
         Implements IDragDropObjectsProvider.ObjectType
         Get
             Return Nothing
@@ -439,7 +438,7 @@ Loop_Continue:      non_sync = GridView.GetNextVisibleRow(non_sync)
     ''' and b gives Contains([Name],'a') OR Contains([Name],'b').
     ''' </summary>
     Protected Function BuildContainsCriteria(ByVal fieldName As String, ByVal values As IEnumerable(Of String)) As ColumnFilterInfo
-        Dim sb As New Text.StringBuilder()
+        Dim sb As New System.Text.StringBuilder()
         For Each s In values
             If sb.Length > 0 Then sb.Append(" OR ")
             sb.AppendFormat("Contains([{0}],{1})", fieldName, ToSearchCriteria(s))

@@ -289,7 +289,7 @@ Partial Public Class GridDevXViewBase
 
 #Region "Reloader"
 
-    Private Class Reloader
+    Partial Private Class Reloader
 
         Public grid As GridDevXViewBase
         Public items As LinqItem()
@@ -537,7 +537,7 @@ Public Structure DevXGridColumnAdapter
         End Get
     End Property
 
-    Public ReadOnly Property Key() As String
+    Public ReadOnly Property Key() As String Implements IGridColumnAdapter.Key
         Get
             Return _col.FieldName
         End Get

@@ -27,7 +27,6 @@ Imports DevExpress.XtraGrid.Views.WinExplorer
 ''' <summary>
 ''' GridDevXViewBase implements a Grid as a view
 ''' </summary>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class GridDevXViewBase
     Inherits ContentViewControl
     Implements IDragDropObjectsProvider

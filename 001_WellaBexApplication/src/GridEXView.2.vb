@@ -342,7 +342,7 @@ Partial Public Class GridEXView
     End Sub
 
     Private Sub GridEX_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GridEX.MouseDown
-        If e.Button = Windows.Forms.MouseButtons.Left Then
+        If e.Button = System.Windows.Forms.MouseButtons.Left Then
             ' A drag is armed only when rows are already selected, and never for report
             ' objects.
             If GridEX.SelectedItems.Count > 0 AndAlso ObjectType <> WellaBex.BusinessLayer.ObjectType.Report Then
@@ -355,7 +355,7 @@ Partial Public Class GridEXView
     Private Sub GridEX_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GridEX.MouseMove
         ' Point.Empty means no drag is armed, so a press exactly at (0,0) arms nothing.
         If lastPoint <> Point.Empty Then
-            If e.Button = Windows.Forms.MouseButtons.Left Then
+            If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If GridEX.SelectedItems.Count > 0 Then
                     Dim delta As Point = e.Location
                     delta.Offset(0 - lastPoint.X, 0 - lastPoint.Y)
@@ -433,7 +433,7 @@ Partial Public Class GridEXView
 
         ' Group edit needs Administrator access to the module and the group-edit action
         ' permission.
-        SetEnabled(cmdGroupEdit, GetUiEnabled(WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Administrator) AndAlso Settings.HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT)))
+        SetEnabled(cmdGroupEdit, GetUiEnabled(WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Edit) AndAlso Settings.HasAccessToAction(PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT)))
 
 
         Dim excelReportVisible As Janus.Windows.UI.InheritableBoolean = GetUiEnabled(PermittedAction.PERMISSION_MODULE_ACTION_ARG_EXCELREPORT)

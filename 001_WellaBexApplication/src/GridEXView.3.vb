@@ -186,7 +186,7 @@ Partial Public Class GridEXView
         End If
         If columns IsNot Nothing Then
             Dim cond As New WellaBex.BusinessLayer.ExtendedConditions
-            cond.SortedColumns = columns.Select(Function(k) New SortedColumn(k.Column.Key, k.Column.HeaderText, k.IsDescending)).ToArray
+            cond.SortedColumns = columns.Select(Function(k) New SortedColumn(k.Column.Key, k.SortOrder <> Janus.Windows.GridEX.SortOrder.Descending)).ToArray
             Return cond
         Else
             Return MyBase.GetExtendedConditions()
@@ -574,7 +574,7 @@ Partial Public Class GridEXView
                         If o IsNot Nothing Then
                             If TypeOf (o) Is IManageableObject Then
                                 Dim mng = DirectCast(o, IManageableObject)
-                                Dim failureReason As ManageDataFailureReason = mng.CanBeDeletedNow(CheckObjectStateMode.Delete)
+                                Dim failureReason As ManageDataFailureReason = mng.CanBeDeletedNow(CheckObjectStateMode.LoadInSync)
                                 If Not failureReason.OK Then
                                     WellaBexApp.Show(grid.ParentForm, failureReason.Reason, "Unable to delete", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                     Return False

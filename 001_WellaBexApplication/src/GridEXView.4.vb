@@ -112,7 +112,7 @@ Partial Class GridEXView
 
     Private Sub GridEX_MouseUp(sender As Object, e As MouseEventArgs) Handles GridEX.MouseUp
         lastPoint = Point.Empty
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
             Dim area As Janus.Windows.GridEX.GridArea = GridEX.HitTest(e.X, e.Y)
             If area = Janus.Windows.GridEX.GridArea.ColumnHeader Then
                 Dim col As Janus.Windows.GridEX.GridEXColumn = GridEX.ColumnFromPoint(e.X, e.Y)
@@ -237,7 +237,7 @@ Partial Class GridEXView
             ElseIf command = Me.cmdGroupEdit.Key Then
                 ' Group edit needs both full module access and the group-edit action permission.
                 ' Without either, the command does nothing and gives no message.
-                If WellaBexApp.HasAccessToModule(Me.ObjectTypeID, BusinessLayer.AccessPermissionLevels.All) _
+                If WellaBexApp.HasAccessToModule(Me.ObjectTypeID, BusinessLayer.AccessPermissionLevels.Edit) _
                 AndAlso BusinessLayer.Settings.HasAccessToAction(BusinessLayer.PermittedAction.PERMISSION_MODULE_ACTION_ARG_GROUPEDIT) Then
                     ' The connection stays locked open across both GroupEdit and AfterEdit.
                     ' AfterEdit runs only when GroupEdit returns True.

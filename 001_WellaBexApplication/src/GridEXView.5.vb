@@ -180,7 +180,7 @@ Partial Public Class GridEXView
     End Get
   End Property
 
-  Public Sub EnterSelectMode(ByVal callbackSearchSelect As System.Action(Of Object), ByVal callbackSearchStarted As WellaBex.Wcf.Interface.Action, ByVal callbackSearchFinished As WellaBex.Wcf.Interface.Action) Implements IEmbeddableSearchGrid.EnterSelectMode
+  Public Sub EnterSelectMode(ByVal callbackSearchSelect As System.Action(Of Object), ByVal callbackSearchStarted As System.Action, ByVal callbackSearchFinished As System.Action) Implements IEmbeddableSearchGrid.EnterSelectMode
     _selectModeCallback = callbackSearchSelect
     ' In select mode the filter editor is shown and the command rebar is hidden.
     FilterEditor1.Visible = True
@@ -210,13 +210,13 @@ Partial Public Class GridEXView
       Return False
     End If
 
-    If Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Change) Then
+    If Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Edit) Then
       Return False
     End If
 
     ' The connection stays locked for the whole edit, dialog included, and is released on every
     ' return path.
-    Using lockedConnection As ConnectionManager.IOpenConnection = ConnectionManager.LockOpenConnection()
+    Using lockedConnection As IDisposable = ConnectionManager.LockOpenConnection()
       Dim obj = CurrentItem
       If obj Is Nothing Then
         Return False
@@ -477,10 +477,10 @@ Partial Public Class GridEXView
 
   Protected Overrides Sub LoadRow(ByVal row As IGridRowAdapter, ByVal setValue As System.Action(Of IGridColumnAdapter, Object), ByVal forceColumns() As IGridColumnAdapter)
     ' This unwraps the Janus adapter types. Any other row adapter type fails the cast.
-    LoadRow(CType(row, JanusGridRowAdapter).Row, Sub(cell, obj) setValue(cell, obj), If(forceColumns Is Nothing, Nothing, Array.ConvertAll(Of IGridColumnAdapter, GridEXColumn)(forceColumns, Function(c) c.Inner)))
+    LoadRow(CType(row, JanusGridRowAdapter).Row, Sub(cell, obj) setValue(cell, obj), If(forceColumns Is Nothing, Nothing, Array.ConvertAll(Of IGridColumnAdapter, GridEXColumn)(forceColumns, Function(c) DirectCast(c, JanusGridColumnAdapter).Column)))
   End Sub
 
-  Private Sub LoadRow(ByVal row As GridEXRow, ByVal setValue As Action(Of GridEXCell, Object), ByVal forceColumns() As GridEXColumn)
+  Private Overloads Sub LoadRow(ByVal row As GridEXRow, ByVal setValue As Action(Of GridEXCell, Object), ByVal forceColumns() As GridEXColumn)
     Dim loadDetails As Boolean
     Try
 

@@ -226,7 +226,7 @@ Partial Public Class GridEXView
         Dim df As ILegacyDetailData = Nothing
         ' Late-bound: the row object must expose a DetailDatas property, otherwise CallByName
         ' throws.
-        For Each val In DirectCast(CallByName(GridEX.CurrentRow.DataRow, "DetailDatas", CallType.Get), IEnumerable)
+        For Each val As Object In DirectCast(CallByName(GridEX.CurrentRow.DataRow, "DetailDatas", CallType.Get), IEnumerable)
             Dim fd = DirectCast(val, IHasId)
             If fd.Id = fieldId Then
                 df = val
@@ -243,7 +243,7 @@ Partial Public Class GridEXView
         If fct = "DropDownMultiSelect" Then
             ComboBoxMulti.AutoSize = False
             e.EditControl = ComboBoxMulti
-            ComboBoxMulti.DropDownDataSource = MultiValue.GetMultiValueList(df.FieldDropDownValues)
+            ComboBoxMulti.DropDownDataSource = MultiValue.GetMultiValueList(DirectCast(df, IBusinessDetailData).FieldDropDownValues)
 
             Dim vals As New List(Of String)
             If Not String.IsNullOrEmpty(df.Data) Then
@@ -315,7 +315,7 @@ Partial Public Class GridEXView
 
     Private Sub GridEX_EditingCell(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.EditingCellEventArgs) Handles GridEX.EditingCell
         ' Cells stay read-only without Modify permission on this module.
-        e.Cancel = Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Modify)
+        e.Cancel = Not WellaBexApp.HasAccessToModule(ObjectTypeID, AccessPermissionLevels.Edit)
     End Sub
 
 #Region "Field chooser"
@@ -331,7 +331,7 @@ Partial Public Class GridEXView
     ''' after the delete checks pass.
     ''' </summary>
     Private Sub GridEX_DeletingRecords(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles GridEX.DeletingRecords
-        If Not DeleteSupported OrElse Not CanDelete(CheckObjectStateMode.Interactive).OK Then
+        If Not DeleteSupported OrElse Not CanDelete(CheckObjectStateMode.LoadInSync).OK Then
             e.Cancel = True
             Return
         End If
@@ -749,6 +749,14 @@ Partial Public Class GridEXView
     Protected Function EnterInitUi() As IDisposable
         Return GCF.ControlFlow.AsDisposable(AddressOf DoInitUi)
     End Function
+
+    ''' <summary>
+    ''' The EnterInitUi scope: entered with done False, left with done True. While it lasts, UI changes to the
+    ''' grid do not save the settings.
+    ''' </summary>
+    Private Sub DoInitUi(ByVal done As Boolean)
+        _isInitializing = Not done
+    End Sub
 
     Private Sub SaveSettingsOnUiChange()
         ' Skipped in the designer and during initialisation. A failed save is ignored, so moving

@@ -67,8 +67,8 @@ Partial Public Class ImportForm
 
         accountMappingTable2.Rows.Add(New Object() {"Description", ""})
 
-        accountMappingTable2.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Account1), ""})
-        accountMappingTable2.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Account2), ""})
+        accountMappingTable2.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.AccountType1), ""})
+        accountMappingTable2.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.AccountType2), ""})
 
         AddCustomFields(accountMappingTable2, AccountDetailFieldList.GetDetailFieldList(), Me.cmbAccountUniqueKey, Me.lblAccountUniqueKey)
 
@@ -138,8 +138,8 @@ Partial Public Class ImportForm
         contactMappingTable.Rows.Add(New Object() {"Site", ""})
         contactMappingTable.Rows.Add(New Object() {"First Name", ""})
         contactMappingTable.Rows.Add(New Object() {"Last Name", ""})
-        contactMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Contact1), ""})
-        contactMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Contact2), ""})
+        contactMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.ContactType1), ""})
+        contactMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.ContactType2), ""})
         contactMappingTable.Rows.Add(New Object() {"Title", ""})
         contactMappingTable.Rows.Add(New Object() {"Salutation", ""})
         contactMappingTable.Rows.Add(New Object() {"Email", ""})
@@ -476,11 +476,11 @@ Partial Public Class ImportForm
         ' Its hidden third column carries "Cat 1" or "Cat 2" so the row can be told apart from its
         ' user-defined label.
         If GlobalCache.Instance.GetNamedObjects(ObjectTypeID.ActivityCat1).Any Then
-            activityMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Activity1), "", "Cat 1"})
+            activityMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.TaskCategory1), "", "Cat 1"})
         End If
 
         If GlobalCache.Instance.GetNamedObjects(ObjectTypeID.ActivityCat2).Any Then
-            activityMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Activity2), "", "Cat 2"})
+            activityMappingTable.Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.TaskCategory2), "", "Cat 2"})
         End If
 
         gridActivityMapping.DataSource = activityMappingTable

@@ -554,7 +554,7 @@ Partial Public Class ImportForm
     Private Sub btnActDbFolder_Click(sender As Object, e As EventArgs) Handles btnActDbFolder.Click
         Dim dialog As New OpenFileDialog
         dialog.Filter = "ACT! Database (*.dbf)|*.dbf"
-        If (dialog.ShowDialog(Me.FindForm()) = Windows.Forms.DialogResult.OK) Then
+        If (dialog.ShowDialog(Me.FindForm()) = System.Windows.Forms.DialogResult.OK) Then
             txtActDbFolderName.Text = dialog.FileName
         End If
     End Sub

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports GCF = WellaBex.Windows.Desktop.ObjectFactories
 
 Partial Public Class ImportForm
     Inherits System.Windows.Forms.Form

@@ -48,8 +48,8 @@ Partial Public Class ImportForm
                 .Rows.Add(New Object() {"Description", ""})
                 ' The label for a user-defined field comes from configuration, so the text in
                 ' AccountField is not fixed.
-                .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.AccountUserDefined1), ""})
-                .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.AccountUserDefined2), ""})
+                .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.AccountType1), ""})
+                .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.AccountType2), ""})
 
                 ' Each account detail field is added after the fixed rows, unmapped. Its field
                 ' info is kept in SourceObj.
@@ -150,8 +150,8 @@ Partial Public Class ImportForm
             .Rows.Add(New Object() {"City", "BusinessAddressCity"})
             .Rows.Add(New Object() {"State", "BusinessAddressState"})
             .Rows.Add(New Object() {"Postal Code", "BusinessAddressPostalCode"})
-            .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.ContactUserDefined1), ""})
-            .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.ContactUserDefined2), ""})
+            .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.ContactType1), ""})
+            .Rows.Add(New Object() {UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.ContactType2), ""})
 
             ' Contact detail fields come from GlobalCache. This table has no SourceObj column, so
             ' only the field name is carried.

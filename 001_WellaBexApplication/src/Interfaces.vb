@@ -1,6 +1,10 @@
 Public Interface IContentControl
     Sub SuspendDataBinding()
     Sub ResumeDataBinding()
+    ''' <summary>
+    ''' The object the form shows or edits now (Nothing when none).
+    ''' </summary>
+    ReadOnly Property CurrentItem As Object
 End Interface
 
 Public Interface ICoordHandler
@@ -59,6 +63,7 @@ Public Interface IGridColumnAdapter
     Property Caption As String
     Property Tag As Object
     ReadOnly Property FriendlyName As String
+    ReadOnly Property Key As String
     ReadOnly Property DataMember As String
     Function NeedReloadRow() As Boolean
     ReadOnly Property DataType As Type
@@ -81,6 +86,7 @@ Public Interface IMeetingsView
     Sub ShowReadOnly(taskId As Guid)
     Sub RefreshAppointment(task As WellaBex.BusinessLayer.Task)
     Sub AfterDelete(taskId As Guid)
+    Function GetSelectedMeetings() As IEnumerable(Of WellaBex.BusinessLayer.Task)
 End Interface
 
 ''' <summary>
@@ -90,6 +96,8 @@ Friend Interface IObjectControlHost
     Sub EnsureLoadBatchInSync(list As IEnumerable(Of Object))
     Sub EnsureLoadInSync(obj As Object)
     Sub LoadRow(row As IGridRowAdapter, setValue As Action(Of IGridColumnAdapter, Object), forceColumns As IGridColumnAdapter())
+    ReadOnly Property SupportsLoadInSync As Boolean
+    ReadOnly Property ExtraFieldExporter As IExtraFieldExporter
 End Interface
 
 Public Interface IRefreshAction

@@ -153,10 +153,10 @@ Public Class ItemsEditorControl
         ' make sure the types are not duplicated
         If _displayNameUDFID <> CommonData.UserDefinedFieldId.None Then
             Dim otherField As CommonData.UserDefinedFieldId?
-            If _displayNameUDFID = CommonData.UserDefinedFieldId.UDF6 Then
-                otherField = CommonData.UserDefinedFieldId.UDF7
-            ElseIf _displayNameUDFID = CommonData.UserDefinedFieldId.UDF7 Then
-                otherField = CommonData.UserDefinedFieldId.UDF6
+            If _displayNameUDFID = CommonData.UserDefinedFieldId.TaskCategory1 Then
+                otherField = CommonData.UserDefinedFieldId.TaskCategory2
+            ElseIf _displayNameUDFID = CommonData.UserDefinedFieldId.TaskCategory2 Then
+                otherField = CommonData.UserDefinedFieldId.TaskCategory1
             End If
             If otherField IsNot Nothing Then
                 If String.Equals(WellaBex.BusinessLayer.UserFieldsHelper.GetUserDefinedValue(otherField.Value), txtTypeDisplayName.Text, StringComparison.OrdinalIgnoreCase) Then

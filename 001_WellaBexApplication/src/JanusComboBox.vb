@@ -182,6 +182,13 @@ Public Class JanusComboBox : Inherits Control
         End Get
     End Property
 
+    ''' <summary>
+    ''' The items the combo lists; each combo overrides it with its own list. A plain combo lists none.
+    ''' </summary>
+    Protected Overridable Function GetAllItems() As IComboSource
+        Return New ItemComboSource With {.Items = New NameWithId() {}}
+    End Function
+
     Private _dataSource As IComboSource
 
     Protected ReadOnly Property DataSource() As IComboSource

@@ -8,7 +8,7 @@ Public Class LeadDataControl
         If Not UIUtils.IsDevStudio Then
             Me.cmbCampaign.Items = BusinessLayer.GlobalCache.Instance.GetCampaignList().Select(Function(x) New NameWithId(x)).ToArray()
             Me.cmbPreferredContactMode.Items = New NameWithId() {BusinessLayer.Lead.CreateNameID(WellaBex.BusinessLayer.PreferredContactMode.Any), _
-            BusinessLayer.Lead.CreateNameID(WellaBex.BusinessLayer.PreferredContactMode.PhoneCall), _
+            BusinessLayer.Lead.CreateNameID(WellaBex.BusinessLayer.PreferredContactMode.Phone), _
             BusinessLayer.Lead.CreateNameID(WellaBex.BusinessLayer.PreferredContactMode.EMail), _
             BusinessLayer.Lead.CreateNameID(WellaBex.BusinessLayer.PreferredContactMode.Fax)}
 

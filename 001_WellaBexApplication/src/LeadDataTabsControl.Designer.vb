@@ -52,7 +52,7 @@ Partial Class LeadDataTabsControl
         Me.LeadAttachmentsDataTabPageControl1.BackColor = System.Drawing.Color.Transparent
         Me.LeadAttachmentsDataTabPageControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.LeadAttachmentsDataTabPageControl1.Enabled = False
-        Me.LeadAttachmentsDataTabPageControl1.ItemType = WellaBex.BusinessLayer.AttachmentType.LeadAttachment
+        Me.LeadAttachmentsDataTabPageControl1.ItemType = WellaBex.BusinessLayer.AttachmentType.VariousObject
         Me.LeadAttachmentsDataTabPageControl1.Location = New System.Drawing.Point(3, 3)
         Me.LeadAttachmentsDataTabPageControl1.Name = "LeadAttachmentsDataTabPageControl1"
         Me.LeadAttachmentsDataTabPageControl1.Size = New System.Drawing.Size(622, 155)
@@ -73,7 +73,7 @@ Partial Class LeadDataTabsControl
         Me.AttachmentsDataTabPageControl1.BackColor = System.Drawing.Color.Transparent
         Me.AttachmentsDataTabPageControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.AttachmentsDataTabPageControl1.Enabled = False
-        Me.AttachmentsDataTabPageControl1.ItemType = WellaBex.BusinessLayer.AttachmentType.LeadAttachment
+        Me.AttachmentsDataTabPageControl1.ItemType = WellaBex.BusinessLayer.AttachmentType.VariousObject
         Me.AttachmentsDataTabPageControl1.Location = New System.Drawing.Point(0, 0)
         Me.AttachmentsDataTabPageControl1.Name = "AttachmentsDataTabPageControl1"
         Me.AttachmentsDataTabPageControl1.Size = New System.Drawing.Size(628, 161)

@@ -4,7 +4,7 @@ Imports WellaBex.BusinessLayer
 ''' Shows two fixed pages, Activities and Attachments, plus user-defined custom tabs restored from
 ''' the saved layout.
 ''' </summary>
-Public Class LeadDataTabsControl : Inherits DataTabsControl
+Partial Public Class LeadDataTabsControl : Inherits DataTabsControl
 
     Private productsDataPageControl As DocumentItemsDataTabPageControl
     Private historyDataPageControl As ContactHistoryActivitiesDataTabPageControl
@@ -13,26 +13,6 @@ Public Class LeadDataTabsControl : Inherits DataTabsControl
         MyBase.New()
         InitializeComponent()
     End Sub
-
-    <DebuggerStepThrough()> _
-    Protected Overrides Function EnumeratePageControls(ByVal type As PageControlType) As IEnumerable(Of DataTabPageControl)
-        ' Controls placed before the tab strip count only if they are DataTabPageControls that
-        ' support the requested type; all others are skipped.
-        Return _
-            From c As Control In ControlsPriorToTabs
-            Let pc As DataTabPageControl = TryCast(c, DataTabPageControl)
-            Where pc IsNot Nothing AndAlso pc.SupportsType(type)
-            Select pc
-    End Function
-
-    <DebuggerStepThrough()> _
-    Protected Overrides Function EnumerateDynamicPages() As IEnumerable(Of Janus.Windows.UI.Tab.UITabPage)
-        ' Every page except the two fixed ones counts as dynamic, so a new fixed page must be
-        ' excluded here too.
-        Return _
-            From p As Janus.Windows.UI.Tab.UITabPage In contentTabs.TabPages
-            Where p IsNot attachmentsTabPage AndAlso p IsNot historyTabPage
-    End Function
 
     Protected Overrides Sub BindDataTabs()
         MyBase.BindDataTabs()

@@ -3,7 +3,6 @@ Imports CA = System.Configuration
 Imports WellaBex.BusinessLayer
 Imports System.Linq
 Imports WellaBex.CommonData.DataManagement
-Imports GCF = WellaBex.Windows.Desktop.GlobalConfigurationFramework
 Imports JanusP = WellaBex.WinControls.JanusPublics
 
 ''' <summary>

@@ -113,7 +113,7 @@ Public Class LeadsDataForm
     Protected Overrides Function CanEditCurrentItem() As Boolean
         ' Without insert-form access to the lead module, the item is treated as Nothing and
         ' editing is refused.
-        Dim item As Lead = If(WellaBexApp.HasAccessToModule(ObjectTypeID.LeadID, AccessPermissionLevels.InsertForm), DirectCast(CurrentItem, Lead), Nothing)
+        Dim item As Lead = If(WellaBexApp.HasAccessToModule(ObjectTypeID.LeadID, AccessPermissionLevels.Edit), DirectCast(CurrentItem, Lead), Nothing)
 
         If item IsNot Nothing Then
             ' Outside advanced search, an existing lead is editable only when Settings.IsOwner

@@ -5,6 +5,13 @@ Imports System.Data.Linq
 Public Class LeadsDataProvider
   : Inherits DataProvider(Of Lead)
 
+  ''' <summary>
+  ''' isLinq: the provider feeds a LINQ query (DevX view) rather than a loaded list.
+  ''' </summary>
+  Public Sub New(ByVal isLinq As Boolean)
+    MyBase.New(New DataProviderArgs With {.IsLinq = isLinq})
+  End Sub
+
 #Region "Support extensions"
   Friend WithEvents mInnerDP As Leads
 
@@ -83,7 +90,7 @@ Public Class LeadsDataProvider
       If TypeOf LookupObject Is Leads.FindLeadsCriteria Then
         mInnerDP = Leads.GetLeads(TryCast(LookupObject, Leads.FindLeadsCriteria))
       ElseIf TypeOf LookupObject Is LeadSearchInfo Then
-        mInnerDP = Leads.GetLeads(TryCast(LookupObject, LeadSearchInfo), Nothing)
+        mInnerDP = Leads.GetLeads(DirectCast(LookupObject, LeadSearchInfo), Nothing)
       Else
         mInnerDP = Leads.GetLeads
       End If

@@ -13,7 +13,6 @@ Partial Public Class LeadsDevXGridView
 
     Public Sub New()
         InitializeComponent()
-        AddHandler commandManager.CommandClick, AddressOf commandManager_CommandClick
     End Sub
 
     Friend Overrides Function GetDataEditForm() As DataForm
@@ -237,11 +236,11 @@ Partial Public Class LeadsDevXGridView
                         Dim cfListData() As String
 
                         Select Case UserFieldsHelper.DatabaseFieldMatchRule(dd)
-                            Case UserDefinedFieldMatchRule.And
+                            Case UserDefinedFieldMatchRule.ContainsAny
                                 ' Splitting on both CR and LF with RemoveEmptyEntries turns each
                                 ' line into one piece.
                                 cfListData = cfData.Split(Environment.NewLine.ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
-                            Case UserDefinedFieldMatchRule.Or
+                            Case UserDefinedFieldMatchRule.Contains
                                 ' The comma split keeps spaces. "a, b" gives "a" and " b", and the
                                 ' second piece must match including its leading space.
                                 cfListData = cfData.Split(","c)

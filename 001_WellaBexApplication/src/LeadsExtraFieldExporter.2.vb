@@ -14,6 +14,6 @@ Imports GCF.Core
 ''' <summary>
 ''' Adds nothing to ExtraFieldExporterBase, so leads exports keep the base behaviour.
 ''' </summary>
-Friend Class LeadsExtraFieldExporter
+Partial Friend Class LeadsExtraFieldExporter
     Inherits ExtraFieldExporterBase
 End Class

@@ -6,12 +6,12 @@ Imports WellaBex.Application.MetadataBindings
 ''' <summary>
 '''Exports the Leads extra fields (Notes).
 ''' </summary>
-Friend Class LeadsExtraFieldExporter
+Partial Friend Class LeadsExtraFieldExporter
     Inherits ExtraFieldExporterBase
 
 
     Public Overrides Iterator Function ExtraFields() As System.Collections.Generic.IEnumerable(Of GridColumnData)
-        Yield New GridColumnData (Constants.Field_Notes, "Notes",  "Notes", Nothing)
+        Yield New GridColumnData("Notes", New FieldCaption("Notes"))
     End Function
 
     Protected Overrides Function ConvertExtraFieldInner(o As Object, ByVal [field] As IGridColumnAdapter, ByVal reportInfo As ReportExportInfo) As Object

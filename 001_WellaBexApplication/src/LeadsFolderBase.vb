@@ -56,7 +56,7 @@ Public Class LeadsFolderBase
                If dlgRes Then
                    ' Called after the form is disposed, so the provider receives the refreshed
                    ' lead rather than the dialog's copy.
-                   obj.Refresh()
+                   obj.Refresh(Nothing)
 
                    AppendToDataProvider(obj)
                    Return False

@@ -36,9 +36,9 @@ Friend Class LinqPredicateBuilder(Of T)
       ' Overwrite values are newline-separated lists and Union values are comma-separated; any
       ' other rule matches exactly, preferring date, then numeric, then text.
       Select Case BusinessLayer.UserFieldsHelper.DatabaseFieldMatchRule(field)
-        Case CommonData.UserDefinedFieldMatchRule.MatchRule_Overwrite
+        Case CommonData.UserDefinedFieldMatchRule.ContainsAny
           delimiter = Environment.NewLine
-        Case CommonData.UserDefinedFieldMatchRule.MatchRule_Union
+        Case CommonData.UserDefinedFieldMatchRule.Contains
           delimiter = ","
         Case Else
           delimiter = Nothing

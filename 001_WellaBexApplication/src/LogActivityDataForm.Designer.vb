@@ -255,7 +255,7 @@ Partial Class LogActivityDataForm
         Me.AttachmentsDataTabPageControl1.BackColor = System.Drawing.Color.Transparent
         Me.AttachmentsDataTabPageControl1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.AttachmentsDataTabPageControl1.Enabled = False
-        Me.AttachmentsDataTabPageControl1.ItemType = WellaBex.BusinessLayer.AttachmentType.Either
+        Me.AttachmentsDataTabPageControl1.ItemType = WellaBex.BusinessLayer.AttachmentType.VariousObject
         Me.AttachmentsDataTabPageControl1.Location = New System.Drawing.Point(0, 13)
         Me.AttachmentsDataTabPageControl1.Name = "AttachmentsDataTabPageControl1"
         Me.AttachmentsDataTabPageControl1.Size = New System.Drawing.Size(350, 93)

@@ -125,7 +125,7 @@ Public Class LogActivityDataForm
                 lblAppCreated.Visible = True
                 ' Only saved activities that have a contact go through the ownership check. New
                 ' activities and ones without a contact stay editable.
-                If Not value.IsNew AndAlso value.ContactId <> Guid.Empty AndAlso Not Settings.IsOwner(GlobalCache.Instance.FetchContact(value), OwnershipMode.ReadOnly) Then
+                If Not value.IsNew AndAlso value.ContactId <> Guid.Empty AndAlso Not Settings.IsOwner(GlobalCache.Instance.FetchContact(value), OwnershipMode.Edit) Then
                     AllowEdit = False
                 End If
 
@@ -208,7 +208,7 @@ Public Class LogActivityDataForm
         Else
             ' btnOK carries DialogResult.OK, so clearing the result keeps the dialog open while
             ' fields are invalid.
-            Me.DialogResult = Windows.Forms.DialogResult.None
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
         End If
     End Sub
 

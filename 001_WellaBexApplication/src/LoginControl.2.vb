@@ -1,10 +1,9 @@
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class LoginControl
     Inherits SafeUserControl
 
 #Region "CreateDbWorker"
 
-    Public Class CreateDbWorker
+    Partial Public Class CreateDbWorker
 
         ''' <summary>
         ''' Yields the model-based handler first, only when the registry holds a non-blank

@@ -15,7 +15,7 @@ Imports Microsoft.Win32
 
 
 
-Public Class LoginControl
+Partial Public Class LoginControl
     Private isLocked As Boolean
     Public isCollapsed As Boolean = False
     Private _localDatabaseDbName As DbName
@@ -186,6 +186,14 @@ Public Class LoginControl
 
     Private serverExpanded As Boolean = False
 
+    ''' <summary>
+    ''' Starts the local database engine behind a wait dialog (a first start can take a while), before the local
+    ''' database is read.
+    ''' </summary>
+    Private Sub StartEngineUI()
+        ActionHelper.ShowWaitAndRun("Starting the local database engine...", Me.ParentForm, New Action(AddressOf DatabaseHelperInstance.DbEngineHandler.StartEngine))
+    End Sub
+
     Private Function TryExpandServer() As Boolean
 
         StartEngineUI()
@@ -204,7 +212,7 @@ Public Class LoginControl
             Catch appException As ApplicationException
                 WellaBexApp.Show(appException.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
-            Catch notifyUserException As Exceptions.NotifyUserException
+            Catch notifyUserException As NotifyUserException
                 WellaBexApp.ShowEx(notifyUserException)
                 Return False
             Catch ex As SqlConnectionException
@@ -387,7 +395,7 @@ Public Class LoginControl
 
                         InsertLocalDatabaseSettings(ldi)
                         Instance.LocalDbInfo = ldi
-                        Settings.SetLocalDatabase(targetDb)
+                        BusinessLayer.Settings.SetLocalDatabase(targetDb)
                         Instance.UpdateDatabaseHelper()
 
                         ' The attachments folder is emptied by deleting and recreating it.
@@ -433,7 +441,7 @@ Public Class LoginControl
                 End If
             Next
             ' This repeats the switch for the path where no database was created in the loop.
-            Settings.SetLocalDatabase(targetDb)
+            BusinessLayer.Settings.SetLocalDatabase(targetDb)
             Instance.UpdateDatabaseHelper()
 
             ParentForm.Hide()
@@ -481,7 +489,7 @@ Public Class LoginControl
 
 
 #Region "Local COM object utilities"
-    Public Class CreateDbWorker
+    Partial Public Class CreateDbWorker
 
         Public ReadOnly Property TargetLocalDb As DbName
             Get
@@ -493,11 +501,11 @@ Public Class LoginControl
 
         Private created As Boolean = False
         Private ReadOnly _serverCredentials As LogOnCredentials
-        Private ReadOnly _dbFactory As IDbLoaderFactory
+        Private ReadOnly _dbFactory As DataLayer.IDbLoaderFactory
 
         Public Sub New(ByVal dbName As DbName, ByVal createDb As Boolean, ByVal serverCredentials As LogOnCredentials)
             Me.localDatabaseDbName = dbName
-            _dbFactory = DatabaseHelperInstance.GetFactory(localDatabaseDbName)
+            _dbFactory = DataLayer.DatabaseHelper.DbFactory.GetFactory(localDatabaseDbName)
 
             Me._createDb = createDb
             Me._serverCredentials = serverCredentials
@@ -509,7 +517,7 @@ Public Class LoginControl
             End Get
         End Property
 
-        Public ReadOnly Property DbFactory As IDbLoaderFactory
+        Public ReadOnly Property DbFactory As DataLayer.IDbLoaderFactory
             Get
                 Return _dbFactory
             End Get

@@ -351,7 +351,7 @@ Partial Public Class MainForm
             End Get
         End Property
 
-        Public Event Disposed As EventHandler
+        Public Event Disposed As EventHandler Implements ILongRunningStatus.Disposed
 
         Public Sub New(ByVal message As String)
             _message = message

@@ -85,7 +85,7 @@ Partial Public Class MainForm
                 If accountList.ContainsKey(accountName) Then
                     _accountID = accountList(accountName)
                 Else
-                    Dim actualAccount = Account.GetAccount(accountName)
+                    Dim actualAccount = Account.GetAccount(accountName, Guid.Empty)
                     If actualAccount Is Nothing Then
                         actualAccount = Account.NewAccount()
                         actualAccount.CoreName = accountText
@@ -223,7 +223,7 @@ FoundExistingContact:
                 Loop
             End If
             Try
-                Using Process.Start(target)
+                Using System.Diagnostics.Process.Start(target)
                 End Using
             Catch ex As Exception
                 Throw New NotifyUserException(String.Format("Unable to open file {0}: {1}. Please check if requested application has active dialog box; you may need to restart that application or reboot your machine.", target, ex.Message), ex)

@@ -55,7 +55,7 @@ Partial Public Class MainForm
     ''' Deferred: each reader opens only when enumeration reaches it, and Using disposes it before
     ''' the next one opens, even if the caller stops early.
     ''' </summary>
-    Private Shared Iterator Function GetScripts(ByVal name As String) As IEnumerable(Of String)
+    Private Shared Iterator Function CollectScriptsFromFileName(ByVal name As String) As IEnumerable(Of String)
         For Each reader As StreamReader In GetScriptReaders(name)
             Using reader
                 For Each script As String In CollectScriptsFromReader(reader)

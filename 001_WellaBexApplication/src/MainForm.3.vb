@@ -316,7 +316,7 @@ Partial Public Class MainForm
                         cmb.Height = (Me.Font.Height + 4)
                         cmb.Padding = New Padding(3)
                         cmb.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007
-                        cmb.ComboStyle = ComboStyle.DropDownList
+                        cmb.ComboStyle = Janus.Windows.EditControls.ComboStyle.DropDownList
                         cmb.UseThemes = True
                         cmb.Dock = DockStyle.Top
                         cmb.Tag = "ViewOption"
@@ -347,9 +347,9 @@ Partial Public Class MainForm
                         ' Activities managers may pick any user. Everyone else picks only from
                         ' users in their own scope.
                         If WellaBexApp.IsActivitiesManager Then
-                            _activitiesUserControl.InnerCombo.ShowUsersMode = WinControls.ShowUsersMode.Everyone
+                            _activitiesUserControl.InnerCombo.ShowUsersMode = ShowUsersMode.Everyone
                         Else
-                            _activitiesUserControl.InnerCombo.ShowUsersMode = WinControls.ShowUsersMode.MyScope
+                            _activitiesUserControl.InnerCombo.ShowUsersMode = ShowUsersMode.MyScope
                         End If
 
                         _activitiesUserControl.InnerCombo.FillObjects()
@@ -371,7 +371,7 @@ Partial Public Class MainForm
                             box.Dock = DockStyle.Top
                             box.Height = Me.Font.Height + 4
                             box.Padding = New Padding(3)
-                            box.ComboStyle = ComboStyle.DropDownList
+                            box.ComboStyle = Janus.Windows.EditControls.ComboStyle.DropDownList
                             box.Combo.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007
                             box.Combo.UseThemes = False
                             .Controls.Add(box)

@@ -9,7 +9,7 @@ Imports WellaBex.WinControls.Reporting
 Imports System.Xml.Serialization
 Imports System.IO
 Imports WellaBex.WinControls.Skins
-Imports WellaBex.Integration.OutlookSync
+Imports WellaBex.Integration.Outlook.OutlookSync
 
 ''' <summary>
 ''' This contains the userinterface implementation for CRM
@@ -38,7 +38,7 @@ Partial Public Class MainForm
                 Select Case e.Command.Key
 
                     Case cmdOpenSpellcheckDictionaries.Key
-                        WellaBexApp.OpenLink(Dictionaries.DictionaryManager.RootFolder)
+                        WellaBexApp.OpenLink(DictionaryManager.RootFolder)
                         Return
 
                     Case cmdReleaseNotes.Key
@@ -194,7 +194,7 @@ Partial Public Class MainForm
                         ElseIf WellaBexApp.Show(String.Format("Mark {0:#,##0} object(s) as NEWLY UPDATED? They will be uploaded during next synchronization and will win sync conflicts if you synchronize immediately", lsFiltered.Count), _
                                                 MessageBoxButtons.OKCancel, _
                                                 MessageBoxIcon.Question, _
-                                                MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.OK Then
+                                                MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.OK Then
 
                             For Each cs As IClaritySaveable In lsFiltered
                                 ' The update is solidified before saving so the saved object
@@ -418,7 +418,7 @@ Partial Public Class MainForm
                         Return
 
                     Case cmdImportPackage.Key
-                        If openPackageDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                        If openPackageDialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                             If ConnectionManager.RunSqlPackageFile(openPackageDialog.FileName) Then
                                 WellaBexApp.Show("Import successful")
                             Else
@@ -509,16 +509,14 @@ Partial Public Class MainForm
 
                         Using host As IDialogHost(Of ISelectIcon) = SkinFactory.Instance.CreateDialogHost(Of ISelectIcon)()
                             host.Skin.ShowReports(icons.ToArray)
-                            If CType(host, IFormHost).Form.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                            If CType(host, IFormHost).Form.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 
-                                ' The picker hands back only the chosen icon image, so the
-                                ' entry is found by reference identity of its Icon object. If
-                                ' two entries share one image instance, the first of them is
-                                ' taken. If nothing matches, fi is Nothing and the command
-                                ' ends without a report.
+                                ' The picker hands back the chosen entry's Id, which is its
+                                ' SourceFile. If nothing matches, fi is Nothing and the
+                                ' command ends without a report.
                                 Dim fi As FileReportingIconInfo = icons.Find( _
                                     Function(ic As FileReportingIconInfo) _
-                                        CObj(ic.Icon) Is CObj(host.Skin.SelectedIcon))
+                                        ic.SourceFile = host.Skin.SelectedId)
                                 If fi Is basic Then
                                     Using RsAccounts As New BaseReportForm
                                         RsAccounts.Handler = New PipelineReportingHandler
@@ -562,7 +560,7 @@ Partial Public Class MainForm
                                                 ' Cancelling the parameter dialog abandons the whole
                                                 ' report. The enclosing Using blocks still dispose
                                                 ' on Exit Sub.
-                                                If CType(parameters, IFormHost).Form.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+                                                If CType(parameters, IFormHost).Form.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then
                                                     Exit Sub
                                                 End If
 
@@ -587,7 +585,7 @@ Partial Public Class MainForm
                                                                 GetType(DictPair()) _
                                                                 )
                                                         x.Serialize(wrt, (From kvp As KeyValuePair(Of String, String) In fi.Values _
-                                                                          Select New DictPair With {.Name = kvp.Key, .Value = kvp.Value}).ToArray)
+                                                                          Select New DictPair With {.Key = kvp.Key, .Value = kvp.Value}).ToArray)
                                                     End Using
                                                 Catch
                                                     'Ignore
@@ -751,6 +749,54 @@ Partial Public Class MainForm
             WellaBexApp.ShowEx(ex)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Whether the main window's command with this key may run now. The code enables and shows a
+    ''' command on the command itself (cmdNewItem, cmdDelete, ...) or on one of its places in a menu
+    ''' or toolbar (cmdSave1): a place set to True or False decides for itself, a place left at
+    ''' Default follows the command. The command is available when one of its places is enabled
+    ''' and visible. Nothing when the main command manager holds no command with this key.
+    ''' </summary>
+    Private Function IsCommandAvailable(ByVal key As String) As Boolean?
+        If String.IsNullOrEmpty(key) OrElse Not commandManager.Commands.Contains(key) Then
+            Return Nothing
+        End If
+
+        Dim command As UICommand = commandManager.Commands(key)
+        Dim places As New List(Of UICommand)
+        For Each bar As UICommandBar In commandManager.CommandBars
+            CollectCommandPlaces(bar.Commands, key, places)
+        Next
+        For Each menu As UICommand In commandManager.Commands
+            CollectCommandPlaces(menu.Commands, key, places)
+        Next
+        If places.Count = 0 Then
+            places.Add(command)
+        End If
+
+        For Each place As UICommand In places
+            If IsStateOn(place.Enabled, command.Enabled) AndAlso IsStateOn(place.Visible, command.Visible) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Private Shared Sub CollectCommandPlaces(ByVal commands As UICommandCollection, ByVal key As String, ByVal places As List(Of UICommand))
+        For Each place As UICommand In commands
+            If place.Key = key Then
+                places.Add(place)
+            End If
+            CollectCommandPlaces(place.Commands, key, places)
+        Next
+    End Sub
+
+    Private Shared Function IsStateOn(ByVal own As Janus.Windows.UI.InheritableBoolean, ByVal inherited As Janus.Windows.UI.InheritableBoolean) As Boolean
+        If own = Janus.Windows.UI.InheritableBoolean.Default Then
+            own = inherited
+        End If
+        Return own <> Janus.Windows.UI.InheritableBoolean.False
+    End Function
 
 #End Region
 

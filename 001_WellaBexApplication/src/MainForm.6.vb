@@ -1,5 +1,6 @@
 Imports System.Threading
 Imports Csla
+Imports WellaBex.DataLayer
 Imports GCF.ControlFlow
 
 Imports Janus.Windows.UI
@@ -116,9 +117,9 @@ Partial Public Class MainForm
   ''' The hidden grid is created on first use and serves only as a source of the current theme's
   ''' grid colours. Any mode or context not handled below returns Color.Empty.
   ''' </summary>
-  Public Function GetControlColor(ByVal mode As WinControls.ControlColorMode, ByVal context As WinControls.ControlColorContext) As System.Drawing.Color
+  Public Function GetControlColor(ByVal mode As ControlColorMode, ByVal context As ControlColorContext) As System.Drawing.Color
     If modelGrid Is Nothing Then
-      modelGrid = New SafeGridEX
+      modelGrid = New WinControls.SafeGridEX
       VisualStyleManager.AddControl(modelGrid, False)
     End If
 
@@ -332,7 +333,7 @@ Partial Public Class MainForm
   End Sub
 #End Region
 
-  Private dictAttachmentGrids As Dictionary(Of String, Grid)
+  Private dictAttachmentGrids As Dictionary(Of String, Janus.Windows.GridEX.GridEX)
 
 #Region "Enter, Leave"
   Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -520,7 +521,7 @@ Partial Public Class MainForm
 
     ' Create the "Default" color scheme.
     defaultColorScheme = New JanusColorScheme("Default")
-    defaultColorScheme.VisualStyle = VisualStyle.Office2007
+    defaultColorScheme.VisualStyle = Janus.Windows.Common.VisualStyle.Office2007
     defaultColorScheme.UseThemes = True
     defaultColorScheme.Office2007ColorScheme = Office2007ColorScheme.Default
 

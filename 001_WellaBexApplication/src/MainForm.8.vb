@@ -5,11 +5,13 @@ Imports System.Data.SqlClient
 Imports System.ComponentModel
 Imports System.Text.RegularExpressions
 Imports WellaBex.BusinessLayer
+Imports Settings = WellaBex.BusinessLayer.Settings
 Imports WellaBex.BusinessLayer.Services
 Imports WellaBex.CommonData
 Imports WellaBex.Excel.Reporting
 Imports WellaBex.Integration.OutlookSync
 Imports WellaBex.LocalDb
+Imports WellaBex.DataLayer
 Imports WellaBex.Wcf.Interface
 Imports WellaBex.WinControls.DevExpress.ExceptionHandling
 

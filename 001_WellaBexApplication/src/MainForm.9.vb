@@ -32,8 +32,6 @@ Partial Public Class MainForm
     Private _updateFolderAfterForecastChanged As Boolean = True
     Private ReadOnly hashInstrumentationStatuses As New Dictionary(Of IInstrumentation, String)
 
-    Public Property CurrentContentView As ContentViewControl
-
     ''' <summary>
     ''' Rebinds the forecast grid to the empty user followed by the owned users who are not audit
     ''' managers, then tries to reselect the previous user. Returns that user's id when it is still
@@ -158,7 +156,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Public ReadOnly Property CurrentItem As Object
+    Public ReadOnly Property CurrentItem As Object Implements IContentControl.CurrentItem
         Get
             If CurrentContentView IsNot Nothing Then
                 Return CurrentContentView.CurrentItem
@@ -284,7 +282,7 @@ Partial Public Class MainForm
                         ' sync already in progress still postpones the next attempt by a full
                         ' interval.
                         My.Settings.OutlookSyncLastTime = DateTime.Now
-                        Dim syncDialog As IFormDialog = frmOutlookSync.Instance
+                        Dim syncDialog As IOutlookSyncFormDialog = frmOutlookSync.Instance
                         If Not syncDialog.IsRunning Then
                             syncDialog.DoShow(Me, Not syncDialog.IsSuspended)
                         Else
@@ -346,12 +344,26 @@ Partial Public Class MainForm
         End Try
     End Sub
 
+    Private Sub MainForm_DragOver(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragOver
+        ' Only Outlook items, which arrive as a FileGroupDescriptor, are offered Copy.
+        If e.Data.GetDataPresent("FileGroupDescriptor") Then
+            e.Effect = DragDropEffects.Copy
+        End If
+    End Sub
+
+    Private Sub MainForm_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragDrop
+        ' The timer imports Outlook's selection once Outlook's drag operation has returned.
+        If e.Data.GetDataPresent("FileGroupDescriptor") Then
+            tmrRunDragDrop.Enabled = True
+        End If
+    End Sub
+
     Private Sub tmrRunDragDrop_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrRunDragDrop.Tick
         ' Disabled first so each scheduling imports the Outlook selection only once.
         tmrRunDragDrop.Enabled = False
         Dim worker As ConvertOutlookMessageToActivityWorker = Nothing
         GCF.GetService(Of ConvertOutlookMessageToActivityWorker)(worker)
-        worker.AutoCreateContact = ImportOutlookItemCreateContactMode.Ask
+        worker.AutoCreateContact = ImportOutlookItemCreateContactMode.AskUser
         WellaBexApp.GetOutlookSelectedMessages(Nothing, worker)
     End Sub
 
@@ -577,7 +589,7 @@ Partial Public Class MainForm
                                     End If
                                 End If
 
-                                Dim address As ContactAddress = currentLead.Address
+                                Dim address As ContactAddress = currentLead.DefaultAddress
 
                                 value = UIUtils.GetStr(row, "Address1", 64)
                                 If Not String.IsNullOrEmpty(value) Then
@@ -622,7 +634,7 @@ Partial Public Class MainForm
                                 End If
                                 ' Address fields are collected on the local address and written
                                 ' back through the property in one assignment.
-                                currentLead.Address = address
+                                currentLead.DefaultAddress = address
 
                                 value = UIUtils.GetStr(row, "Website", 255)
                                 If Not String.IsNullOrEmpty(value) Then

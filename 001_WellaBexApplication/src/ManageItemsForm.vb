@@ -5,7 +5,7 @@ Imports Janus.Windows.UI.CommandBars
 ''' <summary>
 ''' Form for managing items
 ''' </summary>
-Public Class ManageItemsForm
+Partial Public Class ManageItemsForm
 
     Private _groups As ItemGroups
 

@@ -7,7 +7,6 @@ Imports DevExpress.XtraScheduler
 Imports GCF.ServiceModel
 Imports GCF.Core
 Imports WellaBex.BusinessLayer.Services
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class MeetingsDevXScheduleView
     Inherits ScheduleDevXView
     Implements IMeetingsView

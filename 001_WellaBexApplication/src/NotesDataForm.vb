@@ -21,8 +21,8 @@ Public Class NotesDataForm
         ' Whitespace-only text counts as empty and is rejected.
         If String.IsNullOrWhiteSpace(Me.NoteDataControl1.txtNote.Text) Then
             WellaBexApp.Show(Me, "Please enter a note.", _
-                                Windows.Forms.MessageBoxButtons.OK, _
-                                Windows.Forms.MessageBoxIcon.Error)
+                                System.Windows.Forms.MessageBoxButtons.OK, _
+                                System.Windows.Forms.MessageBoxIcon.Error)
             Return False
         End If
 

@@ -1,6 +1,7 @@
 Imports WellaBex.CommonData.Interfaces
 Imports WellaBex.Windows.Desktop.ObjectFactories
 Imports System.Windows.Forms
+Imports WellaBex.DataLayer
 
 Public Class OpenLocalDatabaseDialog
 

@@ -63,7 +63,7 @@ Public Class OpenMergeTemplateDialog
 
     Private Sub lvReports_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvTemplates.DoubleClick
         If Me.lvTemplates.SelectedItems.Count > 0 Then
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If
     End Sub
@@ -134,7 +134,7 @@ Public Class OpenMergeTemplateDialog
 
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         Using oForm As New SaveMergeTemplateDialog
-            If oForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            If oForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 cbForm.CreateAndOpenNewMailMergeTemplate(oForm.FileName)
             End If
         End Using

@@ -11,7 +11,7 @@ Imports DevExpress.Utils
 ''' <summary>
 ''' Adds nothing to ExtraFieldExporterBase, so opportunity exports use the base behaviour.
 ''' </summary>
-Friend Class OpportunitiesExtraFieldsExporter
+Partial Friend Class OpportunitiesExtraFieldsExporter
     Inherits ExtraFieldExporterBase
 
 

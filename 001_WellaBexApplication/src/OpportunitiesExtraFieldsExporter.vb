@@ -1,4 +1,4 @@
-Friend Class OpportunitiesExtraFieldsExporter
+Partial Friend Class OpportunitiesExtraFieldsExporter
     Inherits ExtraFieldExporterBase
 
     Protected Overrides Function ConvertExtraFieldInner(ByVal o As Object, ByVal field As IGridColumnAdapter, ByVal exportInfo As ReportExportInfo) As Object

@@ -123,7 +123,7 @@ Public Class OpportunitiesGridEXView
                 If uiObject IsNot Nothing Then
                     ' One row the user does not own aborts the whole group edit before any object
                     ' is touched, so the edit never applies to only part of the selection.
-                    If Not Settings.IsOwner(uiObject) Then
+                    If Not Settings.IsOwner(uiObject, CommonData.DataManagement.OwnershipMode.Edit) Then
                         WellaBexApp.Show(String.Format("You do not have access to edit opportunity #{0}", uiObject.Title))
                         Return False
                     End If

@@ -150,7 +150,7 @@ Partial Class OpportunityDataTabsControl
         Me.NotesDataTabPageControl1.Enabled = False
         Me.NotesDataTabPageControl1.Location = New System.Drawing.Point(3, 3)
         Me.NotesDataTabPageControl1.Name = "NotesDataTabPageControl1"
-        Me.NotesDataTabPageControl1.NoteType = WellaBex.BusinessLayer.NoteType.OpportunityNote
+        Me.NotesDataTabPageControl1.NoteType = WellaBex.Application.NoteType.OpportunityNote
         Me.NotesDataTabPageControl1.Size = New System.Drawing.Size(628, 178)
         Me.NotesDataTabPageControl1.TabIndex = 0
         '

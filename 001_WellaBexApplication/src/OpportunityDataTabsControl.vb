@@ -7,7 +7,7 @@ Imports Janus.Windows.UI.Tab
 ''' Tab strip for one opportunity. Pages are bound to the record, some are filled lazily, and custom
 ''' tabs are named from the tab list.
 ''' </summary>
-Public Class OpportunityDataTabsControl
+Partial Public Class OpportunityDataTabsControl
     Inherits DataTabsControl
 
     Public Sub New()
@@ -17,28 +17,6 @@ Public Class OpportunityDataTabsControl
     Private relationshipsDataPageControl1 As RelationshipDataPageControl
     Private productsDataPageControl As DocumentItemsDataTabPageControl
     Private historyDataPageControl As ContactHistoryActivitiesDataTabPageControl
-
-    ''' <summary>
-    ''' The type argument is ignored, and every call yields the same eleven designer controls.
-    ''' </summary>
-    Protected Overrides Iterator Function EnumeratePageControls(ByVal type As PageControlType) As IEnumerable(Of DataTabPageControl)
-        Yield OptionDataTabPageControl1
-        Yield NotesDataTabPageControl1
-        Yield OpportunityAttachmentsDataTabPageControl1
-        Yield DecisionTeamMembersDataTabPageControl1
-        Yield ChangeDriversDataTabPageControl1
-        Yield DecisionCriteriasDataTabPageControl1
-        Yield CompetitorEvalutionsDataTabPageControl1
-        Yield DecProcessesDataTabPageControl1
-        Yield AppProcessesDataTabPageControl1
-        Yield CloseStepsDataTabPageControl1
-        Yield UniqueAdvDataTabPageControl1
-    End Function
-
-    Protected Overrides Iterator Function EnumerateDynamicPages() As IEnumerable(Of UITabPage)
-        Yield relationshipsTabPage
-        Yield historyTabPage
-    End Function
 
     Protected Overrides Sub BindDataTabs()
         MyBase.BindDataTabs()

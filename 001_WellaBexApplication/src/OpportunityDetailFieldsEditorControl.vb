@@ -41,7 +41,7 @@ Public Class OpportunityDetailFieldsEditorControl
             If ccf.ShowDialog() = DialogResult.OK Then
                 ' Saving the field and adding its show row happen under one locked open
                 ' connection.
-                Using New ConnectionManager.DatabaseHelperInstance.LockOpenConnection
+                Using ConnectionManager.DatabaseHelperInstance.LockOpenConnection()
                     Dim detailField = OpportunityDetailField.NewOpportunityDetailField
                     ccf.UpdateObject(detailField)
                     detailField.Save()
@@ -67,7 +67,7 @@ Public Class OpportunityDetailFieldsEditorControl
             detailField = OpportunityDetailField.GetOpportunityDetailField(CType(obj, OpportunityDetailFieldInfo).DetailFieldId)
             ccf.InitFromObject(detailField)
             If ccf.ShowDialog() = DialogResult.OK Then
-                Using New ConnectionManager.DatabaseHelperInstance.LockOpenConnection
+                Using ConnectionManager.DatabaseHelperInstance.LockOpenConnection()
                     ccf.UpdateObject(detailField)
                     detailField.Save()
                     BindDetailFields()

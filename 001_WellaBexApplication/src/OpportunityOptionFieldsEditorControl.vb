@@ -67,7 +67,7 @@ Public Class OpportunityOptionFieldsEditorControl
         customFieldsForm.InitFromObject(option_field)
         If customFieldsForm.ShowDialog() = DialogResult.OK Then
             ' Saving and rebinding happen under one locked open connection.
-            Using New ConnectionManager.DatabaseHelperInstance.LockOpenConnection
+            Using ConnectionManager.DatabaseHelperInstance.LockOpenConnection()
                 customFieldsForm.UpdateObject(option_field)
                 option_field.Save()
                 BindOptionFields()

@@ -70,7 +70,7 @@ Public Class OutlookSyncUploadActivityFactory
         ''' This and LeadId return Guid.Empty when the wrapped object lacks the matching reference
         ''' interface.
         ''' </summary>
-        Public ReadOnly Property ContactId As Guid
+        Public ReadOnly Property ContactId As Guid Implements IContactRefObject.ContactId
             Get
                 Dim c = TryCast(_data, IContactRefObject)
                 If c Is Nothing Then
@@ -80,9 +80,9 @@ Public Class OutlookSyncUploadActivityFactory
             End Get
         End Property
 
-        Public ReadOnly Property LeadId As Guid
+        Public ReadOnly Property LeadId As Guid Implements CommonData.ILeadRefObject.LeadId
             Get
-                Dim c = TryCast(_data, ILeadRefObject)
+                Dim c = TryCast(_data, BusinessLayer.ILeadRefObject)
                 If c Is Nothing Then
                     Return Nothing
                 End If

@@ -5,8 +5,7 @@ Imports Janus.Windows
 Imports Janus.Windows.Common
 Imports Janus.Windows.UI
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Public Class PreferenceEditorForm
+Partial Public Class PreferenceEditorForm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>

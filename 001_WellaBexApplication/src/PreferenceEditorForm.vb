@@ -1,7 +1,7 @@
 Imports WellaBex.BusinessLayer
 Imports Janus.Windows.GridEx
 
-Public Class PreferenceEditorForm
+Partial Public Class PreferenceEditorForm
 
     Private frmWait As WaitStatusForm
 
@@ -86,18 +86,6 @@ Public Class PreferenceEditorForm
         Next
 
     End Sub
-    ''' <summary>
-    ''' Depth-first, each parent before its children.
-    ''' </summary>
-    Public Shared Iterator Function EnumerateNodes(ByVal parent As TreeNodeCollection) As IEnumerable(Of TreeNode)
-        For Each item As TreeNode In parent
-            Yield item
-
-            For Each subitem In EnumerateNodes(item.Nodes)
-                Yield subitem
-            Next
-        Next
-    End Function
     Private Function GetTabByNode(ByVal node As TreeNode) As Janus.Windows.UI.Tab.UITabPage
         Select Case node.Name
             Case "NodeGeneral"
@@ -156,7 +144,7 @@ Public Class PreferenceEditorForm
         frmWait.Dispose()
 
         ' A finished rebuild closes the whole dialog with OK, whether or not OK was pressed.
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
 
     End Sub

@@ -63,7 +63,7 @@ Public Class PrintLabelsDialog
                 allFiles.Add(fileInfo.Name)
             Next
             If dlg.Init(allFiles.ToArray()) Then
-                If dlg.ShowDialog(frm) = Windows.Forms.DialogResult.OK Then
+                If dlg.ShowDialog(frm) = System.Windows.Forms.DialogResult.OK Then
                     mmArgs.AddressTypeID = dlg.AddressTypeID
                     mmArgs.FileName = dlg.TemplateFileName
                 Else
@@ -84,7 +84,7 @@ Public Class PrintLabelsDialog
     End Sub
 
     Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOk.Click
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

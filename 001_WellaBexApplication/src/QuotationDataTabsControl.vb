@@ -1,4 +1,4 @@
-Public Class QuotationDataTabsControl
+Partial Public Class QuotationDataTabsControl
 
     ''' <summary>
     ''' Outside the IDE this runs InitializeComponent and builds both page controls. Under the IDE
@@ -37,11 +37,6 @@ Public Class QuotationDataTabsControl
     End Property
 
 #End Region
-
-    Protected Overrides Function EnumeratePageControls(ByVal type As DataTabsControl.PageControlType) As IEnumerable(Of DataTabPageControl)
-        ' The same two controls are returned for every page control type.
-        Return New DataTabPageControl() {Me.productsDataTabPageControl1, Me.attachmentsDataTabPageControl1}
-    End Function
 
     ''' <summary>
     ''' Base bindings come first. Each page then binds to a property of the quotation, and the

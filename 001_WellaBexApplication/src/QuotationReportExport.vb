@@ -124,7 +124,7 @@ Public Class QuotationReportExport
             Try
                 SaveFileDialog1.InitialDirectory = GetInitialDirectory()
                 SaveFileDialog1.FileName = GetFileName()
-                If SaveFileDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                If SaveFileDialog1.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                     Me.txtSavePath.Text = SaveFileDialog1.FileName
                 End If
 
@@ -239,7 +239,7 @@ Public Class QuotationReportExport
                     ' The edited address is written back to the contact before the email
                     ' controller reads it.
                     Me._contact.Email = txtEmailAddress.Text
-                    emailController.Init(_contact)
+                    emailController.Init({_contact})
                     needClose = emailController.DoShowAndSend(Me)
                     If needClose Then
                         Try

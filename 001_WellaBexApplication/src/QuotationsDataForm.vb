@@ -26,7 +26,7 @@ Public Class QuotationsDataForm
         If editableSession IsNot Nothing Then
             ' Ownership only limits existing quotations outside advanced search. New items and
             ' advanced-search criteria stay editable for anyone with module access.
-            If Not IsAdvancedSearch AndAlso Not editableSession.IsNew AndAlso Not BusinessLayer.Settings.IsOwner(editableSession) Then Return False
+            If Not IsAdvancedSearch AndAlso Not editableSession.IsNew AndAlso Not BusinessLayer.Settings.IsOwner(editableSession, CommonData.DataManagement.OwnershipMode.Edit) Then Return False
             Return True
         End If
         Return False

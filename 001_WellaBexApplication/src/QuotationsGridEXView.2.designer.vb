@@ -1,10 +1,9 @@
 Imports WellaBex.WinControls.JanusControls
 Imports WellaBex.CommonData
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Public Class QuotationsGridEXView
+Partial Public Class QuotationsGridEXView
     Inherits GridEXView
 
-    Public Class QuotationExtraFieldsExporter
+    Partial Public Class QuotationExtraFieldsExporter
         Inherits ExtraFieldExporterBase
 
     End Class

@@ -199,7 +199,7 @@ Partial Public Class QuotationsGridEXView
 
     Private Const FieldKey_ContactMobile As String = "ContactMobile"
 
-    Public Class QuotationExtraFieldsExporter
+    Partial Public Class QuotationExtraFieldsExporter
         Inherits ExtraFieldExporterBase
 
         Public Sub New()
@@ -678,7 +678,7 @@ Partial Public Class QuotationsGridEXView
         saleObj.TaxRate = opp.RatePercent
         saleObj.ShipmentAndHandling = opp.SH
         saleObj.TermId = opp.TermId
-        If opp.BtAddress IsNot Nothing Then
+        If opp.BtAddress.HasValue Then
             saleObj.SetAddress(opp.BtAddress)
         End If
 

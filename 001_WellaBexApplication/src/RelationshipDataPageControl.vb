@@ -74,13 +74,13 @@ Public Class RelationshipDataPageControl
     ''' <summary>
     ''' Any mode other than All re-runs OnDataSourceChanged after a save; All skips it.
     ''' </summary>
-    Protected Overrides Sub AfterNewItemSaved(ByVal item As ICslaTransition)
+    Protected Overrides Sub AfterNewItemSaved(ByVal item As BusinessLayer.ICslaTransition)
         If Me.RelationshipMode <> Application.RelationshipMode.All Then
             OnDataSourceChanged()
         End If
     End Sub
 
-    Friend Overrides Function GetNewItem() As ICslaTransition
+    Friend Overrides Function GetNewItem() As BusinessLayer.ICslaTransition
         ' DataSource must be a Relationships collection, or DirectCast throws. AddNew adds the new
         ' item to that collection.
         Dim relationships As BusinessLayer.Relationships = DirectCast(Me.DataSource, BusinessLayer.Relationships)

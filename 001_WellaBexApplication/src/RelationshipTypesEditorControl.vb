@@ -28,17 +28,17 @@ Public Class RelationshipTypesEditorControl
             ' other value throws NotSupportedException after _objectType has already been
             ' assigned.
             Select Case _objectType
-                Case WellaBex.Application.ObjectType.Account
+                Case WellaBex.BusinessLayer.ObjectType.Account
                     Me._objectTypeID = WellaBex.CommonData.ObjectTypeID.AccountID
-                Case WellaBex.Application.ObjectType.Contact
+                Case WellaBex.BusinessLayer.ObjectType.Contact
                     Me._objectTypeID = WellaBex.CommonData.ObjectTypeID.ContactID
-                Case WellaBex.Application.ObjectType.Opportunity
+                Case WellaBex.BusinessLayer.ObjectType.Opportunity
                     Me._objectTypeID = WellaBex.CommonData.ObjectTypeID.OpportunityID
-                Case WellaBex.Application.ObjectType.Task
+                Case WellaBex.BusinessLayer.ObjectType.Task
                     Me._objectTypeID = WellaBex.CommonData.ObjectTypeID.TaskID
-                Case WellaBex.Application.ObjectType.Activity
+                Case WellaBex.BusinessLayer.ObjectType.Activity
                     Me._objectTypeID = WellaBex.CommonData.ObjectTypeID.ActivityID
-                Case WellaBex.Application.ObjectType.Unknown
+                Case WellaBex.BusinessLayer.ObjectType.Unknown
                     ' do nothing
                 Case Else
                     Throw New NotSupportedException

@@ -37,7 +37,7 @@ Public Class ReportingDataSetHelper
                                        ByVal values As FieldValueInfo())
         Dim columns = New Dictionary(Of FieldValueInfo, DataColumn)
 
-        For Each fv In values
+        For Each fv As FieldValueInfo In values
             ' Columns are keyed by localized display name. When two fields share a name, the
             ' first one wins and later ones are left out.
             If Not dt.Columns.Contains(fv.LocalizedDisplayName) Then

@@ -1,6 +1,5 @@
 Imports WellaBex.BusinessLayer
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class SaleDataTabsControl
     Inherits DataTabsControl
 

@@ -4,7 +4,7 @@ Imports System.Linq
 Imports WellaBex.BusinessLayer
 Imports Janus.Windows.UI.Tab
 
-Public Class SaleDataTabsControl
+Partial Public Class SaleDataTabsControl
     Inherits DataTabsControl
 
     ''' <summary>
@@ -28,8 +28,8 @@ Public Class SaleDataTabsControl
 
 
     Protected Overrides Function EnumeratePageControls(ByVal type As DataTabsControl.PageControlType) As IEnumerable(Of DataTabPageControl)
-        ' Where True means every page control is returned, whatever type is asked for.
-        Return (From pageControl In Me.PageControls Where True Select pageControl)
+        ' GetPageList yields the three pages for BoundAlways and none for any other type.
+        Return GetPageList(type)
     End Function
 
     Protected Overrides Sub BindDataTabs()

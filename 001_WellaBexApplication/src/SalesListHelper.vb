@@ -56,7 +56,7 @@ Friend Class SalesListHelper
       If dr <> DialogResult.OK Then Return False
 
       ' Shown only after OK, so a cancelled dialog leaves no wait message.
-      Call ShowWait("Please wait...", ParentForm)
+      Call ActionHelper.ShowWait("Please wait...", ParentForm)
 
       ' An empty shipping or tax box becomes -1, which the loop treats as no change.
       Dim shippingValue As Decimal = _
@@ -64,7 +64,7 @@ Friend Class SalesListHelper
       Dim TaxRateValue As Decimal = _
           frm.SaleDataControl1.TaxRateValue.GetValueOrDefault(Decimal.MinusOne)
 
-      Using batch As ConnectionManager.ClarityBatchAccumulator = _
+      Using batch As IDisposable = _
                ConnectionManager.Instance.BatchAccumulator.MarkStartBatch(False)
 
         For Each quote As Sale In editList

@@ -120,6 +120,18 @@ Partial Class SalesLookupView
         Return WellaBexApp.RootFolder.SalesFolder
     End Function
 
+    ''' <summary>
+    ''' The sales form as an advanced search dialog, as the other lookups make theirs (Init hides the button that opens it).
+    ''' </summary>
+    Protected Overrides Function CreateDataForm() As DataForm
+        Dim df As New SalesDataForm(DataFormMode.AddNew)
+        df.Text = "Sales - Advanced Search"
+        df.OkButtonText = "Search"
+        df.uipBottom.Closed = True
+        df.IsAdvancedSearch = True
+        Return df
+    End Function
+
     Public Overloads Sub Init(ByVal skin As WellaBex.WinControls.Skins.ILookupTextWithCategories)
         skin.ButtonAdvancedSearchVisible = False
         skin.ButtonFindAllVisible = False

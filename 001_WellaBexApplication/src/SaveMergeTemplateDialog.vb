@@ -19,7 +19,7 @@ Public Class SaveMergeTemplateDialog
     Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOk.Click
         If String.IsNullOrEmpty(Me.txtTemplateName.Text) Then
             Me.ErrorProvider1.SetError(Me.txtTemplateName, "Template name cannot be empty.")
-            Me.DialogResult = Windows.Forms.DialogResult.None
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
         Else
             Me.ErrorProvider1.SetError(Me.txtTemplateName, "")
             If IO.File.Exists(FileName) Then
@@ -27,8 +27,8 @@ Public Class SaveMergeTemplateDialog
                        "Template with same name already exists." & Environment.NewLine &
                        "Do you want replace this template?",
                        WellaBexApp.MessageCaption,
-                       MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.Yes Then
-                    Me.DialogResult = Windows.Forms.DialogResult.None
+                       MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = System.Windows.Forms.DialogResult.Yes Then
+                    Me.DialogResult = System.Windows.Forms.DialogResult.None
                 End If
             End If
         End If

@@ -8,7 +8,18 @@ Imports ALLALIO
 Imports System.Drawing.Drawing2D
 Imports DevExpress.XtraScheduler.Reporting
 
-Partial Public Class ScheduleDevXView : Inherits ContentViewControl
+Partial Public MustInherit Class ScheduleDevXView : Inherits ContentViewControl
+
+    ''' <summary>
+    ''' What each calendar view does with its own records: fetch the appointments of a date range,
+    ''' write back, delete or edit an appointment, and create a new one (Nothing appointment: from
+    ''' the start and end the user picked).
+    ''' </summary>
+    Protected MustOverride Function FetchAppointments(ByVal dateMin As Date, ByVal dateMax As Date) As IEnumerable(Of DevExpress.XtraScheduler.Appointment)
+    Protected MustOverride Sub UpdateDbFromAppointment(ByVal obj As DevExpress.XtraScheduler.Appointment)
+    Protected MustOverride Sub DeleteAppointmentInDb(ByVal obj As DevExpress.XtraScheduler.Appointment)
+    Protected MustOverride Function UiEdit(ByVal app As DevExpress.XtraScheduler.Appointment, ByVal openReadOnly As Boolean) As Boolean
+    Protected MustOverride Function CreateNewAppointment(ByVal start As Date, ByVal [end] As Date, ByVal appointment As DevExpress.XtraScheduler.Appointment, ByVal resourceID As Object) As Boolean
 
     Private noDataRefreshLevel As Integer
     Private filterResourceIds As List(Of Object)
@@ -52,7 +63,7 @@ Partial Public Class ScheduleDevXView : Inherits ContentViewControl
     Protected Function GetNoDataRefreshScope() As IDisposable
         ' Scopes nest. Only the outermost one triggers a refresh, when it is disposed.
         noDataRefreshLevel += 1
-        Return ControlFlow.AsDisposable(New Action(AddressOf DecreaseNoRefreshLevel))
+        Return GCF.ControlFlow.AsDisposable(New Action(AddressOf DecreaseNoRefreshLevel))
     End Function
 
     Private Sub DecreaseNoRefreshLevel()
@@ -204,7 +215,7 @@ Partial Public Class ScheduleDevXView : Inherits ContentViewControl
 
     Private _inDelete As Boolean
     Protected Function MarkInDelete() As IDisposable
-        Return ControlFlow.AsDisposable(Sub(x As Boolean) _inDelete = Not x)
+        Return GCF.ControlFlow.AsDisposable(Sub(x As Boolean) _inDelete = Not x)
     End Function
 
     Public Overrides Sub Delete()
@@ -219,7 +230,7 @@ Partial Public Class ScheduleDevXView : Inherits ContentViewControl
                 ' The count is shown with group separators, for example 1234 as "1,234".
                 msg = String.Format("Delete {0:#,##0} selected appointments?", apps.Count)
             End If
-            If WellaBex.WellaBexApp.Show(msg, MessageBoxButtons.OKCancel,
+            If WellaBex.Application.WellaBexApp.Show(msg, MessageBoxButtons.OKCancel,
                                                MessageBoxIcon.Question) <> DialogResult.OK Then
                 Return
             End If
@@ -521,7 +532,7 @@ Partial Public Class ScheduleDevXView : Inherits ContentViewControl
     Private Function AskAllowDelete(ByVal app As Appointment) As Boolean
         Dim id = app.Id
         If id Is Nothing OrElse Not TypeOf id Is Guid Then Return True
-        If WellaBexApp.Show(String.Format("Delete appointment {0}", app.Subject), MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
+        If WellaBexApp.Show(String.Format("Delete appointment {0}", app.Subject), MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
             ConnectionManager.AuthorizeDelete(CType(id, Guid), "UI question")
             Return True
         End If
@@ -738,7 +749,7 @@ Partial Public Class ScheduleDevXView : Inherits ContentViewControl
 
         If WellaBexApp.Show(String.Format("Delete appointment {0}?", app.Subject), _
                                MessageBoxButtons.OKCancel, _
-                               MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
+                               MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.OK Then
             Dim x = CType(id, Guid)
             ' An empty Guid is not sent for authorization, but the deletion still goes ahead.
             If x <> Guid.Empty Then

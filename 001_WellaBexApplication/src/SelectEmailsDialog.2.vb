@@ -1,6 +1,5 @@
 Imports WellaBex.Logging
 Imports WellaBex.WinControls.Integration
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class SelectEmailsDialog
     Inherits System.Windows.Forms.Form
 

@@ -13,7 +13,7 @@ Imports WellaBex.BusinessLayer
 ''' 
 ''' Each of the two controls provide the necessary behavior upon application of a search.
 ''' </remarks>
-Public Class SelectEmailsDialog
+Partial Public Class SelectEmailsDialog
 
     ''' <summary>
     ''' This control must either be managed by the main application form's VisualStyleManager,

@@ -367,7 +367,7 @@ Friend MustInherit Class SendMailProcessData
                     End Using
                     response.Ok = True
                 Catch ex As SmtpException
-                    response.ErrorCode = SendEmailErrorCode.SmtpConnection
+                    response.ErrorCode = SendEmailErrorCode.ServerUnavailable
                     response.Ok = False
                     response.Error = "Cannot send SMTP message, check connection to the server." & Environment.NewLine & WellaBexApp.GetExceptionMessage(ex, True)
                 Catch ex As Exception
@@ -376,7 +376,7 @@ Friend MustInherit Class SendMailProcessData
                     ' Exceptions whose message mentions SMTP are classed as connection failures.
                     If msg.Contains("SMTP") Then
                         response.Error = "Cannot send SMTP message, check connection to the server." & Environment.NewLine & msg
-                        response.ErrorCode = SendEmailErrorCode.SmtpConnection
+                        response.ErrorCode = SendEmailErrorCode.ServerUnavailable
                     Else
                         response.Error = String.Format("Unable to send email to {0}: {1}", recipient.Email, WellaBexApp.GetExceptionMessage(ex, True))
                     End If

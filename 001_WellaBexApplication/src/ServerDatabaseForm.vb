@@ -95,13 +95,13 @@ Public Class ServerDatabaseForm
             Dim OK As Boolean = True
             OK = LoginControl.TestConnection()
 
-            If OK AndAlso LocalDatabase.Current.IsValid Then
-                DialogResult = Windows.Forms.DialogResult.OK
+            If OK AndAlso WellaBex.LocalDb.LocalDatabase.Current.IsValid Then
+                DialogResult = System.Windows.Forms.DialogResult.OK
                 Close()
             Else
                 ' btnOk carries DialogResult OK, which would close the dialog; resetting to None
                 ' keeps it open after a failed test or an invalid local database.
-                DialogResult = Windows.Forms.DialogResult.None
+                DialogResult = System.Windows.Forms.DialogResult.None
             End If
         Catch ex As Exception
             ShowEx(ex)

@@ -17,7 +17,7 @@ Public Class ShellExecuteForm
     Private Sub bgWorker_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgWorker.DoWork
         ' Any exception from Process.Start reaches RunWorkerCompleted as e.Error. Using disposes
         ' the returned process handle, and skips disposal when Process.Start returns Nothing.
-        Using Process.Start(CType(e.Argument, String))
+        Using System.Diagnostics.Process.Start(CType(e.Argument, String))
             'found exception thrown from process handle 0(expected)
             'following threads suggestions the 'using' will
             'make the exception to go away

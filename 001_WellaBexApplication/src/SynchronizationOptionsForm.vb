@@ -3,6 +3,7 @@ Imports GCF.Windows.Forms
 Imports GCF.Windows.Application
 Imports GCF.Windows.Services
 Imports WellaBex.BusinessLayer
+Imports Settings = WellaBex.BusinessLayer.Settings
 Imports System.ComponentModel
 Imports DevExpress.Office.History
 Imports GCF.Configuration
@@ -29,7 +30,7 @@ Public Class SynchronizationOptionsForm
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
 
-        Dim minAutoSyncInterval As Integer? = DebugOptions.GetIntDebugOption("MinAutoSyncInterval")
+        Dim minAutoSyncInterval As Integer? = GCF.DebugOptions.GetIntDebugOption("MinAutoSyncInterval")
         ' A positive MinAutoSyncInterval below the designer minimum of 5 lowers the minimum to 1,
         ' not to the option's value. This must run before the interval is loaded, or the clamp
         ' below would raise a small saved interval to 5.

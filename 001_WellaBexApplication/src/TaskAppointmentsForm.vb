@@ -49,7 +49,7 @@ Partial Public Class TaskAppointmentsForm
 
         Public Sub New()
             ' The handle returned by SetContextParameter is kept so Dispose(True) can release it.
-            stackContextParameter = WellaBex.Windows.Desktop.ObjectFactories.GCF.ServiceMap.SetContextParameter(Of  _
+            stackContextParameter = Global.WellaBex.GCF.ServiceMap.SetContextParameter(Of  _
                 WellaBex.Windows.Desktop.ObjectFactories.Plugins. _
                 IMeetingRequestProvider)(Me)
         End Sub
@@ -163,7 +163,7 @@ Partial Public Class TaskAppointmentsForm
                         child.StartDate = tempTask.StartDate
                         child.EndDate = tempTask.EndDate
                         child.Status = tempTask.Status
-                        child.CompletedDate = tempTask.CompletedDate
+                        child.CompleteDate = tempTask.CompleteDate
                         child.AllDayEvent = tempTask.AllDayEvent
                         child.IsCalendar = tempTask.IsCalendar
                         child.RemEnabled = tempTask.RemEnabled
@@ -556,7 +556,7 @@ Partial Public Class TaskAppointmentsForm
 
         If close Then
             DialogResult = System.Windows.Forms.DialogResult.OK
-            Close()
+            Me.Close()
         End If
 
         Return True

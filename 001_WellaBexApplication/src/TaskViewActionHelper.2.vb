@@ -3,7 +3,7 @@ Imports WellaBex.CommonData
 Imports WellaBex.Windows.Desktop.ObjectFactories
 Imports WellaBex.WinControls.Integration
 
-Friend Class TaskViewActionHelper
+Partial Friend Class TaskViewActionHelper
 
     Private Shared Iterator Function ToContacts(grid As SearchForm(Of Contact).SearchEmbeddableGrid) As IEnumerable(Of Contact)
         Dim processedGuids As New HashSet(Of Guid)

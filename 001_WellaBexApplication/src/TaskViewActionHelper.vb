@@ -18,7 +18,7 @@ Imports Task = WellaBex.BusinessLayer.Task
 ''' Runs the task view's commands against the rows selected in the parent control. The parent is
 ''' held by a weak reference, so this helper does not keep the control alive.
 ''' </summary>
-Friend Class TaskViewActionHelper
+Partial Friend Class TaskViewActionHelper
 	Sub New(ByVal parent As ContentViewControl)
 		Me._parent = New WeakReference(parent)
 	End Sub
@@ -116,11 +116,11 @@ Friend Class TaskViewActionHelper
 		If contact IsNot Nothing Then
 			contactId = contact.ContactId
 		End If
-		Dim folder As TaskFolderBusinessObject = WellaBexApp.RootFolder.TasksFolder
+		Dim folder As TasksFolderBase = WellaBexApp.RootFolder.TasksFolder
 		folder.AddNew(ParentForm, contactId)
 	End Sub
 	Public Sub NewMeeting(context As CreateMeetingContext)
-		Dim folder As MeetingFolderBusinessObject = WellaBexApp.RootFolder.MeetingsFolder
+		Dim folder As MeetingsFolder = WellaBexApp.RootFolder.MeetingsFolder
 		Dim newTask = folder.AddNew(Me.ParentForm, context)
 		If newTask IsNot Nothing Then
 			WellaBexApp.RootFolder.TasksFolder.AppendToDataProvider(newTask)

@@ -6,6 +6,13 @@ Public Class TasksDataProvider
 
     Private mTasks As Tasks
 
+    ''' <summary>
+    ''' isLinq: the provider feeds a LINQ query (DevX view) rather than a loaded list.
+    ''' </summary>
+    Public Sub New(ByVal isLinq As Boolean)
+        MyBase.New(New DataProviderArgs With {.IsLinq = isLinq})
+    End Sub
+
     Protected Overrides ReadOnly Property DataObjectCollection() As System.ComponentModel.BindingList(Of Task)
         Get
             Return Me.mTasks

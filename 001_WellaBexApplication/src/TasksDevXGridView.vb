@@ -473,7 +473,7 @@ Public Class TasksDevXGridView
 
     Private ReadOnly _extraFieldExporter As TaskExtraFieldExporter = New TaskExtraFieldExporter()
 
-    Protected Overrides ReadOnly Property ExtraFieldExporter As WellaBex.BusinessLayer.Interfaces.IExtraFieldExporter
+    Protected Overrides ReadOnly Property ExtraFieldExporter As IExtraFieldExporter
         Get
             Return _extraFieldExporter
         End Get

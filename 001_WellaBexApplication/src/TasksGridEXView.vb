@@ -318,9 +318,9 @@ Public Class TasksGridEXView
         column.EditValueList.Add("Low", "Low")
     End Sub
 
-    Public Overrides ReadOnly Property ObjectType() As WellaBex.Application.ObjectType
+    Public Overrides ReadOnly Property ObjectType() As WellaBex.BusinessLayer.ObjectType
         Get
-            Return WellaBex.Application.ObjectType.TaskObject
+            Return WellaBex.BusinessLayer.ObjectType.Task
         End Get
     End Property
 

@@ -14,7 +14,7 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
     Private WithEvents TreeFolderView1 As JanusControls.TreeFolderView
     Private trapEnter As WeakReference
     Protected WithEvents bgFetch As ComponentModel.BackgroundWorker
-    Private WithEvents timer1 As Windows.Forms.Timer
+    Private WithEvents timer1 As System.Windows.Forms.Timer
 
     Private folderSerializer As ISerializerHelper(Of FolderInfo)
     Private rootFolderInfo As FolderInfo
@@ -51,7 +51,7 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
         ' Registering the worker and timer with the skin's container makes them disposed along
         ' with it.
         skin.SkinContainer.Add(bgFetch)
-        timer1 = New Windows.Forms.Timer(skin.SkinContainer)
+        timer1 = New System.Windows.Forms.Timer(skin.SkinContainer)
         timer1.Interval = 100
 
         ' Must run after timer1 is created, because it switches the timer on or off according to
@@ -117,7 +117,7 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
         ' Items moved out of the folder being viewed must disappear, so refilter only when the
         ' target is outside the current non-root folder's ids.
         If TreeFolderView1.CurrentFolder IsNot Nothing AndAlso Not TreeFolderView1.CurrentFolder.IsRoot AndAlso _
-            Not Linq.Enumerable.Contains(Of Guid)(TreeFolderView1.CurrentFolder.AllIds(), fld.Id) Then
+            Not System.Linq.Enumerable.Contains(Of Guid)(TreeFolderView1.CurrentFolder.AllIds(), fld.Id) Then
             ReapplyFolderFilter()
         End If
     End Sub
@@ -134,7 +134,7 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
             ' everything is shown.
             If folder IsNot Nothing AndAlso Not folder.IsRoot Then
                 fltr = New FolderFilter
-                fltr.IncludeFolders = Linq.Enumerable.ToArray(Of Guid)(folder.AllIds())
+                fltr.IncludeFolders = System.Linq.Enumerable.ToArray(Of Guid)(folder.AllIds())
             Else
                 fltr = Nothing
             End If
@@ -355,11 +355,11 @@ End Class
 
 Friend Class TrapEnterButton
 
-    Private WithEvents c As Windows.Forms.Control
+    Private WithEvents c As System.Windows.Forms.Control
     Private btnLookup As IButtonControl
     Private prvBackupFormAcceptButton As IButtonControl
 
-    Public Sub New(ByVal control As Windows.Forms.Control, ByVal btn As IButtonControl)
+    Public Sub New(ByVal control As System.Windows.Forms.Control, ByVal btn As IButtonControl)
         Me.c = control
         btnLookup = btn
     End Sub
@@ -502,10 +502,10 @@ Friend Class ContactLookupView
                 If useCombos Then
                     If ContactType1CheckedComboBox1.InnerControl.CheckedValues IsNot Nothing Then
                         ' The checked values must be Guids, or the cast throws.
-                        crit.Types = Linq.Enumerable.ToArray(Of Guid)(Linq.Enumerable.Select(Of Object, Global.System.Guid)(DirectCast(ContactType1CheckedComboBox1.InnerControl.CheckedValues, IEnumerable(Of Object)), (Function(x) CType(x, Guid))))
+                        crit.Types = System.Linq.Enumerable.ToArray(Of Guid)(System.Linq.Enumerable.Select(Of Object, Global.System.Guid)(DirectCast(ContactType1CheckedComboBox1.InnerControl.CheckedValues, IEnumerable(Of Object)), (Function(x) CType(x, Guid))))
                     End If
                     If ContactType2CheckedComboBox1.InnerControl.CheckedValues IsNot Nothing Then
-                        crit.Products = Linq.Enumerable.ToArray(Of Guid)(Linq.Enumerable.Select(Of Object, Global.System.Guid)(DirectCast(ContactType2CheckedComboBox1.InnerControl.CheckedValues, IEnumerable(Of Object)), (Function(x) CType(x, Guid))))
+                        crit.Products = System.Linq.Enumerable.ToArray(Of Guid)(System.Linq.Enumerable.Select(Of Object, Global.System.Guid)(DirectCast(ContactType2CheckedComboBox1.InnerControl.CheckedValues, IEnumerable(Of Object)), (Function(x) CType(x, Guid))))
                     End If
                     ' A category selection replaces the text search.
                     If crit.Types IsNot Nothing OrElse crit.Products IsNot Nothing Then crit.Search = Nothing
@@ -524,7 +524,7 @@ Friend Class ContactLookupView
                 crit.Cond = New ExtendedConditions
             End If
             ' When no sort is set, results sort by Account and then by Contact.
-            If crit.Cond.SortedColumns Is Nothing OrElse Not Linq.Enumerable.Any(Of SortedColumn)(crit.Cond.SortedColumns) Then
+            If crit.Cond.SortedColumns Is Nothing OrElse Not System.Linq.Enumerable.Any(Of SortedColumn)(crit.Cond.SortedColumns) Then
                 crit.Cond.SortedColumns = New SortedColumn() {New SortedColumn("Account", True), New SortedColumn("Contact", True)}
             End If
             ' Clear the queue before starting, so neither the timer nor a later completion runs

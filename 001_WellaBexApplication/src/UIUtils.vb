@@ -286,7 +286,7 @@ exit_if:
     ''' <summary>
     ''' Returns the string value of the named cell, or nothing (null) if no name is given.
     ''' </summary>
-    Public Function GetStr(ByVal row As DataRow, ByVal index As String, ByVal l As Integer) As String
+    Public Function GetStr(ByVal row As DataRow, ByVal index As String, Optional ByVal l As Integer = 0) As String
         ' An empty name is treated the same as no name.
         If String.IsNullOrEmpty(index) Then Return Nothing
         Return GetStr(row, index, l, Nothing)

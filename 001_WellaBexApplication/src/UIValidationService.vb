@@ -28,7 +28,7 @@ Public Class UiValidationService(Of T As Class)
         ' NeedsBackgroundValidation. Nothing in this class sets it back to False.
         autoRunBackgroundOperation = True
         Dim result As ValidationResultReason = ValidateOnUiThread(obvalue)
-        Return result <> ValidationResultReason.Fail
+        Return result <> ValidationResultReason.ValidationFailed
     End Function
 
     Private _validationParameters As New ObjectValidationParameters()
@@ -48,11 +48,11 @@ Public Class UiValidationService(Of T As Class)
             If cc IsNot Nothing Then
                 Dim item = cc.CurrentItem
                 If (item IsNot Nothing) Then
-                    Dim isTrans = TryCast(item, ICslaTransition)
+                    Dim isTrans = TryCast(item, BusinessLayer.ICslaTransition)
                     Dim hasId As IHasId = Nothing
                     If isTrans IsNot Nothing Then
                         _validationParameters.AssumeObjectIsNew = isTrans.IsNew
-                        obvalue = CType(isTrans.ToCommonObject, T)
+                        obvalue = CType(TryCast(item, BusinessLayer.IBusinessElementData)?.ToCommonObject(), T)
                         If obvalue IsNot Nothing Then hasId = TryCast(obvalue, IHasId)
                     End If
                     ' An id from the converted common object takes precedence, and the item's own
@@ -67,7 +67,7 @@ Public Class UiValidationService(Of T As Class)
     Public Sub RefreshData() Implements IRefreshable.RefreshData
         RefreshWithCommonObject()
     End Sub
-    Public Sub SetValidationParameters(Of TX As {ICslaTransition, IHasId})(ByVal sourceObject As TX)
+    Public Sub SetValidationParameters(Of TX As {BusinessLayer.ICslaTransition, IHasId})(ByVal sourceObject As TX)
         _validationParameters.AssumeObjectIsNew = sourceObject.IsNew
         _validationParameters.ExistingId = sourceObject.Id
     End Sub
@@ -253,7 +253,7 @@ Public Class UiValidationService(Of T As Class)
         ErrorProvider.Clear()
         '- Validate on an UI thread (important when you want to display a message box for example)
         Dim mdt As CommonData.MetaDataTableInfo = GetMetaData()
-        If (mdt Is Nothing) Then Return ValidationResultReason.Success
+        If (mdt Is Nothing) Then Return ValidationResultReason.ValidationSucceeded
 
         'Nice formatting & validation for controls
         Dim controlsOK As Boolean = True
@@ -265,18 +265,18 @@ Public Class UiValidationService(Of T As Class)
             End If
         Next
         ' If any control fails, the data validators are not run at all.
-        If Not controlsOK Then Return ValidationResultReason.Fail
+        If Not controlsOK Then Return ValidationResultReason.ValidationFailed
 
-        Dim resultChecks = ValidationResultReason.Success
+        Dim resultChecks = ValidationResultReason.ValidationSucceeded
         Dim failure As Boolean = False
         Dim errors As New List(Of String)()
 
         For Each v As IDataValidator In mdt.DataValidators
             Dim r As CheckValidationResult = v.CheckValidate(data, Me.ValidationParameters)
             Select Case (r.Reason)
-                Case ValidationResultReason.NeedsBackgroundValidation
-                    resultChecks = ValidationResultReason.NeedsBackgroundValidation
-                Case ValidationResultReason.Fail, ValidationResultReason.Success
+                Case ValidationResultReason.BackgroundOperationRequired
+                    resultChecks = ValidationResultReason.BackgroundOperationRequired
+                Case ValidationResultReason.ValidationFailed, ValidationResultReason.ValidationSucceeded
                     If Not r.Result.Success Then
                         failure = True
                         If Not String.IsNullOrEmpty(r.Result.FieldCode) AndAlso dictControls.ContainsKey(r.Result.FieldCode) Then
@@ -290,7 +290,7 @@ Public Class UiValidationService(Of T As Class)
         Dim resultValidate As Boolean
         ' When any validator asks for background checking, the background result alone decides the
         ' outcome.
-        If resultChecks = ValidationResultReason.NeedsBackgroundValidation Then
+        If resultChecks = ValidationResultReason.BackgroundOperationRequired Then
             If autoRunBackgroundOperation Then
                 Dim parentForm As Form
                 If weakRef IsNot Nothing Then
@@ -316,12 +316,12 @@ Public Class UiValidationService(Of T As Class)
                     resultValidate = False
                 End If
             Else
-                Return ValidationResultReason.NeedsBackgroundValidation
+                Return ValidationResultReason.BackgroundOperationRequired
             End If
         Else
             resultValidate = (errors.Count = 0)
         End If
-        Return If(resultValidate, ValidationResultReason.Success, ValidationResultReason.Fail)
+        Return If(resultValidate, ValidationResultReason.ValidationSucceeded, ValidationResultReason.ValidationFailed)
     End Function
 
     Private autoRunBackgroundOperation As Boolean

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class UserDataControl
-    Inherits WellaBex.WinControls.JanusControls.SafeUserControl
+    Inherits SafeUserControl
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -45,28 +45,28 @@ Partial Class UserDataControl
         Me.chbIsExecutive = New Janus.Windows.EditControls.UICheckBox()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.panelSaleDetail = New System.Windows.Forms.Panel()
-        Me.cmbSaleRegion = New WellaBex.WinControls.JanusControls.SaleRegionsComboBox()
-        Me.cmbProfile = New WellaBex.WinControls.JanusControls.ProfileComboBox()
+        Me.cmbSaleRegion = New WellaBex.Application.SaleRegionsComboBox()
+        Me.cmbProfile = New WellaBex.Application.ProfileComboBox()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.pnlGroupContainer = New System.Windows.Forms.Panel()
         Me.pnlGroups = New System.Windows.Forms.Panel()
-        Me.chkGroups = New WellaBex.WinControls.JanusControls.IdCheckedListBox()
+        Me.chkGroups = New WellaBex.Application.IdCheckedListBox()
         Me.Label11 = New System.Windows.Forms.Label()
         Me.pnlTeams = New System.Windows.Forms.Panel()
-        Me.cbTeams = New WellaBex.WinControls.JanusControls.IdCheckedListBox()
+        Me.cbTeams = New WellaBex.Application.IdCheckedListBox()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.cmbTeam = New WellaBex.WinControls.JanusControls.TeamsComboBox()
+        Me.cmbTeam = New WellaBex.Application.TeamsComboBox()
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.pnlSupervisesGroups = New System.Windows.Forms.Panel()
-        Me.chkSupervisesGroups = New WellaBex.WinControls.JanusControls.IdCheckedListBox()
+        Me.chkSupervisesGroups = New WellaBex.Application.IdCheckedListBox()
         Me.Label12 = New System.Windows.Forms.Label()
         Me.FlowLayoutPanel1 = New System.Windows.Forms.FlowLayoutPanel()
         Me.chbIsInactive = New Janus.Windows.EditControls.UICheckBox()
-        Me.cbTimezone = New WellaBex.WinControls.JanusControls.NamedObjectsComboBox()
+        Me.cbTimezone = New WellaBex.Application.NamedObjectsComboBox()
         Me.Label10 = New System.Windows.Forms.Label()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.pnlSupervisesUsers = New System.Windows.Forms.Panel()
-        Me.chkSupervisesUsers = New WellaBex.WinControls.JanusControls.IdCheckedListBox()
+        Me.chkSupervisesUsers = New WellaBex.Application.IdCheckedListBox()
         Me.Label13 = New System.Windows.Forms.Label()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.panelSaleDetail.SuspendLayout
@@ -653,33 +653,33 @@ End Sub
     Friend WithEvents txtUserName As Janus.Windows.GridEX.EditControls.EditBox
     Friend WithEvents lblProfile As System.Windows.Forms.Label
     Friend WithEvents cmbReportsTo As Janus.Windows.EditControls.UIComboBox
-    Friend WithEvents cmbProfile As WellaBex.WinControls.JanusControls.ProfileComboBox
+    Friend WithEvents cmbProfile As WellaBex.Application.ProfileComboBox
     Friend WithEvents chbIsActivitiesManager As Janus.Windows.EditControls.UICheckBox
     Friend WithEvents chbIsSales As Janus.Windows.EditControls.UICheckBox
     Friend WithEvents chbIsExecutive As Janus.Windows.EditControls.UICheckBox
-    Friend WithEvents cmbSaleRegion As WellaBex.WinControls.JanusControls.SaleRegionsComboBox
+    Friend WithEvents cmbSaleRegion As WellaBex.Application.SaleRegionsComboBox
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents panelSaleDetail As System.Windows.Forms.Panel
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents cbTimezone As WellaBex.WinControls.JanusControls.NamedObjectsComboBox
+    Friend WithEvents cbTimezone As WellaBex.Application.NamedObjectsComboBox
     Friend WithEvents chbIsInactive As Janus.Windows.EditControls.UICheckBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents pnlGroupContainer As System.Windows.Forms.Panel
     Friend WithEvents pnlGroups As System.Windows.Forms.Panel
-    Friend WithEvents chkGroups As WellaBex.WinControls.JanusControls.IdCheckedListBox
+    Friend WithEvents chkGroups As WellaBex.Application.IdCheckedListBox
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents pnlTeams As System.Windows.Forms.Panel
-    Friend WithEvents cbTeams As WellaBex.WinControls.JanusControls.IdCheckedListBox
+    Friend WithEvents cbTeams As WellaBex.Application.IdCheckedListBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents cmbTeam As WellaBex.WinControls.JanusControls.TeamsComboBox
+    Friend WithEvents cmbTeam As WellaBex.Application.TeamsComboBox
     Friend WithEvents pnlSupervisesGroups As System.Windows.Forms.Panel
-    Friend WithEvents chkSupervisesGroups As WellaBex.WinControls.JanusControls.IdCheckedListBox
+    Friend WithEvents chkSupervisesGroups As WellaBex.Application.IdCheckedListBox
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents pnlSupervisesUsers As System.Windows.Forms.Panel
-    Friend WithEvents chkSupervisesUsers As WellaBex.WinControls.JanusControls.IdCheckedListBox
+    Friend WithEvents chkSupervisesUsers As WellaBex.Application.IdCheckedListBox
     Friend WithEvents Label13 As System.Windows.Forms.Label
     Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
 

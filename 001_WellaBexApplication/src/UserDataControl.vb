@@ -2,7 +2,7 @@ Imports WellaBex.BusinessLayer
 Imports WellaBex.CommonData
 
 Public Class UserDataControl
-    Inherits WellaBex.WinControls.JanusControls.SafeUserControl
+    Inherits SafeUserControl
 
 
     Public Sub New()

@@ -56,7 +56,7 @@ Public Class UserGroupSelectorDataForm
         If Not NameValidator.Validate Then
             ' The OK button's DialogResult would close the dialog, so it is reset to None to keep
             ' it open when the name fails validation.
-            DialogResult = Windows.Forms.DialogResult.None
+            DialogResult = System.Windows.Forms.DialogResult.None
             Return
         End If
         Try
@@ -67,18 +67,18 @@ Public Class UserGroupSelectorDataForm
             If chkIsRegion.Checked Then
                 ' A SourceID that differs only in letter case loads as checked but is rewritten
                 ' here to lowercase "region".
-                If _group.SourceID <> "region" Then _group.SetSourceId("region")
+                If _group.SourceID <> "region" Then _group.SourceID = "region"
             Else
                 ' Only a SourceID of exactly "region" is changed to "team" when unchecked; other
                 ' values stay as they are.
-                If _group.SourceID() = "region" Then _group.SetSourceId("team")
+                If _group.SourceID() = "region" Then _group.SourceID = "team"
             End If
             ''Save member groups
             memberUsers.Value = cbUsers.CheckedIDs
             memberGroups.Value = cbGroups.CheckedIDs
             memberGroups.UpdateDb()
             memberUsers.UpdateDb()
-            DialogResult = Windows.Forms.DialogResult.OK
+            DialogResult = System.Windows.Forms.DialogResult.OK
             Close()
         Catch ex As Exception
             GCF.LogService.ShowEx(ex)

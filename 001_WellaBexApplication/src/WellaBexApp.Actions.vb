@@ -378,8 +378,8 @@ Public Class ActionHelper
         RaiseEvent TaskCompleted()
     End Sub
 
-    Private Shared Sub bgWorker_RunWorkerCompleted(sender As Object, e As ComponentModel.RunWorkerCompletedEventArgs)
-        Dim bgWorker = CType(sender, ComponentModel.BackgroundWorker)
+    Private Shared Sub bgWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        Dim bgWorker = CType(sender, System.ComponentModel.BackgroundWorker)
         ' Detaches itself so a reused worker does not run this handler twice.
         RemoveHandler bgWorker.RunWorkerCompleted, AddressOf bgWorker_RunWorkerCompleted
         ' An exception returned as the result, not thrown, is still shown. The wait dialog
@@ -469,7 +469,7 @@ Public Class ActionHelper
         Private WithEvents bgWorker As New System.ComponentModel.BackgroundWorker
         Private WithEvents WaitStatusForm As WaitStatusForm
         Public Arg As Object
-        Public WorkCallback As ComponentModel.DoWorkEventHandler
+        Public WorkCallback As System.ComponentModel.DoWorkEventHandler
         Public Result As Object
 
         Public Property Form As WaitStatusForm

@@ -425,7 +425,7 @@ Partial Public Class WellaBexApp
 
     Public Shared Sub OpenLink(ByVal link As String)
         Try
-            Process.Start(New ProcessStartInfo(link) With {.UseShellExecute = True})
+            System.Diagnostics.Process.Start(New ProcessStartInfo(link) With {.UseShellExecute = True})
         Catch ex As Exception
             ShowEx(New NotifyUserException(String.Format("Unable to open {0}", link), ex))
         End Try

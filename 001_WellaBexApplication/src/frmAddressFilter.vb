@@ -4,7 +4,7 @@ Public Class frmAddressFilter
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
-        MainForm.VisualStyleManager.AddControl(Me, True)
+        WellaBexApp.MainForm.VisualStyleManager.AddControl(Me, True)
 
         Dim currCountryCode As String = NamedObject.DefaultCountryCode
         ' Without a default country there are no states to list, so the state filter is disabled.

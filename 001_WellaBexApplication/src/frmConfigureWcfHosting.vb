@@ -30,7 +30,7 @@ Public Class frmConfigureWcfHosting
 
         ' The OK button has no DialogResult of its own, so OK is reported only after all three
         ' values are written; a failing registry write throws before this line.
-        DialogResult = Windows.Forms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

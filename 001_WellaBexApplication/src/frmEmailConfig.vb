@@ -80,8 +80,8 @@ Class frmEmailConfig
 
     Private Sub ShowControls()
         ' SMTP fields stay editable in Outlook mode if mass email is on and uses a connector other
-        ' than UseDatabase.
-        Dim useMassEmailSMTP As Boolean = (currentData.MassEmailConnectorMode <> ConnectorMode.UseDatabase AndAlso currentData.UseMassEmailCount > 0)
+        ' than Outlook.
+        Dim useMassEmailSMTP As Boolean = (currentData.MassEmailConnectorMode <> ConnectorMode.Outlook AndAlso currentData.UseMassEmailCount > 0)
 
         panelSmtpParameters.Enabled = currentData.Mode = SmtpMode.Smtp OrElse useMassEmailSMTP
         panelSmtpPassword.Enabled = currentData.Mode <> SmtpMode.Outlook
@@ -184,6 +184,13 @@ Class frmEmailConfig
     End Sub
 
     Private _runCloseOnSuccess As Boolean
+
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        ' Nothing is saved. A test send still running ends on its own, and its completion sees the
+        ' form disposed.
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Close()
+    End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' The form may have been closed while the message was still sending.

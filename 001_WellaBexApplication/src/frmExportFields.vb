@@ -312,6 +312,25 @@ Partial Public Structure GridColumnData
         Me._fieldCaption = caption
     End Sub
 
+    ''' <summary>
+    ''' A column shown under its key.
+    ''' </summary>
+    Public Sub New(ByVal key As String)
+        Me.New(key, New FieldCaption(key))
+    End Sub
+
+    Public Sub New(ByVal key As String, ByVal caption As String)
+        Me.New(key, New FieldCaption(key, caption))
+    End Sub
+
+    ''' <summary>
+    ''' The extra-field exporters' form: caption first. The width is not kept (extra columns get the grid's default
+    ''' width, see GridColumnData.Create).
+    ''' </summary>
+    Public Sub New(ByVal caption As String, ByVal key As String, ByVal width As Integer)
+        Me.New(key, New FieldCaption(key, caption))
+    End Sub
+
     Public Shared Function Create(ByVal source As IEnumerable(Of String)) As IEnumerable(Of GridColumnData)
         Return From e In source Select New GridColumnData(e)
     End Function

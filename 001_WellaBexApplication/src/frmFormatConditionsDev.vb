@@ -263,7 +263,7 @@ Public Class frmFormatConditionsDev
         End If
     End Sub
 
-    Private Sub jsgConditions_CurrentCellChanging(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.CurrentCellChangingEventArgs)
+    Private Sub jsgConditions_CurrentCellChanging(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.CurrentCellChangingEventArgs) Handles jsgConditions.CurrentCellChanging
         If Not e.Row Is Nothing AndAlso jsgConditions.Row >= 0 Then
             If e.Row.Position <> jsgConditions.Row Then
                 If Not GetConditionValues() Then e.Cancel = True

@@ -59,7 +59,7 @@ Public Class frmGroupBy
             Me.UiCommandManager1.Commands("cmdExpand").IsChecked = False
             Me.UiCommandManager1.Commands("cmdExpand").Text = "All collapsed"
         End If
-        If (MyBase.ShowDialog(parent) = Windows.Forms.DialogResult.OK) Then
+        If (MyBase.ShowDialog(parent) = System.Windows.Forms.DialogResult.OK) Then
             ' Create groups if needed
             If Not CreateGroups() Then
                 ' If the groups could not be built, the original grid is left unchanged.
