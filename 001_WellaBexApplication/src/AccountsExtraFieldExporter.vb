@@ -45,23 +45,20 @@ Partial Friend Class AccountsExtraFieldExporter
   End Function
 
   ''' <summary>
-  ''' Columns are yielded as coords, the three fixed columns, object fields, then notes.
+  ''' Columns are yielded as coords, the three fixed columns, then notes (the detail fields come with
+  ''' the grid's own columns, see UpdateDetailColumns).
   ''' </summary>
   Public Overrides Iterator Function ExtraFields() As IEnumerable(Of GridColumnData)
-    For Each field In CoordsBaseExportUtil.GetCoordsExtraFields(of_ACCOUNTS)
+    For Each field In ExtraFieldsAddress(Coords.AccountBillingAddressTypeID).Concat(ExtraFieldsAddress(Coords.AccountShippingAddressTypeID)).Concat(ExtraFields(Coords.AccountPhoneTypeID, "Phone"))
       Yield field
     Next
 
-    'of_ACCOUNTS is only saved in branch and core... no micro accounts... so, manually adding those two fields.
-    Yield New GridColumnData(FieldName_Description, My.Resources.common.string_Delegator_Description, 400, AddressOf BasicTextEditor_GetFormula)
-    Yield New GridColumnData(FieldName_NameCore, "Core Name", 400, AddressOf BasicTextEditor_GetFormula)
-    Yield New GridColumnData(FieldName_NameBranch, "Branch Name", 400, AddressOf BasicTextEditor_GetFormula)
+    ' Description, core and branch name are no coords, so they are added by hand.
+    Yield New GridColumnData(My.Resources.common.string_Delegator_Description, FieldName_Description, 400)
+    Yield New GridColumnData("Core Name", FieldName_NameCore, 400)
+    Yield New GridColumnData("Branch Name", FieldName_NameBranch, 400)
 
-    For Each field In GetObjectExtraFields(of_ACCOUNTS, False)
-      Yield field
-    Next
-
-    For Each field In GetAdditionalNotesField(of_ACCOUNTS)
+    For Each field In GetNotesFields()
       Yield field
     Next
 

@@ -7,7 +7,7 @@ Partial Friend Class ContactsExtraFieldExporter
     ''' <summary>
     ''' Notes columns always come first. Address, phone and e-mail columns follow, in that order.
     ''' </summary>
-    Public Iterator Function GetExtraFields() As IEnumerable(Of GridColumnData)
+    Public Overrides Iterator Function ExtraFields() As IEnumerable(Of GridColumnData)
         For Each noteField As GridColumnData In GetNotesFields()
             Yield noteField
         Next

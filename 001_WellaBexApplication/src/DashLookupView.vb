@@ -10,9 +10,9 @@ Friend Class DashLookupView
 
 #Region " Controls "
 
-    Private termCombo As CheckedNamesCombo
-    Private saleRegionCombo As CheckedNamesCombo
-    Private periodCombo As ValueComboBox
+    Private termCombo As New CheckedNamesCombo
+    Private saleRegionCombo As New CheckedNamesCombo
+    Private periodCombo As New ValueComboBox
 
 #End Region
 
@@ -22,8 +22,15 @@ Friend Class DashLookupView
     ''' </summary>
     Private Shared ReadOnly UNASSIGNED_USERS As Guid = Guid.NewGuid
     Private allRegionIDs() As Guid
-    Private itemAll, itemWeek, itemMonth, itemQuarter, itemYear, itemLastWeek, itemLastMonth, itemLastQuarter, _
-    itemLastYear As NameWithId
+    Private itemAll As New NameWithId("All", Guid.NewGuid())
+    Private itemWeek As New NameWithId("Week", Guid.NewGuid())
+    Private itemMonth As New NameWithId("Month", Guid.NewGuid())
+    Private itemQuarter As New NameWithId("Quarter", Guid.NewGuid())
+    Private itemYear As New NameWithId("Year", Guid.NewGuid())
+    Private itemLastWeek As New NameWithId("Last Week", Guid.NewGuid())
+    Private itemLastMonth As New NameWithId("Last Month", Guid.NewGuid())
+    Private itemLastQuarter As New NameWithId("Last Quarter", Guid.NewGuid())
+    Private itemLastYear As New NameWithId("Last Year", Guid.NewGuid())
     Private dashboardStartDate, dashboardEndDate As DateTime
 
     Protected Overrides Function GetNumberOfLinqDomainRecord() As Integer
@@ -112,6 +119,21 @@ Friend Class DashLookupView
     Protected Overrides Function GetFolder() As ApplicationFolder
         Return WellaBexApp.RootFolder.DashboardsFolder
     End Function
+
+    ''' <summary>
+    ''' Places the status, region and period combos in the skin, the period on "Month"; the advanced
+    ''' search button stays (it opens the dashboards form, see btnAdvancedSearch_Click).
+    ''' </summary>
+    Public Overloads Sub Init(ByVal skin As ILookupTextWithCategories)
+        Init(skin, Nothing)
+
+        periodCombo.ComboStyle = Janus.Windows.EditControls.ComboStyle.DropDownList
+        periodCombo.Items = New NameWithId() {itemAll, itemWeek, itemMonth, itemQuarter, itemYear, itemLastWeek, itemLastMonth, itemLastQuarter, itemLastYear}
+        periodCombo.Combo.SelectedIndex = 2 '"Month"
+
+        skin.PlaceCategories(New Control() {termCombo, saleRegionCombo, periodCombo}, New String() {"Status", "Region", "Period"})
+        WellaBexApp.MainForm.VisualStyleManager.AddControl(periodCombo, True)
+    End Sub
 
     Protected Overrides Sub UpdateLabel()
     End Sub

@@ -564,11 +564,11 @@ Partial Public Class LoginControl
        
         ''' <summary>
         ''' This is a lazy iterator: each handler is built only when the caller asks for the next
-        ''' one.
+        ''' one. The model folder is the DistributionDbPath registry value that Handlers reads too.
         ''' </summary>
         Public Iterator Function GetCreateDbHandlers() As IEnumerable(Of ICreateDbHandler)
             Yield New CreateDbFromScratch(Me)
-            Yield New CreateDbFromModel(Clarity_DATA_PATH, Me)
+            Yield New CreateDbFromModel(CStr(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\WellaBex\ClarityDb1", "DistributionDbPath", Nothing)), Me)
         End Function
 
         Public Sub RemoveBackup()

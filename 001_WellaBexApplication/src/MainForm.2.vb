@@ -248,12 +248,13 @@ Partial Public Class MainForm
 
             ' Screen.FromControl uses the location restored just above, so the saved position
             ' picks the monitor. The size is capped to that screen's bounds, e.g. a saved
-            ' 2560x1440 on a 1920x1080 screen becomes 1920x1080.
+            ' 2560x1440 on a 1920x1080 screen becomes 1920x1080. No saved size (first start) gives
+            ' the MinimumSize, as Windows Forms on .NET clamps it (Mono does not).
             Dim savedSize As Size = My.Settings.MainFormSize
             Dim currentScreen As Screen = Screen.FromControl(Me)
             Dim screenBounds As Rectangle = currentScreen.Bounds
 
-            Me.Size = New Size(Math.Min(screenBounds.Width, savedSize.Width), Math.Min(screenBounds.Height, savedSize.Height))
+            Me.Size = New Size(Math.Max(Me.MinimumSize.Width, Math.Min(screenBounds.Width, savedSize.Width)), Math.Max(Me.MinimumSize.Height, Math.Min(screenBounds.Height, savedSize.Height)))
 
             Dim r As Rectangle = currentScreen.WorkingArea
 

@@ -209,13 +209,13 @@ Partial Public Class MainForm
 
                     tmpDecimal = BizUtils.ParseInputDecimal(dr("Unit Qty"))
                     ' A zero, negative or unparseable quantity keeps the existing value. Only
-                    ' a new item gets a default: 1 in discrete mode, otherwise 0.
+                    ' a new item gets a default: 1 in UseTime mode, otherwise 0.
                     If tmpDecimal.HasValue AndAlso tmpDecimal.Value > 0 Then
                         itm.UnitQty = Convert.ToSingle(tmpDecimal.Value)
                     ElseIf itm.IsNew Then
                         'default value for new item if UnitQty invalid 
-                        If itm.UnitQtyModeID = UnitQtyMode.Discrete Then
-                            'default value for discrete mode
+                        If itm.UnitQtyModeID = UnitQtyMode.UseTime Then
+                            'default value for the unit-quantity mode (UseTime), whose unit is at least 1 (see Item.UnitQtyModeID)
                             itm.UnitQty = 1
                         Else
                             itm.UnitQty = 0

@@ -174,6 +174,17 @@ Public Class OutlookSyncUploadActivityFactory
         ' Nothing is saved unless the activity has a contact or a source object. Otherwise the
         ' caller gets an ExceptionInfo with a user-facing message rather than an exception.
         If uploadActivity.ContactId <> Guid.Empty OrElse uploadActivity.SourceObjectID <> Guid.Empty Then
+            ' Files given by full path are queued for upload under their attachment id (as the
+            ' attachments tab does), so the caller may remove its scratch copies afterwards.
+            Dim attachments As ObjectAttachments = uploadActivity.GetAttachments
+            If attachments IsNot Nothing Then
+                For Each att As ObjectAttachment In attachments
+                    If Path.IsPathRooted(att.Path) AndAlso File.Exists(att.Path) Then
+                        AttachmentsHelper.Save(att.AttachmentID, AttachmentType.VariousObject, New FileInfo(att.Path))
+                        att.Path = Path.GetFileName(att.Path)
+                    End If
+                Next
+            End If
             uploadActivity.SaveObject()
             If targetContact IsNot Nothing Then
                 ' The contact's activity list is loaded before the new activity is appended. The

@@ -3,23 +3,23 @@ Imports WellaBex.BusinessLayer
 Partial Class SalesLookupView
     Inherits TextCategoryLookupView(Of Sale, SaleSearchInfo)
 
-    Private termCombo As CheckedNamesCombo
-    Private saleRegionCombo As CheckedNamesCombo
-    Private periodCombo As ValueComboBox
+    Private termCombo As New CheckedNamesCombo
+    Private saleRegionCombo As New CheckedNamesCombo
+    Private periodCombo As New ValueComboBox
 
     Private Shared ReadOnly UNASSIGNED_USERS As Guid
     Private allRegionIDs As Guid()
 
 #Region " Lookup Items constants "
-    Private itemAll As NameWithId
-    Private itemWeek As NameWithId
-    Private itemMonth As NameWithId
-    Private itemQuarter As NameWithId
-    Private itemYear As NameWithId
-    Private itemLastWeek As NameWithId
-    Private itemLastMonth As NameWithId
-    Private itemLastQuarter As NameWithId
-    Private itemLastYear As NameWithId
+    Private itemAll As New NameWithId("All", Guid.NewGuid())
+    Private itemWeek As New NameWithId("Week", Guid.NewGuid())
+    Private itemMonth As New NameWithId("Month", Guid.NewGuid())
+    Private itemQuarter As New NameWithId("Quarter", Guid.NewGuid())
+    Private itemYear As New NameWithId("Year", Guid.NewGuid())
+    Private itemLastWeek As New NameWithId("Last Week", Guid.NewGuid())
+    Private itemLastMonth As New NameWithId("Last Month", Guid.NewGuid())
+    Private itemLastQuarter As New NameWithId("Last Quarter", Guid.NewGuid())
+    Private itemLastYear As New NameWithId("Last Year", Guid.NewGuid())
 #End Region
 
     Protected Overrides Function GetNumberOfLinqDomainRecord() As Integer

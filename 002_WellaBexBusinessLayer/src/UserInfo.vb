@@ -387,6 +387,15 @@ Public Class UserInfo
 		End Get
 	End Property
 
+	''' <summary>
+	''' The Users table holds no audit-manager flag, so no user of the database is one.
+	''' </summary>
+	Public ReadOnly Property IsAuditManager() As Boolean
+		Get
+			Return False
+		End Get
+	End Property
+
 	Public ReadOnly Property IsBadPassword() As Boolean
 		Get
 			Return _isBadPassword

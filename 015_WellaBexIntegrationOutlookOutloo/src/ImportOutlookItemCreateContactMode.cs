@@ -14,6 +14,10 @@ namespace WellaBex.Integration.Outlook.OutlookSync
 			/// <summary>
 			/// No contact is created (the name the main program's service uses).
 			/// </summary>
-			None = AlwaysSkip
+			None = AlwaysSkip,
+			/// <summary>
+			/// A new contact is made from the address (the name the main program's service uses).
+			/// </summary>
+			AllowToCreate = AlwaysCreate
 		}
 }
