@@ -449,6 +449,7 @@ Partial Public Class MainForm
         End If
         If box.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then
           Me.Close()
+          Return
         End If
       End Using
     End If
