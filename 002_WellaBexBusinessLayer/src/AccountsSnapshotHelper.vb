@@ -276,6 +276,7 @@ Public Class AccountsSnapshotHelper
         Dim restrictView As New RestrictViewParameters()
         restrictView.UserId = ConnectionManager.UserId
         restrictView.ObjectTypeId = ObjectTypeId.AccountId
+        restrictView.JoinFieldName = "AccountID"
         Me.CreateExtensionTable(pars, "Accounts_LC.*, ISNULL(LeadSources.Name, LeadSourceNames.LeadSourceName) AS LeadSourceName, MVOwners.Name As OwnerName", _
                                 "LEFT JOIN Accounts_LC ON Accounts.AccountID = Accounts_LC.LC_AccountID " + _
                                 "LEFT JOIN LeadSourceNames ON Accounts.LeadID = LeadSourceNames.LeadID " + _

@@ -393,6 +393,7 @@ Partial Public Class ContactsSnapshotHelper
         With rvp
             .UserID = ConnectionManager.UserId
             .ObjectTypeID = ObjectTypeID.ContactID
+            .JoinFieldName = "ContactID"
         End With
 
         ' The inner join leaves out contacts without an MVContacts row. The country subquery

@@ -219,7 +219,7 @@ Partial Class User
         If source IsNot Nothing Then
             CopyFieldsFrom(source)
         Else
-            Fetch(dr, UserRecordMode.Full)
+            Fetch(New SafeDataRecord(dr), UserRecordMode.Full)
 
             _allowOpportunities = True
             _allowQuotations = True
