@@ -570,7 +570,7 @@ Public MustInherit Class ApplicationFolder
         Get
             ' Reading can have side effects: DefaultView may add a FolderCurrentView row.
             If IsNothing(mCurrentView) Then
-                CurrentView = DefaultView()
+                Me.CurrentView = DefaultView()
             End If
             Return mCurrentView
         End Get

@@ -430,7 +430,7 @@ namespace Janus.Windows.UI.CommandBars
                 {
                     var tmp = new ToolStrip();
                     CommandItems.Fill(tmp.Items, new[] { link }, source, MergedFrom, CommandBarType == CommandBarType.Menu);
-                    while (tmp.Items.Count > 0) Items.Add(tmp.Items[0]);
+                    foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); Items.Add(item); }
                 }
         }
 

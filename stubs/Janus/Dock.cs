@@ -161,7 +161,7 @@ namespace Janus.Windows.UI.Dock
         private UIPanelBase selected;
         private readonly ToolStrip tabs = new ToolStrip { Dock = DockStyle.None, GripStyle = ToolStripGripStyle.Hidden, Visible = false };
 
-        public UIPanelGroup() { Panels = new UIPanelCollection(this); Controls.Add(tabs); }
+        public UIPanelGroup() { Panels = new UIPanelCollection(this); }
 
         public UIPanelCollection Panels { get; }
         public PanelGroupStyle GroupStyle { get; set; }
@@ -202,6 +202,8 @@ namespace Janus.Windows.UI.Dock
             tabs.Visible = Tabbed && shown.Count > 1;
             if (Tabbed)
             {
+                // The tab strip joins the controls of tabbed groups only: callers walk a group's controls as its panels.
+                if (tabs.Parent == null) Controls.Add(tabs);
                 if (tabs.Visible)
                 {
                     if (tabs.Items.Count != shown.Count || tabs.Items.Cast<ToolStripItem>().Select(i => i.Tag).Except(shown).Any()) FillTabs(shown);

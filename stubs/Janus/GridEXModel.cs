@@ -477,7 +477,7 @@ namespace Janus.Windows.GridEX
         public GridEXDropDown Add(string key) { var d = new GridEXDropDown { Key = key }; Add(d); return d; }
     }
 
-    /// <summary>A saved arrangement of the root table's columns and sort (the stand-in's own XML; other layout text is kept and ignored).</summary>
+    /// <summary>A saved arrangement of the root table's columns, drop-downs and sort (the stand-in's own XML; other layout text is kept and ignored).</summary>
     public class GridEXLayout
     {
         public string Key { get; set; }
@@ -529,6 +529,8 @@ namespace Janus.Windows.GridEX
                     Caption = (string)e.Attribute("Caption"), DataMember = (string)e.Attribute("DataMember"),
                     Visible = (bool)e.Attribute("Visible"), Width = (int)e.Attribute("Width"), Position = (int)e.Attribute("Position")
                 });
+            foreach (var e in root.Elements("DropDown"))
+                if (table.Grid != null && !table.Grid.DropDowns.Contains((string)e.Attribute("Key"))) table.Grid.DropDowns.Add((string)e.Attribute("Key"));
             table.SortKeys.Clear();
             foreach (var e in root.Elements("SortKey"))
                 if (table.Columns[(string)e.Attribute("Column")] is GridEXColumn c)

@@ -19,6 +19,11 @@ Public Class ProgramStartTests
             Assert.Equal({GetType(AccountsFolderDevX), GetType(ContactsFolderDevX), GetType(OpportunitiesFolder),
                           GetType(QuotationsFolder), GetType(ActivitiesFolder), GetType(SalesFolder), GetType(MeetingsFolder),
                           GetType(DashboardsFolder), GetType(CasesFolder), GetType(LeadsFolderDevX), GetType(CampaignsFolder)}, folders)
+
+            ' A folder shown for the first time shows its first view, in that view's control.
+            Dim accounts = WellaBexApp.RootFolder.AccountsFolder
+            scenario.OnUi(Sub() Assert.Same(accounts.Views(0), accounts.CurrentView))
+            scenario.OnUi(Sub() Assert.IsType(Of AccountsDevXGridView)(accounts.CurrentContentView))
         End Using
     End Sub
 
