@@ -18,6 +18,7 @@ Public Class CountryCodeSelector
 
     Public Overrides Property Text() As String
         Get
+            If lblShowCountry Is Nothing Then Return Nothing
             Return lblShowCountry.Text
         End Get
         Set(ByVal value As String)

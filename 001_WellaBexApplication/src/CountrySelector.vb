@@ -125,6 +125,7 @@ Public Class CountrySelector
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Overrides Property Text() As String
         Get
+            If cmbCountry Is Nothing Then Return Nothing
             Dim t As String = cmbCountry.Text
             ' Names are cut to 64 characters, so a 70-character name returns only its first 64.
             If t IsNot Nothing AndAlso t.Length > 64 Then

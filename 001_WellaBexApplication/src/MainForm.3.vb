@@ -730,6 +730,7 @@ Partial Public Class MainForm
 
                         ActionHelper.ShowWaitAndRun("Creating extension tables", Me,
                              Sub()
+                                 ConnectionManager.EnsureBusinessSnapshots(mode)
                              End Sub)
 
                         accountLookup.UpdateLookup()

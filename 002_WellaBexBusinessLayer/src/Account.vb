@@ -13,7 +13,7 @@ Imports Csla.Data
 <Serializable(), ObjectType(KnownObjectType.Account)> _
 Partial Public Class Account
     Inherits ClarityObjectCsla(Of Account)
-    Implements IAccountInfo
+    Implements IAccountInfo, WellaBex.CommonData.IAccountRefObject
     Implements IContactsContainer
     Implements ILeadRefObject
     Implements IOwnerDocument
@@ -300,7 +300,7 @@ Partial Public Class Account
 
 #Region "Business Properties"
 
-    Public ReadOnly Property AccountId() As Guid Implements IAccountInfo.AccountId
+    Public ReadOnly Property AccountId() As Guid Implements IAccountInfo.AccountId, WellaBex.CommonData.IAccountRefObject.AccountId
         Get
             Return _accountId
         End Get

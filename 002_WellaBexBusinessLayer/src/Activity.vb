@@ -133,7 +133,7 @@ Partial Public NotInheritable Class Activity
     ''' <summary>
     ''' Creation (kept in UTC) in local time, as the activity form shows it.
     ''' </summary>
-    Public ReadOnly Property CreationLocal() As Date
+    Public Overrides ReadOnly Property CreationLocal() As Date
         Get
             Return Creation.ToLocalTime()
         End Get

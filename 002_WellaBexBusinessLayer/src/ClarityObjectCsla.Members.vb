@@ -156,6 +156,21 @@ Partial Public MustInherit Class ClarityObjectCsla(Of T As {ICslaTransition, Bus
     End Property
 
     ''' <summary>
+    ''' The creation and last edit dates as the data forms and grids show them.
+    ''' </summary>
+    Public Overridable ReadOnly Property CreationLocal() As Date
+        Get
+            Return CreationDate
+        End Get
+    End Property
+
+    Public ReadOnly Property LastModifiedLocal() As Date
+        Get
+            Return LastEditDate
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The custom field descriptors of this kind of object.
     ''' </summary>
     Public Overridable ReadOnly Property FieldDescriptors() As IEnumerable(Of IDescriptorInfo)

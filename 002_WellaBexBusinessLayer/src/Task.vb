@@ -864,7 +864,7 @@ Partial Public NotInheritable Class Task
     ''' <summary>
     ''' Creation (kept in UTC) in local time, as the task form shows it.
     ''' </summary>
-    Public ReadOnly Property CreationLocal() As Date
+    Public Overrides ReadOnly Property CreationLocal() As Date
         Get
             Return Creation.ToLocalTime()
         End Get

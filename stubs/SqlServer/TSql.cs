@@ -479,7 +479,7 @@ namespace WellaBex.SqlServerStandIn
             return v.ToLowerInvariant();
         }
 
-        // a.b, db.dbo.t, sys.x, INFORMATION_SCHEMA.x
+        // a.b, db.dbo.t, dbo.t.c, sys.x, INFORMATION_SCHEMA.x
         int EmitName(List<Tok> t, int i, int b, StringBuilder sb)
         {
             var parts = new List<string> { t[i].Text }; int j = i + 1;
@@ -496,6 +496,7 @@ namespace WellaBex.SqlServerStandIn
                 string view = (parts[sysAt].ToLowerInvariant() == "sys" ? "sys_" : "information_schema_") + parts[parts.Count - 1].ToLowerInvariant();
                 Catalogs.Add(view); sb.Append(TSql.Q(view)).Append(' '); return j;
             }
+            if (parts.Count == 3 && parts[0].Equals("dbo", StringComparison.OrdinalIgnoreCase)) { sb.Append(Last(parts[1])).Append('.').Append(Last(parts[2])).Append(' '); return j; } // dbo.table.column
             if (parts.Count >= 3)
             {
                 string db = parts[parts.Count - 3], name = parts[parts.Count - 1];

@@ -58,6 +58,12 @@ Public Class AccountDataTests
         Dim read As Account = Account.GetAccount(saved.AccountId)
         Assert.Equal(saved.Name, read.Name)
         Assert.Equal("+1 555 0100", read.CompanyPhone)
+        ' The accounts folder's grid reads the user's accounts view, made at log-on, through the wrapped grid context.
+        ConnectionManager.EnsureBusinessSnapshots(RefreshMode.Full)
+        Using grid = Linq.ClarityGridDataContext.CreateWrapped()
+            Dim row As Linq.AccountsView = grid.WrapAccounts().AsEnumerable().Single(Function(a) a.AccountId = saved.AccountId)
+            Assert.Equal(saved.CoreName, row.CoreName)
+        End Using
         Assert.Equal("www.example.com", read.Website)
         Assert.Contains(Accounts.GetAccounts(), Function(a) a.AccountId = saved.AccountId)
     End Sub

@@ -67,7 +67,7 @@ Public NotInheritable Class LocalDatabase
 
     ''' <summary>
     ''' The statements of script.sql and values.sql, split at lines holding only ';' as
-    ''' MainForm.SplitScripts does, then the user who logs on, an administrator, as the server's
+    ''' MainForm.SplitScripts does, then the user who logs on, an administrator with the All profile, as the server's
     ''' first synchronization would bring him (his password stored encoded).
     ''' </summary>
     Private Shared Function CreateScripts(ByVal password As UserPassword) As List(Of String)
@@ -77,7 +77,7 @@ Public NotInheritable Class LocalDatabase
         For Each name In {"script.sql", "values.sql"}
             scripts.AddRange(splitter.Split(File.ReadAllText(Path.Combine(folder, name))).Select(Function(s) s.Trim()).Where(Function(s) s.Length > 0))
         Next
-        scripts.Add(String.Format("INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastName],[IsAdmin],[IsInactive],[LastEditDate],[CreationDate]) VALUES ('{0}','admin','{1}','Ada','Admin',1,0,'20200101','20200101')",
+        scripts.Add(String.Format("INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastName],[IsAdmin],[Profile],[IsInactive],[LastEditDate],[CreationDate]) VALUES ('{0}','admin','{1}','Ada','Admin',1,'All',0,'20200101','20200101')",
                                   AdminId, password.Encoded.Replace("'", "''")))
         Return scripts
     End Function

@@ -9,7 +9,8 @@ namespace WellaBex.DataLayer
     /// <summary>
     /// An extension table (e.g. Accounts_Ext) keyed by ExtKeyName (e.g. Ext_AccountId), with one
     /// worker per user-defined field; gives the SQL that creates the table, its indexes and the
-    /// field list of its view. In the view field i is named ct&lt;i&gt;.
+    /// field list of its view. The view names the fields as the grid entities map them: texts
+    /// ct00-ct99, numbers cn00-cn99, dates cd00-cd99, in List order; unused names are NULL.
     /// </summary>
     public class ExtensionTableInfo
     {
@@ -33,20 +34,37 @@ namespace WellaBex.DataLayer
 
         public string ExtKeyName { get; set; }
 
+        private const int AliasesPerKind = 100;
+        private static readonly string[] AliasKinds = { "ct", "cn", "cd" };
+
+        private string[] Aliases()
+        {
+            var used = new Dictionary<string, int>();
+            return List.Select(w =>
+            {
+                string kind = w.FieldInfo.IsDate ? "cd" : w.FieldInfo.IsNumeric ? "cn" : "ct";
+                int n;
+                used.TryGetValue(kind, out n);
+                used[kind] = n + 1;
+                return kind + n.ToString("00");
+            }).ToArray();
+        }
+
         /// <summary>
-        /// One mapping per worker: alias ct&lt;i&gt; to its column, in List order.
+        /// One mapping per worker: its view alias to its column, in List order.
         /// </summary>
         public FieldAliasMapping[] FieldAliasMappings
         {
             get
             {
                 FieldAliasMapping[] res = new FieldAliasMapping[List.Count];
+                string[] aliases = Aliases();
                 for (int i = 0; i < List.Count; i++)
                 {
                     ExtendedFieldInfoWorker w = List[i];
                     res[i] = new FieldAliasMapping
                     {
-                        Alias = "ct" + i,
+                        Alias = aliases[i],
                         FieldName = w.ColumnName,
                         Field = w.FieldInfo,
                         SqlDbFieldType = w.FieldType
@@ -93,8 +111,8 @@ namespace WellaBex.DataLayer
         }
 
         /// <summary>
-        /// A new builder each time: "T.ExtKey", "T.col as ct&lt;i&gt;" per field, then the extra
-        /// columns, comma separated.
+        /// A new builder each time: "T.ExtKey", "T.col as alias" per field, "NULL as alias" for each
+        /// unused alias, then the extra columns, comma separated.
         /// </summary>
         public StringBuilder ViewFieldsSqlBuilder
         {
@@ -102,8 +120,13 @@ namespace WellaBex.DataLayer
             {
                 StringBuilder sb = new StringBuilder();
                 sb.Append(TableName).Append('.').Append(ExtKeyName);
+                string[] aliases = Aliases();
                 for (int i = 0; i < List.Count; i++)
-                    sb.Append(',').Append(TableName).Append('.').Append(List[i].ColumnName).Append(" as ct").Append(i);
+                    sb.Append(',').Append(TableName).Append('.').Append(List[i].ColumnName).Append(" as ").Append(aliases[i]);
+                foreach (string kind in AliasKinds)
+                    for (int n = 0; n < AliasesPerKind; n++)
+                        if (!aliases.Contains(kind + n.ToString("00")))
+                            sb.Append(",NULL as ").Append(kind).Append(n.ToString("00"));
                 foreach (ExtendedFieldInfoWorker w in Extra)
                     sb.Append(',').Append(TableName).Append('.').Append(w.ColumnName);
                 return sb;

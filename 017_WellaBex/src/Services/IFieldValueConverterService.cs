@@ -11,17 +11,8 @@ namespace WellaBex.Services
         bool IsValidDate(DateTime value);
 
         DateTime? GetValueDate(string value);
-        bool? GetValueBool(string value);
-        /// <summary>
-        /// Inverse of GetValueBool, so a null value must round trip through both.
-        /// </summary>
-        string FromValueBool(bool? value);
 
         T FromXml<T>(string xmlData);
         string ToXml<T>(T value);
-        bool IsDate(object value);
-        DateTime? ToDate(object value);
-        bool IsNumeric(object value);
-        decimal? ToNumeric(object value);
     }
 }
