@@ -247,6 +247,17 @@ Public Class CountryComboBox
     End Property
     Public Property AllowText As Boolean
 
+    ''' <summary>
+    ''' The window caption is never Nothing, though Text may be: Mono's windowing takes the caption from Text.
+    ''' </summary>
+    Protected Overrides ReadOnly Property CreateParams As CreateParams
+        Get
+            Dim cp As CreateParams = MyBase.CreateParams
+            If cp.Caption Is Nothing Then cp.Caption = ""
+            Return cp
+        End Get
+    End Property
+
     <Browsable(False), Bindable(True), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     Public Overrides Property Text As String
         Get

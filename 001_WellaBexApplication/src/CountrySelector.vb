@@ -122,6 +122,17 @@ Public Class CountrySelector
         End Set
     End Property
 
+    ''' <summary>
+    ''' The window caption is never Nothing, though Text may be: Mono's windowing takes the caption from Text.
+    ''' </summary>
+    Protected Overrides ReadOnly Property CreateParams As CreateParams
+        Get
+            Dim cp As CreateParams = MyBase.CreateParams
+            If cp.Caption Is Nothing Then cp.Caption = ""
+            Return cp
+        End Get
+    End Property
+
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Overrides Property Text() As String
         Get

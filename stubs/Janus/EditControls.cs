@@ -128,7 +128,7 @@ namespace Janus.Windows.EditControls
     public class UIComboBoxItem
     {
         public UIComboBoxItem() { }
-        public UIComboBoxItem(object value) { Value = value; Text = Convert.ToString(value); }
+        public UIComboBoxItem(object value) { Value = value; DataRow = value; Text = Convert.ToString(value); }
         public UIComboBoxItem(string text, object value) { Text = text; Value = value; }
         public string Text { get; set; }
         public object Value { get; set; }
