@@ -1,14 +1,12 @@
 using System;
 using System.Data.SqlTypes;
 using System.Globalization;
-using System.IO;
-using System.Xml.Serialization;
 
 namespace WellaBex.Services
 {
 	/// <summary>
 	/// Dates are valid in the range the database stores; date text is read in the current culture
-	/// first (values are written in it), then invariantly; XML is the XmlSerializer form of the type.
+	/// first (values are written in it), then invariantly; XML as WrapExtensions reads and writes it.
 	/// </summary>
 	[DefaultService(typeof(IFieldValueConverterService), true)]
 	public class DefaultFieldValueConverterService : IFieldValueConverterService
@@ -29,19 +27,12 @@ namespace WellaBex.Services
 
 		public T FromXml<T>(string xmlData)
 		{
-			if (string.IsNullOrEmpty(xmlData))
-				return default(T);
-			using (var reader = new StringReader(xmlData))
-				return (T)new XmlSerializer(typeof(T)).Deserialize(reader);
+			return xmlData.DeserializeDataFromXml<T>();
 		}
 
 		public string ToXml<T>(T value)
 		{
-			using (var writer = new StringWriter(CultureInfo.InvariantCulture))
-			{
-				new XmlSerializer(typeof(T)).Serialize(writer, value);
-				return writer.ToString();
-			}
+			return value.ToXml();
 		}
 	}
 }
