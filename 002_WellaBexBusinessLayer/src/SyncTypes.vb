@@ -274,6 +274,7 @@ Public Class ServiceManager(Of T As IClientServiceBase)
         binding.Security.Message.ClientCredentialType = MessageCredentialType.UserName
 
         If NoSecurityContext Then
+            binding.Security.Mode = SecurityMode.None
             binding.Security.Message.ClientCredentialType = MessageCredentialType.None
             binding.Security.Message.EstablishSecurityContext = False
             binding.Security.Message.NegotiateServiceCredential = False
@@ -377,6 +378,7 @@ Public Class ServiceManager(Of T As IClientServiceBase)
         End If
         Dim serviceEndPoint As New ServiceModel.Description.ServiceEndpoint(contract, customBinding, endpointAddress)
         LogEndpoint(serviceEndPoint, binding)
+        If serviceEndPoint.Behaviors.Find(Of ClientCredentials)() Is Nothing Then serviceEndPoint.Behaviors.Add(New ClientCredentials)
         _factory = New System.ServiceModel.ChannelFactory(Of T)(serviceEndPoint)
         _factory.Credentials.ServiceCertificate.Authentication.CertificateValidationMode = X509CertificateValidationMode.None
         Dim localServerVersion = 59
