@@ -1,0 +1,35 @@
+Imports WellaBex.BusinessLayer
+Imports Xunit
+
+''' <summary>
+''' Log-on to the server through the client's own SyncHelper.TryLogin (plain GET of the address, discovery, then
+''' IClientDataService.ServiceLogin2 through ServiceManager), against the server stand-in.
+''' </summary>
+<Collection("Local database")>
+Public Class ServerLogOnTests
+    Implements IDisposable
+
+    Private ReadOnly server As ServerStandIn
+
+    Public Sub New(db As LocalDatabase)
+        server = New ServerStandIn(db.Server.Port)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub TryLogin_GivesTheServerDatabaseUid()
+        Dim result = SyncHelper.TryLogin(server.LocalInfo(ServerStandIn.Admin, ServerStandIn.AdminPassword), ServiceManagerInitParameters.Create(True))
+        Assert.True(result.LoginResult.Success, result.LoginResult.ErrorDescription)
+        Assert.NotEqual(Guid.Empty, result.Dbuid.ServerDbId)
+    End Sub
+
+    <Fact>
+    Public Sub TryLogin_WrongPasswordIsRefused()
+        Dim result = SyncHelper.TryLogin(server.LocalInfo(ServerStandIn.Admin, "wrong"), ServiceManagerInitParameters.Create(True))
+        Assert.False(result.LoginResult.Success)
+        Assert.Equal("LOGINFAILED", result.LoginResult.ErrorCode)
+    End Sub
+End Class
