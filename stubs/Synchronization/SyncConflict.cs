@@ -19,6 +19,17 @@ namespace Microsoft.Synchronization.Data
         public DataTable ClientChange { get; set; }
         [System.Xml.Serialization.XmlIgnore]
         public DataTable ServerChange { get; set; }
+
+        // the library's internal row adders, which the client provider reaches by reflection
+        internal void AddServerRow(DataRow row) { ServerChange = AddRow(ServerChange, row); }
+        internal void AddClientRow(DataRow row) { ClientChange = AddRow(ClientChange, row); }
+
+        private static DataTable AddRow(DataTable table, DataRow row)
+        {
+            if (table == null) table = row.Table.Clone();
+            table.ImportRow(row);
+            return table;
+        }
     }
 
     public class SyncConflictResolver

@@ -1,6 +1,6 @@
 // Stand-in for the WellaBex server's databases: each is a database on the SQL Server stand-in, made on first use from
 // the program's own schema and first values (the scripts WellaBex.Application embeds, split as
-// MainForm.CreateLocalDatabase splits them), plus the tombstone tables that 023's server adapters read, plus one
+// MainForm.CreateLocalDatabase splits them), plus what 023's server adapters read and write beyond it (views and tombstone tables), plus one
 // administrator (the name and password given at start). Its UID is kept in the stand-in's data folder.
 using System;
 using System.Collections.Generic;
@@ -23,6 +23,8 @@ namespace WellaBex.ServerStandIn
 
     static class ServerDatabases
     {
+        /// <summary>The administrator's id: the program's own fixed admin id (MainForm.CreateLocalDatabase, single version).</summary>
+        static readonly Guid AdminId = new Guid("00000000-0000-0000-0000-0000000000ad");
         static readonly Dictionary<string, ServerDb> open = new Dictionary<string, ServerDb>(StringComparer.OrdinalIgnoreCase);
 
         static string Connection(string catalog)
@@ -46,7 +48,6 @@ namespace WellaBex.ServerStandIn
                 {
                     try { Create(catalog, db.ConnectionString); }
                     catch (Exception ex) { Console.Error.WriteLine("making the server database {0} failed: {1}", name, ex); throw; }
-                    File.WriteAllText(uidFile, Guid.NewGuid().ToString());
                     Console.WriteLine("server database {0} made on the SQL Server stand-in as {1}", name, catalog);
                 }
                 db.Uid = File.Exists(uidFile) ? new Guid(File.ReadAllText(uidFile).Trim()) : Guid.NewGuid();
@@ -82,12 +83,12 @@ namespace WellaBex.ServerStandIn
                 cn.Open();
                 foreach (var script in ProgramScripts("script").Concat(ProgramScripts("values")))
                     Run(cn, script, null);
-                foreach (var t in TombstoneTables(cn))
+                foreach (var t in AdapterObjects(cn).ToList())
                     Run(cn, t, null);
                 var o = Options.Current;
                 Run(cn, "INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastName],[IsAdmin],[Profile],[IsInactive],[IsSales],[LastEditDate],[CreationDate]) " +
                     "VALUES (@UserId,@UserName,@Password,@UserName,'',1,'All',0,1,GETUTCDATE(),GETUTCDATE())",
-                    new Dictionary<string, object> { { "@UserId", Guid.NewGuid() }, { "@UserName", o.Admin }, { "@Password", WellaBex.Wcf.SecurityHelper.Encode(o.Password) } });
+                    new Dictionary<string, object> { { "@UserId", AdminId }, { "@UserName", o.Admin }, { "@Password", WellaBex.Wcf.SecurityHelper.Encode(o.Password) } });
             }
         }
 
@@ -113,36 +114,56 @@ namespace WellaBex.ServerStandIn
             return (IEnumerable<string>)split.Invoke(null, new object[] { text });
         }
 
-        /// <summary>dbo.T_Tombstone (key, DeletionDate) for each server adapter that reads one, the key typed as in T.</summary>
-        static IEnumerable<string> TombstoneTables(SqlConnection cn)
+        /// <summary>What 023's server adapters read and write beyond the program's schema: the server's views
+        /// WcfApi_T over the program's table T and CompatibleAttachments over Attachments (the adapter reads its changes
+        /// there and writes Attachments), then dbo.T_Tombstone (the keys typed as in T, and DeletionDate) for each
+        /// adapter that reads one.</summary>
+        static IEnumerable<string> AdapterObjects(SqlConnection cn)
         {
-            var result = new List<string>();
-            var seen = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            var texts = new List<string>();
             using (var provider = new ClarityDataCacheServerSyncProvider(cn.ConnectionString))
+                foreach (var a in provider.SyncAdapters)
+                    texts.AddRange(new[] { a.InsertCommand, a.UpdateCommand, a.DeleteCommand, a.SelectIncrementalInsertsCommand, a.SelectIncrementalUpdatesCommand,
+                        a.SelectIncrementalDeletesCommand, a.SelectConflictUpdatedRowsCommand, a.SelectConflictDeletedRowsCommand }.Where(c => c != null).Select(c => c.CommandText));
+            var names = new HashSet<string>(texts.SelectMany(t => Regex.Matches(t, @"\bdbo\.\[?(\w+)").Cast<Match>().Select(m => m.Groups[1].Value)), StringComparer.OrdinalIgnoreCase);
+            foreach (var n in names.Where(n => !n.EndsWith("_Tombstone", StringComparison.OrdinalIgnoreCase) && !ObjectExists(cn, n)))
             {
-                foreach (var adapter in provider.SyncAdapters)
-                {
-                    var texts = new[] { adapter.SelectIncrementalDeletesCommand, adapter.SelectConflictDeletedRowsCommand }
-                        .Where(c => c != null).Select(c => c.CommandText);
-                    foreach (var text in texts)
-                        foreach (Match m in Regex.Matches(text, @"SELECT\s+\[(\w+)\],\s*\[DeletionDate\]\s+FROM\s+dbo\.(\w+)_Tombstone", RegexOptions.IgnoreCase))
-                        {
-                            string key = m.Groups[1].Value, table = m.Groups[2].Value;
-                            if (!seen.Add(table)) continue;
-                            string type = "uniqueidentifier";
-                            using (var cmd = cn.CreateCommand())
-                            {
-                                cmd.CommandText = "SELECT DATA_TYPE FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = @t AND COLUMN_NAME = @c";
-                                cmd.Parameters.AddWithValue("@t", table);
-                                cmd.Parameters.AddWithValue("@c", key);
-                                var t = cmd.ExecuteScalar() as string;
-                                if (!string.IsNullOrEmpty(t)) type = t;
-                            }
-                            result.Add("CREATE TABLE [" + table + "_Tombstone] ([" + key + "] " + type + " NOT NULL PRIMARY KEY, [DeletionDate] datetime NOT NULL)");
-                        }
-                }
+                string source = n.Equals("CompatibleAttachments", StringComparison.OrdinalIgnoreCase) ? "Attachments" : n.StartsWith("WcfApi_", StringComparison.OrdinalIgnoreCase) ? n.Substring(7) : null;
+                if (source != null && ObjectExists(cn, source))
+                    Run(cn, "CREATE VIEW [" + n + "] AS SELECT * FROM [" + source + "]", null);
             }
-            return result;
+            var done = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+            foreach (var text in texts)
+                foreach (Match m in Regex.Matches(text, @"SELECT\s+((?:\[\w+\],\s*)+)\[DeletionDate\]\s+FROM\s+dbo\.(\w+)_Tombstone", RegexOptions.IgnoreCase))
+                {
+                    string table = m.Groups[2].Value;
+                    if (!done.Add(table) || ObjectExists(cn, table + "_Tombstone")) continue;
+                    var keys = Regex.Matches(m.Groups[1].Value, @"\[(\w+)\]").Cast<Match>().Select(k => k.Groups[1].Value).ToList();
+                    var columns = keys.Select(k => "[" + k + "] " + ColumnType(cn, table, k) + " NOT NULL");
+                    yield return "CREATE TABLE [" + table + "_Tombstone] (" + string.Join(", ", columns) + ", [DeletionDate] datetime NOT NULL, PRIMARY KEY (" + string.Join(", ", keys.Select(k => "[" + k + "]")) + "))";
+                }
+        }
+
+        static bool ObjectExists(SqlConnection cn, string name)
+        {
+            using (var cmd = cn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT COUNT(*) FROM sys.objects WHERE name = @name";
+                cmd.Parameters.AddWithValue("@name", name);
+                return Convert.ToInt32(cmd.ExecuteScalar(), CultureInfo.InvariantCulture) > 0;
+            }
+        }
+
+        static string ColumnType(SqlConnection cn, string table, string column)
+        {
+            using (var cmd = cn.CreateCommand())
+            {
+                cmd.CommandText = "SELECT DATA_TYPE FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = @t AND COLUMN_NAME = @c";
+                cmd.Parameters.AddWithValue("@t", table);
+                cmd.Parameters.AddWithValue("@c", column);
+                var t = cmd.ExecuteScalar() as string;
+                return string.IsNullOrEmpty(t) ? "uniqueidentifier" : t;
+            }
         }
     }
 }

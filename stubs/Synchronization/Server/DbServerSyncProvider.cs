@@ -272,7 +272,7 @@ namespace Microsoft.Synchronization.Data.Server
                 object value;
                 switch (name.ToLowerInvariant())
                 {
-                    case SyncSession.SyncLastReceivedAnchor: value = tm == null ? DBNull.Value : SyncAnchor.ToValue(tm.LastReceivedAnchor); break;
+                    case SyncSession.SyncLastReceivedAnchor: value = tm == null ? DBNull.Value : LastReceived(tm.LastReceivedAnchor, group.NewAnchor); break;
                     case SyncSession.SyncNewReceivedAnchor: value = SyncAnchor.ToValue(group.NewAnchor); break;
                     case SyncSession.SyncClientId: value = session == null ? Guid.Empty : session.ClientId; break;
                     case SyncSession.SyncClientIdHash: value = session == null ? 0 : session.ClientId.GetHashCode(); break;
@@ -290,6 +290,17 @@ namespace Microsoft.Synchronization.Data.Server
                 p.Value = value;
             }
             return cmd;
+        }
+
+        /// <summary>The table's last received anchor; a table never received yet (first synchronization) gets the
+        /// lowest value of the new anchor's type, so that everything up to the new anchor is selected.</summary>
+        private static object LastReceived(SyncAnchor last, SyncAnchor next)
+        {
+            if (last != null && !last.IsNull) return SyncAnchor.ToValue(last);
+            object n = SyncAnchor.ToValue(next);
+            if (n is DateTime) return System.Data.SqlTypes.SqlDateTime.MinValue.Value;
+            if (n is int || n is long || n is decimal) return Convert.ChangeType(0, n.GetType());
+            return DBNull.Value;
         }
 
         private static IDataParameter FindParameter(IDbCommand cmd, string name)
