@@ -19,14 +19,15 @@ namespace WellaBex.ServerStandIn
         public Guid LocalId, UserId;
         public Dictionary<string, string> Values = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
 
-        /// <summary>The server's version: the client's schema revision, with audit and chunked uploads.</summary>
+        /// <summary>The server's version: the revision of its databases (the program's scripts, the current database
+        /// version), with audit and chunked uploads.</summary>
         public static VersionInfo ServerVersion
         {
             get
             {
                 return new VersionInfo
                 {
-                    Revision = WellaBex.Synchronization.ClarityDataCacheSyncAgent.SchemaVersion,
+                    Revision = WellaBex.BusinessLayer.ConnectionManager.CurrentDatabaseVersion,
                     MainVersion = 1,
                     MinorVersion = 0,
                     BuildNumber = 1,

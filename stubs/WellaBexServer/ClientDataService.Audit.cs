@@ -106,6 +106,13 @@ namespace WellaBex.ServerStandIn
 
     public partial class ClientDataService
     {
+        /// <summary>A partial match of the search text, '*' standing for any text (as the search form says).</summary>
+        static bool Matches(string text, string search)
+        {
+            var pattern = string.Join(".*", search.Split('*').Select(System.Text.RegularExpressions.Regex.Escape));
+            return System.Text.RegularExpressions.Regex.IsMatch(text, pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+        }
+
         public AuditObjectData[] GetAuditChangesForObject(Guid[] ids, Guid[] typesOfChanges, Guid[] userIds, Guid[] deviceIds, DateTime? dateMin, DateTime? dateMax)
         {
             var c = Caller.Require();
@@ -122,7 +129,7 @@ namespace WellaBex.ServerStandIn
             request = request ?? new AuditObjectRequest();
             var found = AuditLog.Read(c.Database)
                 .Where(e => request.Ids == null || request.Ids.Length == 0 || request.Ids.Contains(e.RecordId))
-                .Where(e => string.IsNullOrEmpty(request.SearchData) || e.ToData().Data.IndexOf(request.SearchData, StringComparison.OrdinalIgnoreCase) >= 0)
+                .Where(e => string.IsNullOrEmpty(request.SearchData) || Matches(e.ToData().Data, request.SearchData))
                 .Where(e => string.IsNullOrEmpty(request.FilterDescription) || e.Table.IndexOf(request.FilterDescription, StringComparison.OrdinalIgnoreCase) >= 0
                     || e.Operation.ToString().IndexOf(request.FilterDescription, StringComparison.OrdinalIgnoreCase) >= 0)
                 .Where(e => (request.DateMin == null || e.Time >= request.DateMin.Value.Date.ToUniversalTime())
