@@ -19,7 +19,8 @@ Public NotInheritable Class ServerStandIn
     Public ReadOnly Port As Integer
     Public ReadOnly DataFolder As String
 
-    Public Sub New(sqlPort As Integer)
+    ''' <param name="uid">The server database's UID, when it must be one the local database already knows.</param>
+    Public Sub New(sqlPort As Integer, Optional uid As Guid? = Nothing)
         Dim exe As String = Path.Combine(StandInServer.RepoRoot, "stubs", "WellaBexServer", "bin", "Debug", "WellaBex.ServerStandIn.exe")
         If Not File.Exists(exe) Then Throw New FileNotFoundException("Build the solution first: the server stand-in is missing.", exe)
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
@@ -28,6 +29,7 @@ Public NotInheritable Class ServerStandIn
         probe.Stop()
         DataFolder = Path.Combine(Path.GetTempPath(), "wellabex-server-tests-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(DataFolder)
+        If uid.HasValue Then File.WriteAllText(Path.Combine(DataFolder, "Server_" & Database & ".uid"), uid.Value.ToString())
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(DataFolder, "registry"))
         Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\WellaBex\ClarityWcfServer")
             key.SetValue("DontEstablishSecurityContext", 1)
@@ -56,6 +58,11 @@ Public NotInheritable Class ServerStandIn
             End Try
         Loop
     End Sub
+
+    ''' <summary>The server database's connection string on the SQL Server stand-in.</summary>
+    Public Function ServerDatabaseConnection(sqlServer As StandInServer) As String
+        Return sqlServer.ConnectionString("Server_" & Database)
+    End Function
 
     Public ReadOnly Property Address As String
         Get

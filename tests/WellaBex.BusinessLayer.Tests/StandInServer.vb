@@ -48,10 +48,11 @@ Public NotInheritable Class StandInServer
     End Sub
 
     ''' <summary>
-    ''' The connection string the stand-in takes for a database.
+    ''' The connection string the stand-in takes for a database; no transaction enlistment, as in the program's App.config
+    ''' (Mono's WCF client leaves a completed ambient transaction scope on the thread that called the server).
     ''' </summary>
     Public Function ConnectionString(ByVal database As String) As String
-        Return String.Format("Data Source=127.0.0.1,{0};Initial Catalog={1};User ID=sa;Password=x", Port, database)
+        Return String.Format("Data Source=127.0.0.1,{0};Initial Catalog={1};User ID=sa;Password=x;Enlist=false", Port, database)
     End Function
 
     ''' <summary>

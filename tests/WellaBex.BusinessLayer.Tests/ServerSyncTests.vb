@@ -1,0 +1,71 @@
+Imports System.Data.SqlClient
+Imports WellaBex.BusinessLayer
+Imports WellaBex.DataLayer
+Imports Xunit
+
+''' <summary>
+''' One synchronization round trip through the client's own SyncHelper.SyncInBackground (GetSyncAgent: the sync agent
+''' factory, the WCF wrapper over ServiceManager) against the server stand-in: the local database is pointed at the server (its Dbuid
+''' row, as the log-on dialog stores it), an account saved locally goes up, a user made on the server comes down.
+''' </summary>
+<Collection("Local database")>
+Public Class ServerSyncTests
+    Implements IDisposable
+
+    Private ReadOnly db As LocalDatabase
+    Private ReadOnly server As ServerStandIn
+
+    Public Sub New(db As LocalDatabase)
+        Me.db = db
+        server = New ServerStandIn(db.Server.Port, ConnectionManager.Instance.LocalDbInfo.ServerInfo.ServerDbId)
+        SetServer(server.Address, ServerStandIn.Database)
+    End Sub
+
+    Private Shared Sub SetServer(address As String, database As String)
+        Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
+            cmd.AddParameter("@Server", address)
+            cmd.AddParameter("@Database", database)
+            cmd.ExecuteNonQuery("UPDATE [Dbuid] SET [Server] = @Server, [Database] = @Database")
+        End Using
+        ConnectionManager.Instance.LocalDbInfo = ConnectionManager.GetLocalDatabaseSettings(True)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SetServer(Nothing, Nothing)
+        server.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub Synchronize_UploadsALocalAccount_AndDownloadsAServerUser()
+        ' The server database is made at the first log-on; then a user is added there, as another client would.
+        Dim login = SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True))
+        Assert.True(login.LoginResult.Success, login.LoginResult.ErrorDescription)
+        Dim samId As Guid = Guid.NewGuid()
+        Using cn As New SqlConnection(server.ServerDatabaseConnection(db.Server))
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = "INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastName],[IsAdmin],[Profile],[IsInactive],[LastEditDate],[CreationDate]) VALUES (@id,'sam','','Sam','Sample',0,'All',0,GETUTCDATE(),GETUTCDATE())"
+                cmd.Parameters.AddWithValue("@id", samId)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Contoso " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        account.SaveObject()
+
+        SyncHelper.SyncInBackground()
+
+        Using cn As New SqlConnection(server.ServerDatabaseConnection(db.Server))
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = "SELECT [Name] FROM [Accounts] WHERE [AccountId] = @id"
+                cmd.Parameters.AddWithValue("@id", account.AccountId)
+                Assert.Equal(account.CoreName, CStr(cmd.ExecuteScalar()))
+            End Using
+        End Using
+        Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
+            cmd.AddParameter("@id", samId)
+            Assert.Equal("sam", CStr(cmd.ExecuteScalar("SELECT [UserName] FROM [Users] WHERE [UserId] = @id")))
+        End Using
+    End Sub
+End Class
