@@ -705,13 +705,20 @@ Partial Public Class OutlookRemoteManager
 
                     Try
                         Return cli.GetAvailableFunctionality <> AvailableFunctionality.None
+                    Catch
+                        ' A failed probe (over HTTP, Open succeeds with no listener) moves on to the
+                        ' next address as a failed Open does.
+                        sendItemWorkerIndex += 1
+                        DisposeService(_syncWorker)
+                        DisposeService(_outlookWorker)
+                        Throw
                     Finally
                         .OperationTimeout = existingTimeout
                     End Try
                 End With
             Catch ex As Exception
                 LogService.LogWarningOnce("EmailManager:IsRunning shows error:" + ex.ToString())
-                DisposeFaulted(_sendWorker)
+                DisposeService(_sendWorker)
                 Return False
             End Try
         End With

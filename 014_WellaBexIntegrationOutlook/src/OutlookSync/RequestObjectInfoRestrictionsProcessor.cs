@@ -20,9 +20,10 @@ namespace WellaBex.Integration.Outlook.OutlookSync
 
         public RequestObjectInfoRestrictionsProcessor(RequestObjectInfoRestrictions source)
         {
-            _dateMaxUtc = source.DateMaxUtc;
-            _dateMinUtc = source.DateMinUtc;
-            _incrementalAnchor = source.IncrementalAnchor;
+            // No restrictions (RequestObjectInfo.Restrictions left null) leave every side open.
+            _dateMaxUtc = source?.DateMaxUtc;
+            _dateMinUtc = source?.DateMinUtc;
+            _incrementalAnchor = source?.IncrementalAnchor;
         }
 
         /// <summary>
