@@ -473,7 +473,7 @@ Loop_Continue:      non_sync = GridView.GetNextVisibleRow(non_sync)
     End Function
 
     Private Function EnsureQueryWrapper() As QueryWrapper
-        ' The wrapper is created once and reused while _queryWrapper is set.
+        ' The wrapper is created once and reused while _queryWrapper is set (DismissQueryable drops it).
         If _queryWrapper IsNot Nothing Then Return _queryWrapper
         Dim dtProv = Me.DataProvider
         If dtProv Is Nothing Then Return Nothing
@@ -510,8 +510,10 @@ Loop_Continue:      non_sync = GridView.GetNextVisibleRow(non_sync)
 
 
     Private Sub LinqInstantFeedbackSource1_DismissQueryable(ByVal sender As Object, ByVal e As DevExpress.Data.Linq.GetQueryableEventArgs) Handles LinqInstantFeedbackSource1.DismissQueryable
-        ' Disposes the DataContext stored in Tag by GetQueryable.
+        ' Disposes the DataContext stored in Tag by GetQueryable, and drops the wrapper over it so
+        ' the next GetQueryable makes a new one.
         If TypeOf e.Tag Is IDisposable Then CType(e.Tag, IDisposable).Dispose()
+        If _queryWrapper IsNot Nothing AndAlso e.Tag Is _queryWrapper.DataContext Then _queryWrapper = Nothing
     End Sub
 
     Private Sub GridView_RowCountChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GridView.RowCountChanged

@@ -113,13 +113,30 @@ namespace DevExpress.Data.Linq
         public event EventHandler<GetQueryableEventArgs> GetQueryable;
         public event EventHandler<GetQueryableEventArgs> DismissQueryable;
 
-        // Asks the handler for the query, reads its rows, then hands the query back for disposal.
+        private GetQueryableEventArgs current;
+
+        // Asks the handler for the query when it holds none, and reads its rows; the query is kept until the
+        // source is refreshed or disposed, then handed back for disposal.
         public override IList GetList()
         {
-            var e = new GetQueryableEventArgs { AreSourceRowsThreadSafe = AreSourceRowsThreadSafe };
-            GetQueryable?.Invoke(this, e);
-            try { return ToList(e.QueryableSource); }
-            finally { DismissQueryable?.Invoke(this, e); }
+            if (current == null)
+            {
+                var e = new GetQueryableEventArgs { AreSourceRowsThreadSafe = AreSourceRowsThreadSafe };
+                GetQueryable?.Invoke(this, e);
+                current = e;
+            }
+            return ToList(current.QueryableSource);
+        }
+
+        public override void Refresh() { Dismiss(); base.Refresh(); }
+
+        protected override void Dispose(bool disposing) { if (disposing) Dismiss(); base.Dispose(disposing); }
+
+        private void Dismiss()
+        {
+            var e = current;
+            current = null;
+            if (e != null) DismissQueryable?.Invoke(this, e);
         }
     }
 

@@ -1,5 +1,5 @@
 // Stand-in for Janus.Windows.CalendarCombo (Janus WinForms Controls Suite): a date/time editor that can be empty,
-// built on DateTimePicker (an empty date is an unchecked box).
+// built on DateTimePicker (an empty date is an unchecked box); it holds any DateTime, the picker shows what it can.
 using System;
 using System.ComponentModel;
 using System.Windows.Forms;
@@ -24,7 +24,7 @@ namespace Janus.Windows.CalendarCombo
         private bool readOnly;
         private DateTime shown;
 
-        public CalendarCombo() { shown = Value; }
+        public CalendarCombo() { shown = held = base.Value; }
 
         public event CancelEventHandler DroppingDown;
 
@@ -56,13 +56,42 @@ namespace Janus.Windows.CalendarCombo
             }
         }
 
-        public new DateTime Value { get => base.Value; set { shown = value; base.Value = value; } }
+        private DateTime held;
+        private DateTime? minDate, maxDate;
+        private bool setting;
+
+        /// <summary>Any DateTime, as the real control takes; the picker inside shows it within the range it can show.</summary>
+        public new DateTime Value
+        {
+            get => held;
+            set
+            {
+                if (value < MinDate || value > MaxDate) throw new ArgumentOutOfRangeException(nameof(Value));
+                shown = held = value;
+                setting = true;
+                try { base.Value = value < base.MinDate ? base.MinDate : value > base.MaxDate ? base.MaxDate : value; }
+                finally { setting = false; }
+            }
+        }
+
+        public new DateTime MinDate
+        {
+            get => minDate ?? DateTime.MinValue;
+            set { minDate = value; if (value >= MinimumDateTime) base.MinDate = value; }
+        }
+
+        public new DateTime MaxDate
+        {
+            get => maxDate ?? DateTime.MaxValue;
+            set { maxDate = value; if (value <= MaximumDateTime) base.MaxDate = value; }
+        }
 
         /// <summary>A read-only combo keeps its value against the user's edits.</summary>
         public bool ReadOnly { get => readOnly; set { readOnly = value; shown = Value; } }
 
         protected override void OnValueChanged(EventArgs e)
         {
+            if (!setting) held = base.Value;
             if (readOnly && Value != shown) { Value = shown; return; }
             shown = Value;
             base.OnValueChanged(e);

@@ -378,7 +378,10 @@ namespace Janus.Windows.UI.CommandBars
                 var list = new CheckedListBox { Dock = DockStyle.Fill, CheckOnClick = true };
                 foreach (var bar in CommandBars) list.Items.Add(bar.Text ?? bar.Key, bar.Visible);
                 list.ItemCheck += (s, e) => CommandBars[e.Index].Visible = e.NewValue == CheckState.Checked;
+                var close = new Button { Text = "Close", Dock = DockStyle.Bottom, DialogResult = DialogResult.Cancel };
                 form.Controls.Add(list);
+                form.Controls.Add(close);
+                form.CancelButton = close;
                 form.ShowDialog(ContainerControl?.FindForm());
             }
         }

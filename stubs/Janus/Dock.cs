@@ -155,7 +155,8 @@ namespace Janus.Windows.UI.Dock
         }
     }
 
-    /// <summary>A group of panels: side by side (HorizontalTiles), stacked (VerticalTiles, ExplorerBar, Outlook) or one at a time with a tab strip.</summary>
+    /// <summary>A group of panels: side by side (HorizontalTiles), stacked (VerticalTiles), one at a time with a tab strip,
+    /// or one at a time above a stack of group headers (ExplorerBar, Outlook2003: the navigator).</summary>
     public class UIPanelGroup : UIPanelBase
     {
         private UIPanelBase selected;
@@ -177,6 +178,7 @@ namespace Janus.Windows.UI.Dock
         public Point FloatingLocation { get; set; }
         public TabDisplayMode TabDisplayMode { get; set; }
 
+        private bool Navigator => GroupStyle == PanelGroupStyle.ExplorerBar || GroupStyle == PanelGroupStyle.Outlook2003;
         private bool Tabbed => GroupStyle == PanelGroupStyle.Tab || GroupStyle == PanelGroupStyle.Tabbed || GroupStyle == PanelGroupStyle.Document;
 
         public UIPanelBase SelectedPanel
@@ -214,6 +216,19 @@ namespace Janus.Windows.UI.Dock
                 foreach (var p in shown) p.Bounds = area;
                 SelectedPanel?.BringToFront();
                 tabs.BringToFront();
+                return;
+            }
+            if (Navigator)
+            {
+                // The group headers stack at the bottom; a header selects its panel, which alone shows above them.
+                if (tabs.Parent == null) { tabs.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow; tabs.AutoSize = false; Controls.Add(tabs); }
+                tabs.Visible = shown.Count > 0;
+                if (tabs.Items.Count != shown.Count || tabs.Items.Cast<ToolStripItem>().Select(i => i.Tag).Except(shown).Any()) FillTabs(shown);
+                foreach (ToolStripButton b in tabs.Items) { b.Checked = b.Tag == SelectedPanel; b.AutoSize = false; b.Margin = Padding.Empty; b.Size = new Size(area.Width - 4, 24); if (!b.Font.Bold) b.Font = new Font(Font, FontStyle.Bold); }
+                var h = Math.Min(shown.Count * 24 + tabs.Padding.Vertical + 6, area.Height);
+                tabs.SetBounds(0, area.Height - h, area.Width, h);
+                area = new Rectangle(0, 0, area.Width, area.Height - h);
+                foreach (var p in shown) { p.Bounds = area; ((Control)p).Visible = p == SelectedPanel; }
                 return;
             }
             var across = GroupStyle == PanelGroupStyle.HorizontalTiles;
