@@ -111,7 +111,9 @@ namespace WellaBex.Integration.Outlook.OutlookSync
                 if (newObject.Id != Guid.Empty && mapContacts.TryGetValue(newObject.Id, out existing))
                 {
                     current = Wrap(existing);
-                    if (current.IsAssignedToCurrentUser)
+                    // A contact is kept in step when it is synced with the mail system (the desktop's contacts are
+                    // never "assigned", unlike tasks and meetings).
+                    if (current.IsSyncWithOutlookEnabled())
                     {
                         switch (ResolveSyncDirection(newObject, current, anchorTracker))
                         {
@@ -247,7 +249,7 @@ namespace WellaBex.Integration.Outlook.OutlookSync
                 if (processedContacts.Contains(o.Id) || exportContacts.ContainsKey(o.Id))
                     continue;
                 var wrapped = Wrap(o);
-                if (wrapped.AllowEdit && wrapped.IsAssignedToCurrentUser && wrapped.IsSyncWithOutlookEnabled())
+                if (wrapped.AllowEdit && wrapped.IsSyncWithOutlookEnabled())
                     exportContacts[o.Id] = o;
             }
         }
