@@ -130,6 +130,25 @@ namespace WellaBex.Integration.Outlook.Tests
         }
 
         [Fact]
+        public void ContactsAskedForWithoutRestrictionsAreAllTaken()
+        {
+            using (var store = new OutlookStoreFixture())
+            {
+                dynamic outlook = new Microsoft.Office.Interop.Outlook.Application();
+                dynamic made = outlook.CreateItem(2);
+                made.FullName = "Charles Babbage";
+                made.Save();
+                var worker = new OutlookWorker();
+                var ctx = new OutlookSyncContextInfo { Url = store.ContextUrl };
+
+                // As the manager's tray "Test Sync" asks for contacts: no restrictions at all.
+                var taken = Assert.Single(worker.GetItems(ctx, false, new RequestObjectInfo { RequestNewItems = true }, null, null).Contacts);
+
+                Assert.Equal("Charles Babbage", taken.FullName);
+            }
+        }
+
+        [Fact]
         public void PrivateAppointmentLeavesTheWorkerWithoutItsDetails()
         {
             using (var store = new OutlookStoreFixture())
