@@ -13,6 +13,9 @@ namespace Microsoft.Office.Interop.Outlook
         object ActiveWindow();
     }
 
+    /// <summary>Outlook's ItemSend: setting Cancel keeps the item from being sent.</summary>
+    public delegate void ApplicationEvents_11_ItemSendEventHandler(object Item, ref bool Cancel);
+
     [ProgId("Outlook.Application")]
     public class Application : _Application
     {
@@ -52,16 +55,31 @@ namespace Microsoft.Office.Interop.Outlook
             return explorers.Item(1);
         }
 
-        /// <summary>The stand-in opens no item windows, so there is no active inspector.</summary>
-        public Inspector ActiveInspector()
+        /// <summary>Raised before an item is sent (the add-in's file-on-send hooks it).</summary>
+        public event ApplicationEvents_11_ItemSendEventHandler ItemSend;
+
+        /// <summary>True when a handler of ItemSend cancelled the send.</summary>
+        internal bool RaiseItemSend(object item)
         {
-            return null;
+            bool cancel = false;
+            var handler = ItemSend;
+            if (handler != null)
+                handler(item, ref cancel);
+            return cancel;
         }
 
-        /// <summary>The window on top: the explorer, as no inspector is ever open.</summary>
+        /// <summary>The inspector of the item last displayed (the stand-in draws no window), else none.</summary>
+        public Inspector ActiveInspector()
+        {
+            return activeInspector;
+        }
+
+        internal Inspector activeInspector;
+
+        /// <summary>The window on top: the active inspector, else the explorer.</summary>
         public object ActiveWindow()
         {
-            return ActiveExplorer();
+            return (object)activeInspector ?? ActiveExplorer();
         }
 
         /// <summary>A new, unsaved item: 0 mail, 1 appointment, 2 contact, 3 task (OlItemType).</summary>

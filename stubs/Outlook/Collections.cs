@@ -266,7 +266,7 @@ namespace Microsoft.Office.Interop.Outlook
         public object Item(object Index) { return items[Convert.ToInt32(Index) - 1]; }
     }
 
-    /// <summary>An item's window; the stand-in shows none, CurrentItem is the item.</summary>
+    /// <summary>An item's window (opened by the item's Display); the stand-in draws none, CurrentItem is the item.</summary>
     public class Inspector
     {
         internal Inspector(object item) { CurrentItem = item; }

@@ -106,13 +106,15 @@ namespace Microsoft.Office.Interop.Outlook
             return Wrap(session, copy);
         }
 
-        /// <summary>The stand-in has no windows: displaying an item shows nothing.</summary>
+        /// <summary>The stand-in draws no window: displaying an item makes it the active inspector's item.</summary>
         public void Display()
         {
+            Application.activeInspector = new Inspector(this);
         }
 
         public void Display(object Modal)
         {
+            Display();
         }
 
         /// <summary>0 olSave saves; 1 olDiscard and 2 olPromptForSave close without saving.</summary>
@@ -133,11 +135,13 @@ namespace Microsoft.Office.Interop.Outlook
         }
 
         /// <summary>
-        /// Sends the item: it needs a recipient; the sent message is filed in Sent Items with the sender's
+        /// Sends the item unless a handler of the application's ItemSend cancels it: it needs a recipient; the sent message is filed in Sent Items with the sender's
         /// name and address and the send time.
         /// </summary>
         public virtual void Send()
         {
+            if (Application.RaiseItemSend(this))
+                return;
             var sent = SentMessageData();
             sent.Set("Sent", true);
             sent.Set("SentOn", DateTime.Now);

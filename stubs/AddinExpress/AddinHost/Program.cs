@@ -1,8 +1,10 @@
 // Stand-in for Outlook hosting an Add-in Express add-in (the part of Office that loads the module and calls it):
-//   AddinHost.exe <add-in.dll> [button caption]
+//   AddinHost.exe <add-in.dll> [button caption] [compose]
 // puts one received mail into the Outlook stand-in's store and selects it, connects the add-in's module, raises
-// its start-up, loads the explorer ribbon and clicks the button (default "Save to WellaBex"). Dialogs and message
-// boxes the add-in shows are printed and closed; the host ends after the first one after the click, or after 60 s.
+// its start-up, loads the explorer ribbon and clicks the button (default "Save to WellaBex"). With "compose" it
+// writes a new mail instead, opens it (new inspector), presses the button on the mail's compose ribbon and sends
+// it (Outlook's ItemSend goes to the add-in first). Dialogs and message boxes the add-in shows are printed and
+// closed; the host ends after the first one after the click (or the send), or after 60 s.
 using System;
 using System.Linq;
 using System.Reflection;
@@ -20,17 +22,18 @@ namespace AddinExpress.MSO.AddinHost
         {
             if (args.Length < 1)
             {
-                Console.WriteLine("usage: AddinHost.exe <add-in.dll> [button caption]");
+                Console.WriteLine("usage: AddinHost.exe <add-in.dll> [button caption] [compose]");
                 return 2;
             }
             string caption = args.Length > 1 ? args[1] : "Save to WellaBex";
+            bool compose = args.Length > 2 && args[2] == "compose";
             // As Office's add-in loader does, the add-in runs in a domain of its own whose base is the add-in's
             // folder: the assemblies it needs (and the WellaBex*.dll files its service map looks for) are there.
             string addinFolder = System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(args[0]));
             if (AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\') != addinFolder.TrimEnd('/', '\\'))
             {
                 var domain = AppDomain.CreateDomain("Outlook add-in", null, new AppDomainSetup { ApplicationBase = addinFolder });
-                return domain.ExecuteAssembly(Assembly.GetExecutingAssembly().Location, new[] { System.IO.Path.GetFullPath(args[0]), caption });
+                return domain.ExecuteAssembly(Assembly.GetExecutingAssembly().Location, new[] { System.IO.Path.GetFullPath(args[0]), caption, compose ? "compose" : "" });
             }
 
             // The mail goes into a store of its own, unless OUTLOOK_STANDIN_STORE names one.
@@ -77,11 +80,28 @@ namespace AddinExpress.MSO.AddinHost
             module.OnStartupComplete();
             Console.WriteLine("{0}: AddinStartupComplete raised", module.AddinName);
 
-            var ribbon = XElement.Parse(module.GetCustomUI("Microsoft.Outlook.Explorer"));
+            // Outlook hands its ItemSend to the add-in, which may cancel the send.
+            outlook.ItemSend += (object item, ref bool cancel) => cancel = module.OnItemSend(item);
+            MailItem draft = null;
+            object context = outlook.ActiveExplorer();
+            if (compose)
+            {
+                draft = (MailItem)outlook.CreateItem(0);
+                draft.Recipients.Add("bob@example.com");
+                draft.Subject = "Our quote for 20 office chairs";
+                draft.Body = "Hello Bob, here is our quote. Ann";
+                draft.Save();
+                draft.Display();
+                context = outlook.ActiveInspector();
+                module.OnNewInspector(context, "Drafts");
+                module.OnInspectorActivate(context, "Drafts");
+                Console.WriteLine("Outlook stand-in: new mail '{0}' to {1} opened", draft.Subject, draft.To);
+            }
+            var ribbon = XElement.Parse(module.GetCustomUI(compose ? "Microsoft.Outlook.Mail.Compose" : "Microsoft.Outlook.Explorer"));
             var button = ribbon.Descendants().FirstOrDefault(e => (string)e.Attribute("label") == caption && (string)e.Attribute("visible") != "false");
             if (button == null)
             {
-                Console.WriteLine("No visible button '{0}' on the explorer ribbon", caption);
+                Console.WriteLine("No visible button '{0}' on the {1} ribbon", caption, compose ? "compose" : "explorer");
                 return 1;
             }
             string id = (string)button.Attribute("id");
@@ -92,7 +112,15 @@ namespace AddinExpress.MSO.AddinHost
                 clickTimer.Stop();
                 clicked = true;
                 Console.WriteLine("Ribbon button '{0}' ({1}) clicked", caption, id);
-                module.OnRibbonAction(id, outlook.ActiveExplorer(), false);
+                module.OnRibbonAction(id, context, compose);
+                if (compose)
+                {
+                    draft.Send();
+                    bool sent = draft.MapiData.Get<bool>("Sent");
+                    Console.WriteLine("Outlook stand-in: mail '{0}' {1}", draft.Subject, sent ? "sent, in Sent Items" : "not sent, still in Drafts");
+                    if (sent)
+                        boxesAfterClick++;
+                }
             };
             clickTimer.Start();
             System.Windows.Forms.Application.Run();
