@@ -18,7 +18,8 @@ namespace Janus.Windows.UI.Dock
     public enum PanelCaptionStyle { Office, Dark, Small, Custom, None, VerticalText }
     public enum PanelColors { CaptionLinear, Caption }
     public enum PanelDockStyle { Left, Right, Top, Bottom, Fill }
-    public enum PanelGroupStyle { NotSet, Default, HorizontalTiles, VerticalTiles, Tab, Tabbed, Document, ExplorerBar, Outlook2003, VerticalNoMargin }
+    // HorizontalTiles (0) stacks horizontal strips, VerticalTiles (1) puts vertical strips side by side: the designers cast the numbers.
+    public enum PanelGroupStyle { HorizontalTiles, VerticalTiles, NotSet, Default, Tab, Tabbed, Document, ExplorerBar, Outlook2003, VerticalNoMargin }
     public enum PanelImageAlignment { Left, BelowCaption }
     public enum PanelInnerAreaStyle { None, ControlContainer, Custom, Office2007CustomText, UseFormatStyle, UseFormContainerBackground, UseTextBoxBackColor, Window }
     public enum PanelTextAlignment { Near, Center, Far }
@@ -81,6 +82,9 @@ namespace Janus.Windows.UI.Dock
         public void AddRange(UIPanelBase[] panels) { foreach (var p in panels) Add(p); }
         protected override void InsertItem(int index, UIPanelBase item)
         {
+            // A derived form's designer adds the inherited panels again: the panel is held once, at its new place.
+            var old = IndexOf(item);
+            if (old >= 0) { base.RemoveItem(old); index = Math.Min(index, Count); }
             base.InsertItem(index, item);
             if (owner is UIPanelGroup g) { g.Controls.Add(item); item.Manager = g.Manager; }
             if (owner is UIPanelManager m) item.Manager = m;
@@ -155,7 +159,7 @@ namespace Janus.Windows.UI.Dock
         }
     }
 
-    /// <summary>A group of panels: side by side (HorizontalTiles), stacked (VerticalTiles), one at a time with a tab strip,
+    /// <summary>A group of panels: stacked (HorizontalTiles), side by side (VerticalTiles), one at a time with a tab strip,
     /// or one at a time above a stack of group headers (ExplorerBar, Outlook2003: the navigator).</summary>
     public class UIPanelGroup : UIPanelBase
     {
@@ -231,7 +235,7 @@ namespace Janus.Windows.UI.Dock
                 foreach (var p in shown) { p.Bounds = area; ((Control)p).Visible = p == SelectedPanel; }
                 return;
             }
-            var across = GroupStyle == PanelGroupStyle.HorizontalTiles;
+            var across = GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
             foreach (var p in shown) if (p.TileSize <= 0) p.TileSize = across ? p.Width : p.Height;
             float total = Math.Max(shown.Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
             for (int i = 0; i < shown.Count; i++)
@@ -315,6 +319,8 @@ namespace Janus.Windows.UI.Dock
             p.Dock = ToDock(dock);
             p.Closed = !visible;
             if (p.Parent == null && ContainerControl != null) ContainerControl.Controls.Add(p);
+            // The filling panel takes the room the edge panels leave: it is docked last, so it goes in front.
+            if (p.Dock == DockStyle.Fill) p.BringToFront();
         }
 
         public void AddDockPanelInfo(Guid id, PanelGroupStyle groupStyle, PanelDockStyle dock, bool visible, Size size, bool staticGroup)
