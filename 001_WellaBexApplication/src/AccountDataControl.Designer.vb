@@ -336,7 +336,7 @@ Partial Class AccountDataControl
         Me.panelAccountName.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
         Me.panelAccountName.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 30.0!))
         Me.panelAccountName.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 15.0!))
-        Me.panelAccountName.Controls.Add(Me.lblAccountNumber, 0, 0)
+        Me.panelAccountName.Controls.Add(Me.lblAccountNumber, 1, 0)
         Me.panelAccountName.Controls.Add(Me.txtAccount, 0, 0)
         Me.panelAccountName.Controls.Add(Me.txtAccountSite, 3, 0)
         Me.panelAccountName.Controls.Add(Me.lblSiteSep, 2, 0)
