@@ -121,7 +121,14 @@ namespace Janus.Windows.GridEX
         public string CardCaptionPrefix { get; set; }
         public string BuiltInTextsData { get; set; }
         public ImageList ImageList { get; set; }
-        public GridEXLayout DesignTimeLayout { get; set; }
+        private GridEXLayout designTimeLayout;
+        private bool initializing;
+        /// <summary>The designer's layout: applied at EndInit, or at once when set outside BeginInit/EndInit (a derived designer's layout).</summary>
+        public GridEXLayout DesignTimeLayout
+        {
+            get => designTimeLayout;
+            set { designTimeLayout = value; if (!initializing && value != null) CurrentLayout = value; }
+        }
         public GridEXFormatStyle GroupByBoxFormatStyle { get; } = new GridEXFormatStyle();
         public GridEXFormatStyle HeaderFormatStyle { get; } = new GridEXFormatStyle();
         public GridEXFormatStyle RowFormatStyle { get; } = new GridEXFormatStyle();
@@ -187,7 +194,10 @@ namespace Janus.Windows.GridEX
             dataMember = member ?? "";
             boundList = List as IBindingList;
             if (boundList != null) boundList.ListChanged += OnListChanged;
-            if (RootTable.Columns.Count == 0) RetrieveStructure();
+            // A table from a layout made for other data (none of its bound fields in the list) gives way to the list's own fields.
+            var fields = RootTable.Columns.Count == 0 ? null : ItemProperties(List);
+            if (RootTable.Columns.Count == 0 || (fields != null && fields.Count > 0 && RootTable.Columns.Where(c => !string.IsNullOrEmpty(c.DataMember)).Any()
+                && !RootTable.Columns.Any(c => !string.IsNullOrEmpty(c.DataMember) && fields.Find(c.DataMember, true) != null))) RetrieveStructure();
             Refetch();
         }
 
@@ -632,9 +642,10 @@ namespace Janus.Windows.GridEX
             if (GridEXLayout.Read(text, RootTable)) LayoutLoad?.Invoke(this, EventArgs.Empty);
         }
 
-        public void BeginInit() { }
+        public void BeginInit() => initializing = true;
         public void EndInit()
         {
+            initializing = false;
             var layout = Layouts.FirstOrDefault(l => l.IsCurrentLayout) ?? DesignTimeLayout;
             if (layout != null) CurrentLayout = layout;
         }

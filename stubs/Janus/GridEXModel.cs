@@ -477,8 +477,8 @@ namespace Janus.Windows.GridEX
         public GridEXDropDown Add(string key) { var d = new GridEXDropDown { Key = key }; Add(d); return d; }
     }
 
-    /// <summary>A saved arrangement of the root table's columns, drop-downs and sort (the stand-in's own XML; other layout text is kept and ignored).</summary>
-    public class GridEXLayout
+    /// <summary>A saved arrangement of the root table's columns, drop-downs and sort (Janus's layout data or the stand-in's own XML; other layout text is kept and ignored).</summary>
+    public partial class GridEXLayout
     {
         public string Key { get; set; }
         public string Description { get; set; }
@@ -516,11 +516,12 @@ namespace Janus.Windows.GridEX
                     new XAttribute("DataMember", c.DataMember ?? ""), new XAttribute("Visible", c.Visible), new XAttribute("Width", c.Width), new XAttribute("Position", c.Position))),
                 table.SortKeys.Where(k => k.Column != null).Select(k => new XElement("SortKey", new XAttribute("Column", k.Column.Key), new XAttribute("Order", k.SortOrder)))).ToString();
 
-        /// <summary>Applies a layout written by Write; returns false for any other text.</summary>
+        /// <summary>Applies a layout written by Write, or one in Janus's own form (GridEXLayoutData); returns false for any other text.</summary>
         internal static bool Read(string xml, GridEXTable table)
         {
             XElement root;
             try { root = XElement.Parse(xml ?? ""); } catch (Exception) { return false; }
+            if (root.Name == "GridEXLayoutData") return ReadLayoutData(root, table);
             if (root.Name != "GridEXLayout") return false;
             table.Columns.Clear();
             foreach (var e in root.Elements("Column"))
@@ -535,6 +536,37 @@ namespace Janus.Windows.GridEX
             foreach (var e in root.Elements("SortKey"))
                 if (table.Columns[(string)e.Attribute("Column")] is GridEXColumn c)
                     table.SortKeys.Add(c, (SortOrder)Enum.Parse(typeof(SortOrder), (string)e.Attribute("Order")));
+            return true;
+        }
+    }
+
+    public partial class GridEXLayout
+    {
+        /// <summary>Janus's layout data: the root table's key and caption and its columns (Column0, Column1 ... with Key, Caption,
+        /// DataMember, Position, Visible, Width, ColumnType, EditType, ActAsSelector). With no root table, the grid keeps the table it has.</summary>
+        private static bool ReadLayoutData(XElement root, GridEXTable table)
+        {
+            var rt = root.Element("RootTable");
+            if (rt == null) return false;
+            if (rt.Element("Key") != null) table.Key = (string)rt.Element("Key");
+            if (rt.Element("Caption") != null) table.Caption = (string)rt.Element("Caption");
+            if (rt.Element("DataMember") != null) table.DataMember = (string)rt.Element("DataMember");
+            var columns = rt.Element("Columns")?.Elements().ToList();
+            if (columns == null) return false;
+            table.Columns.Clear();
+            foreach (var e in columns)
+            {
+                var c = new GridEXColumn((string)e.Element("Key") ?? (string)e.Attribute("ID"))
+                {
+                    Caption = (string)e.Element("Caption"), DataMember = (string)e.Element("DataMember"),
+                    Position = (int?)e.Element("Position") ?? table.Columns.Count, Visible = e.Element("Visible") == null || bool.Parse((string)e.Element("Visible"))
+                };
+                if (e.Element("Width") != null) c.Width = (int)e.Element("Width");
+                if (e.Element("ColumnType") != null) c.ColumnType = (ColumnType)Enum.Parse(typeof(ColumnType), (string)e.Element("ColumnType"));
+                if (e.Element("EditType") != null) c.EditType = (EditType)Enum.Parse(typeof(EditType), (string)e.Element("EditType"));
+                if (e.Element("ActAsSelector") != null) c.ActAsSelector = bool.Parse((string)e.Element("ActAsSelector"));
+                table.Columns.Add(c);
+            }
             return true;
         }
     }
