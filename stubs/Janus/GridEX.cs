@@ -328,7 +328,7 @@ namespace Janus.Windows.GridEX
         {
             if (building) return;
             if (visibility) { StructureChanged(); ColumnVisibleChanged?.Invoke(this, new ColumnActionEventArgs(column)); }
-            else if (view.Columns[column.Key] is DataGridViewColumn col && col.Tag == column) { building = true; col.Width = Math.Max(column.Width, 5); building = false; }
+            else if (column.Key != null && view.Columns[column.Key] is DataGridViewColumn col && col.Tag == column) { building = true; col.Width = Math.Max(column.Width, 5); col.HeaderText = column.Caption ?? column.Key; building = false; }
         }
 
         internal void AutoSizeColumn(GridEXColumn column)

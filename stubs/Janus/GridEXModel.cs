@@ -542,10 +542,15 @@ namespace Janus.Windows.GridEX
 
     public partial class GridEXLayout
     {
-        /// <summary>Janus's layout data: the root table's key and caption and its columns (Column0, Column1 ... with Key, Caption,
+        /// <summary>Janus's layout data: the grid's drop-downs (by key), the root table's key and caption and its columns (Column0, Column1 ... with Key, Caption,
         /// DataMember, Position, Visible, Width, ColumnType, EditType, ActAsSelector). With no root table, the grid keeps the table it has.</summary>
         private static bool ReadLayoutData(XElement root, GridEXTable table)
         {
+            foreach (var d in root.Element("DropDowns")?.Elements() ?? Enumerable.Empty<XElement>())
+            {
+                var key = (string)d.Element("Key") ?? (string)d.Attribute("ID");
+                if (table.Grid != null && !table.Grid.DropDowns.Contains(key)) table.Grid.DropDowns.Add(key);
+            }
             var rt = root.Element("RootTable");
             if (rt == null) return false;
             if (rt.Element("Key") != null) table.Key = (string)rt.Element("Key");
