@@ -271,7 +271,10 @@ Partial Public Class WellaBexApp
         CloseAppServiceHost()
         Try
             Dim host As ServiceHost = New ClarityAppService().CreateServiceHost(False)
+            Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
             host.Open()
+            ' Mono's transaction channel listener leaves its own transaction ambient on the opening thread.
+            If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
             _appServiceHost = host
         Catch ex As Exception
             GCF.LogService.Log(ex, "Unable to open the application service")
