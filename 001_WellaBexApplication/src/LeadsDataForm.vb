@@ -51,7 +51,7 @@ Public Class LeadsDataForm
 
         AddBinding(LeadDataControl1.txtWebsite, "Text", "Website")
         AddBinding(LeadDataControl1.txtNotes, "Text", "Notes")
-        AddBinding(LeadDataControl1.AddressBox1, "DefaultAddress", "Address")
+        AddBinding(LeadDataControl1.AddressBox1, "DefaultAddress", "DefaultAddress")
 
         AddBinding(LeadDataControl1.cmbLeadQualityID, "SelectedId", "LeadQualityID")
         AddBinding(LeadDataControl1.cmbLeadSourceID, "SelectedId", "LeadSourceID")
