@@ -689,12 +689,13 @@ Partial Public Class DataForm
         Try
 
             If IsValidated() Then
-                UpdateIfDirty()
+                Try
+                    UpdateIfDirty()
+                Finally
+                    ' Only valid data closes the form: Mono closes a modal form as soon as DialogResult is set.
+                    Me.DialogResult = DialogResult.OK
+                End Try
 
-            Else
-                ' btnOK carries DialogResult.OK from the designer. Resetting it to None keeps the
-                ' form open when validation fails.
-                Me.DialogResult = DialogResult.None
             End If
         Catch ex As Exception
             GCF.LogService.ShowEx(ex)

@@ -81,11 +81,9 @@ Public Class EmailContactsDataForm
                 My.Settings.RecordActivityMainAttachment = Me.cbSaveMailMessageAsAttachment.Checked
                 My.Settings.RecordActivityAttachments = Me.cbSaveIndividualAttachments.Checked
             End If
+            ' Only valid data closes the dialog (Mono closes a modal form as soon as DialogResult is set).
+            Me.DialogResult = DialogResult.OK
             Me.Close()
-        Else
-            ' btnOK carries DialogResult.OK, so a click would close the dialog. Resetting to None
-            ' keeps it open so the user can fix the error shown by errorProvider.
-            Me.DialogResult = Nothing
         End If
     End Sub
 
