@@ -133,7 +133,7 @@ namespace WellaBex.SqlServerStandIn
                 else if (depth == 0 && k.IsOp(";")) break;
                 else if (k.Is("CASE")) cases++;
                 else if (k.Is("END") && cases > 0) { cases--; into.Add(k); i++; continue; }
-                else if (depth == 0 && k.Kind == K.Word && Starts.Contains(k.U) && (cond || into.Count > 0))
+                else if (depth == 0 && cases == 0 && k.Kind == K.Word && Starts.Contains(k.U) && (cond || into.Count > 0))
                 {
                     var prev = into.Count > 0 ? into[into.Count - 1] : null;
                     string u = k.U; bool cont = false;
