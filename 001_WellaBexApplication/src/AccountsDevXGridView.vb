@@ -44,6 +44,19 @@ Public Class AccountsDevXGridView
 
     End Sub
 
+    Private Sub commandManager_CommandClick(ByVal sender As Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs) Handles commandManager.CommandClick
+        Try
+            Select Case e.Command.Key
+                Case cmdExcelExport1.Key
+                    Using table = GetXlsExportTable("Accounts", -1)
+                        ActionHelper.ExportToXls(table, ParentForm)
+                    End Using
+            End Select
+        Catch ex As Exception
+            GCF.LogService.ShowEx(ex)
+        End Try
+    End Sub
+
     Public Overrides ReadOnly Property ObjectTypeID() As WellaBex.CommonData.ObjectTypeID
         Get
             Return CommonData.ObjectTypeID.AccountID
