@@ -4,9 +4,6 @@ Imports WellaBex.BusinessLayer
 Imports WellaBex.DataLayer
 Imports Xunit
 
-' The business layer keeps its connection in shared state, so these tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' A new local database made by MainForm.CreateLocalDatabase (the scripts the log-on dialog's
 ''' "Creating local database..." step runs) on the SQL Server stand-in, that the program set up as
