@@ -561,6 +561,13 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             return list.Select(x => Types.Base(x.Item2)).Distinct().Count() == 1 ? list[0].Item2 : null;
         }
 
+        // whether a table of the current database has the column
+        public bool HasColumn(string table, string name)
+        {
+            ColumnType(name, new string[0]);
+            return colTypes.TryGetValue(name, out var list) && list.Any(x => string.Equals(x.Item1, table, StringComparison.OrdinalIgnoreCase));
+        }
+
         public string VarType(string name)
         {
             name = name.ToLowerInvariant();

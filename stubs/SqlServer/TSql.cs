@@ -213,10 +213,24 @@ namespace WellaBex.SqlServerStandIn
         void Emit(List<Tok> t, int a, int b, StringBuilder sb, bool top)
         {
             var limits = new Stack<string>(); limits.Push(null);
+            string onTable = null, onQual = null; int onDepth = -1; // the ON of a join: its table, qualifier, depth
             for (int i = a; i < b; i++)
             {
                 var k = t[i];
                 string u = k.U;
+                // SQL Server resolves a bare column in a join's ON among the tables joined so far, SQLite among the whole
+                // FROM: a bare column of the joined table is qualified with it.
+                if (onDepth >= 0 && limits.Count == onDepth && (u == "JOIN" || u == "WHERE" || u == "GROUP" || u == "ORDER" || u == "UNION" || u == "HAVING" || k.IsOp(")") || k.IsOp(";"))) onDepth = -1;
+                if (u == "JOIN")
+                {
+                    int j = i + 1; while (j + 2 < b && t[j + 1].IsOp(".")) j += 2;
+                    onTable = j < b && t[j].Kind != K.Op ? t[j].Text : null;
+                    int q = j + 1 < b && t[j + 1].Is("AS") ? j + 2 : j + 1;
+                    onQual = q < b && t[q].IsName && !t[q].Is("ON") ? t[q].Text : onTable;
+                }
+                else if (u == "ON" && onTable != null) onDepth = limits.Count;
+                else if (onDepth >= 0 && k.IsName && !(i + 1 < b && (t[i + 1].IsOp(".") || t[i + 1].IsOp("("))) && !(i > a && t[i - 1].IsOp(".")) && s.HasColumn(onTable, k.Text))
+                { sb.Append(TSql.Q(onQual)).Append('.').Append(TSql.Q(k.Text)).Append(' '); continue; }
                 if (k.IsOp("(")) { limits.Push(null); sb.Append("( "); continue; }
                 if (k.IsOp(")"))
                 {
@@ -277,7 +291,7 @@ namespace WellaBex.SqlServerStandIn
                 { sb.Append(k.Text.ToLowerInvariant()).Append("('").Append(t[i + 2].Text.ToLowerInvariant()).Append("' "); limits.Push(null); i += 2; continue; }
                 if (k.Kind == K.Word && i + 1 < b && t[i + 1].IsOp("(") && Renames.TryGetValue(k.Text, out var rn)) { sb.Append(rn).Append(' '); continue; }
                 if (k.IsName && i + 2 < b && t[i + 1].IsOp(".") ) { i = EmitName(t, i, b, sb) - 1; continue; }
-                if (k.Kind == K.Name || (k.Kind == K.Word && k.Text.StartsWith("#"))) { sb.Append(TSql.Q(k.Text)).Append(' '); continue; }
+                if (k.Kind == K.Name || (k.Kind == K.Word && k.Text.Contains("#"))) { sb.Append(TSql.Q(k.Text)).Append(' '); continue; }
                 if (k.Kind == K.Str) { sb.Append('\'').Append((IsDateLiteral(t, i) ? NormDate(k.Text) : k.Text).Replace("'", "''")).Append("' "); continue; }
                 if (k.Kind == K.Blob) { sb.Append("X'").Append(k.Text.Length % 2 == 1 ? "0" + k.Text : k.Text).Append("' "); continue; }
                 if (k.Kind == K.Var) { sb.Append(VarName(k.Text)).Append(' '); continue; }
