@@ -688,12 +688,12 @@ Partial Public Class MainForm
 
                     If mode <> RefreshMode.CustomizationsOnly Then WellaBexApp.UpgradeDatabase(False)
 
+                    WellaBexApp.UpdateServerUser()
+
                     If (mode And RefreshMode.LoginOnly) = RefreshMode.LoginOnly Then
                         Me.EnableView()
                         UpdateCommandVisibility()
                     End If
-
-                    WellaBexApp.UpdateServerUser()
 
                     If mode = RefreshMode.LoginOnly Then
                         For Each plugin In GCF.ServiceMap.GetService(Of WellaBex.Plugins.IPluginManager).GetPlugins
