@@ -544,16 +544,29 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             if (colTypes == null)
             {
                 colTypes = new Dictionary<string, List<(string, string)>>(StringComparer.OrdinalIgnoreCase);
+                var objects = new List<string>();
                 using (var c = cn.CreateCommand())
                 {
-                    c.CommandText = "SELECT m.name, p.name, p.type FROM main.sqlite_master m, pragma_table_info(m.name) p WHERE m.type IN ('table','view')";
-                    using (var rd = c.ExecuteReader())
-                        while (rd.Read())
-                        {
-                            if (!colTypes.TryGetValue(rd.GetString(1), out var l)) colTypes[rd.GetString(1)] = l = new List<(string, string)>();
-                            l.Add((rd.GetString(0), rd.IsDBNull(2) ? "" : rd.GetString(2)));
-                        }
+                    c.CommandText = "SELECT name FROM main.sqlite_master WHERE type IN ('table','view')";
+                    using (var rd = c.ExecuteReader()) while (rd.Read()) objects.Add(rd.GetString(0));
                 }
+                foreach (string m in objects)
+                    using (var c = cn.CreateCommand())
+                    {
+                        c.CommandText = "SELECT name, type FROM pragma_table_info($m)"; c.Parameters.AddWithValue("$m", m);
+                        // A view over a dropped view or table: SQLite can't read its columns, SQL Server keeps it
+                        // in its catalog until it is used, so the other objects' columns are still read.
+                        try
+                        {
+                            using (var rd = c.ExecuteReader())
+                                while (rd.Read())
+                                {
+                                    if (!colTypes.TryGetValue(rd.GetString(0), out var l)) colTypes[rd.GetString(0)] = l = new List<(string, string)>();
+                                    l.Add((m, rd.IsDBNull(1) ? "" : rd.GetString(1)));
+                                }
+                        }
+                        catch (SqliteException) { }
+                    }
             }
             if (!colTypes.TryGetValue(name, out var list)) return null;
             var hit = list.Where(x => tables.Contains(x.Item1)).Select(x => x.Item2).FirstOrDefault();
