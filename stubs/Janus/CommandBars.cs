@@ -432,6 +432,20 @@ namespace Janus.Windows.UI.CommandBars
                     CommandItems.Fill(tmp.Items, new[] { link }, source, MergedFrom, CommandBarType == CommandBarType.Menu);
                     foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); Items.Add(item); }
                 }
+            // MergeItems: a child menu of the same key shows its items at the end of this bar's menu.
+            var from = MergedFrom;
+            if (from != null)
+                foreach (var link in from.Commands.Where(c => c.Master.MergeType == CommandMergeType.MergeItems && Commands.Contains(c.Key)))
+                {
+                    var dd = Items.OfType<ToolStripDropDownItem>().FirstOrDefault(i => (i.Tag as UICommand)?.Key == link.Key);
+                    if (dd == null) continue;
+                    dd.DropDownOpening += (s, e) =>
+                    {
+                        var tmp = new ToolStrip();
+                        CommandItems.Fill(tmp.Items, link.Master.Commands, source, from, true);
+                        foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); dd.DropDownItems.Add(item); }
+                    };
+                }
         }
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); if (Items.Count == 0) Build(); }
