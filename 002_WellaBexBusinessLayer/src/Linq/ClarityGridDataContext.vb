@@ -744,9 +744,9 @@ Namespace Linq
                 Connection.Close()
             End If
             Connection.ConnectionString = connStr
-            ' Reopens only a connection that was open before, so closed connections keep opening
-            ' on demand.
-            If wasOpen Then
+            ' Reopens only a connection that was open before and has a database again (none after
+            ' Database > Close), so closed connections keep opening on demand.
+            If wasOpen AndAlso Not String.IsNullOrEmpty(connStr) Then
                 Connection.Open()
             End If
         End Sub
