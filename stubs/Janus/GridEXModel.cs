@@ -41,6 +41,8 @@ namespace Janus.Windows.GridEX
     {
         public GridEXValueListItem Add(object value, string text) { var i = new GridEXValueListItem(value, text); Add(i); return i; }
         public bool Contains(object value) => TextOf(value) != null;
+        /// <summary>The item of that value, null when there is none.</summary>
+        public GridEXValueListItem this[object value] => this.FirstOrDefault(i => Equals(i.Value, value));
         public new void Sort() => base.Sort((a, b) => string.Compare(a.Text, b.Text, StringComparison.CurrentCultureIgnoreCase));
         public void PopulateValueList(IEnumerable list, string valueMember, string displayMember)
         {
@@ -353,7 +355,13 @@ namespace Janus.Windows.GridEX
                 if (!Column.IsBound) return value;
                 return GridEXRow.Member(Row.DataRow, Column.Field);
             }
-            set { this.value = value; valueSet = true; }
+            set
+            {
+                // A bound row's field takes the value, as the grid's own edits do; other cells keep it.
+                var p = Column.IsBound && Row.DataRow != null && !(Row.DataRow is object[]) ? TypeDescriptor.GetProperties(Row.DataRow).Find(Column.Field, true) : null;
+                if (p != null && !p.IsReadOnly) { p.SetValue(Row.DataRow, value ?? DBNull.Value); ClearValue(); return; }
+                this.value = value; valueSet = true;
+            }
         }
 
         internal void ClearValue() { valueSet = false; value = null; }
