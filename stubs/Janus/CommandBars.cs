@@ -378,7 +378,10 @@ namespace Janus.Windows.UI.CommandBars
                 var list = new CheckedListBox { Dock = DockStyle.Fill, CheckOnClick = true };
                 foreach (var bar in CommandBars) list.Items.Add(bar.Text ?? bar.Key, bar.Visible);
                 list.ItemCheck += (s, e) => CommandBars[e.Index].Visible = e.NewValue == CheckState.Checked;
+                var close = new Button { Text = "Close", Dock = DockStyle.Bottom, DialogResult = DialogResult.Cancel };
                 form.Controls.Add(list);
+                form.Controls.Add(close);
+                form.CancelButton = close;
                 form.ShowDialog(ContainerControl?.FindForm());
             }
         }
@@ -431,6 +434,20 @@ namespace Janus.Windows.UI.CommandBars
                     var tmp = new ToolStrip();
                     CommandItems.Fill(tmp.Items, new[] { link }, source, MergedFrom, CommandBarType == CommandBarType.Menu);
                     foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); Items.Add(item); }
+                }
+            // MergeItems: a child menu of the same key shows its items at the end of this bar's menu.
+            var from = MergedFrom;
+            if (from != null)
+                foreach (var link in from.Commands.Where(c => c.Master.MergeType == CommandMergeType.MergeItems && Commands.Contains(c.Key)))
+                {
+                    var dd = Items.OfType<ToolStripDropDownItem>().FirstOrDefault(i => (i.Tag as UICommand)?.Key == link.Key);
+                    if (dd == null) continue;
+                    dd.DropDownOpening += (s, e) =>
+                    {
+                        var tmp = new ToolStrip();
+                        CommandItems.Fill(tmp.Items, link.Master.Commands, source, from, true);
+                        foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); dd.DropDownItems.Add(item); }
+                    };
                 }
         }
 
