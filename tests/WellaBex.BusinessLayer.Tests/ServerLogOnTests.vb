@@ -32,4 +32,13 @@ Public Class ServerLogOnTests
         Assert.False(result.LoginResult.Success)
         Assert.Equal("LOGINFAILED", result.LoginResult.ErrorCode)
     End Sub
+
+    <Fact>
+    Public Sub TryLogin_UnknownServerDatabaseIsRefused()
+        Dim info = server.LocalInfo(ServerStandIn.Admin, ServerStandIn.AdminPassword)
+        info.ServerInfo.ServerCredentials = New LogOnCredentials() With {.Server = server.Address, .Database = "Nowhere", .User = ServerStandIn.Admin, .Password = New UserPassword(ServerStandIn.AdminPassword)}
+        Dim result = SyncHelper.TryLogin(info, ServiceManagerInitParameters.Create(True))
+        Assert.False(result.LoginResult.Success)
+        Assert.Equal("UNKNOWNDATABASE", result.LoginResult.ErrorCode)
+    End Sub
 End Class
