@@ -29,20 +29,27 @@ namespace WellaBex.SqlServerStandIn
                         if (k0 == "CREATE")
                         {
                             if (DbExists(name)) throw new SqlErr(1801, "Database '" + name + "' already exists. Choose a different database name.");
-                            using (File.Create(DbPath(name))) { }
-                            File.WriteAllText(Path.ChangeExtension(DbPath(name), ".name"), name);
+                            if (!CreateFileDb(name, t))
+                            {
+                                using (File.Create(DbPath(name))) { }
+                                File.WriteAllText(Path.ChangeExtension(DbPath(name), ".name"), name);
+                            }
                             BumpGen(name);
                         }
                         else if (k0 == "DROP")
                         {
                             if (!DbExists(name) || IsMaster(name)) throw new SqlErr(3701, "Cannot drop the database '" + name + "', because it does not exist or you do not have permission.", 11);
                             if (IsCurrentDb(name)) throw new SqlErr(3702, "Cannot drop database \"" + name + "\" because it is currently in use.");
-                            foreach (var f in new[] { "", "-wal", "-shm" }) File.Delete(DbPath(name) + f);
-                            File.Delete(Path.ChangeExtension(DbPath(name), ".name"));
+                            if (!DropFileDb(name))
+                            {
+                                foreach (var f in new[] { "", "-wal", "-shm" }) File.Delete(DbPath(name) + f);
+                                File.Delete(Path.ChangeExtension(DbPath(name), ".name"));
+                            }
                             BumpGen(name);
                         }
                         else if (k0 == "ALTER")
                         {
+                            if (!DbExists(name)) throw new SqlErr(5011, "User does not have permission to alter database '" + name + "', the database does not exist, or the database is not in a state that allows access checks.", 14);
                             int ct = t.FindIndex(x => x.Is("CHANGE_TRACKING"));
                             if (ct > 0 && ct + 2 < t.Count && t[ct + 1].IsOp("=") && t[ct + 2].Is("ON")) EnableCtDatabase(name);
                         }

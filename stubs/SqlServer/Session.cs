@@ -39,17 +39,18 @@ namespace WellaBex.SqlServerStandIn
         static long tranSeq;
         Tds o;
 
-        public Session(string dataDir, string db, int spid, Tds output)
+        public Session(string dataDir, string db, int spid, Tds output, string attach = "")
         {
             this.dataDir = dataDir; Spid = spid; o = output;
-            LoginDb = string.IsNullOrEmpty(db) ? "master" : db;
+            LoginDb = attach.Length > 0 ? AttachFile(db, attach) : string.IsNullOrEmpty(db) ? "master" : db;
             if (!DbExists(LoginDb)) throw new SqlErr(4060, "Cannot open database \"" + LoginDb + "\" requested by the login. The login failed.", 11);
             Open(LoginDb);
         }
 
         // one file per database: its name made a safe lower-case file name (a name may be a path, as with AttachDbFilename);
         // the name as created is kept beside it in <file>.name
-        string DbPath(string name) => Path.Combine(dataDir, new string(name.ToLowerInvariant().Select(c => Path.GetInvalidFileNameChars().Contains(c) || c == '\\' || c == ':' ? '_' : c).ToArray()) + ".db");
+        string DbPath(string name) => Link(name)?[0] ?? DefaultPath(name);
+        string DefaultPath(string name) => Path.Combine(dataDir, new string(name.ToLowerInvariant().Select(c => Path.GetInvalidFileNameChars().Contains(c) || c == '\\' || c == ':' ? '_' : c).ToArray()) + ".db");
         static string DisplayName(string file) { var n = Path.ChangeExtension(file, ".name"); return File.Exists(n) ? File.ReadAllText(n) : Path.GetFileNameWithoutExtension(file); }
         bool IsMaster(string name) => name.Equals("master", StringComparison.OrdinalIgnoreCase) || name.Equals("tempdb", StringComparison.OrdinalIgnoreCase) || name.Equals("model", StringComparison.OrdinalIgnoreCase) || name.Equals("msdb", StringComparison.OrdinalIgnoreCase);
         bool DbExists(string name) => IsMaster(name) || File.Exists(DbPath(name));
@@ -64,12 +65,13 @@ namespace WellaBex.SqlServerStandIn
         void Open(string name)
         {
             cn?.Dispose(); attached.Clear(); colTypes = null; openGen = Gen(name);
-            Db = IsMaster(name) ? "master" : DisplayName(DbPath(name));
+            Db = IsMaster(name) ? "master" : DisplayName(DefaultPath(name));
+            openFile = Link(Db)?[0];
             cn = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = IsMaster(name) ? ":memory:" : DbPath(Db), Pooling = false, Mode = IsMaster(name) ? SqliteOpenMode.ReadWriteCreate : SqliteOpenMode.ReadWrite }.ToString());
             cn.Open();
             // "name" is always a name, never a string (T-SQL's QUOTED_IDENTIFIER ON): SQLITE_DBCONFIG_DQS_DML / _DDL off
             raw.sqlite3_db_config(cn.Handle, 1013, 0, out int _); raw.sqlite3_db_config(cn.Handle, 1014, 0, out int _);
-            Raw("PRAGMA foreign_keys=ON; PRAGMA busy_timeout=30000;" + (IsMaster(name) ? "" : " PRAGMA journal_mode=WAL;"));
+            Raw("PRAGMA foreign_keys=ON; PRAGMA busy_timeout=30000;" + (IsMaster(name) || openFile != null ? "" : " PRAGMA journal_mode=WAL;"));
             Functions.Register(cn, this);
             Raw("CREATE TABLE IF NOT EXISTS main.__standin_constraints(name TEXT COLLATE NOCASE, tbl TEXT COLLATE NOCASE, kind TEXT, reftbl TEXT COLLATE NOCASE)");
             Raw(CatalogViews);
@@ -114,7 +116,7 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
         {
             vars.Clear(); varTypes.Clear(); fmtOnly = noCount = false;
             if (!keepTran && TranCount > 0) { try { Raw("ROLLBACK"); } catch { } TranCount = 0; }
-            if (!IsCurrentDb(LoginDb) && TranCount == 0) Open(LoginDb);
+            if (!IsCurrentDb(LoginDb) && TranCount == 0 && DbExists(LoginDb)) Open(LoginDb);
         }
 
         // ---- running ----
@@ -125,7 +127,7 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             depth++;
             try
             {
-                if (Gen(Db) != openGen)
+                if (Gen(Db) != openGen || FileGone())
                 {
                     if (!File.Exists(DbPath(Db))) { string gone = Db; TranCount = 0; Open("master"); o.EnvDatabase("master", gone); throw new SqlErr(911, "Database '" + gone + "' does not exist. Make sure that the name is entered correctly."); }
                     TranCount = 0; Open(Db);
@@ -169,7 +171,7 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
         {
             Raw("DELETE FROM temp.sys_databases");
             var names = new List<string> { "master", "tempdb", "model", "msdb" };
-            names.AddRange(Directory.GetFiles(dataDir, "*.db").Select(DisplayName).OrderBy(x => x));
+            names.AddRange(Directory.GetFiles(dataDir, "*.db").Select(DisplayName).Concat(FileDbNames()).OrderBy(x => x));
             for (int i = 0; i < names.Count; i++)
                 using (var c = cn.CreateCommand()) { c.CommandText = "INSERT INTO temp.sys_databases(name, database_id) VALUES ($n, $i)"; c.Parameters.AddWithValue("$n", names[i]); c.Parameters.AddWithValue("$i", i + 1); c.ExecuteNonQuery(); }
         }

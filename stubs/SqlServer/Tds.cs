@@ -128,11 +128,10 @@ namespace WellaBex.SqlServerStandIn
         void Login(byte[] m)
         {
             string user = LoginString(m, 40), db = LoginString(m, 68), attach = LoginString(m, 82);
-            if (db.Length == 0 && attach.Length > 0) db = attach; // AttachDbFilename alone: SQL Server names the database after the file's path
             int sspiLen = BitConverter.ToUInt16(m, 80);
-            Console.WriteLine("login spid={0} user={1} db={2}{3}", spid, user, db, sspiLen > 0 ? " (integrated security)" : "");
+            Console.WriteLine("login spid={0} user={1} db={2}{3}", spid, user, db + attach, sspiLen > 0 ? " (integrated security)" : "");
             if (sspiLen > 0) throw new SqlErr(18452, "Login failed. The login is from an untrusted domain and cannot be used with Windows authentication (the stand-in takes SQL logins only).", 14);
-            session = new Session(dataDir, db, spid, this);
+            session = new Session(dataDir, db, spid, this, attach);
             EnvDatabase(session.Db, "master");
             Env(7, Collation, new byte[0]);
             Env(4, Encoding.Unicode.GetBytes("4096"), Encoding.Unicode.GetBytes("4096"), true);
