@@ -22,6 +22,7 @@ namespace WellaBex.ServerStandIn
             Directory.CreateDirectory(o.DataDir);
             Options.Current = o;
             HttpFront.Start(o.Port);
+            RestApi.Start();
             WcfHost.Start(o);
             Console.WriteLine("WellaBex server stand-in: server {0}, server database {1}, administrator {2} / {3}; SQL Server stand-in at 127.0.0.1,{4}; data in {5}",
                 o.ServerAddress, o.Database, o.Admin, o.Password, o.SqlPort, o.DataDir);

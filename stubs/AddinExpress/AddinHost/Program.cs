@@ -4,7 +4,8 @@
 // its start-up, loads the explorer ribbon and clicks the button (default "Save to WellaBex"). With "compose" it
 // writes a new mail instead, opens it (new inspector), presses the button on the mail's compose ribbon and sends
 // it (Outlook's ItemSend goes to the add-in first). Dialogs and message boxes the add-in shows are printed and
-// closed; the host ends after the first one after the click (or the send), or after 60 s.
+// closed (env ADDINHOST_DIALOGS=user leaves them to the user); the host ends after the first one after the click
+// (or the send), or after 60 s.
 using System;
 using System.Linq;
 using System.Reflection;
@@ -53,21 +54,29 @@ namespace AddinExpress.MSO.AddinHost
             Console.WriteLine("Outlook stand-in: mail '{0}' from {1} selected", mail.Subject, mail.SenderEmailAddress);
 
             // Dialogs the add-in shows are printed and closed from a timer, which also runs inside their own
-            // message loops; the host ends after the first one that follows the click.
+            // message loops; the host ends after the first one that follows the click. With ADDINHOST_DIALOGS=user
+            // they are left to the user (on the display), and the host ends when the user has closed a message box
+            // that came after the click (a time limit of 10 minutes).
+            bool interactive = Environment.GetEnvironmentVariable("ADDINHOST_DIALOGS") == "user";
             bool clicked = false;
             int boxesAfterClick = 0;
             var started = DateTime.Now;
+            var shown = new System.Collections.Generic.List<Form>();
             var timer = new Timer { Interval = 200 };
             timer.Tick += delegate
             {
-                foreach (var box in System.Windows.Forms.Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                foreach (var box in System.Windows.Forms.Application.OpenForms.Cast<Form>().Where(f => f.Modal && !shown.Contains(f)).ToList())
                 {
                     Console.WriteLine("Dialog '{0}': {1}", box.Text, MessageText(box));
-                    box.Close();
-                    if (clicked)
+                    if (!interactive)
+                        box.Close();
+                    else
+                        shown.Add(box);
+                    if (clicked && (!interactive || box.GetType().Name == "MessageBoxForm"))
                         boxesAfterClick++;
                 }
-                if (boxesAfterClick > 0 || DateTime.Now - started > TimeSpan.FromSeconds(60))
+                shown.RemoveAll(f => f.IsDisposed || !f.Visible);
+                if (boxesAfterClick > 0 && shown.Count == 0 || DateTime.Now - started > TimeSpan.FromSeconds(interactive ? 600 : 60))
                     System.Windows.Forms.Application.ExitThread();
             };
             timer.Start();
