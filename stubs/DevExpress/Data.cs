@@ -114,21 +114,28 @@ namespace DevExpress.Data.Linq
         public event EventHandler<GetQueryableEventArgs> DismissQueryable;
 
         private GetQueryableEventArgs current;
+        private bool fetching;
 
         // Asks the handler for the query when it holds none, and reads its rows; the query is kept until the
         // source is refreshed or disposed, then handed back for disposal.
         public override IList GetList()
         {
+            if (fetching) return new ArrayList();
             if (current == null)
             {
                 var e = new GetQueryableEventArgs { AreSourceRowsThreadSafe = AreSourceRowsThreadSafe };
-                GetQueryable?.Invoke(this, e);
+                fetching = true;
+                try { GetQueryable?.Invoke(this, e); }
+                finally { fetching = false; }
                 current = e;
             }
-            return ToList(current.QueryableSource);
+            // The real source reads the rows on a background thread: a failed read leaves the grid empty, the caller goes on.
+            try { return ToList(current.QueryableSource); }
+            catch (Exception ex) { System.Diagnostics.Trace.TraceError("LinqInstantFeedbackSource: " + ex); return new ArrayList(); }
         }
 
-        public override void Refresh() { Dismiss(); base.Refresh(); }
+        // A refresh asked for while the handler is still making the query is that same load (the real source loads apart from the caller).
+        public override void Refresh() { if (fetching) return; Dismiss(); base.Refresh(); }
 
         protected override void Dispose(bool disposing) { if (disposing) Dismiss(); base.Dispose(disposing); }
 
