@@ -543,7 +543,7 @@ namespace Janus.Windows.GridEX
     public partial class GridEXLayout
     {
         /// <summary>Janus's layout data: the grid's drop-downs (by key), the root table's key and caption and its columns (Column0, Column1 ... with Key, Caption,
-        /// DataMember, Position, Visible, Width, ColumnType, EditType, ActAsSelector). With no root table, the grid keeps the table it has.</summary>
+        /// DataMember, BoundMode, Position, Visible, Width, ColumnType, EditType, ActAsSelector). With no root table, the grid keeps the table it has.</summary>
         private static bool ReadLayoutData(XElement root, GridEXTable table)
         {
             foreach (var d in root.Element("DropDowns")?.Elements() ?? Enumerable.Empty<XElement>())
@@ -569,6 +569,7 @@ namespace Janus.Windows.GridEX
                 if (e.Element("Width") != null) c.Width = (int)e.Element("Width");
                 if (e.Element("ColumnType") != null) c.ColumnType = (ColumnType)Enum.Parse(typeof(ColumnType), (string)e.Element("ColumnType"));
                 if (e.Element("EditType") != null) c.EditType = (EditType)Enum.Parse(typeof(EditType), (string)e.Element("EditType"));
+                if (e.Element("BoundMode") != null) c.BoundMode = (ColumnBoundMode)Enum.Parse(typeof(ColumnBoundMode), (string)e.Element("BoundMode"));
                 if (e.Element("ActAsSelector") != null) c.ActAsSelector = bool.Parse((string)e.Element("ActAsSelector"));
                 table.Columns.Add(c);
             }
