@@ -2059,7 +2059,7 @@ Partial Public NotInheritable Class Task
     End Property
 
     Private _attachments As ObjectAttachments
-    Private _attachmentsAsync As AsyncLoader(Of ObjectAttachments)
+    Private _attachmentsAsync As AsyncLoader(Of ObjectAttachments) = NewAsyncLoader(Of ObjectAttachments)(ObjectAttachments.Loading, New Converter(Of Guid, ObjectAttachments)(AddressOf FetchObjectAttachments))
     Private Shared Function FetchObjectAttachments(taskId As Guid) As ObjectAttachments
         Dim r As New ObjectAttachments(taskId, ObjectTypeID.TaskID)
         r.FetchFromDatabase()
