@@ -44,6 +44,7 @@ namespace WellaBex.SqlServerStandIn
         }
 
         static readonly Regex IsoDate = new Regex(@"^\d{4}-\d\d-\d\d[ T]\d\d:\d\d(:\d\d(\.\d+)?)?$");
+        static readonly Regex GuidText = new Regex(@"^[0-9a-fA-F]{8}-[0-9a-fA-F]{4}-[0-9a-fA-F]{4}-[0-9a-fA-F]{4}-[0-9a-fA-F]{12}$");
 
         /// <summary>Sets the column's SQL Server type from its declared type, else from the values it holds.</summary>
         public static void Resolve(Col c, string decl, List<object[]> rows, int i)
@@ -62,7 +63,7 @@ namespace WellaBex.SqlServerStandIn
                 if (v is long) { k = "int"; foreach (var r in rows) if (r[i] is long l && (l > int.MaxValue || l < int.MinValue)) k = "bigint"; }
                 else if (v is double) k = "float";
                 else if (v is byte[]) k = "varbinary";
-                else if (v is string s) k = IsoDate.IsMatch(s) ? "datetime" : "nvarchar";
+                else if (v is string s) k = IsoDate.IsMatch(s) ? "datetime" : rows.TrueForAll(r => r[i] == null || r[i] is string x && GuidText.IsMatch(x)) ? "uniqueidentifier" : "nvarchar";
                 else k = "int";
             }
             c.Type = k;
