@@ -472,6 +472,33 @@ Partial Public Class LeadsDevXGridView
         Return ListActionHelper.GroupEdit()
     End Function
 
+    Private Sub commandManager_CommandClick(ByVal sender As Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs) Handles commandManager.CommandClick
+        Try
+            Select Case e.Command.Key
+                Case cmdConvertLead.Key
+                    ListActionHelper.ConvertLead()
+                Case cmdLogActivity.Key
+                    ListActionHelper.LogActivity()
+                Case cmdMailMerge.Key
+                    ListActionHelper.MailMerge()
+                Case cmdEmail.Key
+                    ListActionHelper.EmailContacts()
+                Case cmdPrintLabels.Key
+                    ListActionHelper.PrintLabels()
+                Case cmdNewActivity.Key
+                    ListActionHelper.NewTask()
+                Case cmdNewMeeting.Key
+                    ListActionHelper.NewMeeting()
+                Case cmdExcelExport1.Key
+                    Using table = GetXlsExportTable("Leads", -1)
+                        ActionHelper.ExportToXls(table, ParentForm)
+                    End Using
+            End Select
+        Catch ex As Exception
+            GCF.LogService.ShowEx(ex)
+        End Try
+    End Sub
+
     Protected Overrides ReadOnly Property ReportingFolderName() As String
         Get
             Return "Context_LeadList"
