@@ -309,6 +309,8 @@ namespace Janus.Windows.GridEX
                 else if (c.TextAlignment == TextAlignment.Center) col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
                 view.Columns.Add(col);
             }
+            // Clearing its columns empties the DataGridView: the loaded rows are shown again.
+            if (view.Columns.Count > 0 && view.RowCount != rows.Count) view.RowCount = rows.Count;
             ShowSortGlyphs();
             building = false;
             view.Invalidate();
@@ -488,7 +490,7 @@ namespace Janus.Windows.GridEX
 
         public GridEXRow GetRow() => CurrentRow;
         public GridEXRow GetRow(int position) => position >= 0 && position < rows.Count ? rows[position] : null;
-        public GridEXRow GetRow(object dataRow) => rows.FirstOrDefault(r => Equals(r.DataRow, dataRow));
+        public GridEXRow GetRow(object dataRow) => rows.FirstOrDefault(r => Equals(r.DataRow, dataRow) || (r.DataRow as System.Data.DataRowView)?.Row == dataRow && dataRow != null);
         public GridEXRow[] GetRows() => rows.ToArray();
         public GridEXRow[] GetDataRows() => rows.Where(r => r.RowType == RowType.Record).ToArray();
         internal int PositionOf(GridEXRow row) => rows.IndexOf(row);
@@ -582,7 +584,7 @@ namespace Janus.Windows.GridEX
             }
         }
 
-        internal void RowChanged(GridEXRow row) { var i = rows.IndexOf(row); if (i >= 0) view.InvalidateRow(i); }
+        internal void RowChanged(GridEXRow row) { var i = rows.IndexOf(row); if (i >= 0 && i < view.RowCount) view.InvalidateRow(i); }
 
         internal bool DeleteRow(GridEXRow row)
         {
