@@ -441,6 +441,11 @@ Partial Public Class ImportForm
         caseMappingTable.Rows.Add(New Object() {"Status", ""})
         caseMappingTable.Rows.Add(New Object() {"Owner", ""})
 
+        gridCasesMapping.DataSource = caseMappingTable
+        gridCasesMapping.RetrieveStructure()
+
+        gridCasesMapping.RootTable.Columns(0).EditType = EditType.NoEdit
+
         ' Activities
 
         Dim activityMappingTable As New DataTable("ActivityMapping")
