@@ -328,7 +328,7 @@ namespace WellaBex.BusinessLayer.Services.Importing
 
 		ImportStatisticsElement contactStats
 		{
-			get { return importStats.Contacts; }
+			get { return importStats.Contacts ?? (importStats.Contacts = new ImportStatisticsElement { Caption = "Contacts" }); }
 		}
 
 		static void UpdateList(ITypeList list, HashSet<Guid> ids)
@@ -783,8 +783,8 @@ namespace WellaBex.BusinessLayer.Services.Importing
 		/// </summary>
 		public ImportRecordResult ImportContactRow()
 		{
-			// Contact rows are counted as imported without any data being written.
-			return ImportRecordResult.Imported;
+			// The row's contact is found by name under the row's account, or made there.
+			return cm.ParseContact(logic.DataRow) == Guid.Empty ? ImportRecordResult.Skipped : ImportRecordResult.Imported;
 		}
 
 		/// <summary>
