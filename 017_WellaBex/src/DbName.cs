@@ -4,10 +4,10 @@ namespace WellaBex
 {
     /// <summary>
     /// Names a local database: Name as the user sees it, DbInfo where the engine finds it (file
-    /// path or server database).
+    /// path or server database). A value: a DbName that names nothing (default, or New DbName()) has no DbInfo.
     /// </summary>
     [Serializable]
-    public class DbName
+    public struct DbName
     {
         public string Name { get; set; }
         public string DbInfo { get; set; }

@@ -321,7 +321,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Tests
         public bool HasBackup(DbName name) { return false; }
         public bool RestoreFromBackup(DbName name) { return false; }
         public void Delete(DbName dbName) { throw new NotSupportedException(); }
-        public bool IsSame(DbName value, DbName other) { return value != null && other != null && string.Equals(value.Name, other.Name, StringComparison.OrdinalIgnoreCase); }
+        public bool IsSame(DbName value, DbName other) { return string.Equals(value.Name, other.Name, StringComparison.OrdinalIgnoreCase); }
         public bool CopyManifest(string xmlPath, string password, string targetDbName, string targetPassword) { throw new NotSupportedException(); }
         public string GetDbPath(DbName source) { return ""; }
     }
