@@ -128,7 +128,7 @@ Public Class SalesDataForm
         If Not IsGroupEdit Then
             Me.AddBinding(SaleDataControl1.txtTax, "Value", "Tax")
             Me.AddBinding(SaleDataControl1.txtSubTotal, "Value", "SubTotal")
-            Me.AddBinding(SaleDataControl1.txtTotal, "Value", "TotalAmount")
+            Me.AddBinding(SaleDataControl1.txtTotal, "Value", "Total")
             Me.AddBinding(SaleDataControl1.txtCost, "Value", "Cost")
         End If
 
