@@ -112,6 +112,33 @@ Public Class DataFormTests
     End Sub
 
     <Fact>
+    Public Sub NewSale_ShowsItsTotal_AndOkWithoutAContactKeepsItOpenWithTheMessage()
+        Dim sale As Sale = Sale.NewSale
+        Dim shownTotal As Object = Nothing
+        Dim openAfterOk As Boolean
+        Dim message As String = Nothing
+
+        Using bindHost As New UiBindHost()
+            ShowDialogWithSteps(
+                Function() New SalesDataForm(DataFormMode.AddNew) With {.UIBindHost = bindHost, .Text = "New Sale", .DataSource = sale},
+                Sub(form)
+                    Dim fields As Control = Member(Of Control)(form, "SaleDataControl1")
+                    shownTotal = Member(Of Control)(fields, "txtTotal").DataBindings("Value").DataSource
+                    form.AcceptButton.PerformClick()
+                End Sub,
+                Sub(form)
+                    openAfterOk = form.Visible
+                    message = Member(Of ErrorProvider)(form, "errorProvider").GetError(Member(Of Control)(Member(Of Control)(form, "SaleDataControl1"), "cmbContact"))
+                End Sub)
+        End Using
+
+        Assert.Same(sale, shownTotal)
+        Assert.True(openAfterOk)
+        Assert.Equal("Contact is required.", message)
+        Assert.True(sale.IsNew)
+    End Sub
+
+    <Fact>
     Public Sub NewLead_ShowsItsAddress_AsksForCompanyContactOrEmail_ThenSavesWithTheAddress()
         Dim lead As Lead = Lead.NewLead()
         lead.IsInteractive = True
