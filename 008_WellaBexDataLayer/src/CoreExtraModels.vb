@@ -797,7 +797,7 @@ Public Structure TObjectDetailData
             If DatabaseHelper.AppendWhereIDs(where, "ObjectDetailDataId", ids) <> AppendIdsResult.AllAppended Then _
                 Throw New InvalidOperationException()
             Return helper.ExecuteReader( _
-                "Select ObjectDetailDataId, Notes From ObjectDetailData Where not Notes is null and " & where, CommandType.Text)
+                "Select ObjectDetailDataId, Notes From ObjectDetailData Where not Notes is null and " & where, CommandType.Text, False)
         End Using
     End Function
 

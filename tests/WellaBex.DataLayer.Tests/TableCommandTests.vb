@@ -178,3 +178,26 @@ Public Class FindCriteriaWorkerTests
         End Using
     End Sub
 End Class
+
+''' <summary>
+''' The notes of detail rows (the e-mail dialog's signature): one query by the rows' ids.
+''' </summary>
+Public Class ObjectDetailDataNotesTests
+
+    Public Sub New()
+        TestDatabase.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub SelectNotes_SendsTheNotesQueryItself()
+        Dim id As Guid = Guid.NewGuid()
+
+        Using TObjectDetailData.SelectNotes(New Guid() {id})
+        End Using
+
+        Dim sent = Assert.Single(TestDatabase.Sent)
+        Assert.StartsWith("Select ObjectDetailDataId, Notes From ObjectDetailData Where not Notes is null and ", sent.Sql)
+        Assert.Contains(id.ToString(), sent.Sql, StringComparison.OrdinalIgnoreCase)
+        Assert.DoesNotContain(" WHERE 1", sent.Sql)
+    End Sub
+End Class
