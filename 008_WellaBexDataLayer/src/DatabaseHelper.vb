@@ -1941,7 +1941,7 @@ Partial Public NotInheritable Class DatabaseHelper
         Using comm As New DatabaseHelper(connectionStr)
             Using xlock As ExclusiveSemaphoreLock = LockCrossThreads(connectionStr)
                 Using openLock = comm.LockOpenConnection()
-                    Dim res As New LocalDbInfo
+                    Dim res As New LocalDbInfo With {.ClientCredentials = New LogOnCredentials() With {.Password = password}}
                     Dim uid As ServerDbInfo = Nothing
 
                     Try
