@@ -234,9 +234,13 @@ Public Class ServiceManager(Of T As IClientServiceBase)
         discBind.Security.Message.EstablishSecurityContext = False
         discBind.Security.Message.NegotiateServiceCredential = False
         Dim disEndPoint As New ServiceModel.Description.ServiceEndpoint(System.ServiceModel.Description.ContractDescription.GetContract(GetType(IDiscoveryService)), discBind, New EndpointAddress(New Uri(dbInfo.ServerInfo.Server & "_discover/DiscoveryService")))
+        Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
         Using disFactory = New System.ServiceModel.ChannelFactory(Of IDiscoveryService)(disEndPoint).Wrap
             Try
-                discInfo = disFactory.Source.CreateChannel.DiscoverServerInfo
+                Dim disChannel As IDiscoveryService = disFactory.Source.CreateChannel
+                ' Mono's channel factory leaves its own transaction ambient on the thread that creates a channel.
+                If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
+                discInfo = disChannel.DiscoverServerInfo
                 discInfo.Success = True
             Catch
                 discInfo = Nothing
@@ -391,7 +395,10 @@ Public Class ServiceManager(Of T As IClientServiceBase)
         _factory.Credentials.UserName.UserName = userName
         Dim password As String = dbInfo.ServerInfo.Password.Encoded
         _factory.Credentials.UserName.Password = password
+        Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
         _manager = _factory.CreateChannel
+        ' Mono's channel factory leaves its own transaction ambient on the thread that creates a channel.
+        If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
         If NoSecurityContext Then
             If Not NoSecurityNotified Then
                 NoSecurityNotified = True

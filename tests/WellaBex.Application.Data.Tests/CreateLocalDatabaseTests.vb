@@ -30,6 +30,7 @@ Public Class CreateLocalDatabaseTests
         ' settings provider finds no config for a test domain, which has no entry assembly.
         Dim factory = TryCast(DatabaseHelper.DbFactory, SqlExpressAttachedDbFactory)
         If factory IsNot Nothing Then
+            factory.SqlServerName = "127.0.0.1," & server.Port
             factory.UseLogin = "sa"
             factory.UseIntegratedSecurity = False
         End If

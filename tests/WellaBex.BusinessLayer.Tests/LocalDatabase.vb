@@ -9,8 +9,8 @@ Imports Xunit
 
 ''' <summary>
 ''' A local database on the SQL Server stand-in, set up as the program does it: the service map, the
-''' forced connection string (setting SqlExpress.ForceConnectionString, which makes the database
-''' factory the remote SQL connection factory), the connection manager as the data layer's
+''' stand-in as SQL Server Express (setting SqlExpress.DataSourceName, which makes the database factory the
+''' attached-files factory, with the SQL login), the connection manager as the data layer's
 ''' connection provider, the database created from part 001's script.sql and values.sql by the
 ''' connection manager, then chosen as the local database with its server record and user.
 ''' </summary>
@@ -31,12 +31,17 @@ Public NotInheritable Class LocalDatabase
             RemoveLocalFiles()
             GCF.Initialize()
             Dim testSettings As New TestSettings()
-            testSettings.SetValue("SqlExpress", "ForceConnectionString", Server.ConnectionString(DatabaseName))
+            testSettings.SetValue("SqlExpress", "DataSourceName", "127.0.0.1," & Server.Port)
             GCF.ServiceMap.RegisterService(Of WellaBex.Services.ISettingsService)(testSettings, True)
             GCF.LogService.Initialize("WellaBex")
+            ' The SQL login of App.config's applicationSettings for 009, and this stand-in (the factory is the process's).
+            Dim factory As SqlExpressAttachedDbFactory = DirectCast(DatabaseHelper.DbFactory, SqlExpressAttachedDbFactory)
+            factory.SqlServerName = "127.0.0.1," & Server.Port
+            factory.UseLogin = "sa"
+            factory.UseIntegratedSecurity = False
 
             DatabaseHelper.DbInfoProvider = ConnectionManager.Instance
-            Db = New DbName With {.Name = DatabaseName, .DbInfo = DatabaseName}
+            Db = ConnectionManager.DbLoaderFactory.Resolve(New DbName With {.Name = DatabaseName}, Nothing)
             Password = New UserPassword("x")
             ConnectionManager.CreateDb(Db, Password, CreateScripts(Password))
 
@@ -88,7 +93,7 @@ Public NotInheritable Class LocalDatabase
     ''' </summary>
     Private Shared Sub RemoveLocalFiles()
         Dim marker As String = Path.Combine(BizUtils.RootDatabaseFolder, DatabaseName)
-        For Each file In {marker, marker & ".xml"}
+        For Each file In {marker, marker & ".xml", marker & ".mdf", marker & "_log.ldf"}
             If IO.File.Exists(file) Then IO.File.Delete(file)
         Next
         If Directory.Exists(marker & ".files") Then Directory.Delete(marker & ".files", True)
