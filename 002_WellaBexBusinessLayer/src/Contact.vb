@@ -116,12 +116,14 @@ Partial Public NotInheritable Class Contact
 
     Protected Overrides Property SyncToOutlookInner() As Boolean
         Get
+            If Not ConnectionManager.CustomFieldsNative Then Return MyBase.SyncToOutlookInner
             Dim val = GetExtendedFieldValue("Ext_" & SyncToOutputDal.Name)
             ' Stored as a numeric extended field. Nothing or a non-numeric value reads as False,
             ' and any non-zero number reads as True.
             Return val IsNot Nothing AndAlso IsNumeric(val) AndAlso CDec(val) <> 0
         End Get
         Set(ByVal value As Boolean)
+            If Not ConnectionManager.CustomFieldsNative Then MyBase.SyncToOutlookInner = value : Return
             Dim currValue = SyncToOutlookInner
             If currValue <> value Then
                 ' Only writes 1 or 0 when the value actually changes, and marks the contact dirty

@@ -16,7 +16,7 @@ Public Class OutlookSyncTests
     End Sub
 
     <Fact>
-    Public Sub OutlookContactComesIn_AndTheProgramsTaskGoesOut()
+    Public Sub OutlookContactComesIn_AndTheProgramsContactAndTaskGoOut()
         Dim store As String = Path.Combine(Path.GetTempPath(), "WellaBexOutlookSync", Guid.NewGuid().ToString("N"))
         Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_STORE", store)
         Try
@@ -33,6 +33,16 @@ Public Class OutlookSyncTests
             task.DueDate = Date.Today.AddDays(2)
             task.AssignedToId = LocalDatabase.AdminId
             task.Save()
+            ' A contact made in the program with its "Sync with Outlook" box ticked (the contact form's cbOLSync).
+            Dim account As Account = Account.NewAccount()
+            account.CoreName = "Analytical Engines"
+            account.SaveObject()
+            Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+            contact.FirstName = "Ada"
+            contact.LastName = "Lovelace"
+            contact.Email = "ada@example.com"
+            contact.SyncToOutlookLocal = True
+            contact.SaveObject()
 
             ' The form's defaults, with new contacts taken from Outlook.
             Using logic = ContactManagerSyncLogic2.CreateNew()
@@ -48,6 +58,11 @@ Public Class OutlookSyncTests
                 subjects.Add(CStr(item.Subject))
             Next
             Assert.Contains(subjects, Function(s) s.StartsWith("Send the quote"))
+            Dim emails As New List(Of String)
+            For Each item As Object In outlook.Session.GetDefaultFolder(10).Items
+                emails.Add(CStr(item.Email1Address))
+            Next
+            Assert.Contains("ada@example.com", emails)
         Finally
             Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_STORE", Nothing)
         End Try
