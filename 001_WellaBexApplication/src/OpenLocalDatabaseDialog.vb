@@ -26,6 +26,7 @@ Public Class OpenLocalDatabaseDialog
 
         Dim allowDelete As Boolean = Me.dbFactory.AllowDelete
 
+        btnDelete.Visible = allowDelete
         btnDelete.Enabled = False
 
     End Sub

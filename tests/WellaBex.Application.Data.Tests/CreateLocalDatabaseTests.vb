@@ -8,31 +8,16 @@ Imports Xunit
 ''' <summary>
 ''' A new local database made by MainForm.CreateLocalDatabase (the scripts the log-on dialog's
 ''' "Creating local database..." step runs) as files in the Databases folder on the SQL Server stand-in,
-''' set up as the program sets itself up: the service map, App.config's SqlExpress.DataSourceName
-''' (given here as the stand-in's port) and the data layer's SQL login, so that
-''' DbClassFactory picks SqlExpressAttachedDbFactory; the connection manager as the data layer's
-''' connection provider.
+''' set up as the program sets itself up (the shared local database's set-up: SqlExpress.DataSourceName, so that
+''' DbClassFactory picks SqlExpressAttachedDbFactory, with 009's SQL login).
 ''' </summary>
+<Collection("Local database")>
 Public Class CreateLocalDatabaseTests
-    Implements IClassFixture(Of StandInServer), IDisposable
+    Implements IDisposable
 
     Private ReadOnly dbName As String = "Local" & Guid.NewGuid().ToString("N").Substring(0, 8)
 
-    ''' <summary>One stand-in for the class: the data layer keeps its factory, and the factory its server name, for the process.</summary>
-    Public Sub New(ByVal server As StandInServer)
-        GCF.Initialize()
-        Dim settings As New TestSettings()
-        settings.SetValue("SqlExpress", "DataSourceName", "127.0.0.1," & server.Port)
-        GCF.ServiceMap.RegisterService(Of WellaBex.Services.ISettingsService)(settings, True)
-        GCF.LogService.Initialize("WellaBex")
-        DatabaseHelper.DbInfoProvider = ConnectionManager.Instance
-        ' The SQL login that App.config's applicationSettings give 009 (UseLogin, UseIntegratedSecurity): under Mono the
-        ' settings provider finds no config for a test domain, which has no entry assembly.
-        Dim factory = TryCast(DatabaseHelper.DbFactory, SqlExpressAttachedDbFactory)
-        If factory IsNot Nothing Then
-            factory.UseLogin = "sa"
-            factory.UseIntegratedSecurity = False
-        End If
+    Public Sub New(ByVal fixture As LocalDatabase)
     End Sub
 
     ''' <summary>MainForm.CreateLocalDatabase(db, password, createValues, checkExist), a Friend of the program.</summary>
@@ -79,7 +64,6 @@ Public Class CreateLocalDatabaseTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        DatabaseHelper.DropCache()
         For Each f In Directory.GetFiles(BizUtils.RootDatabaseFolder, dbName & "*")
             File.Delete(f)
         Next

@@ -20,7 +20,7 @@ Public Class ConnectionTests
         Assert.True(ConnectionManager.IsConnection(True))
         Assert.True(ConnectionManager.CheckClientDatabaseVersion(ConnectionManager.GetLocalConnectionStringStatic(False), version))
         Assert.Equal(ConnectionManager.CurrentDatabaseVersion, version)
-        Assert.IsType(Of SqlDbRemoteConnectionFactory)(ConnectionManager.DbFactory)
+        Assert.IsType(Of SqlExpressAttachedDbFactory)(ConnectionManager.DbFactory)
     End Sub
 End Class
 

@@ -9,10 +9,11 @@ Imports Xunit
 
 ''' <summary>
 ''' A local database on the SQL Server stand-in, set up as the program does it: the service map, the
-''' forced connection string (setting SqlExpress.ForceConnectionString, which makes the database
-''' factory the remote SQL connection factory), the connection manager as the data layer's
-''' connection provider, the database created from part 001's script.sql and values.sql by the
-''' connection manager, then chosen as the local database with its server record and user.
+''' SQL Server that keeps the local databases as files in the Databases folder (setting SqlExpress.DataSourceName,
+''' which makes the database factory SqlExpressAttachedDbFactory, with 009's SQL login), the connection manager
+''' as the data layer's connection provider, the database created from part 001's script.sql and values.sql by
+''' the connection manager, then chosen as the local database with its server record and user. The data layer
+''' picks its factory once per process: every test of the process shares it, and this fixture's stand-in.
 ''' </summary>
 Public NotInheritable Class LocalDatabase
     Implements IDisposable
@@ -31,12 +32,17 @@ Public NotInheritable Class LocalDatabase
             RemoveLocalFiles()
             GCF.Initialize()
             Dim testSettings As New TestSettings()
-            testSettings.SetValue("SqlExpress", "ForceConnectionString", Server.ConnectionString(DatabaseName))
+            testSettings.SetValue("SqlExpress", "DataSourceName", "127.0.0.1," & Server.Port)
             GCF.ServiceMap.RegisterService(Of WellaBex.Services.ISettingsService)(testSettings, True)
             GCF.LogService.Initialize("WellaBex")
 
             DatabaseHelper.DbInfoProvider = ConnectionManager.Instance
-            Db = New DbName With {.Name = DatabaseName, .DbInfo = DatabaseName}
+            ' The SQL login that App.config's applicationSettings give 009 (UseLogin, UseIntegratedSecurity): under Mono the
+            ' settings provider finds no config for a test domain, which has no entry assembly.
+            Dim factory = DirectCast(DatabaseHelper.DbFactory, SqlExpressAttachedDbFactory)
+            factory.UseLogin = "sa"
+            factory.UseIntegratedSecurity = False
+            Db = ConnectionManager.DbLoaderFactory.Resolve(New DbName With {.Name = DatabaseName}, Nothing)
             Password = New UserPassword("x")
             ConnectionManager.CreateDb(Db, Password, CreateScripts(Password))
 
@@ -84,11 +90,11 @@ Public NotInheritable Class LocalDatabase
 
     ''' <summary>
     ''' The program keeps what it learns of a local database beside it in the databases folder (an
-    ''' empty marker file, DB.xml with its tables' extension fields, DB.files): none may outlive the test run.
+    ''' files DB.mdf and DB_log.ldf, DB.xml with its tables' extension fields, DB.files): none may outlive the test run.
     ''' </summary>
     Private Shared Sub RemoveLocalFiles()
         Dim marker As String = Path.Combine(BizUtils.RootDatabaseFolder, DatabaseName)
-        For Each file In {marker, marker & ".xml"}
+        For Each file In {marker, marker & ".xml", marker & ".mdf", marker & "_log.ldf"}
             If IO.File.Exists(file) Then IO.File.Delete(file)
         Next
         If Directory.Exists(marker & ".files") Then Directory.Delete(marker & ".files", True)
