@@ -9,11 +9,10 @@ Imports Xunit
 
 ''' <summary>
 ''' A local database on the SQL Server stand-in, set up as the program does it: the service map, the
-''' SQL Server that keeps the local databases as files in the Databases folder (setting SqlExpress.DataSourceName,
-''' which makes the database factory SqlExpressAttachedDbFactory, with 009's SQL login), the connection manager
-''' as the data layer's connection provider, the database created from part 001's script.sql and values.sql by
-''' the connection manager, then chosen as the local database with its server record and user. The data layer
-''' picks its factory once per process: every test of the process shares it, and this fixture's stand-in.
+''' stand-in as SQL Server Express (setting SqlExpress.DataSourceName, which makes the database factory the
+''' attached-files factory, with the SQL login), the connection manager as the data layer's
+''' connection provider, the database created from part 001's script.sql and values.sql by the
+''' connection manager, then chosen as the local database with its server record and user.
 ''' </summary>
 Public NotInheritable Class LocalDatabase
     Implements IDisposable
@@ -35,13 +34,13 @@ Public NotInheritable Class LocalDatabase
             testSettings.SetValue("SqlExpress", "DataSourceName", "127.0.0.1," & Server.Port)
             GCF.ServiceMap.RegisterService(Of WellaBex.Services.ISettingsService)(testSettings, True)
             GCF.LogService.Initialize("WellaBex")
-
-            DatabaseHelper.DbInfoProvider = ConnectionManager.Instance
-            ' The SQL login that App.config's applicationSettings give 009 (UseLogin, UseIntegratedSecurity): under Mono the
-            ' settings provider finds no config for a test domain, which has no entry assembly.
-            Dim factory = DirectCast(DatabaseHelper.DbFactory, SqlExpressAttachedDbFactory)
+            ' The SQL login of App.config's applicationSettings for 009, and this stand-in (the factory is the process's).
+            Dim factory As SqlExpressAttachedDbFactory = DirectCast(DatabaseHelper.DbFactory, SqlExpressAttachedDbFactory)
+            factory.SqlServerName = "127.0.0.1," & Server.Port
             factory.UseLogin = "sa"
             factory.UseIntegratedSecurity = False
+
+            DatabaseHelper.DbInfoProvider = ConnectionManager.Instance
             Db = ConnectionManager.DbLoaderFactory.Resolve(New DbName With {.Name = DatabaseName}, Nothing)
             Password = New UserPassword("x")
             ConnectionManager.CreateDb(Db, Password, CreateScripts(Password))
@@ -90,7 +89,7 @@ Public NotInheritable Class LocalDatabase
 
     ''' <summary>
     ''' The program keeps what it learns of a local database beside it in the databases folder (an
-    ''' files DB.mdf and DB_log.ldf, DB.xml with its tables' extension fields, DB.files): none may outlive the test run.
+    ''' empty marker file, DB.xml with its tables' extension fields, DB.files): none may outlive the test run.
     ''' </summary>
     Private Shared Sub RemoveLocalFiles()
         Dim marker As String = Path.Combine(BizUtils.RootDatabaseFolder, DatabaseName)
