@@ -1,5 +1,5 @@
 // Stand-in for Outlook hosting an Add-in Express add-in (the part of Office that loads the module and calls it):
-//   AddinHost.exe <add-in.dll> [button caption] [compose]
+//   AddinHost.exe <add-in.dll> [button caption, or a group's caption for its dialog launcher] [compose]
 // puts one received mail into the Outlook stand-in's store and selects it, connects the add-in's module, raises
 // its start-up, loads the explorer ribbon and clicks the button (default "Save to WellaBex"). With "compose" it
 // writes a new mail instead, opens it (new inspector), presses the button on the mail's compose ribbon and sends
@@ -108,6 +108,9 @@ namespace AddinExpress.MSO.AddinHost
             }
             var ribbon = XElement.Parse(module.GetCustomUI(compose ? "Microsoft.Outlook.Mail.Compose" : "Microsoft.Outlook.Explorer"));
             var button = ribbon.Descendants().FirstOrDefault(e => (string)e.Attribute("label") == caption && (string)e.Attribute("visible") != "false");
+            // A group's label stands for the dialog launcher in the group's corner, which has no label of its own.
+            if (button != null && button.Name.LocalName == "group")
+                button = button.Elements(button.Name.Namespace + "dialogBoxLauncher").Elements().FirstOrDefault();
             if (button == null)
             {
                 Console.WriteLine("No visible button '{0}' on the {1} ribbon", caption, compose ? "compose" : "explorer");
