@@ -260,14 +260,27 @@ namespace Janus.Windows.UI.Dock
 
     }
 
-    /// <summary>Scrolls a child control too large for its area.</summary>
+    /// <summary>Fills its area with the child control, not smaller than MinSize; scrolls when the area is smaller.</summary>
     public class UIPager : Panel
     {
         private Control child;
+        private Size minSize;
         public UIPager() { AutoScroll = true; }
-        public Control ChildControl { get => child; set { if (child != null) Controls.Remove(child); child = value; if (value != null) Controls.Add(value); } }
-        public Size MinSize { get; set; }
+        public Control ChildControl
+        {
+            get => child;
+            set { if (child != null) Controls.Remove(child); child = value; if (value != null) { value.Dock = DockStyle.None; Controls.Add(value); } PerformLayout(); }
+        }
+        public Size MinSize { get => minSize; set { minSize = value; AutoScrollMinSize = value; PerformLayout(); } }
         public ScrollMode ScrollMode { get; set; }
+
+        protected override void OnLayout(LayoutEventArgs levent)
+        {
+            base.OnLayout(levent);
+            if (child == null) return;
+            var area = ClientSize;
+            child.SetBounds(AutoScrollPosition.X, AutoScrollPosition.Y, Math.Max(area.Width, minSize.Width), Math.Max(area.Height, minSize.Height));
+        }
     }
 
     /// <summary>Places the form's panels by the designer's panel info and raises the panel events.</summary>
