@@ -84,11 +84,12 @@ Public NotInheritable Class LocalDatabase
 
     ''' <summary>
     ''' The program keeps what it learns of a local database beside it in the databases folder (an
-    ''' empty marker file, DB.xml with its tables' extension fields, DB.files): none may outlive the test run.
+    ''' empty marker file, DB.xml with its tables' extension fields, DB.files), and the stand-in keeps the database's
+    ''' own files (DB.mdf, DB_log.ldf, named without a folder) in its working folder, the test's: none may outlive the test run.
     ''' </summary>
     Private Shared Sub RemoveLocalFiles()
         Dim marker As String = Path.Combine(BizUtils.RootDatabaseFolder, DatabaseName)
-        For Each file In {marker, marker & ".xml"}
+        For Each file In {marker, marker & ".xml", DatabaseName & ".mdf", DatabaseName & "_log.ldf"}
             If IO.File.Exists(file) Then IO.File.Delete(file)
         Next
         If Directory.Exists(marker & ".files") Then Directory.Delete(marker & ".files", True)
