@@ -16,9 +16,9 @@ Public Class CreateItemForm
         ' Capture the full width before the permissions panel collapses, so InitPermissions can
         ' restore it later.
         widthOrg = Me.Width
-        ' Panel1's width must be read before collapsing Panel2, because after that Panel1 fills
-        ' the whole split.
-        Dim orgSplitWidthOrg As Integer = SplitShowPermissions.Panel1.Width
+        ' Panel1's width (the splitter distance; Mono lays the panels out only later) must be read
+        ' before collapsing Panel2, because after that Panel1 fills the whole split.
+        Dim orgSplitWidthOrg As Integer = SplitShowPermissions.SplitterDistance
         ShowPermissions = False
         Me.Width = orgSplitWidthOrg
 
