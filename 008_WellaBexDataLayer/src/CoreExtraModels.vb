@@ -87,11 +87,11 @@ Public Structure TNamedObjects
         End Set
     End Property
 
-    Public Property OwnerUserID() As System.Guid
+    Public Property OwnerUserID() As Nullable(Of System.Guid)
         Get
             Return CommonObject.OwnerUserId
         End Get
-        Set(ByVal value As System.Guid)
+        Set(ByVal value As Nullable(Of System.Guid))
             CommonObject.OwnerUserId = value
         End Set
     End Property
@@ -132,11 +132,11 @@ Public Structure TNamedObjects
         End Set
     End Property
 
-    Public Property ParentObjectID() As System.Guid
+    Public Property ParentObjectID() As Nullable(Of System.Guid)
         Get
             Return CommonObject.ParentObjectId
         End Get
-        Set(ByVal value As System.Guid)
+        Set(ByVal value As Nullable(Of System.Guid))
             CommonObject.ParentObjectId = value
         End Set
     End Property
