@@ -268,8 +268,8 @@ namespace WellaBex.DataLayer
 		public bool IsSame(DbName value, DbName other)
 		{
 			if (string.IsNullOrEmpty(value.DbInfo))
-				return string.IsNullOrEmpty(other.DbInfo);
-			if (string.IsNullOrEmpty(other.DbInfo))
+				return string.IsNullOrEmpty(other?.DbInfo);
+			if (string.IsNullOrEmpty(other?.DbInfo))
 				return false;
 			try
 			{
