@@ -272,9 +272,12 @@ Partial Public Class WellaBexApp
         Try
             Dim host As ServiceHost = New ClarityAppService().CreateServiceHost(False)
             Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
-            host.Open()
-            ' Mono's transaction channel listener leaves its own transaction ambient on the opening thread.
-            If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
+            Try
+                host.Open()
+            Finally
+                ' Mono's transaction channel listener leaves its own transaction ambient on the opening thread, also when the open fails.
+                If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
+            End Try
             _appServiceHost = host
         Catch ex As Exception
             GCF.LogService.Log(ex, "Unable to open the application service")

@@ -236,7 +236,11 @@ Public Class ServiceManager(Of T As IClientServiceBase)
         Dim disEndPoint As New ServiceModel.Description.ServiceEndpoint(System.ServiceModel.Description.ContractDescription.GetContract(GetType(IDiscoveryService)), discBind, New EndpointAddress(New Uri(dbInfo.ServerInfo.Server & "_discover/DiscoveryService")))
         Using disFactory = New System.ServiceModel.ChannelFactory(Of IDiscoveryService)(disEndPoint).Wrap
             Try
-                discInfo = disFactory.Source.CreateChannel.DiscoverServerInfo
+                Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
+                Dim discChannel = disFactory.Source.CreateChannel
+                ' Mono's transaction channel factory leaves its own transaction ambient on the opening thread.
+                If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
+                discInfo = discChannel.DiscoverServerInfo
                 discInfo.Success = True
             Catch
                 discInfo = Nothing
@@ -391,7 +395,10 @@ Public Class ServiceManager(Of T As IClientServiceBase)
         _factory.Credentials.UserName.UserName = userName
         Dim password As String = dbInfo.ServerInfo.Password.Encoded
         _factory.Credentials.UserName.Password = password
+        Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
         _manager = _factory.CreateChannel
+        ' Mono's transaction channel factory leaves its own transaction ambient on the opening thread.
+        If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
         If NoSecurityContext Then
             If Not NoSecurityNotified Then
                 NoSecurityNotified = True
