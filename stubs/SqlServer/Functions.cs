@@ -76,9 +76,10 @@ namespace WellaBex.SqlServerStandIn
         {
             string b = Types.Base(t);
             var m = Regex.Match(t, @"\(\s*(\d+|max)\s*(?:,\s*(\d+)\s*)?\)", RegexOptions.IgnoreCase);
-            bool max = m.Success && m.Groups[1].Value.ToLowerInvariant() == "max" || b == "ntext" || b == "text" || b == "image" || b == "xml";
-            long n = m.Success && !max ? long.Parse(m.Groups[1].Value) : 0;
             bool chars = TSql.StringTypes.Contains(b), bin = b == "binary" || b == "varbinary" || b == "image";
+            // The DDL keeps a (max) type without its length (SQLite takes no "max"), so a string or binary type without one is a max type.
+            bool max = m.Success ? m.Groups[1].Value.ToLowerInvariant() == "max" : chars || bin || b == "xml";
+            long n = m.Success && !max ? long.Parse(m.Groups[1].Value) : 0;
             switch (what)
             {
                 case "length": return chars || bin ? (object)(max ? (b == "ntext" ? 1073741823L : b == "text" || b == "image" ? 2147483647L : -1L) : n == 0 ? 1L : n) : null;
