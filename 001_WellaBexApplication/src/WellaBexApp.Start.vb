@@ -275,7 +275,8 @@ Partial Public Class WellaBexApp
             Try
                 host.Open()
             Finally
-                ' Mono's transaction channel listener leaves its own transaction ambient on the opening thread, also when the open fails.
+                ' Mono's transaction channel listener leaves its own transaction ambient on the opening thread, also
+                ' when the opening fails (another program holds the address).
                 If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
             End Try
             _appServiceHost = host
