@@ -89,7 +89,8 @@ Public NotInheritable Class LocalDatabase
 
     ''' <summary>
     ''' The program keeps what it learns of a local database beside it in the databases folder (an
-    ''' empty marker file, DB.xml with its tables' extension fields, DB.files): none may outlive the test run.
+    ''' empty marker file, DB.xml with its tables' extension fields, DB.files) and the database's own files (DB.mdf,
+    ''' DB_log.ldf): none may outlive the test run.
     ''' </summary>
     Private Shared Sub RemoveLocalFiles()
         Dim marker As String = Path.Combine(BizUtils.RootDatabaseFolder, DatabaseName)
