@@ -100,6 +100,7 @@ namespace DevExpress.XtraGrid
     }
 
     public enum ColumnFilterMode { Value, DisplayText }
+    public enum ColumnSortMode { Default, Value, DisplayText, Custom }
     public enum FormatConditionEnum { None, Equal, NotEqual, Between, NotBetween, Less, Greater, GreaterOrEqual, LessOrEqual, Expression }
 
     // A column filter kept as the criteria text the code builds.

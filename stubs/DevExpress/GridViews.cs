@@ -56,6 +56,8 @@ namespace DevExpress.XtraGrid.Columns
         public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
         public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public ColumnFilterMode FilterMode { get; set; }
+        /// <summary>Custom: the view's CustomColumnSort compares the column's values.</summary>
+        public ColumnSortMode SortMode { get; set; }
         public UnboundColumnType UnboundType { get; set; }
         public int GroupIndex { get; set; } = -1;
         public ColumnSortOrder SortOrder { get; set; }
@@ -465,7 +467,7 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             var p = column.Property ?? _props.Find(column.FieldName ?? "", true);
             object v1 = p?.GetValue(a.Value), v2 = p?.GetValue(b.Value);
-            if (CustomColumnSort != null)
+            if (CustomColumnSort != null && column.SortMode == ColumnSortMode.Custom)
             {
                 var e = new CustomColumnSortEventArgs(column, v1, v2, a.Key, b.Key, column.SortOrder);
                 CustomColumnSort(this, e);
