@@ -191,7 +191,7 @@ Partial Class LoginControl
         'LoginControl
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit
         Me.Controls.Add(Me.Credentials)
         Me.Controls.Add(Me.btnTestConnection)
         Me.Controls.Add(Me.btnHideServer)
