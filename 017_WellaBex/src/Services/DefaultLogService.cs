@@ -265,8 +265,19 @@ namespace WellaBex.Services
                     {
                         sb.AppendLine("--BEGIN ERROR DUMP--");
                         // Skips one frame so the dump starts at the caller of Log rather than at
-                        // Log itself.
-                        sb.AppendLine(new StackTrace(1, true).ToString());
+                        // Log itself. Mono's StackTrace.ToString fails on a frame whose file name is
+                        // empty (the VB compiler's own My code, e.g. the program's Main); the frames
+                        // are then listed without their files.
+                        string stackTrace;
+                        try
+                        {
+                            stackTrace = new StackTrace(1, true).ToString();
+                        }
+                        catch (IndexOutOfRangeException)
+                        {
+                            stackTrace = new StackTrace(1, false).ToString();
+                        }
+                        sb.AppendLine(stackTrace);
                         // Each ToString already includes nested inner exceptions, so a chain of
                         // depth n prints the innermost one n times.
                         for (Exception exception = ex; exception != null; exception = exception.InnerException)
