@@ -5,9 +5,6 @@ Imports WellaBex.BusinessLayer
 Imports WellaBex.DataLayer
 Imports Xunit
 
-' The business layer keeps its connection in shared state, so these tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' A new local database made by MainForm.CreateLocalDatabase (the scripts the log-on dialog's
 ''' "Creating local database..." step runs) as files in the Databases folder on the SQL Server stand-in,
