@@ -8,8 +8,7 @@ Partial Public Class Campaigns
 #Region "Properties"
     Public Shared ReadOnly Property Supported() As Boolean
         Get
-            ' Always False. No shown code sets it otherwise.
-            Return False
+            Return DataLayer.TCampaigns.Supported
         End Get
     End Property
 #End Region
