@@ -209,7 +209,10 @@ namespace Janus.Windows.UI.CommandBars
             }
             else if (m.Commands.Count > 0)
             {
-                ToolStripDropDownItem dd = menu ? (ToolStripDropDownItem)new ToolStripMenuItem() : new ToolStripDropDownButton();
+                // On a toolbar a plain command with commands under it is a split button: its own part clicks the command (Janus's Container only drops down).
+                ToolStripDropDownItem dd = menu ? (ToolStripDropDownItem)new ToolStripMenuItem() : m.CommandType == CommandType.Command ? new ToolStripSplitButton() : new ToolStripDropDownButton();
+                if (dd is ToolStripSplitButton sb)
+                    sb.ButtonClick += (s, e) => { var args = new CommandEventArgs(m); m.OnClick(args); (source as UICommandBar)?.OnCommandClick(args); manager?.OnCommandClick(args); };
                 dd.DropDownOpening += (s, e) =>
                 {
                     Fill(dd.DropDownItems, m.Commands, manager, source, true);
