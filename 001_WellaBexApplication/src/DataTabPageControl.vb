@@ -34,7 +34,7 @@ Public Class DataTabPageControl
 #Region "Enable controls"
   Private Sub SetControlEnabled(ByVal enabled As ControlEnableState)
     _controlEnabled = enabled
-    Enabled = True 'to avoid disabling control by subsequent EnableControls()
+    Me.Enabled = True 'to avoid disabling control by subsequent EnableControls()
     EnableControls(CurrentObject)
   End Sub
 

@@ -40,6 +40,33 @@ namespace Janus.Windows.EditControls
         public TextAlignment TextHorizontalAlignment { get; set; }
         public string ToolTipText { get; set; }
         public VisualStyle VisualStyle { get; set; }
+
+        private bool hot, pressed;
+        protected override void OnMouseEnter(EventArgs e) { hot = true; Invalidate(); base.OnMouseEnter(e); }
+        protected override void OnMouseLeave(EventArgs e) { hot = false; Invalidate(); base.OnMouseLeave(e); }
+        protected override void OnMouseDown(MouseEventArgs e) { if (e.Button == MouseButtons.Left) { pressed = true; Invalidate(); } base.OnMouseDown(e); }
+        protected override void OnMouseUp(MouseEventArgs e) { pressed = false; Invalidate(); base.OnMouseUp(e); }
+
+        // The real button draws its own face, then its image and text side by side, centred, in any height (Mono's
+        // Windows Forms button leaves out a text taller than its inner area, as on the 17-pixel buttons of the tab pages).
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            var state = !Enabled ? PushButtonState.Disabled : pressed ? PushButtonState.Pressed : hot ? PushButtonState.Hot : Focused ? PushButtonState.Default : PushButtonState.Normal;
+            ButtonRenderer.DrawButton(e.Graphics, ClientRectangle, state);
+            const TextFormatFlags flags = TextFormatFlags.SingleLine | TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPadding;
+            var img = Image;
+            var ts = string.IsNullOrEmpty(Text) ? Size.Empty : TextRenderer.MeasureText(e.Graphics, Text, Font, ClientSize, flags);
+            int x = Math.Max(0, (ClientSize.Width - ts.Width - (img == null ? 0 : img.Width + (ts.Width > 0 ? 3 : 0))) / 2);
+            if (img != null)
+            {
+                int y = (ClientSize.Height - img.Height) / 2;
+                if (Enabled) e.Graphics.DrawImage(img, x, y, img.Width, img.Height);
+                else ControlPaint.DrawImageDisabled(e.Graphics, img, x, y, BackColor);
+                x += img.Width + 3;
+            }
+            if (ts.Width > 0)
+                TextRenderer.DrawText(e.Graphics, Text, Font, new Rectangle(x, 0, ClientSize.Width - x, ClientSize.Height), Enabled ? ForeColor : SystemColors.GrayText, flags);
+        }
     }
 
     public class UICheckBox : CheckBox
