@@ -34,6 +34,11 @@ Partial Public Class DataForm
         MyBase.OnLayout(levent)
     End Sub
 
+    ' Keeps the form within its MinimumSize as .NET's Form does (Mono's takes a smaller size, e.g. UsersDataForm's 400x250).
+    Protected Overrides Sub SetBoundsCore(ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal specified As BoundsSpecified)
+        MyBase.SetBoundsCore(x, y, Math.Max(width, MinimumSize.Width), Math.Max(height, MinimumSize.Height), specified)
+    End Sub
+
     Protected Overridable ReadOnly Property AccountComboBox() As AccountsComboBox
         Get
             Return Nothing
