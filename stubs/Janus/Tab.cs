@@ -113,7 +113,7 @@ namespace Janus.Windows.UI.Tab
 
         private void RaiseIfChanged()
         {
-            if (SelectedTab == lastSelected) return;
+            if (initializing || SelectedTab == lastSelected) return;
             lastSelected = SelectedTab;
             SelectedTabChanged?.Invoke(this, new TabEventArgs(lastSelected));
         }
@@ -126,7 +126,10 @@ namespace Janus.Windows.UI.Tab
             w.Flush();
         }
 
-        public void BeginInit() { }
-        public void EndInit() { }
+        // Between BeginInit and EndInit (the designer's InitializeComponent, before the pages have their keys) the
+        // real tab raises no SelectedTabChanged; the page selected then counts as the current one.
+        private bool initializing;
+        public void BeginInit() { initializing = true; }
+        public void EndInit() { initializing = false; lastSelected = SelectedTab; }
     }
 }
