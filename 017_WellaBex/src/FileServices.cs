@@ -76,11 +76,12 @@ namespace WellaBex
         }
 
         /// <summary>
-        /// Creates a new, uniquely named file in <paramref name="folder"/> and returns its path with
-        /// the stream open for writing; the caller disposes the stream.
+        /// Creates a new, uniquely named file beside the file <paramref name="filePath"/> (in its
+        /// folder) and returns its path with the stream open for writing; the caller disposes the stream.
         /// </summary>
-        public static KeyValuePair<string, FileStream> CreateTempFile(string folder)
+        public static KeyValuePair<string, FileStream> CreateTempFile(string filePath)
         {
+            string folder = string.IsNullOrEmpty(filePath) ? null : Path.GetDirectoryName(filePath);
             if (string.IsNullOrEmpty(folder))
                 folder = Path.GetTempPath();
             Directory.CreateDirectory(folder);

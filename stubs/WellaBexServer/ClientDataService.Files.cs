@@ -1,5 +1,5 @@
 // Stand-in for the WellaBex server's file calls of IClientDataService: attachments (whole-file and chunked uploads by
-// file name, downloads by file name), report files, error reports, the upload queue and the account deletion. Files
+// file name, downloads by file name, the information and chunks of an attachment by id), report files, error reports, the upload queue and the account deletion. Files
 // are kept under the stand-in's data folder, one folder per server database.
 using System;
 using System.Collections.Generic;
@@ -90,15 +90,51 @@ namespace WellaBex.ServerStandIn
             }
         }
 
-        /// <summary>Attachments here are kept by file name only (the uploads by record carry no data in this contract):
-        /// no information by id, so the client fetches the file by name.</summary>
-        public AttachmentInfo GetAttachmentInfo(Guid id) { Caller.Require(); return null; }
+        /// <summary>The uploaded file of attachment ID (the client names it ID_TYPE.csat, GZip-compressed), or null.</summary>
+        static string AttachmentById(Caller c, Guid id)
+        {
+            var files = Directory.GetFiles(Folder(c, "Attachments"), id.ToString() + "_*.csat");
+            Array.Sort(files, StringComparer.Ordinal);
+            return files.Length > 0 ? files[0] : null;
+        }
+
+        /// <summary>What the server has of attachment ID: its length, GZip encoding and an HMAC hash of the file. An
+        /// attachment not uploaded has length 0, so the client goes on to fetch it by name and says it is not there.</summary>
+        public AttachmentInfo GetAttachmentInfo(Guid id)
+        {
+            var path = AttachmentById(Caller.Require(), id);
+            if (path == null) return new AttachmentInfo { FileLen = 0, FullyUploaded = false };
+            byte[] data;
+            lock (fileLock) data = File.ReadAllBytes(path);
+            var key = Guid.NewGuid().ToByteArray();
+            using (var h = new System.Security.Cryptography.HMACSHA256(key))
+                return new AttachmentInfo
+                {
+                    FileLen = data.Length, Encoding = FileEncoding.CompressedGZip, FullyUploaded = true,
+                    HashMode = FileHashMode.HMAC, HashKey = key, FileHash = h.ComputeHash(data)
+                };
+        }
 
         public bool UploadAttachmentStart(AttachmentObject record, UploadAttachmentInfo info, byte[] data) { Caller.Require(); return true; }
 
         public bool UploadAttachmentChunk(Guid id, long position, byte[] data) { Caller.Require(); return true; }
 
-        public byte[] DownloadAttachmentChunk(Guid id, long position) { Caller.Require(); return null; }
+        /// <summary>Up to 1 MB of attachment ID's file from POSITION; null past its end or when the server does not have it.</summary>
+        public byte[] DownloadAttachmentChunk(Guid id, long position)
+        {
+            var path = AttachmentById(Caller.Require(), id);
+            if (path == null) return null;
+            lock (fileLock)
+                using (var fs = File.OpenRead(path))
+                {
+                    if (position < 0 || position >= fs.Length) return null;
+                    fs.Position = position;
+                    var buffer = new byte[Math.Min(1024 * 1024, fs.Length - position)];
+                    int read = fs.Read(buffer, 0, buffer.Length);
+                    if (read != buffer.Length) Array.Resize(ref buffer, read);
+                    return buffer;
+                }
+        }
 
         public FolderManifest[] GetFileManifests(string fileChapter) { Caller.Require(); return new FolderManifest[0]; }
 

@@ -68,4 +68,28 @@ Public Class ServerSyncTests
             Assert.Equal("sam", CStr(cmd.ExecuteScalar("SELECT [UserName] FROM [Users] WHERE [UserId] = @id")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Attachment_UploadsAndDownloadsThroughTheServer()
+        ' Saved to the attachment buffer as the Attachments tab does, uploaded as the synchronization does; with the
+        ' local copy gone it is fetched back by id (GetAttachmentInfo, chunks, hash) and unpacked.
+        Dim login = SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True))
+        Assert.True(login.LoginResult.Success, login.LoginResult.ErrorDescription)
+        Dim id As Guid = Guid.NewGuid()
+        Dim source As String = IO.Path.Combine(IO.Path.GetTempPath(), id.ToString("N") & ".txt")
+        IO.File.WriteAllText(source, "Minutes of the meeting " & id.ToString())
+        AttachmentsHelper.Save(id, AttachmentType.VariousObject, New IO.FileInfo(source))
+
+        Dim comp As ComponentModel.IComponent = Nothing
+        Dim lr As Wcf.ServiceContracts.LoginResult = Nothing
+        Dim failed As Integer
+        Dim client = SyncHelper.GetServiceObject(comp, lr, ServiceManagerInitParameters.Create(True))
+        Using comp
+            Assert.Equal(1, SyncHelper.UploadAttachments(client, True, failed))
+        End Using
+        Assert.Equal(0, failed)
+
+        Dim path As String = AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "minutes.txt")
+        Assert.Equal(IO.File.ReadAllText(source), IO.File.ReadAllText(path))
+    End Sub
 End Class
