@@ -132,7 +132,10 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
                     if (!File.Exists(DbPath(Db))) { string gone = Db; TranCount = 0; Open("master"); o.EnvDatabase("master", gone); throw new SqlErr(911, "Database '" + gone + "' does not exist. Make sure that the name is entered correctly."); }
                     TranCount = 0; Open(Db);
                 }
-                foreach (var st in TSql.Parse(TSql.Lex(sql))) if (!Exec(st, inProc)) break;
+                var sts = TSql.Parse(TSql.Lex(sql));
+                // a batch that opens with a procedure's name runs it, as EXEC does
+                if (sts.Count > 0 && sts[0] is Simple s0 && s0.T[0].Kind == K.Word && !TSql.Starts.Contains(s0.T[0].U)) s0.T.Insert(0, W("EXEC"));
+                foreach (var st in sts) if (!Exec(st, inProc)) break;
             }
             catch (SqlErr e) { o.Error(e.Number, e.Class, e.Message); o.Done(inProc, Tds.DoneError, 0, false); }
             finally { depth--; }

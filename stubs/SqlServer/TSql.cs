@@ -73,7 +73,7 @@ namespace WellaBex.SqlServerStandIn
         }
 
         // ---- statements ----
-        static readonly HashSet<string> Starts = new HashSet<string> { "SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "IF", "DECLARE", "SET", "BEGIN", "COMMIT", "ROLLBACK", "SAVE", "USE", "EXEC", "EXECUTE", "PRINT", "WITH", "GO", "TRUNCATE", "RETURN", "ELSE", "END", "RECONFIGURE", "CHECKPOINT", "DBCC" };
+        internal static readonly HashSet<string> Starts = new HashSet<string> { "SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "IF", "DECLARE", "SET", "BEGIN", "COMMIT", "ROLLBACK", "SAVE", "USE", "EXEC", "EXECUTE", "PRINT", "WITH", "GO", "TRUNCATE", "RETURN", "ELSE", "END", "RECONFIGURE", "CHECKPOINT", "DBCC" };
 
         public static List<Stmt> Parse(List<Tok> t)
         {
