@@ -103,7 +103,8 @@ namespace DevExpress.XtraGrid.Columns
         }
     }
 
-    public class GridColumnCollection : IEnumerable<GridColumn>
+    // A list, as DevExpress's (a CollectionBase), so a combo box can take it as its DataSource.
+    public class GridColumnCollection : IEnumerable<GridColumn>, IList
     {
         private readonly List<GridColumn> _items = new List<GridColumn>();
         private readonly Views.Base.ColumnView _view;
@@ -126,6 +127,18 @@ namespace DevExpress.XtraGrid.Columns
         public int IndexOf(GridColumn column) => _items.IndexOf(column);
         public IEnumerator<GridColumn> GetEnumerator() => _items.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => _items.GetEnumerator();
+        object IList.this[int index] { get => _items[index]; set => throw new NotSupportedException(); }
+        bool IList.IsReadOnly => false;
+        bool IList.IsFixedSize => false;
+        int IList.Add(object value) { Add((GridColumn)value); return _items.Count - 1; }
+        bool IList.Contains(object value) => _items.Contains(value as GridColumn);
+        int IList.IndexOf(object value) => _items.IndexOf(value as GridColumn);
+        void IList.Insert(int index, object value) => throw new NotSupportedException();
+        void IList.Remove(object value) => Remove((GridColumn)value);
+        void IList.RemoveAt(int index) => Remove(_items[index]);
+        bool ICollection.IsSynchronized => false;
+        object ICollection.SyncRoot => this;
+        void ICollection.CopyTo(Array array, int index) => ((ICollection)_items).CopyTo(array, index);
     }
 
     public class GridColumnSortInfo

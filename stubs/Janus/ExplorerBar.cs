@@ -62,7 +62,9 @@ namespace Janus.Windows.ExplorerBar
         public bool Expandable { get; set; } = true;
         public bool ShowGroupCaption { get; set; } = true;
         public bool SpecialGroup { get; set; }
-        public bool Enabled { get; set; } = true;
+        private bool enabled = true;
+        /// <summary>Enables or disables the group's container at once.</summary>
+        public bool Enabled { get => enabled; set { enabled = value; if (ContainerControl != null) ContainerControl.Enabled = value; } }
         public bool Visible { get; set; } = true;
         public ExplorerBarItemCollection Items { get; }
         internal Label Caption { get; set; }
