@@ -675,6 +675,7 @@ Partial Public Class OutlookRemoteManager
         With CType(cli, ICommunicationObject)
             Try
                 If .State = CommunicationState.Created Then
+                    Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
                     Try
                         .Open()
                     Catch
@@ -691,6 +692,10 @@ Partial Public Class OutlookRemoteManager
                         End If
 
                         Throw
+                    Finally
+                        ' Mono's transaction channel factory leaves its own transaction ambient on the opening thread
+                        ' (also when the open fails): every later connection of that thread would enlist in it.
+                        If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
                     End Try
                 End If
 
