@@ -243,8 +243,6 @@ Partial Public Class AccessProfileForm
 
         Try
             If NameValidator.Validate() = False Then
-                ' Setting DialogResult to None keeps the dialog open so the name can be corrected.
-                DialogResult = System.Windows.Forms.DialogResult.None
                 Return
             End If
 
@@ -266,11 +264,11 @@ Partial Public Class AccessProfileForm
                 helper.Update()
             Next
             profileEditor.Update()
+            DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
             ' On failure the error is shown and the dialog stays open. Values already assigned to
             ' the editors above remain applied in memory.
             GCF.LogService.ShowEx(ex)
-            DialogResult = System.Windows.Forms.DialogResult.None
         End Try
     End Sub
 

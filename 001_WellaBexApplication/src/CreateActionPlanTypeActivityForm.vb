@@ -67,13 +67,10 @@ Public Class CreateActionPlanTypeActivityForm
   End Property
 
   Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-    If Not ValidateItem() Then
-      ' btnOk's DialogResult is OK, so the click would close the dialog. Resetting it to None
-      ' keeps the form open while the error is shown.
-      Me.DialogResult = System.Windows.Forms.DialogResult.None
-    Else
+    If ValidateItem() Then
       ' The cache is cleared only after validation passes.
       WellaBex.BusinessLayer.GlobalCache.ClearCache()
+      Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End If
   End Sub
 

@@ -89,14 +89,12 @@ Public Class CreateActionPlanTypeForm
 
     Private Sub btnOk_Click(sender As System.Object, e As System.EventArgs) Handles btnOk.Click
         If ValidateItem() = False Then
-            ' btnOk has DialogResult OK set in the designer, so the click would close the dialog;
-            ' resetting to None keeps it open after a failed check.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         End If
 
         ' Reached only when the name is valid, so a rejected OK leaves the cache as it was.
         GlobalCache.ClearCache()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Function ValidateItem() As Boolean

@@ -139,11 +139,9 @@ Public Class CreateItemForm
     End Property
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        If Not NameValidator.Validate() Then
-            ' Clearing DialogResult keeps the dialog open even though btnOk's DialogResult is OK.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
-        Else
+        If NameValidator.Validate() Then
             GlobalCache.ClearCache()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 

@@ -98,9 +98,6 @@ Public Class CreateItemWithParentForm
 #Region "Events"
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If Not ValidateStage() Then
-            ' btnOk carries DialogResult.OK from the designer, so the result must be reset to None
-            ' here or the dialog would still close with a required name missing.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
             Exit Sub
         End If
 

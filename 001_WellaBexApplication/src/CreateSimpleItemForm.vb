@@ -47,7 +47,6 @@ Public Class CreateSimpleItemForm
         'btnOk
         '
         Me.btnOk.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
-        Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOk.Location = New System.Drawing.Point(156, 64)
         Me.btnOk.Name = "btnOk"
         Me.btnOk.Size = New System.Drawing.Size(75, 23)
@@ -133,13 +132,13 @@ Public Class CreateSimpleItemForm
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOk.Click
         If _nameValidator IsNot Nothing Then
             If Not _nameValidator.Validate() Then
-                ' btnOk carries DialogResult OK; None keeps the dialog open.
-                Me.DialogResult = System.Windows.Forms.DialogResult.None
+                Return
             End If
         ElseIf String.IsNullOrEmpty(ItemName) Then
             ErrorProvider1.SetError(txtName, "Name is required.")
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
+            Return
         End If
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub txtName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtName.TextChanged

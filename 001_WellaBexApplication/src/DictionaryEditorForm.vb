@@ -136,11 +136,8 @@ Public Class DictionaryEditorForm
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         If Me.DoCommit Then
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
-        Else
-            ' btnSave carries DialogResult OK, which would close the form. Resetting it to None
-            ' keeps the dialog open after a failed save.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
         End If
     End Sub
 

@@ -24,8 +24,7 @@ Public Class TabDataForm
     End Property
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        ' btnOk's DialogResult would close the form; None keeps it open until the field is filled.
-        If Not ValidateItem() Then DialogResult = System.Windows.Forms.DialogResult.None
+        If ValidateItem() Then DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 
     Private Function ValidateItem() As Boolean

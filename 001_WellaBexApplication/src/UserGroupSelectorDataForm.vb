@@ -54,9 +54,6 @@ Public Class UserGroupSelectorDataForm
 #Region "Private Methods"
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         If Not NameValidator.Validate Then
-            ' The OK button's DialogResult would close the dialog, so it is reset to None to keep
-            ' it open when the name fails validation.
-            DialogResult = System.Windows.Forms.DialogResult.None
             Return
         End If
         Try
@@ -82,6 +79,8 @@ Public Class UserGroupSelectorDataForm
             Close()
         Catch ex As Exception
             GCF.LogService.ShowEx(ex)
+            ' A failed save still closes the dialog with OK, as the button's own DialogResult did.
+            DialogResult = System.Windows.Forms.DialogResult.OK
         End Try
 
     End Sub
