@@ -268,11 +268,9 @@ Public Class CreateCustomFieldForm
     End Function
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        If Not ValidateItem() Then
-            ' btnOk carries DialogResult.OK. Resetting it to None keeps the dialog open.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
-        Else
+        If ValidateItem() Then
             WellaBex.BusinessLayer.GlobalCache.ClearCache()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 

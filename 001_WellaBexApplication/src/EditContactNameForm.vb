@@ -31,13 +31,10 @@ Public Class EditContactNameForm
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-        If Not ValidateItem() Then
-            ' Overriding the OK button's DialogResult with None keeps the dialog open after a
-            ' failed check.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
-        Else
+        If ValidateItem() Then
             ''fill the Global Cache on need 
             BusinessLayer.GlobalCache.ClearCache()
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 

@@ -18,9 +18,8 @@ Public Class EmailAssigneeDataForm
 
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        If Not ValidateData() Then
-            ' btnOK carries DialogResult.OK, so resetting it to None keeps the dialog open.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
+        If ValidateData() Then
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 

@@ -205,10 +205,7 @@ Public Class LogActivityDataForm
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         If ValidateData() Then
-        Else
-            ' btnOK carries DialogResult.OK, so clearing the result keeps the dialog open while
-            ' fields are invalid.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 

@@ -19,7 +19,6 @@ Public Class SaveMergeTemplateDialog
     Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOk.Click
         If String.IsNullOrEmpty(Me.txtTemplateName.Text) Then
             Me.ErrorProvider1.SetError(Me.txtTemplateName, "Template name cannot be empty.")
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
         Else
             Me.ErrorProvider1.SetError(Me.txtTemplateName, "")
             If IO.File.Exists(FileName) Then
@@ -28,9 +27,10 @@ Public Class SaveMergeTemplateDialog
                        "Do you want replace this template?",
                        WellaBexApp.MessageCaption,
                        MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = System.Windows.Forms.DialogResult.Yes Then
-                    Me.DialogResult = System.Windows.Forms.DialogResult.None
+                    Exit Sub
                 End If
             End If
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 End Class

@@ -91,7 +91,6 @@ Partial Class frmExportFields
         '
         'btnOk
         '
-        Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOk.Location = New System.Drawing.Point(305, 208)
         Me.btnOk.Name = "btnOk"
         Me.btnOk.Size = New System.Drawing.Size(80, 24)

@@ -239,9 +239,6 @@ Public Class frmExportFields
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If mExportFields Is Nothing OrElse mExportFields.Count = 0 Then
-            ' The OK button carries DialogResult.OK. Resetting to None keeps the dialog open until
-            ' at least one field is chosen.
-            Me.DialogResult = DialogResult.None
             Exit Sub
         End If
         Me.DialogResult = DialogResult.OK
