@@ -12,6 +12,7 @@ Public NotInheritable Class ObjectAttachment
     Inherits CslaBusinessBase(Of ObjectAttachment)
     Implements IAttachmentInfo
     Implements IHasAuditInfo
+    Implements IDetailData
 
 #Region " Fields "
     ''' <summary>
@@ -216,7 +217,7 @@ Public NotInheritable Class ObjectAttachment
 
     Private _isLoading As Boolean
 
-    Public ReadOnly Property IsLoading() As Boolean
+    Public ReadOnly Property IsLoading() As Boolean Implements IDetailData.IsLoading
         Get
             Return _isLoading
         End Get
