@@ -115,7 +115,6 @@ Partial Class UserDataControl
         'txtPassword
         '
         Me.txtPassword.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right),System.Windows.Forms.AnchorStyles)
-        Me.txtPassword.Enabled = false
         Me.txtPassword.Font = New System.Drawing.Font("Tahoma", 8.25!)
         Me.txtPassword.Location = New System.Drawing.Point(99, 33)
         Me.txtPassword.MaxLength = 64

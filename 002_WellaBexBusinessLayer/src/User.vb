@@ -258,10 +258,16 @@ Partial Public Class User
         End Get
     End Property
 
-    Public ReadOnly Property Password() As String
+    Public Property Password() As String
         Get
             Return _password.Plain
         End Get
+        Set(ByVal value As String)
+            If _password.Plain <> value Then
+                _password = New UserPassword(value)
+                PropertyHasChanged("Password")
+            End If
+        End Set
     End Property
 
     Public ReadOnly Property IsBadPassword() As Boolean
