@@ -171,10 +171,11 @@ Public Class NamedObject
 	End Sub
 
 	''' <summary>
-	''' A copy of the entry as a CommonData object.
+	''' The entry as a CommonData object: the entry's own data, so an editor that keeps it (the
+	''' access profile editor) changes the entry its caller saves.
 	''' </summary>
 	Public Function ToCommonData() As CNamedObject
-		Return _data.Clone()
+		Return _data
 	End Function
 
 	''' <summary>
@@ -289,15 +290,26 @@ Public Class NamedObject
 		Return New TNamedObjects With {.CommonObject = _data.Clone()}
 	End Function
 
+	''' <summary>
+	''' A new entry (NamedObjects.CreateNew) gets its key at once, as a new group does, so
+	''' permissions can be stored against it before its first save.
+	''' </summary>
+	<RunLocal()> _
+	Protected Overloads Sub DataPortal_Create(ByVal criteria As Object)
+		If _data.Id = Guid.Empty Then _data.Id = Guid.NewGuid()
+	End Sub
+
 	Protected Overrides Sub DataPortal_Insert()
 		If _data.Id = Guid.Empty Then _data.Id = Guid.NewGuid()
 		ToTable().Insert(Nothing)
 	End Sub
 
+	''' <summary>
+	''' Always written: editors that hold the entry's data (ToCommonData) change it without
+	''' marking the entry dirty.
+	''' </summary>
 	Protected Overrides Sub DataPortal_Update()
-		If IsDirty Then
-			ToTable().Update(Nothing)
-		End If
+		ToTable().Update(Nothing)
 	End Sub
 
 	Protected Overrides Sub DataPortal_DeleteSelf()

@@ -1,0 +1,49 @@
+Imports WellaBex.BusinessLayer
+Imports WellaBex.BusinessLayer.Management
+Imports WellaBex.CommonData
+Imports Xunit
+
+''' <summary>
+''' Tools > Customize as its editors save: a new user with the password typed in the user dialog
+''' (UsersEditorControl.AddNew, UsersDataForm), and a new access profile through the profile editor
+''' (AccessProfileEditorControl.AddNew, AccessProfileForm's OK).
+''' </summary>
+<Collection("Local database")>
+Public Class CustomizeTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub NewUser_IsSavedWithThePasswordTyped()
+        Dim name As String = "clerk" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim newUser As User = Users.GetUsers().CreateNew()
+        newUser.UserName = name
+        newUser.Password = "s3cret"
+        newUser.SaveObject()
+
+        Dim stored As User = Users.GetUsers().Single(Function(u) u.UserName = name)
+        Assert.Equal("s3cret", stored.Password)
+    End Sub
+
+    <Fact>
+    Public Sub NewAccessProfile_IsSavedWithItsNameAndActionRights()
+        Dim name As String = "Clerk " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim profile As NamedObject = NamedObjects.GetNamedObjects(ObjectTypeID.AccessProfileID, False).CreateNew()
+        Dim factory As ISecurityEditorFactory = Nothing
+        GCF.GetService(factory)
+        Dim editor As ISecurityEditorProfile = factory.GetProfileEditor(profile.ToCommonData())
+        editor.ProfileName = name
+        editor.GetActionPermissionEditor().SetPermission(PermittedAction.PERMISSION_MODULE_ACTION_ARG_IMPORTDATA, False)
+        editor.GetActionPermissionEditor().SetPermission(PermittedAction.PERMISSION_MODULE_ACTION_ARG_PRINT, True)
+        editor.Update()
+        profile.SaveObject()
+
+        Dim stored As NamedObject = NamedObjects.GetNamedObjects(ObjectTypeID.AccessProfileID, False).Single(Function(p) p.Name = name)
+        Dim actions As IElementPermissionEditor = factory.GetProfileEditor(stored.ID).GetActionPermissionEditor()
+        Assert.False(actions.CheckPermission(PermittedAction.PERMISSION_MODULE_ACTION_ARG_IMPORTDATA))
+        Assert.True(actions.CheckPermission(PermittedAction.PERMISSION_MODULE_ACTION_ARG_PRINT))
+    End Sub
+End Class
