@@ -228,7 +228,7 @@ Public Class AccountsSnapshotHelper
 
         ' get custom fields for this object
         For Each fld As AccountDetailFieldInfo In GlobalCache.Instance.GetAccountDetailFieldList
-            Dim fieldInfo As DatabaseFieldInfo = UserFieldsHelper.CreateDatabaseFieldInfo(fld.Id, fld.Name, CType(fld.DataType, DatabaseFieldTypes), fld.DataFormat, fld.DropDownValueList)
+            Dim fieldInfo As DatabaseFieldInfo = UserFieldsHelper.CreateDatabaseFieldInfo(fld.Id, fld.Name, fld.DataType, fld.DataFormat, fld.DropDownValueList)
             sourceFields.Add(fld)
             allFields.Add(fieldInfo)
         Next
@@ -240,7 +240,7 @@ Public Class AccountsSnapshotHelper
 
         ' get custom fields for this object
         For Each fld As AccountDetailFieldInfo In GlobalCache.Instance.GetAccountDetailFieldList
-            Dim fieldInfo As DatabaseFieldInfo = UserFieldsHelper.CreateDatabaseFieldInfo(fld.Id, fld.Name, CType(fld.DataType, DatabaseFieldTypes), fld.DataFormat, fld.DropDownValueList)
+            Dim fieldInfo As DatabaseFieldInfo = UserFieldsHelper.CreateDatabaseFieldInfo(fld.Id, fld.Name, fld.DataType, fld.DataFormat, fld.DropDownValueList)
             sourceFields.Add(fld)
             allFields.Add(fieldInfo)
         Next
