@@ -163,6 +163,13 @@ namespace DevExpress.XtraGrid.Views.Grid
             var hi = CalcHitInfo(e.Location);
             var args = new PopupMenuShowingEventArgs(hi);
             PopupMenuShowing?.Invoke(this, args);
+            // The grid's own column header menu, when the handler allows it (its column chooser item); it
+            // takes the place of the control's context menu, as the suite's own menus do.
+            Table.ContextMenuStrip = null;
+            if (!args.Allow || !hi.InColumnPanel) return;
+            var menu = new ContextMenuStrip();
+            menu.Items.Add(Localization.GridLocalizer.Active.GetLocalizedString(Localization.GridStringId.MenuColumnColumnCustomization), null, (s, a) => ShowCustomization());
+            Table.ContextMenuStrip = menu;
         }
 
         protected override void OnRowCellClick(DataGridViewCellMouseEventArgs e)
