@@ -109,6 +109,9 @@ namespace Janus.Windows.UI.Dock
         public int ImageIndex { get; set; } = -1;
         public int LargeImageIndex { get; set; } = -1;
         public InheritableBoolean AllowResize { get; set; } = InheritableBoolean.Default;
+        /// <summary>A panel's size limits: -1 in a dimension sets no limit there (Windows Forms' 0).</summary>
+        public new Size MaximumSize { get => base.MaximumSize; set => base.MaximumSize = new Size(Math.Max(value.Width, 0), Math.Max(value.Height, 0)); }
+        public new Size MinimumSize { get => base.MinimumSize; set => base.MinimumSize = new Size(Math.Max(value.Width, 0), Math.Max(value.Height, 0)); }
         public InheritableBoolean CaptionVisible { get; set; } = InheritableBoolean.Default;
         public InheritableBoolean CloseButtonVisible { get; set; } = InheritableBoolean.Default;
         public PanelCaptionStyle CaptionStyle { get; set; }
@@ -237,11 +240,16 @@ namespace Janus.Windows.UI.Dock
             }
             var across = GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
             foreach (var p in shown) if (p.TileSize <= 0) p.TileSize = across ? p.Width : p.Height;
-            float total = Math.Max(shown.Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
+            // A panel that may not be resized (AllowResize False) keeps its size; the others share the rest by their tile sizes.
+            Func<UIPanelBase, bool> fixedSize = p => p.AllowResize == InheritableBoolean.False;
+            float total = Math.Max(shown.Where(p => !fixedSize(p)).Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
+            float share = Math.Max(space - shown.Where(fixedSize).Sum(p => p.TileSize), 0), shared = 0;
+            var last = shown.LastOrDefault(p => !fixedSize(p));
             for (int i = 0; i < shown.Count; i++)
             {
                 var p = shown[i];
-                var size = i == shown.Count - 1 ? space - pos : (float)Math.Round(space * p.TileSize / total);
+                var size = fixedSize(p) ? Math.Min(p.TileSize, space - pos) : p == last ? share - shared : (float)Math.Round(share * p.TileSize / total);
+                if (!fixedSize(p)) shared += size;
                 p.Bounds = across ? new Rectangle((int)pos, 0, (int)size, area.Height) : new Rectangle(0, (int)pos, area.Width, (int)size);
                 pos += size;
             }
