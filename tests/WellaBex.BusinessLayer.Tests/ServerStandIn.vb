@@ -39,23 +39,19 @@ Public NotInheritable Class ServerStandIn
         Dim args As String = String.Format("--port {0} --sql-port {1} --data ""{2}"" --name wellabex --db {3} --admin {4} --password {5}", Port, sqlPort, DataFolder, Database, Admin, AdminPassword)
         Dim info As New ProcessStartInfo(If(onMono, "mono", exe), If(onMono, """" & exe & """ " & args, args)) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .CreateNoWindow = True}
-        server = System.Diagnostics.Process.Start(info)
+        ' It prints its first line once its services are open (its address answers a little before).
+        Dim started As New Threading.ManualResetEvent(False)
+        server = New System.Diagnostics.Process With {.StartInfo = info}
+        AddHandler server.OutputDataReceived, Sub(sender, e) started.Set()
+        server.Start()
         server.BeginOutputReadLine()
         server.BeginErrorReadLine()
-        Dim deadline As DateTime = DateTime.UtcNow.AddSeconds(30)
-        Do
-            Try
-                Using client As New WebClient()
-                    client.DownloadString(Address)
-                    Exit Do
-                End Using
-            Catch ex As WebException
-                If server.HasExited OrElse DateTime.UtcNow > deadline Then
-                    Dispose()
-                    Throw New InvalidOperationException("The server stand-in did not start.", ex)
-                End If
-                Threading.Thread.Sleep(200)
-            End Try
+        Dim deadline As DateTime = DateTime.UtcNow.AddSeconds(60)
+        Do Until started.WaitOne(200)
+            If server.HasExited OrElse DateTime.UtcNow > deadline Then
+                Dispose()
+                Throw New InvalidOperationException("The server stand-in did not start.")
+            End If
         Loop
     End Sub
 
