@@ -324,9 +324,22 @@ namespace DevExpress.XtraGrid.Views.Base
             Fill();
             int handle = focused != null ? _rows.IndexOf(focused) : -1;
             SetFocused(handle >= 0 ? handle : (_rows.Count > 0 ? 0 : GridControl_InvalidRowHandle), true);
+            // An instant feedback source loads its rows on a background thread: the loaded events come after the caller is done.
+            if (GridControl.DataSource is Data.Linq.LinqInstantFeedbackSource && GridControl.IsHandleCreated)
+            {
+                if (!_loadedPending) { _loadedPending = true; GridControl.BeginInvoke((Action)RaiseRowsLoaded); }
+            }
+            else RaiseRowsLoaded();
+            if (before != _rows.Count) RowCountChanged?.Invoke(this, EventArgs.Empty);
+        }
+
+        private bool _loadedPending;
+
+        private void RaiseRowsLoaded()
+        {
+            _loadedPending = false;
             for (int i = 0; i < _rows.Count; i++) RowLoaded?.Invoke(this, new RowEventArgs(i));
             if (IsValidRowHandle(_focused)) FocusedRowLoaded?.Invoke(this, new RowEventArgs(_focused));
-            if (before != _rows.Count) RowCountChanged?.Invoke(this, EventArgs.Empty);
         }
 
         private void PopulateColumns()
