@@ -550,10 +550,11 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             {
                 colTypes = new Dictionary<string, List<(string, string)>>(StringComparer.OrdinalIgnoreCase);
                 var objects = new List<string>();
+                var views = new Dictionary<string, string>();
                 using (var c = cn.CreateCommand())
                 {
-                    c.CommandText = "SELECT name FROM main.sqlite_master WHERE type IN ('table','view')";
-                    using (var rd = c.ExecuteReader()) while (rd.Read()) objects.Add(rd.GetString(0));
+                    c.CommandText = "SELECT name, type, sql FROM main.sqlite_master WHERE type IN ('table','view')";
+                    using (var rd = c.ExecuteReader()) while (rd.Read()) { objects.Add(rd.GetString(0)); if (rd.GetString(1) == "view") views[rd.GetString(0)] = rd.GetString(2); }
                 }
                 foreach (string m in objects)
                     using (var c = cn.CreateCommand())
@@ -572,11 +573,20 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
                         }
                         catch (SqliteException) { }
                     }
+                // SQLite types a view's plain columns only; SQL Server types its expression columns too (CONVERT(bit, 1) AS IsTask)
+                foreach (var v in views)
+                {
+                    var types = new Translator(this).ViewTypes(TSql.Lex(v.Value));
+                    foreach (var col in colTypes)
+                        for (int j = 0; j < col.Value.Count; j++)
+                            if (col.Value[j].Item1 == v.Key && col.Value[j].Item2 == "" && types.TryGetValue(col.Key, out var ty)) col.Value[j] = (v.Key, ty);
+                }
             }
             if (!colTypes.TryGetValue(name, out var list)) return null;
-            var hit = list.Where(x => tables.Contains(x.Item1)).Select(x => x.Item2).FirstOrDefault();
+            var hit = list.Where(x => tables.Contains(x.Item1) && x.Item2 != "").Select(x => x.Item2).FirstOrDefault();
             if (hit != null) return hit;
-            return list.Select(x => Types.Base(x.Item2)).Distinct().Count() == 1 ? list[0].Item2 : null;
+            var typed = list.Where(x => x.Item2 != "").ToList();
+            return typed.Count > 0 && typed.Select(x => Types.Base(x.Item2)).Distinct().Count() == 1 ? typed[0].Item2 : null;
         }
 
         // whether a table of the current database has the column

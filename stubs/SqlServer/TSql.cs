@@ -331,6 +331,18 @@ namespace WellaBex.SqlServerStandIn
                 }
         }
 
+        /// <summary>Types of a view definition's result columns, by name, where they can be inferred.</summary>
+        public Dictionary<string, string> ViewTypes(List<Tok> t)
+        {
+            var r = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+            int sel = t.FindIndex(x => x.Is("SELECT"));
+            if (sel < 0) return r;
+            Infer(t);
+            var items = SelectList(t, sel);
+            for (int c = 0; c < items.Count; c++) if (items[c].Item3 != null && Hints.TryGetValue(c, out var ty)) r[items[c].Item3] = ty;
+            return r;
+        }
+
         // items of the select list starting at SELECT token i: (start, end, alias)
         static List<(int, int, string)> SelectList(List<Tok> t, int i)
         {
@@ -378,6 +390,7 @@ namespace WellaBex.SqlServerStandIn
             if (k.Kind == K.Word && a + 1 < e && t[a + 1].IsOp("(") && TSql.Close(t, a + 1) == e - 1)
             {
                 string u = k.U;
+                if (u == "TSQL_CONVERT" && t[a + 2].Kind == K.Str) return t[a + 2].Text; // a stored view's CONVERT, as Emit wrote it
                 if (u == "CONVERT" || u == "TRY_CONVERT") return string.Concat(TSql.SplitArgs(t, a + 2, e - 1)[0].Select(x => x.Text)).ToLowerInvariant();
                 if (u == "CAST" || u == "TRY_CAST") { for (int j = e - 2; j > a; j--) if (t[j].Is("AS")) return string.Concat(t.Skip(j + 1).Take(e - 2 - j).Select(x => x.Text)).ToLowerInvariant(); }
                 if (FnHints.TryGetValue(u, out var h)) return h;
