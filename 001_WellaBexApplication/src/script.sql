@@ -4389,7 +4389,8 @@ SELECT Tasks.[TaskId],
 	CAST(NULL AS datetime) AS [CompleteTime],
 	Cat1.[Name] AS [CategoryName1],
 	Cat2.[Name] AS [CategoryName2],
-	CAST(NULL AS int) AS [PriorityId]
+	CASE WHEN Tasks.[ActivityTypeId] = '38E9906B-B5C4-4847-A498-47D513BA05FE' AND DATEDIFF(day, Tasks.[StartDate], GETDATE()) = 0 THEN 100
+		WHEN UPPER(Tasks.[Priority]) = 'HIGH' THEN 3 WHEN UPPER(Tasks.[Priority]) = 'LOW' THEN -1 ELSE 0 END AS [PriorityId]
 FROM [Tasks] Tasks
 LEFT JOIN [Contacts] ON Tasks.[ContactId] = Contacts.[ContactId]
 LEFT JOIN [Accounts] ON Contacts.[AccountId] = Accounts.[AccountId]
