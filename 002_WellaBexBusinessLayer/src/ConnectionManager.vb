@@ -393,7 +393,7 @@ Public Class ConnectionManager
     End Function
 
     Private Sub New()
-
+        DatabaseHelper.DeserializeCustomProfileAccessLevel = AddressOf DeserializeCustomProfileAccessLevel
     End Sub
     Public Shared Function GetAllowDeleteScope(ByVal reason As String) As IDisposable
         Return DatabaseHelper.Instance.GetAutoAuthorizeScope(reason)
