@@ -284,8 +284,10 @@ namespace WellaBex.SqlServerStandIn
                 if (u == "OBJECT_ID" && i + 2 < b && t[i + 2].Kind == K.Str)
                 {
                     // a name in another database: attach it now, object_id() looks there
-                    var parts = TSql.Lex(t[i + 2].Text).Where(x => x.IsName).ToList();
-                    if (parts.Count >= 3 && !s.IsCurrentDb(parts[parts.Count - 3].Text)) s.Attach(parts[parts.Count - 3].Text);
+                    // (only a dotted name: 'ContactsView_E13BAC9A-B3E5-...' is one object's name, as SQL Server reads it)
+                    var lexed = TSql.Lex(t[i + 2].Text);
+                    var parts = lexed.Where(x => x.IsName).ToList();
+                    if (parts.Count >= 3 && lexed.All(x => x.IsName || x.IsOp(".")) && !s.IsCurrentDb(parts[parts.Count - 3].Text)) s.Attach(parts[parts.Count - 3].Text);
                 }
                 if (k.Kind == K.Word && DatePartFns.Contains(k.Text) && i + 2 < b && t[i + 1].IsOp("("))
                 { sb.Append(k.Text.ToLowerInvariant()).Append("('").Append(t[i + 2].Text.ToLowerInvariant()).Append("' "); limits.Push(null); i += 2; continue; }
