@@ -46,4 +46,27 @@ Public Class CustomizeTests
         Assert.False(actions.CheckPermission(PermittedAction.PERMISSION_MODULE_ACTION_ARG_IMPORTDATA))
         Assert.True(actions.CheckPermission(PermittedAction.PERMISSION_MODULE_ACTION_ARG_PRINT))
     End Sub
+
+    <Fact>
+    Public Sub UserOfACustomProfile_GetsTheProfilesDataAccess()
+        Dim profile As NamedObject = NamedObjects.GetNamedObjects(ObjectTypeID.AccessProfileID, False).CreateNew()
+        Dim factory As ISecurityEditorFactory = Nothing
+        GCF.GetService(factory)
+        Dim editor As ISecurityEditorProfile = factory.GetProfileEditor(profile.ToCommonData())
+        editor.ProfileName = "Desk " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        editor.DataAccess = "All"
+        profile.SaveObject()
+        Dim clerk As User = Users.GetUsers().CreateNew()
+        clerk.UserName = "desk" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        clerk.Password = "pw"
+        clerk.Profile = profile.ID.ToString("N")
+        clerk.SaveObject()
+        DataLayer.DatabaseHelper.ResetCache()
+
+        Assert.True(DataLayer.DatabaseHelper.IsAccessToAll(clerk.UserId))
+        editor.DataAccess = "Individual"
+        profile.SaveObject()
+        DataLayer.DatabaseHelper.ResetCache()
+        Assert.False(DataLayer.DatabaseHelper.IsAccessToAll(clerk.UserId))
+    End Sub
 End Class
