@@ -18,7 +18,13 @@ Public Class ServerSyncTests
     Public Sub New(db As LocalDatabase)
         Me.db = db
         server = New ServerStandIn(db.Server.Port, ConnectionManager.Instance.LocalDbInfo.ServerInfo.ServerDbId)
-        SetServer(server.Address, ServerStandIn.Database)
+        ' xunit calls no Dispose when the constructor fails: the stand-in started above is stopped here.
+        Try
+            SetServer(server.Address, ServerStandIn.Database)
+        Catch
+            server.Dispose()
+            Throw
+        End Try
     End Sub
 
     Private Shared Sub SetServer(address As String, database As String)
