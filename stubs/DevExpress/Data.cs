@@ -53,6 +53,9 @@ namespace DevExpress.Data.Filtering
         public CriteriaOperator LeftOperand { get; set; }
         public CriteriaOperator RightOperand { get; set; }
         public BinaryOperatorType OperatorType { get; set; }
+        public override string ToString() => LeftOperand + (OperatorType == BinaryOperatorType.Equal ? " = " : OperatorType == BinaryOperatorType.NotEqual ? " <> "
+            : OperatorType == BinaryOperatorType.Greater ? " > " : OperatorType == BinaryOperatorType.Less ? " < " : OperatorType == BinaryOperatorType.LessOrEqual ? " <= "
+            : OperatorType == BinaryOperatorType.GreaterOrEqual ? " >= " : " Like ") + RightOperand;
     }
 
     public class CriteriaOperatorCollection : List<CriteriaOperator> { }

@@ -50,13 +50,47 @@ namespace DevExpress.XtraEditors
     public delegate void FilterChangedEventHandler(object sender, FilterChangedEventArgs e);
 
     // Holds a filter (criteria object) for its source grid and shows it as text; ApplyFilter hands it to the grid's view.
-    // There is no tree editor: criteria are built by code (e.g. a Contains condition) and shown read-only.
+    // There is no tree editor: the user edits the condition as its text, one "Contains([Field], value)",
+    // "[Field] = value" or "[Field] <> value" clause (value 'text', a number or ? for none), as the real editor's nodes read.
     public class FilterControl : Control
     {
-        private readonly TextBox _text = new TextBox { Dock = DockStyle.Fill, Multiline = true, ReadOnly = true };
+        private static readonly System.Text.RegularExpressions.Regex Clause = new System.Text.RegularExpressions.Regex(
+            @"^\s*(?:(?<fn>Contains)\(\s*\[(?<f>[^\]]+)\]\s*,\s*(?<v>'(?:[^']|'')*'|\?|[-0-9.]+)\s*\)|\[(?<f>[^\]]+)\]\s*(?<op><>|=)\s*(?<v>'(?:[^']|'')*'|\?|[-0-9.]+))\s*$");
+        private readonly TextBox _text = new TextBox { Dock = DockStyle.Fill, Multiline = true };
         private CriteriaOperator _criteria;
+        private bool _showing;
 
-        public FilterControl() { Controls.Add(_text); }
+        public FilterControl()
+        {
+            Controls.Add(_text);
+            // Emptied text removes the condition, as deleting the editor's last node does; text in no known form keeps the last one.
+            _text.TextChanged += (s, e) =>
+            {
+                if (_showing) return;
+                if (string.IsNullOrWhiteSpace(_text.Text)) SetCriteria(null, FilterChangedAction.RemoveNode);
+                else if (Parse(_text.Text) is CriteriaOperator c) SetCriteria(c, FilterChangedAction.ValueChanged);
+            };
+        }
+
+        private static CriteriaOperator Parse(string text)
+        {
+            var m = Clause.Match(text ?? "");
+            if (!m.Success) return null;
+            var v = m.Groups["v"].Value;
+            var value = v == "?" ? new OperandValue() : v.StartsWith("'") ? new OperandValue(v.Substring(1, v.Length - 2).Replace("''", "'"))
+                : new OperandValue(decimal.Parse(v, System.Globalization.CultureInfo.InvariantCulture));
+            var field = new OperandProperty(m.Groups["f"].Value);
+            if (m.Groups["fn"].Success)
+                return new FunctionOperator((FunctionOperatorType)Enum.Parse(typeof(FunctionOperatorType), m.Groups["fn"].Value), field, value);
+            return new BinaryOperator(field, value, m.Groups["op"].Value == "=" ? BinaryOperatorType.Equal : BinaryOperatorType.NotEqual);
+        }
+
+        private void SetCriteria(CriteriaOperator value, FilterChangedAction action)
+        {
+            _criteria = value;
+            FilterChanged?.Invoke(this, new FilterChangedEventArgs(action));
+            FilterStringChanged?.Invoke(this, EventArgs.Empty);
+        }
 
         public object SourceControl { get; set; }
         public FilterColumnCollection FilterColumns { get; private set; } = new FilterColumnCollection();
@@ -71,10 +105,10 @@ namespace DevExpress.XtraEditors
             get => _criteria;
             set
             {
-                _criteria = value;
-                _text.Text = value?.ToString() ?? "";
-                FilterChanged?.Invoke(this, new FilterChangedEventArgs(FilterChangedAction.RebuildWholeTree));
-                FilterStringChanged?.Invoke(this, EventArgs.Empty);
+                _showing = true;
+                try { _text.Text = value?.ToString() ?? ""; }
+                finally { _showing = false; }
+                SetCriteria(value, FilterChangedAction.RebuildWholeTree);
             }
         }
 

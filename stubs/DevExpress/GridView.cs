@@ -171,16 +171,22 @@ namespace DevExpress.XtraGrid.Views.Grid
             RowCellClick?.Invoke(this, new RowCellClickEventArgs(new MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, 0), e.RowIndex, col, GetRowCellValue(e.RowIndex, col)));
         }
 
-        // Row and cell styles: alternating rows, format conditions, then the RowStyle/RowCellStyle handlers.
+        // Row and cell styles: alternating rows through the RowStyle/RowCellStyle handlers, then the format conditions, whose
+        // colours and font (one other than the default) rank above the even/odd row appearances, as in the suite.
         protected override void OnCellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
         {
             if (e.RowIndex < 0 || e.ColumnIndex < 0 || !(Table.Columns[e.ColumnIndex].Tag is GridColumn col)) return;
             var state = (e.RowIndex % 2 == 0 ? GridRowCellState.Even : GridRowCellState.Odd) | (e.RowIndex == FocusedRowHandle ? GridRowCellState.Focused : 0);
             var app = new Utils.AppearanceObject();
-            foreach (var fc in FormatConditions)
-                if (fc.Enabled && (fc.ApplyToRow || fc.Column == col) && fc.Column != null && fc.Fits(GetRowCellValue(e.RowIndex, fc.Column))) app.Assign(fc.Appearance);
             RowStyle?.Invoke(this, new RowStyleEventArgs(e.RowIndex, state, app));
             RowCellStyle?.Invoke(this, new RowCellStyleEventArgs(e.RowIndex, col, state, app));
+            foreach (var fc in FormatConditions)
+                if (fc.Enabled && (fc.ApplyToRow || fc.Column == col) && fc.Column != null && fc.Fits(GetRowCellValue(e.RowIndex, fc.Column)))
+                {
+                    if (!fc.Appearance.BackColor.IsEmpty) app.BackColor = fc.Appearance.BackColor;
+                    if (!fc.Appearance.ForeColor.IsEmpty) app.ForeColor = fc.Appearance.ForeColor;
+                    if (fc.Appearance.Font != null && !fc.Appearance.Font.Equals(Utils.AppearanceObject.DefaultFont)) e.CellStyle.Font = fc.Appearance.Font;
+                }
             if (!app.BackColor.IsEmpty) e.CellStyle.BackColor = app.BackColor;
             if (!app.ForeColor.IsEmpty) e.CellStyle.ForeColor = app.ForeColor;
         }
