@@ -82,14 +82,16 @@ namespace Janus.Windows.UI.Dock
         public void AddRange(UIPanelBase[] panels) { foreach (var p in panels) Add(p); }
         protected override void InsertItem(int index, UIPanelBase item)
         {
-            // A derived form's designer adds the inherited panels again: the panel is held once, at its new place.
+            // A derived form's designer adds the inherited panels again, or to another group: the panel is held once, at its new place.
             var old = IndexOf(item);
             if (old >= 0) { base.RemoveItem(old); index = Math.Min(index, Count); }
+            else item.Owner?.Remove(item);
             base.InsertItem(index, item);
+            item.Owner = this;
             if (owner is UIPanelGroup g) { g.Controls.Add(item); item.Manager = g.Manager; }
             if (owner is UIPanelManager m) item.Manager = m;
         }
-        protected override void RemoveItem(int index) { if (owner is UIPanelGroup g) g.Controls.Remove(this[index]); base.RemoveItem(index); }
+        protected override void RemoveItem(int index) { if (owner is UIPanelGroup g) g.Controls.Remove(this[index]); this[index].Owner = null; base.RemoveItem(index); }
     }
 
     /// <summary>A panel or group; Closed hides it.</summary>
@@ -106,6 +108,13 @@ namespace Janus.Windows.UI.Dock
         }
         /// <summary>Showing or hiding a panel opens or closes it, so its group lays out the others.</summary>
         public new bool Visible { get => !closed && base.Visible; set => Closed = !value; }
+        private Size maximumSize;
+        /// <summary>A side of -1 (or 0) sets no limit on that side.</summary>
+        public new Size MaximumSize
+        {
+            get => maximumSize;
+            set { maximumSize = value; base.MaximumSize = new Size(Math.Max(value.Width, 0), Math.Max(value.Height, 0)); }
+        }
         public int ImageIndex { get; set; } = -1;
         public int LargeImageIndex { get; set; } = -1;
         public InheritableBoolean AllowResize { get; set; } = InheritableBoolean.Default;
@@ -116,6 +125,22 @@ namespace Janus.Windows.UI.Dock
         public PanelTextAlignment InfoTextAlignment { get; set; }
         /// <summary>Width (in a side-by-side group) or height (stacked) the panel asks for; 0 = its size when first laid out.</summary>
         internal int TileSize { get; set; }
+        /// <summary>The group's (or manager's) panel collection that holds the panel.</summary>
+        internal UIPanelCollection Owner { get; set; }
+        /// <summary>Width and height a caller gave the shown panel in its group (0: none); the group's next layout keeps them.</summary>
+        internal int PinnedWidth { get; set; }
+        internal int PinnedHeight { get; set; }
+
+        protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
+        {
+            // A caller sizing a tiled panel moves its splitter: the panel keeps that size and the others share the rest.
+            if (Parent is UIPanelGroup g && !g.Arranging && IsHandleCreated)
+            {
+                if ((specified & BoundsSpecified.Width) != 0) PinnedWidth = width;
+                if ((specified & BoundsSpecified.Height) != 0) PinnedHeight = height;
+            }
+            base.SetBoundsCore(x, y, width, height, specified);
+        }
         [Browsable(true)]
         public override string Text { get => base.Text; set { base.Text = value; Parent?.PerformLayout(); } }
         internal UIPanelManager Manager
@@ -200,13 +225,25 @@ namespace Janus.Windows.UI.Dock
             }
         }
 
+        /// <summary>True while the group places its panels.</summary>
+        internal bool Arranging { get; private set; }
+
         protected override void OnLayout(LayoutEventArgs levent)
+        {
+            Arranging = true;
+            try { Arrange(levent); }
+            finally { Arranging = false; }
+        }
+
+        private void Arrange(LayoutEventArgs levent)
         {
             base.OnLayout(levent);
             var shown = Panels.Where(p => !p.Closed).ToList();
             var area = ClientRectangle;
-            tabs.Visible = Tabbed && shown.Count > 1;
-            if (Tabbed)
+            // A tabbed group whose panels the designer placed apart shows them tiled, as placed (the forms' items under their details).
+            var apart = Tabbed && shown.Count > 1 && shown[1].Location != shown[0].Location;
+            tabs.Visible = Tabbed && shown.Count > 1 && !apart;
+            if (Tabbed && !apart)
             {
                 // The tab strip joins the controls of tabbed groups only: callers walk a group's controls as its panels.
                 if (tabs.Parent == null) Controls.Add(tabs);
@@ -235,9 +272,22 @@ namespace Janus.Windows.UI.Dock
                 foreach (var p in shown) { p.Bounds = area; ((Control)p).Visible = p == SelectedPanel; }
                 return;
             }
-            var across = GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
+            var across = apart ? shown[1].Left > shown[0].Left : GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
             foreach (var p in shown) if (p.TileSize <= 0) p.TileSize = across ? p.Width : p.Height;
             float total = Math.Max(shown.Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
+            var pin = shown.FirstOrDefault(p => (across ? p.PinnedWidth : p.PinnedHeight) > 0);
+            if (pin != null && shown.Count > 1)
+            {
+                // The sized panel gets its size; the others share the rest as before, the last taking what rounding leaves.
+                var own = (int)Math.Min(across ? pin.PinnedWidth : pin.PinnedHeight, space);
+                var others = shown.Where(p => p != pin).ToList();
+                float rest = space - own, share = Math.Max(others.Sum(p => p.TileSize), 1);
+                foreach (var p in others) p.TileSize = (int)Math.Round(rest * p.TileSize / share);
+                others[others.Count - 1].TileSize += (int)rest - others.Sum(p => p.TileSize);
+                pin.TileSize = own;
+                total = Math.Max(space, 1);
+            }
+            foreach (var p in shown) { p.PinnedWidth = 0; p.PinnedHeight = 0; }
             for (int i = 0; i < shown.Count; i++)
             {
                 var p = shown[i];
