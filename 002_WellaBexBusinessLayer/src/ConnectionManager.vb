@@ -393,7 +393,7 @@ Public Class ConnectionManager
     End Function
 
     Private Sub New()
-        DatabaseHelper.DeserializeCustomProfileAccessLevel = AddressOf DeserializeCustomProfileAccessLevel
+
     End Sub
     Public Shared Function GetAllowDeleteScope(ByVal reason As String) As IDisposable
         Return DatabaseHelper.Instance.GetAutoAuthorizeScope(reason)
@@ -826,6 +826,7 @@ Public Class ConnectionManager
     ''' cleared afterwards, so nothing is read from state that was cached earlier.
     ''' </summary>
     Public Sub UpdateDatabaseHelper()
+        DatabaseHelper.DeserializeCustomProfileAccessLevel = AddressOf DeserializeCustomProfileAccessLevel
         DatabaseHelper.DropCache()
         Dim localDatabase = Settings.GetLocalDatabase().LocalDb
         localDatabase.ServerDbInfo = Me.LocalDbInfo.ServerInfo
