@@ -48,6 +48,22 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub NewAccountCustomField_IsAmongTheAccountsFields()
+        Dim field As AccountDetailField = AccountDetailField.NewAccountDetailField()
+        field.Name = "Region " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        field.DataType = "Text"
+        field.Enabled = True
+        field.Save()
+        GlobalCache.ClearCache()
+
+        Dim fields As DAL.DatabaseFieldInfo() = AccountsSnapshotHelper.GetCustomFields(True)
+
+        Dim stored As DAL.DatabaseFieldInfo = Assert.Single(fields, Function(f) f.Id = field.DetailFieldId)
+        Assert.Equal(field.Name, stored.Caption)
+        Assert.Equal(DAL.DatabaseFieldTypes.Text, stored.FieldType)
+    End Sub
+
+    <Fact>
     Public Sub UserOfACustomProfile_GetsTheProfilesDataAccess()
         Dim profile As NamedObject = NamedObjects.GetNamedObjects(ObjectTypeID.AccessProfileID, False).CreateNew()
         Dim factory As ISecurityEditorFactory = Nothing
