@@ -37,13 +37,15 @@ namespace WellaBex.DataLayer
             {
                 switch (FieldInfo.FieldType)
                 {
+                    // Bit is a 0/1 int column: script.sql makes Contacts_Ext.SyncToOutlook (a Bit field) int, and the
+                    // ContactsView grid entity reads it as int.
                     case DatabaseFieldTypes.WholeNumber:
                     case DatabaseFieldTypes.Int32:
+                    case DatabaseFieldTypes.Bit:
                         return "int";
                     case DatabaseFieldTypes.Currency:
                     case DatabaseFieldTypes.FtMoney:
                         return "money";
-                    case DatabaseFieldTypes.Bit:
                     case DatabaseFieldTypes.Boolean:
                         return "bit";
                     case DatabaseFieldTypes.ForeignId:
