@@ -110,7 +110,8 @@ Public Class Wizard
         _buttonBar.Controls.Add(_btnBack)
         _buttonBar.Controls.Add(_btnNext)
         _buttonBar.Controls.Add(_btnCancel)
-        AddHandler _buttonBar.Resize, AddressOf LayoutButtons
+        ' Placed on the bar's layout, which runs after the form's font scaling has moved its children.
+        AddHandler _buttonBar.Layout, AddressOf LayoutButtons
         AddHandler _btnBack.Click, AddressOf OnBackClick
         AddHandler _btnNext.Click, AddressOf OnNextClick
         AddHandler _btnCancel.Click, AddressOf OnCancelClick
