@@ -6,7 +6,9 @@
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
+using System.Data;
 using System.IO;
+using System.Linq;
 using System.ServiceModel;
 using System.Xml.Serialization;
 using Microsoft.Synchronization.Data;
@@ -111,6 +113,7 @@ namespace WellaBex.ServerStandIn
             return Write(WithProvider(c, p =>
             {
                 p.PrepareGroupMetadata(d.GroupMetadata, null);
+                MoveBackAnchors(c, d.GroupMetadata);
                 return p.GetChanges(d.GroupMetadata, d.SyncSession);
             }));
         }
@@ -123,10 +126,43 @@ namespace WellaBex.ServerStandIn
             {
                 p.PrepareGroupMetadata(d.GroupMetadata, d.DataSet);
                 var changes = AuditLog.Collect(c, d.DataSet);
+                NoteArrivals(c, d.DataSet);
                 var result = p.ApplyChanges(d.GroupMetadata, d.DataSet, d.SyncSession);
                 AuditLog.Add(c, changes, result);
                 return result;
             }));
+        }
+
+        // Rows keep the client's dates, and the changes a client gets are chosen by those dates between its anchors: a row
+        // that reaches the server after another client's last anchor, dated before it, would never go down to that client.
+        // So the stand-in keeps, per server database and table, when uploaded rows arrived and their dates, and moves a
+        // client's last anchor back before the oldest date of the rows that arrived since.
+        static readonly List<Tuple<string, string, DateTime, DateTime>> arrivals = new List<Tuple<string, string, DateTime, DateTime>>();
+
+        static void NoteArrivals(Caller c, DataSet ds)
+        {
+            if (ds == null) return;
+            var now = DateTime.UtcNow;
+            lock (arrivals)
+                foreach (DataTable t in ds.Tables)
+                    foreach (DataRow r in t.Rows)
+                        if (r.RowState == DataRowState.Added || r.RowState == DataRowState.Modified)
+                            foreach (var col in new[] { "CreationDate", "LastEditDate" })
+                                if (t.Columns.Contains(col) && r[col] is DateTime)
+                                    arrivals.Add(Tuple.Create(c.Database, t.TableName, now, (DateTime)r[col]));
+        }
+
+        static void MoveBackAnchors(Caller c, SyncGroupMetadata group)
+        {
+            foreach (var tm in group.TablesMetadata)
+            {
+                var last = SyncAnchor.ToValue(tm.LastReceivedAnchor);
+                if (!(last is DateTime)) continue;
+                DateTime? oldest;
+                lock (arrivals)
+                    oldest = arrivals.Where(a => a.Item1 == c.Database && a.Item2 == tm.TableName && a.Item3 > (DateTime)last).Select(a => (DateTime?)a.Item4).Min();
+                if (oldest <= (DateTime)last) tm.LastReceivedAnchor = SyncAnchor.FromValue(oldest.Value.AddSeconds(-1));
+            }
         }
 
         public byte[] RequestData(DataRequest[] tables, IndirectDataRequest[] sourceTables)
