@@ -239,6 +239,8 @@ namespace Janus.Windows.EditControls
             {
                 var item = Items.FirstOrDefault(i => Equals(i.Value, value) || (i.Value != null && value != null && i.Value.ToString() == value.ToString() && i.Value.GetType() == value.GetType()));
                 SelectedIndex = item == null ? -1 : item.Index;
+                // an editable combo shows a value that no item holds as its text (a combo whose list is filled later keeps it)
+                if (item == null && comboStyle != ComboStyle.DropDownList) Text = Convert.ToString(value);
             }
         }
 
