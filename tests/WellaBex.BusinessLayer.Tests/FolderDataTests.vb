@@ -1,0 +1,82 @@
+Imports WellaBex.BusinessLayer
+Imports WellaBex.DataLayer
+Imports Xunit
+
+''' <summary>
+''' Activities saved through the business objects and read back by the activities folder's grid,
+''' which reads the task list view through the grid context.
+''' </summary>
+<Collection("Local database")>
+Public Class ActivityDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    Private Shared Function SaveNewTask(ByVal subject As String, ByVal typeId As Guid, ByVal priority As String) As Task
+        Dim task As Task = Task.NewTask()
+        task.Name = subject
+        task.ActivityTypeId = typeId
+        task.Priority = priority
+        task.StartDate = Date.Now
+        task.DueDate = Date.Now.AddMinutes(30)
+        task.SaveObject()
+        Return task
+    End Function
+
+    <Fact>
+    Public Sub SavedActivities_AreReadByTheActivitiesGrid_WithTheirRank()
+        Dim meeting As Task = SaveNewTask("Kickoff " & Guid.NewGuid().ToString("N").Substring(0, 8), TActivityType.ActivityTypeMeetingID, "")
+        Dim mail As Task = SaveNewTask("Offer " & Guid.NewGuid().ToString("N").Substring(0, 8), TActivityType.ActivityTypeEmailID, "High")
+
+        Using grid = Linq.ClarityGridDataContext.CreateWrapped()
+            Dim rows = grid.WrapTasks().AsEnumerable().Where(Function(t) t.TaskId = meeting.TaskId OrElse t.TaskId = mail.TaskId).ToList()
+            Assert.Equal(2, rows.Count)
+            Dim meetingRow = rows.Single(Function(t) t.TaskId = meeting.TaskId)
+            Dim mailRow = rows.Single(Function(t) t.TaskId = mail.TaskId)
+            Assert.True(meetingRow.IsTask)
+            Assert.Equal(meeting.Name, meetingRow.Name)
+            ' The grid sorts on the rank the task itself gives: a meeting today first, then by priority.
+            Assert.Equal(meeting.PriorityId, meetingRow.PriorityId)
+            Assert.Equal(100, meetingRow.PriorityId)
+            Assert.Equal(mail.PriorityId, mailRow.PriorityId)
+            Assert.Equal(3, mailRow.PriorityId)
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' Campaigns saved, listed, found, changed and deleted as the campaigns folder does it.
+''' </summary>
+<Collection("Local database")>
+Public Class CampaignDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub SavedCampaign_IsListedFoundUpdatedAndDeleted()
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim campaign As Campaign = Campaign.NewCampaign()
+        campaign.Name = "Spring " & tag
+        campaign.SaveObject()
+
+        Assert.Contains(Campaigns.GetCampaigns(), Function(c) c.CampaignID = campaign.CampaignID)
+        Dim found As Campaigns = Campaigns.GetCampaigns(New Campaigns.FindCampaignsCriteria With {.Search = tag})
+        Assert.Equal(campaign.CampaignID, Assert.Single(found).CampaignID)
+        Assert.Empty(Campaigns.GetCampaigns(New Campaigns.FindCampaignsCriteria With {.Search = "no such " & tag}))
+
+        Dim read As Campaign = Campaign.GetCampaign(campaign.CampaignID)
+        read.Name = "Autumn " & tag
+        read.SaveObject()
+        Assert.Equal("Autumn " & tag, Campaign.GetCampaign(campaign.CampaignID).Name)
+
+        ' The grid asks the user, then authorizes the delete.
+        ConnectionManager.AuthorizeDelete(campaign.CampaignID, "Delete the selected item?")
+        Campaign.DeleteCampaign(campaign.CampaignID)
+        Assert.Null(Campaign.GetCampaign(campaign.CampaignID))
+    End Sub
+End Class
