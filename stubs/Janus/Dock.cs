@@ -82,14 +82,16 @@ namespace Janus.Windows.UI.Dock
         public void AddRange(UIPanelBase[] panels) { foreach (var p in panels) Add(p); }
         protected override void InsertItem(int index, UIPanelBase item)
         {
-            // A derived form's designer adds the inherited panels again: the panel is held once, at its new place.
+            // A derived form's designer adds the inherited panels again, or to another group: the panel is held once, at its new place.
             var old = IndexOf(item);
             if (old >= 0) { base.RemoveItem(old); index = Math.Min(index, Count); }
+            else item.Owner?.Remove(item);
             base.InsertItem(index, item);
+            item.Owner = this;
             if (owner is UIPanelGroup g) { g.Controls.Add(item); item.Manager = g.Manager; }
             if (owner is UIPanelManager m) item.Manager = m;
         }
-        protected override void RemoveItem(int index) { if (owner is UIPanelGroup g) g.Controls.Remove(this[index]); base.RemoveItem(index); }
+        protected override void RemoveItem(int index) { if (owner is UIPanelGroup g) g.Controls.Remove(this[index]); this[index].Owner = null; base.RemoveItem(index); }
     }
 
     /// <summary>A panel or group; Closed hides it.</summary>
@@ -119,6 +121,8 @@ namespace Janus.Windows.UI.Dock
         public PanelTextAlignment InfoTextAlignment { get; set; }
         /// <summary>Width (in a side-by-side group) or height (stacked) the panel asks for; 0 = its size when first laid out.</summary>
         internal int TileSize { get; set; }
+        /// <summary>The group's (or manager's) panel collection that holds the panel.</summary>
+        internal UIPanelCollection Owner { get; set; }
         [Browsable(true)]
         public override string Text { get => base.Text; set { base.Text = value; Parent?.PerformLayout(); } }
         internal UIPanelManager Manager
@@ -208,8 +212,10 @@ namespace Janus.Windows.UI.Dock
             base.OnLayout(levent);
             var shown = Panels.Where(p => !p.Closed).ToList();
             var area = ClientRectangle;
-            tabs.Visible = Tabbed && shown.Count > 1;
-            if (Tabbed)
+            // A tabbed group whose panels the designer placed apart shows them tiled, as placed (the forms' items under their details).
+            var apart = Tabbed && shown.Count > 1 && shown[1].Location != shown[0].Location;
+            tabs.Visible = Tabbed && shown.Count > 1 && !apart;
+            if (Tabbed && !apart)
             {
                 // The tab strip joins the controls of tabbed groups only: callers walk a group's controls as its panels.
                 if (tabs.Parent == null) Controls.Add(tabs);
@@ -238,7 +244,7 @@ namespace Janus.Windows.UI.Dock
                 foreach (var p in shown) { p.Bounds = area; ((Control)p).Visible = p == SelectedPanel; }
                 return;
             }
-            var across = GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
+            var across = apart ? shown[1].Left > shown[0].Left : GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
             foreach (var p in shown) if (p.TileSize <= 0) p.TileSize = across ? p.Width : p.Height;
             // A panel that may not be resized (AllowResize False) keeps its size; the others share the rest by their tile sizes.
             Func<UIPanelBase, bool> fixedSize = p => p.AllowResize == InheritableBoolean.False;
