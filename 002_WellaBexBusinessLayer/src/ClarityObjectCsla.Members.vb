@@ -456,10 +456,11 @@ Partial Public MustInherit Class ClarityObjectCsla(Of T As {ICslaTransition, Bus
 
     ''' <summary>
     ''' When False the object's loaders wait (a grid row not yet worth loading); a form or a grid sets it.
+    ''' A new object is never a waiting grid row: its loaders run at once (and find its empty lists).
     ''' </summary>
     Protected Friend Overridable Property OkToDataFetch() As Boolean Implements IBusinessObject.OkToDataFetch
         Get
-            Return _okToDataFetch
+            Return _okToDataFetch OrElse IsNew
         End Get
         Set(ByVal value As Boolean)
             _okToDataFetch = value
