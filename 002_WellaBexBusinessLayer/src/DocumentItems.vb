@@ -84,7 +84,8 @@ Partial Public Class DocumentItems
     Protected Overrides Function AddNewCore() As Object
         Dim item As DocumentItem = DocumentItem.NewDocumentItem
         PrepareItem(item)
-        ' The item is already in the list, so the event reports the last index.
+        Items.Add(item)
+        ' The item is now last in the list, so the event reports the last index.
         OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Count - 1))
         Return item
     End Function
@@ -92,8 +93,8 @@ Partial Public Class DocumentItems
     Protected Overrides Sub PrepareItem(ByVal item As DocumentItem)
         MyBase.PrepareItem(item)
         item.MarkChild()
-        Items.Add(item)
-        item.ItemIndex = Me.Max(Function(x) x.ItemIndex) + 1
+        ' AddNewCore and AddItem put the item in the list after this.
+        item.ItemIndex = If(Count = 0, 0, Me.Max(Function(x) x.ItemIndex)) + 1
     End Sub
 
 #End Region
