@@ -108,16 +108,12 @@ namespace Janus.Windows.UI.Dock
         }
         /// <summary>Showing or hiding a panel opens or closes it, so its group lays out the others.</summary>
         public new bool Visible { get => !closed && base.Visible; set => Closed = !value; }
-        private Size maximumSize;
-        /// <summary>A side of -1 (or 0) sets no limit on that side.</summary>
-        public new Size MaximumSize
-        {
-            get => maximumSize;
-            set { maximumSize = value; base.MaximumSize = new Size(Math.Max(value.Width, 0), Math.Max(value.Height, 0)); }
-        }
         public int ImageIndex { get; set; } = -1;
         public int LargeImageIndex { get; set; } = -1;
         public InheritableBoolean AllowResize { get; set; } = InheritableBoolean.Default;
+        /// <summary>A panel's size limits: -1 in a dimension sets no limit there (Windows Forms' 0).</summary>
+        public new Size MaximumSize { get => base.MaximumSize; set => base.MaximumSize = new Size(Math.Max(value.Width, 0), Math.Max(value.Height, 0)); }
+        public new Size MinimumSize { get => base.MinimumSize; set => base.MinimumSize = new Size(Math.Max(value.Width, 0), Math.Max(value.Height, 0)); }
         public InheritableBoolean CaptionVisible { get; set; } = InheritableBoolean.Default;
         public InheritableBoolean CloseButtonVisible { get; set; } = InheritableBoolean.Default;
         public PanelCaptionStyle CaptionStyle { get; set; }
@@ -127,20 +123,6 @@ namespace Janus.Windows.UI.Dock
         internal int TileSize { get; set; }
         /// <summary>The group's (or manager's) panel collection that holds the panel.</summary>
         internal UIPanelCollection Owner { get; set; }
-        /// <summary>Width and height a caller gave the shown panel in its group (0: none); the group's next layout keeps them.</summary>
-        internal int PinnedWidth { get; set; }
-        internal int PinnedHeight { get; set; }
-
-        protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
-        {
-            // A caller sizing a tiled panel moves its splitter: the panel keeps that size and the others share the rest.
-            if (Parent is UIPanelGroup g && !g.Arranging && IsHandleCreated)
-            {
-                if ((specified & BoundsSpecified.Width) != 0) PinnedWidth = width;
-                if ((specified & BoundsSpecified.Height) != 0) PinnedHeight = height;
-            }
-            base.SetBoundsCore(x, y, width, height, specified);
-        }
         [Browsable(true)]
         public override string Text { get => base.Text; set { base.Text = value; Parent?.PerformLayout(); } }
         internal UIPanelManager Manager
@@ -225,17 +207,7 @@ namespace Janus.Windows.UI.Dock
             }
         }
 
-        /// <summary>True while the group places its panels.</summary>
-        internal bool Arranging { get; private set; }
-
         protected override void OnLayout(LayoutEventArgs levent)
-        {
-            Arranging = true;
-            try { Arrange(levent); }
-            finally { Arranging = false; }
-        }
-
-        private void Arrange(LayoutEventArgs levent)
         {
             base.OnLayout(levent);
             var shown = Panels.Where(p => !p.Closed).ToList();
@@ -274,24 +246,16 @@ namespace Janus.Windows.UI.Dock
             }
             var across = apart ? shown[1].Left > shown[0].Left : GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
             foreach (var p in shown) if (p.TileSize <= 0) p.TileSize = across ? p.Width : p.Height;
-            float total = Math.Max(shown.Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
-            var pin = shown.FirstOrDefault(p => (across ? p.PinnedWidth : p.PinnedHeight) > 0);
-            if (pin != null && shown.Count > 1)
-            {
-                // The sized panel gets its size; the others share the rest as before, the last taking what rounding leaves.
-                var own = (int)Math.Min(across ? pin.PinnedWidth : pin.PinnedHeight, space);
-                var others = shown.Where(p => p != pin).ToList();
-                float rest = space - own, share = Math.Max(others.Sum(p => p.TileSize), 1);
-                foreach (var p in others) p.TileSize = (int)Math.Round(rest * p.TileSize / share);
-                others[others.Count - 1].TileSize += (int)rest - others.Sum(p => p.TileSize);
-                pin.TileSize = own;
-                total = Math.Max(space, 1);
-            }
-            foreach (var p in shown) { p.PinnedWidth = 0; p.PinnedHeight = 0; }
+            // A panel that may not be resized (AllowResize False) keeps its size; the others share the rest by their tile sizes.
+            Func<UIPanelBase, bool> fixedSize = p => p.AllowResize == InheritableBoolean.False;
+            float total = Math.Max(shown.Where(p => !fixedSize(p)).Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
+            float share = Math.Max(space - shown.Where(fixedSize).Sum(p => p.TileSize), 0), shared = 0;
+            var last = shown.LastOrDefault(p => !fixedSize(p));
             for (int i = 0; i < shown.Count; i++)
             {
                 var p = shown[i];
-                var size = i == shown.Count - 1 ? space - pos : (float)Math.Round(space * p.TileSize / total);
+                var size = fixedSize(p) ? Math.Min(p.TileSize, space - pos) : p == last ? share - shared : (float)Math.Round(share * p.TileSize / total);
+                if (!fixedSize(p)) shared += size;
                 p.Bounds = across ? new Rectangle((int)pos, 0, (int)size, area.Height) : new Rectangle(0, (int)pos, area.Width, (int)size);
                 pos += size;
             }
