@@ -39,11 +39,11 @@ namespace WellaBex.DataLayer
                 {
                     case DatabaseFieldTypes.WholeNumber:
                     case DatabaseFieldTypes.Int32:
+                    case DatabaseFieldTypes.Bit: // a 0/1 number, as script.sql's Contacts_Ext.SyncToOutlook and ContactsView's int mapping of it
                         return "int";
                     case DatabaseFieldTypes.Currency:
                     case DatabaseFieldTypes.FtMoney:
                         return "money";
-                    case DatabaseFieldTypes.Bit:
                     case DatabaseFieldTypes.Boolean:
                         return "bit";
                     case DatabaseFieldTypes.ForeignId:
