@@ -396,12 +396,21 @@ Partial Public Class DataForm
     Protected Sub OnDataSourceChanged()
         UpdateNextPrevious()
         OnDataSourceChangedInner()
+        ' The controls show their values once all bindings are added (as .NET pushes them when the controls are made;
+        ' Mono pushed each on adding, before the others were there).
+        For Each b As Binding In addedBindings
+            b.ControlUpdateMode = ControlUpdateMode.OnPropertyChanged
+            b.ReadValue()
+        Next
+        addedBindings.Clear()
 
         RaiseEvent CurrentItemChanged(Me, EventArgs.Empty)
     End Sub
     Protected Overridable Sub OnDataSourceChangedInner()
     End Sub
 
+
+    Private ReadOnly addedBindings As New List(Of Binding)
 
     Protected Function AddBinding(ByVal control As Control, ByVal propertyName As String, ByVal dataMember As String) As Binding
 
@@ -413,7 +422,9 @@ Partial Public Class DataForm
         End If
         ' An empty dataMember binds the whole object, so write-back is turned off to keep the
         ' control from replacing the source.
-        Dim b As Binding = control.DataBindings.Add(propertyName, mDataSource, dataMember)
+        Dim b As New Binding(propertyName, mDataSource, dataMember) With {.ControlUpdateMode = ControlUpdateMode.Never}
+        control.DataBindings.Add(b)
+        addedBindings.Add(b)
         If String.IsNullOrEmpty(dataMember) Then
             b.DataSourceUpdateMode = DataSourceUpdateMode.Never
         End If

@@ -239,6 +239,8 @@ namespace Janus.Windows.EditControls
             {
                 var item = Items.FirstOrDefault(i => Equals(i.Value, value) || (i.Value != null && value != null && i.Value.ToString() == value.ToString() && i.Value.GetType() == value.GetType()));
                 SelectedIndex = item == null ? -1 : item.Index;
+                // An editable combo shows a value its list lacks (yet) as its text, as Janus does: the lazily filled combos show the record's value.
+                if (item == null && value != null && comboStyle != ComboStyle.DropDownList) Text = value.ToString();
             }
         }
 

@@ -172,4 +172,45 @@ Public Class DataFormTests
         Assert.Equal("1 Main Street", stored.DefaultAddress.Address1)
         Assert.Equal("Springfield", stored.DefaultAddress.City)
     End Sub
+
+    <Fact>
+    Public Sub SavedSale_OpensWithItsAccountAndContact_AndOkSavesItWithThem()
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Fabrikam " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.FirstName = "Dana"
+        contact.LastName = "Park"
+        contact.SaveObject()
+        GlobalCache.Instance.ResetAccountList()
+        GlobalCache.Instance.ResetContactList()
+        Dim sale As Sale = Sale.NewSale(account.AccountId)
+        sale.ContactId = contact.ContactId
+        sale.Description = "Opened again"
+        sale.SaveObject()
+        sale = Sale.GetSale(sale.SaleID)
+        Dim shownAccount As Guid
+        Dim shownContact As Guid
+        Dim result As DialogResult
+
+        Using bindHost As New UiBindHost()
+            result = ShowDialogWithSteps(
+                Function() New SalesDataForm(DataFormMode.Edit) With {.UIBindHost = bindHost, .Text = "Sale", .DataSource = sale},
+                Sub(form)
+                    Dim fields As Control = Member(Of Control)(form, "SaleDataControl1")
+                    shownAccount = Member(Of AccountsComboBox)(fields, "cmbAccount").SelectedId
+                    shownContact = Member(Of ContactsComboBox)(fields, "cmbContact").SelectedId
+                    Member(Of Control)(fields, "txtDescription").Text = "Edited"
+                    Member(Of Control)(fields, "txtDescription").DataBindings("Text").WriteValue()
+                    form.AcceptButton.PerformClick()
+                End Sub)
+        End Using
+
+        Assert.Equal(account.AccountId, shownAccount)
+        Assert.Equal(contact.ContactId, shownContact)
+        Assert.Equal(DialogResult.OK, result)
+        Dim stored As Sale = Sale.GetSale(sale.SaleID)
+        Assert.Equal("Edited", stored.Description)
+        Assert.Equal(contact.ContactId, stored.ContactId)
+    End Sub
 End Class
