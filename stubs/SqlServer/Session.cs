@@ -111,12 +111,20 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
 
         public void Dispose() { try { if (TranCount > 0) Raw("ROLLBACK"); } catch { } cn?.Dispose(); cn = null; }
 
-        /// <summary>sp_reset_connection: back to the login database, open transaction rolled back.</summary>
+        /// <summary>sp_reset_connection: back to the login database, open transaction rolled back, the session's #temp tables dropped.</summary>
         public void Reset(bool keepTran)
         {
             vars.Clear(); varTypes.Clear(); fmtOnly = noCount = false;
+            DropTempTables();
             if (!keepTran && TranCount > 0) { try { Raw("ROLLBACK"); } catch { } TranCount = 0; }
             if (!IsCurrentDb(LoginDb) && TranCount == 0 && DbExists(LoginDb)) Open(LoginDb);
+        }
+
+        void DropTempTables()
+        {
+            var names = new List<string>();
+            using (var c = cn.CreateCommand()) { c.CommandText = "SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name LIKE '#%'"; using (var r = c.ExecuteReader()) while (r.Read()) names.Add(r.GetString(0)); }
+            foreach (var n in names) Raw("DROP TABLE temp." + TSql.Q(n));
         }
 
         // ---- running ----
@@ -245,6 +253,7 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
                 bulkCols = TSql.SplitArgs(t, open + 1, TSql.Close(t, open)).Select(c => TSql.Q(c[0].Text)).ToList();
                 o.Done(inProc, 0, 0, false); return true;
             }
+            if (k0 == "INSERT" || k0 == "UPDATE" || k0 == "DELETE") t = ThroughView(t);
             if (k0 == "UPDATE") t = UpdateFrom(t);
             // SELECT @v = expr, ...
             if (k0 == "SELECT" && t.Count > 2 && t[1].Kind == K.Var && t[2].IsOp("="))
@@ -275,6 +284,20 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
                 RowCount = dml ? n : 0;
             }
             return true;
+        }
+
+        // INSERT/UPDATE/DELETE on a view over one table (CREATE VIEW v AS SELECT * FROM t) change t, as SQL Server's updatable views do
+        List<Tok> ThroughView(List<Tok> t)
+        {
+            int i = 1;
+            if (i < t.Count && (t[i].Is("INTO") || t[i].Is("FROM"))) i++;
+            while (i + 2 < t.Count && t[i + 1].IsOp(".")) i += 2;
+            if (i >= t.Count || !t[i].IsName) return t;
+            string view;
+            using (var c = cn.CreateCommand()) { c.CommandText = "SELECT sql FROM main.sqlite_master WHERE type = 'view' AND name = $n COLLATE NOCASE"; c.Parameters.AddWithValue("$n", t[i].Text); view = c.ExecuteScalar() as string; }
+            var m = view == null ? null : Regex.Match(view, @"\bAS\s+SELECT\s+\*\s+FROM\s+""([^""]+)""\s*$", RegexOptions.IgnoreCase);
+            if (m == null || !m.Success) return t;
+            var r = new List<Tok>(t); r[i] = new Tok(K.Name, m.Groups[1].Value); return r;
         }
 
         readonly Dictionary<string, string> varTypes = new Dictionary<string, string>();

@@ -124,7 +124,7 @@ namespace WellaBex.SqlServerStandIn
         {
             int depth = 0, cases = 0;
             string first = into.Count > 0 ? into[0].U : null;
-            bool seenSet = false, seenValues = false, seenDml = false;
+            bool seenSet = false, seenValues = false, seenDml = false, seenUpdate = false;
             while (i < t.Count)
             {
                 var k = t[i];
@@ -139,7 +139,7 @@ namespace WellaBex.SqlServerStandIn
                     string u = k.U; bool cont = false;
                     if (cond && into.Count == 0 || prev != null && prev.Is("WITH")) cont = true; // ... WITH ROLLBACK IMMEDIATE
                     else if (u == "SELECT") cont = prev != null && (prev.Is("UNION") || prev.Is("ALL") || prev.Is("EXCEPT") || prev.Is("INTERSECT") || prev.IsOp("(")) || (first == "INSERT" && !seenValues && !seenDml) || (first == "WITH" && !seenDml) || (first == "CREATE" && prev != null && prev.Is("AS"));
-                    else if (u == "SET") cont = first == "UPDATE" && !seenSet || first == "ALTER";
+                    else if (u == "SET") cont = (first == "UPDATE" || seenUpdate) && !seenSet || first == "ALTER"; // WITH CHANGE_TRACKING_CONTEXT (...) UPDATE t SET ...
                     else if (u == "INSERT" || u == "UPDATE" || u == "DELETE") cont = (prev != null && prev.Is("ON")) || (first == "WITH" && !seenDml);
                     else if (u == "DROP" || u == "ALTER") cont = first == "ALTER";
                     else if (u == "IF") cont = prev != null && (prev.Is("TABLE") || prev.Is("VIEW") || prev.Is("INDEX") || prev.Is("EXISTS") || prev.Is("DROP"));
@@ -147,6 +147,7 @@ namespace WellaBex.SqlServerStandIn
                     if (!cont) break;
                     if (u == "SET") seenSet = true;
                     if (u == "SELECT" || u == "INSERT" || u == "UPDATE" || u == "DELETE") seenDml = true;
+                    if (u == "UPDATE") seenUpdate = true;
                 }
                 if (k.Is("VALUES")) seenValues = true;
                 into.Add(k); i++;
