@@ -344,10 +344,21 @@ namespace Janus.Windows.UI.Dock
             if (p == null) return;
             p.Size = size;
             p.Dock = ToDock(dock);
-            p.Closed = !visible;
+            // The panel info's flag is no Closed state: a panel the designer closed (a small form's User Fields) stays closed.
+            if (!visible) p.Closed = true;
             if (p.Parent == null && ContainerControl != null) ContainerControl.Controls.Add(p);
             // The filling panel takes the room the edge panels leave: it is docked last, so it goes in front.
             if (p.Dock == DockStyle.Fill) p.BringToFront();
+            if (ContainerControl != null) { ContainerControl.Layout -= FitToContainer; ContainerControl.Layout += FitToContainer; }
+        }
+
+        /// <summary>A panel docked to a side is no wider than its container: a form made smaller than its design
+        /// (New Attachment) keeps its panel in view, not past its left edge.</summary>
+        private void FitToContainer(object sender, LayoutEventArgs e)
+        {
+            var room = ContainerControl.DisplayRectangle.Width - ContainerControl.Padding.Horizontal;
+            if (room <= 0) return;
+            foreach (var p in Panels) if ((p.Dock == DockStyle.Left || p.Dock == DockStyle.Right) && p.Width > room) p.Width = room;
         }
 
         public void AddDockPanelInfo(Guid id, PanelGroupStyle groupStyle, PanelDockStyle dock, bool visible, Size size, bool staticGroup)
@@ -369,7 +380,7 @@ namespace Janus.Windows.UI.Dock
             var p = Find(id);
             if (p == null) return;
             p.TileSize = size;
-            p.Closed = !visible;
+            if (!visible) p.Closed = true;
         }
 
         public void AddFloatingPanelInfo(Guid id, PanelGroupStyle groupStyle, bool visible, Point location, Size size, bool staticGroup) { }
