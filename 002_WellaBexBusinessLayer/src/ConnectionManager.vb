@@ -826,6 +826,7 @@ Public Class ConnectionManager
     ''' cleared afterwards, so nothing is read from state that was cached earlier.
     ''' </summary>
     Public Sub UpdateDatabaseHelper()
+        DatabaseHelper.DeserializeCustomProfileAccessLevel = AddressOf DeserializeCustomProfileAccessLevel
         DatabaseHelper.DropCache()
         Dim localDatabase = Settings.GetLocalDatabase().LocalDb
         localDatabase.ServerDbInfo = Me.LocalDbInfo.ServerInfo
