@@ -10,6 +10,8 @@ Public Class FieldListViewControl
     Private mDataSource As Object
     Private firstLoad As Boolean = True
     Private lastControlCount As Integer = 0
+    Private Shared ReadOnly onMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+    Private takingPushedValue As Boolean
 
     Public Sub New()
         InitializeComponent()
@@ -152,6 +154,20 @@ Public Class FieldListViewControl
             Return mDataSource
         End Get
         Set(ByVal value As Object)
+            ' The rebuild below binds the fields to the same list as this property's own binding. Mono walks that
+            ' list's bindings with an enumerator while it pushes them (after a saved record's reset), so there the
+            ' pushed value is taken once the walk is over; .NET walks them by index and takes it at once.
+            If onMono AndAlso Not takingPushedValue AndAlso IsHandleCreated AndAlso DataBindings("DataSource") IsNot Nothing Then
+                BeginInvoke(New Action(Sub()
+                                           takingPushedValue = True
+                                           Try
+                                               Me.DataSource = value
+                                           Finally
+                                               takingPushedValue = False
+                                           End Try
+                                       End Sub))
+                Return
+            End If
             Using instrumentation As WellaBex.Services.IInstrumentation = GCF.LogService.GetInstrumentation("FieldListViewControl_DataSource")
                 ' Compares references, so assigning the same object again does nothing.
                 If mDataSource IsNot value Then
