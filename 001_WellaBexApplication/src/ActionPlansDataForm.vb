@@ -136,6 +136,9 @@ Public Class ActionPlansDataForm
     End Sub
 
     Private Sub RemoveActivity_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' Removing the row deletes the task, which the data layer refuses unless it is authorized first.
+        Dim row As GridEXRow = Me.ActionPlanDataControl1.dgvActivities.CurrentRow
+        If row IsNot Nothing AndAlso TypeOf row.DataRow Is Task Then ConnectionManager.AuthorizeDelete(CType(row.DataRow, Task).TaskId, CStr(Nothing))
         Me.ActionPlanDataControl1.dgvActivities.Delete()
     End Sub
 
