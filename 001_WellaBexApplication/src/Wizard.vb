@@ -117,6 +117,7 @@ Public Class Wizard
         AddHandler _btnCancel.Click, AddressOf OnCancelClick
 
         Me.Controls.Add(_buttonBar)
+        Me.Dock = DockStyle.Fill
         Me.Size = New Size(498, 400)
         LayoutButtons(Nothing, EventArgs.Empty)
     End Sub
