@@ -80,3 +80,102 @@ Public Class CampaignDataTests
         Assert.Null(Campaign.GetCampaign(campaign.CampaignID))
     End Sub
 End Class
+
+''' <summary>
+''' An action plan as the action plans folder makes it: built from a plan type with two activities (one
+''' task per activity, as Build Plan does), saved with its contact, listed, read back with its tasks and
+''' deleted.
+''' </summary>
+<Collection("Local database")>
+Public Class ActionPlanDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub PlanBuiltFromItsType_IsSavedWithItsTasks_ListedAndDeleted()
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Plan " & tag
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.LastName = "Planner"
+        contact.SaveObject()
+
+        Dim planType As ActionPlanType = ActionPlanType.NewActionPlanType()
+        planType.Name = "Onboarding " & tag
+        planType.Order = 1
+        planType.Enabled = True
+        For Each regarding As String In {"Welcome mail", "Kick-off call"}
+            Dim activity As ActionPlanTypeActivity = ActionPlanTypeActivity.NewActionPlanTypeActivity()
+            activity.ActivityTypeId = TActivityType.ActivityTypeEmailID
+            activity.Regarding = regarding
+            activity.DueAfterDays = 2
+            activity.AssignedToId = ConnectionManager.UserId
+            activity.ActionPlanTypeId = planType.ActionPlanTypeId
+            planType.ActionPlanTypeActivities.Add(activity)
+        Next
+        planType.Save()
+        Dim storedType As ActionPlanType = ActionPlanType.GetActionPlanType(planType.ActionPlanTypeId)
+        Assert.Equal(2, storedType.ActionPlanTypeActivities.Count)
+
+        Dim plan As ActionPlan = ActionPlan.NewActionPlan(contact.ContactId)
+        plan.ActionPlanTypeId = storedType.ActionPlanTypeId
+        plan.StartDate = Date.Today.AddHours(6)
+        For Each activity As ActionPlanTypeActivity In storedType.ActionPlanTypeActivities
+            Dim planTask As Task = Task.NewChildTask()
+            planTask.Name = activity.Regarding
+            planTask.Status = "In Process"
+            planTask.AssignedToId = activity.AssignedToId
+            planTask.ContactId = contact.ContactId
+            planTask.ActivityTypeId = activity.ActivityTypeId
+            planTask.StartDate = plan.StartDate.AddDays(activity.StartAfterDays)
+            planTask.EndDate = plan.StartDate.AddDays(activity.DueAfterDays)
+            plan.ActionPlanTasks.Add(planTask)
+        Next
+        plan.SaveObject()
+
+        Assert.Contains(ActionPlans.GetActionPlans(), Function(p) p.ActionPlanId = plan.ActionPlanId)
+        Dim read As ActionPlan = ActionPlan.GetActionPlan(plan.ActionPlanId)
+        Assert.Equal(contact.ContactId, read.ContactId)
+        Assert.Equal({"Kick-off call", "Welcome mail"}, read.ActionPlanTasks.Select(Function(t) t.Name).OrderBy(Function(n) n).ToArray())
+
+        ' The plan's form asks, then authorizes the delete.
+        ConnectionManager.AuthorizeDelete(plan.ActionPlanId, "Delete the selected item?")
+        read.DeleteObject()
+        Assert.DoesNotContain(ActionPlans.GetActionPlans(), Function(p) p.ActionPlanId = plan.ActionPlanId)
+    End Sub
+End Class
+
+''' <summary>
+''' A meeting as the calendar makes, lists and deletes it: saved, fetched for its day's range
+''' (Tasks.GetMeetings, as the calendar view fetches its appointments) and deleted.
+''' </summary>
+<Collection("Local database")>
+Public Class CalendarDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub SavedMeeting_IsListedForItsDay_AndDeleted()
+        Dim day As Date = Date.Today
+        Dim meeting As Task = Task.NewTask()
+        meeting.Name = "Board meeting " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        meeting.ActivityTypeId = TActivityType.ActivityTypeMeetingID
+        meeting.StartDate = day.AddHours(10)
+        meeting.DueDate = day.AddHours(11)
+        meeting.SaveObject()
+
+        Assert.Contains(Tasks.GetMeetings(day, day.AddDays(1)), Function(t) t.TaskId = meeting.TaskId)
+
+        ' The calendar asks, then authorizes the delete before the task is deleted.
+        ConnectionManager.AuthorizeDelete(meeting.TaskId, "Delete appointment through Calendar UI")
+        meeting.DeleteObject()
+        Assert.DoesNotContain(Tasks.GetMeetings(day, day.AddDays(1)), Function(t) t.TaskId = meeting.TaskId)
+    End Sub
+End Class
