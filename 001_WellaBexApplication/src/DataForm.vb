@@ -234,6 +234,9 @@ Partial Public Class DataForm
     End Sub
     Private Sub DataForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         Try
+            ' Mono validates the focused field once more while showing the form; .NET validates no field before the
+            ' user leaves it, so no mark is left from showing.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then BeginInvoke(New MethodInvoker(AddressOf errorProvider.Clear))
             ' The flag is cleared only after a control actually received focus. Edit mode focuses
             ' OK, and other modes ask GetControlToFocus, which returns Nothing here.
             If mMoveFocus Then
