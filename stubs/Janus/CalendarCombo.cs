@@ -1,5 +1,6 @@
 // Stand-in for Janus.Windows.CalendarCombo (Janus WinForms Controls Suite): a date/time editor that can be empty,
 // built on DateTimePicker (an empty date is an unchecked box); it holds any DateTime, the picker shows what it can.
+// An empty date (DateTime.MinValue, the value an unset date field holds) shows no text, as the real control shows it.
 using System;
 using System.ComponentModel;
 using System.Windows.Forms;
@@ -24,7 +25,9 @@ namespace Janus.Windows.CalendarCombo
         private bool readOnly;
         private DateTime shown;
 
-        public CalendarCombo() { shown = held = base.Value; }
+        private string customFormat;
+
+        public CalendarCombo() { shown = held = base.Value; customFormat = base.CustomFormat; ShowValue(); }
 
         public event CancelEventHandler DroppingDown;
 
@@ -36,12 +39,22 @@ namespace Janus.Windows.CalendarCombo
         public DateFormat DateFormat
         {
             get => dateFormat;
-            set { dateFormat = value; Format = value == DateFormat.Custom ? DateTimePickerFormat.Custom : value == DateFormat.Time ? DateTimePickerFormat.Time : value == DateFormat.Long ? DateTimePickerFormat.Long : DateTimePickerFormat.Short; }
+            set { dateFormat = value; ShowValue(); }
+        }
+
+        public new string CustomFormat { get => customFormat; set { customFormat = value; ShowValue(); } }
+
+        /// <summary>Shows the held date in the chosen format, or no text for an empty date.</summary>
+        private void ShowValue()
+        {
+            if (held == DateTime.MinValue) { base.CustomFormat = " "; Format = DateTimePickerFormat.Custom; return; }
+            base.CustomFormat = customFormat;
+            Format = dateFormat == DateFormat.Custom ? DateTimePickerFormat.Custom : dateFormat == DateFormat.Time ? DateTimePickerFormat.Time : dateFormat == DateFormat.Long ? DateTimePickerFormat.Long : DateTimePickerFormat.Short;
         }
 
         /// <summary>True lets the date be empty (shown with a check box).</summary>
         public bool Nullable { get => ShowCheckBox; set => ShowCheckBox = value; }
-        public bool IsNullDate => ShowCheckBox && !Checked;
+        public bool IsNullDate => (ShowCheckBox && !Checked) || held == DateTime.MinValue;
 
         /// <summary>The date, or DBNull when empty.</summary>
         [Bindable(true)]
@@ -71,6 +84,7 @@ namespace Janus.Windows.CalendarCombo
                 setting = true;
                 try { base.Value = value < base.MinDate ? base.MinDate : value > base.MaxDate ? base.MaxDate : value; }
                 finally { setting = false; }
+                ShowValue();
             }
         }
 
@@ -91,7 +105,7 @@ namespace Janus.Windows.CalendarCombo
 
         protected override void OnValueChanged(EventArgs e)
         {
-            if (!setting) held = base.Value;
+            if (!setting) { held = base.Value; ShowValue(); }
             if (readOnly && Value != shown) { Value = shown; return; }
             shown = Value;
             base.OnValueChanged(e);
