@@ -246,16 +246,27 @@ namespace Janus.Windows.UI.Dock
             }
             var across = apart ? shown[1].Left > shown[0].Left : GroupStyle == PanelGroupStyle.VerticalTiles || GroupStyle == PanelGroupStyle.VerticalNoMargin;
             foreach (var p in shown) if (p.TileSize <= 0) p.TileSize = across ? p.Width : p.Height;
-            // A panel that may not be resized (AllowResize False) keeps its size; the others share the rest by their tile sizes.
+            // A panel that may not be resized (AllowResize False) keeps its size; one whose share falls below its MinimumSize
+            // keeps that minimum; the others share the rest by their tile sizes.
+            Func<UIPanelBase, int> least = p => across ? p.MinimumSize.Width : p.MinimumSize.Height;
+            var atLeast = new HashSet<UIPanelBase>();
             Func<UIPanelBase, bool> fixedSize = p => p.AllowResize == InheritableBoolean.False;
-            float total = Math.Max(shown.Where(p => !fixedSize(p)).Sum(p => p.TileSize), 1), space = across ? area.Width : area.Height, pos = 0;
-            float share = Math.Max(space - shown.Where(fixedSize).Sum(p => p.TileSize), 0), shared = 0;
-            var last = shown.LastOrDefault(p => !fixedSize(p));
+            Func<UIPanelBase, bool> shares = p => !fixedSize(p) && !atLeast.Contains(p);
+            float total, space = across ? area.Width : area.Height, pos = 0, share, shared = 0;
+            while (true)
+            {
+                total = Math.Max(shown.Where(shares).Sum(p => p.TileSize), 1);
+                share = Math.Max(space - shown.Where(fixedSize).Sum(p => p.TileSize) - atLeast.Sum(least), 0);
+                var small = shown.Where(shares).Where(p => share * p.TileSize / total < least(p)).ToList();
+                if (small.Count == 0) break;
+                atLeast.UnionWith(small);
+            }
+            var last = shown.LastOrDefault(shares);
             for (int i = 0; i < shown.Count; i++)
             {
                 var p = shown[i];
-                var size = fixedSize(p) ? Math.Min(p.TileSize, space - pos) : p == last ? share - shared : (float)Math.Round(share * p.TileSize / total);
-                if (!fixedSize(p)) shared += size;
+                var size = fixedSize(p) ? Math.Min(p.TileSize, space - pos) : atLeast.Contains(p) ? least(p) : p == last ? share - shared : (float)Math.Round(share * p.TileSize / total);
+                if (shares(p)) shared += size;
                 p.Bounds = across ? new Rectangle((int)pos, 0, (int)size, area.Height) : new Rectangle(0, (int)pos, area.Width, (int)size);
                 pos += size;
             }
