@@ -159,9 +159,9 @@ Partial Public Class Campaigns
 
     Public Sub AddItem(item As Campaign)
         ' Marks the item as a child before adding it, the same way AddNewCore does, so this list
-        ' owns it.
+        ' owns it; the base AddItem adds it also while the folder's grid holds the list read-only.
         item.MarkChild()
-        MyBase.Add(item)
+        MyBase.AddItem(item)
     End Sub
 
     ''' <summary>
