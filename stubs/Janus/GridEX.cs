@@ -50,6 +50,7 @@ namespace Janus.Windows.GridEX
             {
                 if (building || syncing) return;
                 if (view.CurrentCell != null) current = view.CurrentCell.RowIndex;
+                SyncPosition();
                 CurrentCellChanged?.Invoke(this, EventArgs.Empty);
             };
             view.ColumnHeaderMouseClick += OnHeaderClick;
@@ -272,6 +273,7 @@ namespace Janus.Windows.GridEX
             var index = currentData == null ? -1 : rows.FindIndex(r => Equals(r.DataRow, currentData));
             current = index >= 0 ? index : rows.Count > 0 ? 0 : -1;
             SyncCurrent();
+            SyncPosition();
             view.Invalidate();
             RowsLoaded?.Invoke();
             SelectionChanged?.Invoke(this, EventArgs.Empty);
@@ -469,6 +471,7 @@ namespace Janus.Windows.GridEX
                 if (args.Cancel) return;
                 current = value;
                 SyncCurrent();
+                SyncPosition();
             }
         }
 
@@ -480,6 +483,18 @@ namespace Janus.Windows.GridEX
             try { view.CurrentCell = view.Rows[current].Cells[col]; }
             catch (InvalidOperationException) { }
             finally { syncing = false; }
+        }
+
+        /// <summary>Moves the binding context's position on the bound list to the current row's item, as the real grid's
+        /// currency manager does (a data form that shares the context shows that item).</summary>
+        private void SyncPosition()
+        {
+            if (dataSource == null || BindingContext == null || current < 0 || current >= rows.Count) return;
+            if (BindingContext[dataSource, dataMember] is CurrencyManager cm)
+            {
+                int index = cm.List.IndexOf(rows[current].DataRow);
+                if (index >= 0 && cm.Position != index) cm.Position = index;
+            }
         }
 
         private int FirstVisibleColumn() => view.Columns.Cast<DataGridViewColumn>().Where(c => c.Visible).Select(c => c.Index).DefaultIfEmpty(-1).First();
