@@ -11,13 +11,18 @@ namespace WellaBex.SqlServerStandIn
     sealed partial class Session
     {
         public byte[] CtContext;
+        /// <summary>The statement running outside a transaction: a transaction of its own, as on SQL Server.</summary>
+        public long CtStatement;
+        static readonly string CtRun = Guid.NewGuid().ToString("N");
+        /// <summary>The transaction that changes rows now: all its changes share one change version, as on SQL Server.</summary>
+        public string CtTx => CtRun + ":" + (TranCount > 0 ? TranId : CtStatement);
         const string CtVersion = "__standin_ct_version";
         static string CtTable(string table) => "__standin_ct_" + table;
 
-        /// <summary>ALTER DATABASE x SET CHANGE_TRACKING = ON: starts the database's change version at 0.</summary>
+        /// <summary>ALTER DATABASE x SET CHANGE_TRACKING = ON: starts the database's change version at 0 (tx: the transaction that took the last version).</summary>
         void EnableCtDatabase(string db)
         {
-            const string sql = "CREATE TABLE IF NOT EXISTS " + CtVersion + "(v INTEGER NOT NULL); INSERT INTO " + CtVersion + " SELECT 0 WHERE NOT EXISTS (SELECT 1 FROM " + CtVersion + ");";
+            const string sql = "CREATE TABLE IF NOT EXISTS " + CtVersion + "(v INTEGER NOT NULL, tx TEXT); INSERT INTO " + CtVersion + "(v) SELECT 0 WHERE NOT EXISTS (SELECT 1 FROM " + CtVersion + ");";
             if (IsCurrentDb(db)) { Raw(sql); return; }
             if (!File.Exists(DbPath(db))) throw new SqlErr(5011, "User does not have permission to alter database '" + db + "', the database does not exist, or the database is not in a state that allows access checks.", 14);
             using (var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = DbPath(db), Pooling = false }.ToString()))
@@ -51,7 +56,7 @@ namespace WellaBex.SqlServerStandIn
             var pk = PrimaryKey(table);
             if (pk.Count == 0) throw new SqlErr(4997, "Cannot enable change tracking on table '" + table + "'. Change tracking requires a primary key on the table.");
             string ct = TSql.Q(CtTable(table)), cols = string.Join(", ", pk.Select(p => TSql.Q(p.name)));
-            string next = "(SELECT v FROM " + CtVersion + ")", bump = "UPDATE " + CtVersion + " SET v = v + 1; ";
+            string next = "(SELECT v FROM " + CtVersion + ")", bump = "UPDATE " + CtVersion + " SET v = v + 1, tx = ct_tx() WHERE tx IS NOT ct_tx(); ";
             string Upsert(string row, string op) =>
                 "INSERT INTO " + ct + " (" + cols + ", ver, cver, op, ctx) VALUES (" + string.Join(", ", pk.Select(p => row + "." + TSql.Q(p.name))) + ", " + next + ", " + next + ", '" + op + "', ct_context()) " +
                 "ON CONFLICT (" + cols + ") DO UPDATE SET ver = excluded.ver, ctx = excluded.ctx" + (op == "U" ? "" : ", op = excluded.op" + (op == "I" ? ", cver = excluded.cver" : "")) + "; ";

@@ -49,6 +49,7 @@ namespace WellaBex.SqlServerStandIn
             cn.CreateFunction("quotename", (object x) => Null(x) ? null : (object)("[" + Str(x).Replace("]", "]]") + "]"), true);
             cn.CreateFunction("change_tracking_current_version", () => s.CurrentCtVersion());
             cn.CreateFunction("ct_context", () => (object)s.CtContext);
+            cn.CreateFunction("ct_tx", () => s.CtTx);
             cn.CreateFunction("tsql_typebase", (string t) => Types.Base(t), true);
             cn.CreateFunction("tsql_typeinfo", (string t, string what) => TypeInfo(t ?? "", what), true);
             cn.CreateFunction<object>("object_id", a =>

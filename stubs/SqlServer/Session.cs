@@ -163,6 +163,7 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
                 return next == null || Exec(next, inProc);
             }
             var t = ((Simple)st).T;
+            if (TranCount == 0) CtStatement = System.Threading.Interlocked.Increment(ref tranSeq);
             try { return ExecSimple(t, inProc); }
             catch (SqliteException e) { throw Map(e.Message); }
             catch (SqlErr e) when (e.Number == 208 && t[0].Is("DROP")) { throw new SqlErr(3701, "Cannot drop the object '" + t.Last().Text + "', because it does not exist or you do not have permission.", 11); }
@@ -319,6 +320,7 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             if (bulkTarget == null) throw new SqlErr(4864, "Bulk load data was sent without an INSERT BULK statement.");
             string sql = "INSERT INTO " + bulkTarget + " (" + string.Join(", ", bulkCols) + ") VALUES (" + string.Join(", ", bulkCols.Select((c, i) => "@bulk" + i)) + ")";
             bulkTarget = null;
+            if (TranCount == 0) CtStatement = System.Threading.Interlocked.Increment(ref tranSeq);
             Raw("SAVEPOINT bulkload");
             try
             {
