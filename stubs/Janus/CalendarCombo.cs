@@ -44,10 +44,13 @@ namespace Janus.Windows.CalendarCombo
 
         public new string CustomFormat { get => customFormat; set { customFormat = value; ShowValue(); } }
 
-        /// <summary>Shows the held date in the chosen format, or no text for an empty date.</summary>
+        private bool entered;
+
+        /// <summary>Shows the held date in the chosen format, or no text for an empty date; an empty date being
+        /// edited shows the picker's fields (today) for typing, and stays empty unless one is changed.</summary>
         private void ShowValue()
         {
-            if (held == DateTime.MinValue) { base.CustomFormat = " "; Format = DateTimePickerFormat.Custom; return; }
+            if (held == DateTime.MinValue && !(entered && !readOnly)) { base.CustomFormat = " "; Format = DateTimePickerFormat.Custom; return; }
             base.CustomFormat = customFormat;
             Format = dateFormat == DateFormat.Custom ? DateTimePickerFormat.Custom : dateFormat == DateFormat.Time ? DateTimePickerFormat.Time : dateFormat == DateFormat.Long ? DateTimePickerFormat.Long : DateTimePickerFormat.Short;
         }
@@ -82,7 +85,8 @@ namespace Janus.Windows.CalendarCombo
                 if (value < MinDate || value > MaxDate) throw new ArgumentOutOfRangeException(nameof(Value));
                 shown = held = value;
                 setting = true;
-                try { base.Value = value < base.MinDate ? base.MinDate : value > base.MaxDate ? base.MaxDate : value; }
+                // An empty date keeps today in the picker inside, so its calendar drops down at today.
+                try { base.Value = value == DateTime.MinValue ? DateTime.Today : value < base.MinDate ? base.MinDate : value > base.MaxDate ? base.MaxDate : value; }
                 finally { setting = false; }
                 ShowValue();
             }
@@ -110,6 +114,9 @@ namespace Janus.Windows.CalendarCombo
             shown = Value;
             base.OnValueChanged(e);
         }
+
+        protected override void OnEnter(EventArgs e) { entered = true; ShowValue(); base.OnEnter(e); }
+        protected override void OnLeave(EventArgs e) { entered = false; ShowValue(); base.OnLeave(e); }
 
         protected override void OnDropDown(EventArgs e)
         {
