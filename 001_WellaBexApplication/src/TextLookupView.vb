@@ -22,7 +22,7 @@ Class TextLookupView
         Me.Timer1.Start()
     End Sub
 
-    Private Sub btnListAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles skin.CommandTextClear
+    Private Sub btnListAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles skin.CommandTextClear, skin.CommandListAll
         ' clear search text and filter
         Timer1.Stop()
         skin.Text = ""
