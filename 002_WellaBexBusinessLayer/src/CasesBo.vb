@@ -113,9 +113,10 @@ Partial Public Class Cases
     End Function
 
     Public Sub AddItem(ByVal item As CaseGeneral)
-        ' Marked as a child before adding, so the item is saved with the list.
+        ' Marked as a child before adding, so the item is saved with the list; the base AddItem adds it also
+        ' while the folder's grid holds the list read-only.
         item.MarkChild()
-        Me.Add(item)
+        MyBase.AddItem(item)
     End Sub
 #End Region
 

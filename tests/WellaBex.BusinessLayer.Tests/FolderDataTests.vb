@@ -80,3 +80,56 @@ Public Class CampaignDataTests
         Assert.Null(Campaign.GetCampaign(campaign.CampaignID))
     End Sub
 End Class
+
+''' <summary>
+''' A case for an account's contact, as the cases folder and its grid handle it: saved by its form, added to the
+''' folder's loaded list, listed and found, opened by its key and changed, then removed from the list.
+''' </summary>
+<Collection("Local database")>
+Public Class CaseDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub CaseForAnAccount_IsSavedListedEditedAndDeleted()
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Casework " & tag
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.LastName = "Client"
+        contact.SaveObject()
+
+        ' The folder's list as its data provider loads it and hands it to the grid (read-only).
+        Dim folderList As Cases = Cases.GetCases()
+        folderList.AllowNew = False
+        folderList.AllowEdit = False
+        folderList.AllowRemove = False
+
+        Dim item As CaseGeneral = CaseGeneral.NewCase()
+        item.IsInteractive = True
+        item.SetAccountAndContact(account.AccountId, contact.ContactId)
+        item.CaseNumber = "C-" & tag
+        item.Title = "Broken hinge " & tag
+        item.SaveObject()
+        folderList.AddItem(item)
+        Assert.Contains(folderList, Function(c) c.CaseID = item.CaseID)
+
+        Dim listed As CaseGeneral = Assert.Single(Cases.GetCases(), Function(c) c.CaseID = item.CaseID)
+        Assert.Equal(contact.ContactId, listed.AssignedContactID)
+        Assert.Equal(item.CaseID, Assert.Single(Cases.GetCases(New Cases.FindCasesCriteria With {.Search = tag})).CaseID)
+
+        Dim read As CaseGeneral = CaseGeneral.GetCase(item.CaseID)
+        read.Title = "Fixed hinge " & tag
+        read.SaveObject()
+        Assert.Equal("Fixed hinge " & tag, CaseGeneral.GetCase(item.CaseID).Title)
+
+        ' The grid asks the user, authorizes the delete, then removes the row from its list.
+        ConnectionManager.AuthorizeDelete(item.CaseID, "Delete the selected item?")
+        DirectCast(folderList, IAppendableCollection).RemoveItem(item)
+        Assert.Null(CaseGeneral.GetCase(item.CaseID))
+    End Sub
+End Class
