@@ -128,7 +128,7 @@ namespace Janus.Windows.GridEX
         public GridEXColumn Add(string key, ColumnType type, EditType editType) { var c = new GridEXColumn(key, type, editType) { DataMember = key }; Add(c); return c; }
         public void AddRange(GridEXColumn[] columns) { foreach (var c in columns) Add(c); }
         public bool Remove(string key) => Find(key) is GridEXColumn c && Remove(c);
-        public GridEXColumn GetColumnInPosition(int position) => this.Where(c => c.Visible).OrderBy(c => c.Position).ElementAtOrDefault(position);
+        public GridEXColumn GetColumnInPosition(int position) => this.OrderBy(c => c.Position).ElementAtOrDefault(position);
         private GridEXColumn Find(string key) => this.FirstOrDefault(c => string.Equals(c.Key, key, StringComparison.OrdinalIgnoreCase));
 
         protected override void InsertItem(int index, GridEXColumn item) { base.InsertItem(index, item); item.Table = table; if (item.Position < 0) item.Position = index; table.Grid?.StructureChanged(); }
