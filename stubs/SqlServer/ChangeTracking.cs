@@ -58,7 +58,7 @@ namespace WellaBex.SqlServerStandIn
             string ct = TSql.Q(CtTable(table)), cols = string.Join(", ", pk.Select(p => TSql.Q(p.name)));
             string next = "(SELECT v FROM " + CtVersion + ")", bump = "UPDATE " + CtVersion + " SET v = v + 1, tx = ct_tx() WHERE tx IS NOT ct_tx(); ";
             string Upsert(string row, string op) =>
-                "INSERT INTO " + ct + " (" + cols + ", ver, cver, op, ctx) VALUES (" + string.Join(", ", pk.Select(p => row + "." + TSql.Q(p.name))) + ", " + next + ", " + next + ", '" + op + "', ct_context()) " +
+                "INSERT INTO " + ct + " (" + cols + ", ver, cver, op, ctx) VALUES (" + string.Join(", ", pk.Select(p => row + "." + TSql.Q(p.name))) + ", " + next + ", " + (op == "I" ? next : "NULL") + ", '" + op + "', ct_context()) " +
                 "ON CONFLICT (" + cols + ") DO UPDATE SET ver = excluded.ver, ctx = excluded.ctx" + (op == "U" ? "" : ", op = excluded.op" + (op == "I" ? ", cver = excluded.cver" : "")) + "; ";
             string t = TSql.Q(table);
             Raw("CREATE TABLE " + ct + " (" + string.Join(", ", pk.Select(p => TSql.Q(p.name) + " " + p.type)) + ", ver bigint NOT NULL, cver bigint, op TEXT NOT NULL, ctx varbinary, PRIMARY KEY (" + cols + "));" +
@@ -73,12 +73,13 @@ namespace WellaBex.SqlServerStandIn
             Raw("DROP TABLE IF EXISTS " + TSql.Q(CtTable(table)));
         }
 
-        /// <summary>CHANGETABLE(CHANGES t, v) as a SQLite subquery: the key columns and SYS_CHANGE_* of rows changed after v.</summary>
+        /// <summary>CHANGETABLE(CHANGES t, v) as a SQLite subquery: the key columns and SYS_CHANGE_* of rows changed after v
+        /// (the creation version is the row's insert's, also where the operation after v is an update).</summary>
         public string ChangeTable(string table, string since)
         {
             if (!Exists(CtTable(table))) throw new SqlErr(4998, "Change tracking is not enabled on table '" + table + "'.");
             string cols = string.Join(", ", PrimaryKey(CtTable(table)).Select(p => TSql.Q(p.name)));
-            return "(SELECT " + cols + ", ver AS SYS_CHANGE_VERSION, CASE WHEN op = 'I' AND cver > (" + since + ") THEN cver END AS SYS_CHANGE_CREATION_VERSION, " +
+            return "(SELECT " + cols + ", ver AS SYS_CHANGE_VERSION, CASE WHEN op <> 'D' THEN cver END AS SYS_CHANGE_CREATION_VERSION, " +
                 "CASE WHEN op = 'D' THEN 'D' WHEN cver > (" + since + ") THEN 'I' ELSE 'U' END AS SYS_CHANGE_OPERATION, NULL AS SYS_CHANGE_COLUMNS, ctx AS SYS_CHANGE_CONTEXT FROM " +
                 TSql.Q(CtTable(table)) + " WHERE ver > (" + since + "))";
         }
