@@ -10,8 +10,9 @@ namespace WellaBex.WCF
     /// Addresses and bindings of the program's own WCF services on this machine. The endpoint type is the
     /// setting WCF.EndpointType (NetNamedPipe or WsHttp); without it, named pipes where the platform has them
     /// (Windows) and plain HTTP on localhost elsewhere. Over HTTP each service address (relUrl) has its own port,
-    /// WCF.HttpPort (default 8733) plus a number from 1 to 100 fixed by the relUrl, since a port cannot be shared
-    /// between processes there.
+    /// WCF.HttpPort (default 8733) plus a number from 1 to 100 fixed by the relUrl and the user's home folder, since a
+    /// port cannot be shared between processes there: a pipe name is per Windows session through the session number
+    /// in a relUrl, which Mono gives as 0 to every process, so the home folder keeps each user's services apart.
     /// </summary>
     public class WcfHelper
     {
@@ -87,7 +88,7 @@ namespace WellaBex.WCF
                         port = DefaultHttpPort;
                     }
                     int offset = 0;
-                    foreach (char c in (relUrl ?? "").ToLowerInvariant())
+                    foreach (char c in ((relUrl ?? "") + "|" + Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)).ToLowerInvariant())
                     {
                         offset = (offset * 31 + c) % 100;
                     }
