@@ -11,13 +11,18 @@ namespace WellaBex.SqlServerStandIn
     sealed partial class Session
     {
         public byte[] CtContext;
+        /// <summary>The statement running outside a transaction: a transaction of its own, as on SQL Server.</summary>
+        public long CtStatement;
+        static readonly string CtRun = Guid.NewGuid().ToString("N");
+        /// <summary>The transaction that changes rows now: all its changes share one change version, as on SQL Server.</summary>
+        public string CtTx => CtRun + ":" + (TranCount > 0 ? TranId : CtStatement);
         const string CtVersion = "__standin_ct_version";
         static string CtTable(string table) => "__standin_ct_" + table;
 
-        /// <summary>ALTER DATABASE x SET CHANGE_TRACKING = ON: starts the database's change version at 0.</summary>
+        /// <summary>ALTER DATABASE x SET CHANGE_TRACKING = ON: starts the database's change version at 0 (tx: the transaction that took the last version).</summary>
         void EnableCtDatabase(string db)
         {
-            const string sql = "CREATE TABLE IF NOT EXISTS " + CtVersion + "(v INTEGER NOT NULL); INSERT INTO " + CtVersion + " SELECT 0 WHERE NOT EXISTS (SELECT 1 FROM " + CtVersion + ");";
+            const string sql = "CREATE TABLE IF NOT EXISTS " + CtVersion + "(v INTEGER NOT NULL, tx TEXT); INSERT INTO " + CtVersion + "(v) SELECT 0 WHERE NOT EXISTS (SELECT 1 FROM " + CtVersion + ");";
             if (IsCurrentDb(db)) { Raw(sql); return; }
             if (!File.Exists(DbPath(db))) throw new SqlErr(5011, "User does not have permission to alter database '" + db + "', the database does not exist, or the database is not in a state that allows access checks.", 14);
             using (var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = DbPath(db), Pooling = false }.ToString()))
@@ -51,9 +56,9 @@ namespace WellaBex.SqlServerStandIn
             var pk = PrimaryKey(table);
             if (pk.Count == 0) throw new SqlErr(4997, "Cannot enable change tracking on table '" + table + "'. Change tracking requires a primary key on the table.");
             string ct = TSql.Q(CtTable(table)), cols = string.Join(", ", pk.Select(p => TSql.Q(p.name)));
-            string next = "(SELECT v FROM " + CtVersion + ")", bump = "UPDATE " + CtVersion + " SET v = v + 1; ";
+            string next = "(SELECT v FROM " + CtVersion + ")", bump = "UPDATE " + CtVersion + " SET v = v + 1, tx = ct_tx() WHERE tx IS NOT ct_tx(); ";
             string Upsert(string row, string op) =>
-                "INSERT INTO " + ct + " (" + cols + ", ver, cver, op, ctx) VALUES (" + string.Join(", ", pk.Select(p => row + "." + TSql.Q(p.name))) + ", " + next + ", " + next + ", '" + op + "', ct_context()) " +
+                "INSERT INTO " + ct + " (" + cols + ", ver, cver, op, ctx) VALUES (" + string.Join(", ", pk.Select(p => row + "." + TSql.Q(p.name))) + ", " + next + ", " + (op == "I" ? next : "NULL") + ", '" + op + "', ct_context()) " +
                 "ON CONFLICT (" + cols + ") DO UPDATE SET ver = excluded.ver, ctx = excluded.ctx" + (op == "U" ? "" : ", op = excluded.op" + (op == "I" ? ", cver = excluded.cver" : "")) + "; ";
             string t = TSql.Q(table);
             Raw("CREATE TABLE " + ct + " (" + string.Join(", ", pk.Select(p => TSql.Q(p.name) + " " + p.type)) + ", ver bigint NOT NULL, cver bigint, op TEXT NOT NULL, ctx varbinary, PRIMARY KEY (" + cols + "));" +
@@ -68,12 +73,13 @@ namespace WellaBex.SqlServerStandIn
             Raw("DROP TABLE IF EXISTS " + TSql.Q(CtTable(table)));
         }
 
-        /// <summary>CHANGETABLE(CHANGES t, v) as a SQLite subquery: the key columns and SYS_CHANGE_* of rows changed after v.</summary>
+        /// <summary>CHANGETABLE(CHANGES t, v) as a SQLite subquery: the key columns and SYS_CHANGE_* of rows changed after v
+        /// (the creation version is the row's insert's, also where the operation after v is an update).</summary>
         public string ChangeTable(string table, string since)
         {
             if (!Exists(CtTable(table))) throw new SqlErr(4998, "Change tracking is not enabled on table '" + table + "'.");
             string cols = string.Join(", ", PrimaryKey(CtTable(table)).Select(p => TSql.Q(p.name)));
-            return "(SELECT " + cols + ", ver AS SYS_CHANGE_VERSION, CASE WHEN op = 'I' AND cver > (" + since + ") THEN cver END AS SYS_CHANGE_CREATION_VERSION, " +
+            return "(SELECT " + cols + ", ver AS SYS_CHANGE_VERSION, CASE WHEN op <> 'D' THEN cver END AS SYS_CHANGE_CREATION_VERSION, " +
                 "CASE WHEN op = 'D' THEN 'D' WHEN cver > (" + since + ") THEN 'I' ELSE 'U' END AS SYS_CHANGE_OPERATION, NULL AS SYS_CHANGE_COLUMNS, ctx AS SYS_CHANGE_CONTEXT FROM " +
                 TSql.Q(CtTable(table)) + " WHERE ver > (" + since + "))";
         }
