@@ -18,11 +18,12 @@ Friend Class UiErrorProviderInBox
         Me.ErrorProvider.SetError(control, value)
         ' Mono keeps the icon as a sibling control just behind the one it marks (.NET puts it on top), so the
         ' icon drawn inside the edge would stay hidden: bring Mono's icon controls forward. A table would lay
-        ' the icon out in a row of its own: it goes over the table, at the control's edge.
+        ' the control's own icon (Mono adds it right after the control) out in a row of its own: it goes over
+        ' the table, at the control's edge.
         If control.Parent Is Nothing Then Return
         Dim table As TableLayoutPanel = TryCast(control.Parent, TableLayoutPanel)
         For Each icon As Control In control.Parent.Controls.Cast(Of Control)().Where(Function(c) c.GetType().DeclaringType Is GetType(ErrorProvider)).ToList()
-            If table IsNot Nothing AndAlso table.Parent IsNot Nothing Then
+            If table IsNot Nothing AndAlso table.Parent IsNot Nothing AndAlso table.Controls.GetChildIndex(icon) = table.Controls.GetChildIndex(control) + 1 Then
                 icon.Parent = table.Parent
                 Dim place As EventHandler = Sub() icon.Location = New Point(table.Left + control.Right + Me.ErrorProvider.GetIconPadding(control), table.Top + control.Top + (control.Height - icon.Height) \ 2)
                 place(Nothing, EventArgs.Empty)
