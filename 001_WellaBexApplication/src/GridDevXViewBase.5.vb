@@ -484,6 +484,8 @@ Loop_Continue:      non_sync = GridView.GetNextVisibleRow(non_sync)
         ' casts throw.
         _queryWrapper = New QueryWrapper(source, CType(ctx, System.Data.Linq.DataContext), AddressOf GetFilteredQuery)
         _queryWrapper.CommandHost = CType(ctx, WellaBex.BusinessLayer.Linq.ILinqCommandHost)
+        ' The provider reads through the live wrapper, also one made after a dismiss (as OnDataProviderChanged sets it).
+        dtProv.DataQuery = _queryWrapper.ResolveSource
         Return _queryWrapper
     End Function
 
