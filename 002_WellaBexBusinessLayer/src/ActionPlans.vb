@@ -83,7 +83,7 @@ Public Class ActionPlans
     End Sub
     Public Overloads Sub AddItem(ByVal item As ActionPlan)
         item.MarkChild()
-        Add(item)
+        MyBase.AddItem(item)
     End Sub
 
     ''' <summary>
