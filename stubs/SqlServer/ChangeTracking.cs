@@ -74,12 +74,12 @@ namespace WellaBex.SqlServerStandIn
         }
 
         /// <summary>CHANGETABLE(CHANGES t, v) as a SQLite subquery: the key columns and SYS_CHANGE_* of rows changed after v
-        /// (the creation version is the row's insert's, also where the operation after v is an update).</summary>
+        /// (the creation version is the row's last insert's, also where the operation after v is an update or a delete).</summary>
         public string ChangeTable(string table, string since)
         {
             if (!Exists(CtTable(table))) throw new SqlErr(4998, "Change tracking is not enabled on table '" + table + "'.");
             string cols = string.Join(", ", PrimaryKey(CtTable(table)).Select(p => TSql.Q(p.name)));
-            return "(SELECT " + cols + ", ver AS SYS_CHANGE_VERSION, CASE WHEN op <> 'D' THEN cver END AS SYS_CHANGE_CREATION_VERSION, " +
+            return "(SELECT " + cols + ", ver AS SYS_CHANGE_VERSION, cver AS SYS_CHANGE_CREATION_VERSION, " +
                 "CASE WHEN op = 'D' THEN 'D' WHEN cver > (" + since + ") THEN 'I' ELSE 'U' END AS SYS_CHANGE_OPERATION, NULL AS SYS_CHANGE_COLUMNS, ctx AS SYS_CHANGE_CONTEXT FROM " +
                 TSql.Q(CtTable(table)) + " WHERE ver > (" + since + "))";
         }

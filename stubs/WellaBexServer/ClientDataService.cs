@@ -127,6 +127,7 @@ namespace WellaBex.ServerStandIn
                 p.PrepareGroupMetadata(d.GroupMetadata, d.DataSet);
                 var changes = AuditLog.Collect(c, d.DataSet);
                 NoteArrivals(c, d.DataSet);
+                p.ChangesApplied += (s, e) => Tombstones.Write(e.Connection, e.Transaction, d.DataSet);
                 var result = p.ApplyChanges(d.GroupMetadata, d.DataSet, d.SyncSession);
                 AuditLog.Add(c, changes, result);
                 return result;
