@@ -579,6 +579,9 @@ Partial Public Class DataForm
                 If GridEXView.DeleteSelectedGridObjects(Me.GridEX, Nothing, Me.DataSource, False, Nothing) Then
                     anyValidated = True
                     UpdateNextPrevious()
+                    ' The modal form ends on its result, which Close sets on .NET; Mono's Close validates the form's
+                    ' controls first and, when one refuses (as after this delete), leaves the form open.
+                    Me.DialogResult = DialogResult.Cancel
                     Me.Close()
                 End If
             Else
