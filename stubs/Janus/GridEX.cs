@@ -493,6 +493,9 @@ namespace Janus.Windows.GridEX
             if (BindingContext[dataSource, dataMember] is CurrencyManager cm)
             {
                 int index = cm.List.IndexOf(rows[current].DataRow);
+                // A list changed while it raised no events leaves the manager past its end, and Mono's manager then
+                // throws on a move where .NET's does not: it re-reads the list first.
+                if (cm.Position >= cm.Count) cm.Refresh();
                 if (index >= 0 && cm.Position != index) cm.Position = index;
             }
         }
