@@ -576,7 +576,7 @@ Partial Public Class MainForm
 
 #Region " Load Folder Data "
     Public Sub LoadCurrentFolder()
-        LoadCurrentFolder(Nothing)
+        LoadCurrentFolder(listCrit:=Nothing)
     End Sub
 
 
