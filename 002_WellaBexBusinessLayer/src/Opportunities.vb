@@ -190,7 +190,10 @@ Partial Public Class Opportunities
 
     Public Sub AddItem(ByVal item As Opportunity)
         item.MarkChild()
-        Me.Add(item)
+        ' The list is handed to the grid read-only: the helper lets the item in, as the base AddItem does.
+        Using Me.GetAllowAddNewHelper()
+            Me.Add(item)
+        End Using
     End Sub
 
     ''' <summary>

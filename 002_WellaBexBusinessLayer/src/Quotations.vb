@@ -167,7 +167,10 @@ Partial Public Class Quotations : Inherits CslaBusinessIndexedCollection(Of Quot
   End Function
   Public Sub AddItem(ByVal item As Quotation)
     item.MarkChild()
-    Me.Add(item)
+    ' The list is handed to the grid read-only: the helper lets the item in, as the base AddItem does.
+    Using Me.GetAllowAddNewHelper()
+      Me.Add(item)
+    End Using
   End Sub
 
 #Region "Data Access - Criteria Class"

@@ -349,7 +349,10 @@ Partial Public Class Sales
 
     Public Sub AddItem(ByVal item As Sale)
         item.MarkChild()
-        Add(item)
+        ' The list is handed to the grid read-only: the helper lets the item in, as the base AddItem does.
+        Using Me.GetAllowAddNewHelper()
+            Add(item)
+        End Using
     End Sub
 #End Region
 
