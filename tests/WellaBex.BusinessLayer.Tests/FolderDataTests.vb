@@ -80,3 +80,155 @@ Public Class CampaignDataTests
         Assert.Null(Campaign.GetCampaign(campaign.CampaignID))
     End Sub
 End Class
+
+''' <summary>
+''' A case for an account's contact, as the cases folder and its grid handle it: saved by its form, added to the
+''' folder's loaded list, listed and found, opened by its key and changed, then removed from the list.
+''' </summary>
+<Collection("Local database")>
+Public Class CaseDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub CaseForAnAccount_IsSavedListedEditedAndDeleted()
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Casework " & tag
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.LastName = "Client"
+        contact.SaveObject()
+
+        ' The folder's list as its data provider loads it and hands it to the grid (read-only).
+        Dim folderList As Cases = Cases.GetCases()
+        folderList.AllowNew = False
+        folderList.AllowEdit = False
+        folderList.AllowRemove = False
+
+        Dim item As CaseGeneral = CaseGeneral.NewCase()
+        item.IsInteractive = True
+        item.SetAccountAndContact(account.AccountId, contact.ContactId)
+        item.CaseNumber = "C-" & tag
+        item.Title = "Broken hinge " & tag
+        item.SaveObject()
+        folderList.AddItem(item)
+        Assert.Contains(folderList, Function(c) c.CaseID = item.CaseID)
+
+        Dim listed As CaseGeneral = Assert.Single(Cases.GetCases(), Function(c) c.CaseID = item.CaseID)
+        Assert.Equal(contact.ContactId, listed.AssignedContactID)
+        Assert.Equal(item.CaseID, Assert.Single(Cases.GetCases(New Cases.FindCasesCriteria With {.Search = tag})).CaseID)
+
+        Dim read As CaseGeneral = CaseGeneral.GetCase(item.CaseID)
+        read.Title = "Fixed hinge " & tag
+        read.SaveObject()
+        Assert.Equal("Fixed hinge " & tag, CaseGeneral.GetCase(item.CaseID).Title)
+
+        ' The grid asks the user, authorizes the delete, then removes the row from its list.
+        ConnectionManager.AuthorizeDelete(item.CaseID, "Delete the selected item?")
+        DirectCast(folderList, IAppendableCollection).RemoveItem(item)
+        Assert.Null(CaseGeneral.GetCase(item.CaseID))
+    End Sub
+End Class
+
+''' <summary>
+''' An action plan as the action plans folder makes it: built from a plan type with two activities (one
+''' task per activity, as Build Plan does), saved with its contact, listed, read back with its tasks and
+''' deleted.
+''' </summary>
+<Collection("Local database")>
+Public Class ActionPlanDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub PlanBuiltFromItsType_IsSavedWithItsTasks_ListedAndDeleted()
+        Dim tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Plan " & tag
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.LastName = "Planner"
+        contact.SaveObject()
+
+        Dim planType As ActionPlanType = ActionPlanType.NewActionPlanType()
+        planType.Name = "Onboarding " & tag
+        planType.Order = 1
+        planType.Enabled = True
+        For Each regarding As String In {"Welcome mail", "Kick-off call"}
+            Dim activity As ActionPlanTypeActivity = ActionPlanTypeActivity.NewActionPlanTypeActivity()
+            activity.ActivityTypeId = TActivityType.ActivityTypeEmailID
+            activity.Regarding = regarding
+            activity.DueAfterDays = 2
+            activity.AssignedToId = ConnectionManager.UserId
+            activity.ActionPlanTypeId = planType.ActionPlanTypeId
+            planType.ActionPlanTypeActivities.Add(activity)
+        Next
+        planType.Save()
+        Dim storedType As ActionPlanType = ActionPlanType.GetActionPlanType(planType.ActionPlanTypeId)
+        Assert.Equal(2, storedType.ActionPlanTypeActivities.Count)
+
+        Dim plan As ActionPlan = ActionPlan.NewActionPlan(contact.ContactId)
+        plan.ActionPlanTypeId = storedType.ActionPlanTypeId
+        plan.StartDate = Date.Today.AddHours(6)
+        For Each activity As ActionPlanTypeActivity In storedType.ActionPlanTypeActivities
+            Dim planTask As Task = Task.NewChildTask()
+            planTask.Name = activity.Regarding
+            planTask.Status = "In Process"
+            planTask.AssignedToId = activity.AssignedToId
+            planTask.ContactId = contact.ContactId
+            planTask.ActivityTypeId = activity.ActivityTypeId
+            planTask.StartDate = plan.StartDate.AddDays(activity.StartAfterDays)
+            planTask.EndDate = plan.StartDate.AddDays(activity.DueAfterDays)
+            plan.ActionPlanTasks.Add(planTask)
+        Next
+        plan.SaveObject()
+
+        Assert.Contains(ActionPlans.GetActionPlans(), Function(p) p.ActionPlanId = plan.ActionPlanId)
+        Dim read As ActionPlan = ActionPlan.GetActionPlan(plan.ActionPlanId)
+        Assert.Equal(contact.ContactId, read.ContactId)
+        Assert.Equal({"Kick-off call", "Welcome mail"}, read.ActionPlanTasks.Select(Function(t) t.Name).OrderBy(Function(n) n).ToArray())
+
+        ' The plan's form asks, then authorizes the delete.
+        ConnectionManager.AuthorizeDelete(plan.ActionPlanId, "Delete the selected item?")
+        read.DeleteObject()
+        Assert.DoesNotContain(ActionPlans.GetActionPlans(), Function(p) p.ActionPlanId = plan.ActionPlanId)
+    End Sub
+End Class
+
+''' <summary>
+''' A meeting as the calendar makes, lists and deletes it: saved, fetched for its day's range
+''' (Tasks.GetMeetings, as the calendar view fetches its appointments) and deleted.
+''' </summary>
+<Collection("Local database")>
+Public Class CalendarDataTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub SavedMeeting_IsListedForItsDay_AndDeleted()
+        Dim day As Date = Date.Today
+        Dim meeting As Task = Task.NewTask()
+        meeting.Name = "Board meeting " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        meeting.ActivityTypeId = TActivityType.ActivityTypeMeetingID
+        meeting.StartDate = day.AddHours(10)
+        meeting.DueDate = day.AddHours(11)
+        meeting.SaveObject()
+
+        Assert.Contains(Tasks.GetMeetings(day, day.AddDays(1)), Function(t) t.TaskId = meeting.TaskId)
+
+        ' The calendar asks, then authorizes the delete before the task is deleted.
+        ConnectionManager.AuthorizeDelete(meeting.TaskId, "Delete appointment through Calendar UI")
+        meeting.DeleteObject()
+        Assert.DoesNotContain(Tasks.GetMeetings(day, day.AddDays(1)), Function(t) t.TaskId = meeting.TaskId)
+    End Sub
+End Class
