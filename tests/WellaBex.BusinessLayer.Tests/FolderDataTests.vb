@@ -136,7 +136,7 @@ End Class
 
 ''' <summary>
 ''' An action plan as the action plans folder makes it: built from a plan type with two activities (one
-''' task per activity, as Build Plan does), saved with its contact, listed, read back with its tasks and
+''' task per activity, as Build Plan does), saved with its contact, added to the folder's read-only list, listed, read back with its tasks and
 ''' deleted.
 ''' </summary>
 <Collection("Local database")>
@@ -188,7 +188,13 @@ Public Class ActionPlanDataTests
             planTask.EndDate = plan.StartDate.AddDays(activity.DueAfterDays)
             plan.ActionPlanTasks.Add(planTask)
         Next
+        ' The folder's list as its data provider holds it for the grid (read-only) takes the saved plan.
+        Dim folderList As ActionPlans = ActionPlans.GetActionPlans()
+        folderList.AllowNew = False
+        folderList.AllowEdit = False
         plan.SaveObject()
+        folderList.AddItem(plan)
+        Assert.Contains(folderList, Function(p) p.ActionPlanId = plan.ActionPlanId)
 
         Assert.Contains(ActionPlans.GetActionPlans(), Function(p) p.ActionPlanId = plan.ActionPlanId)
         Dim read As ActionPlan = ActionPlan.GetActionPlan(plan.ActionPlanId)
