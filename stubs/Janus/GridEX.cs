@@ -14,7 +14,7 @@ namespace Janus.Windows.GridEX
 {
     public class GridEX : UserControl, ISupportInitialize
     {
-        private readonly DataGridView view;
+        private readonly InnerView view;
         private readonly List<GridEXRow> rows = new List<GridEXRow>();      // shown: filtered and sorted
         private readonly List<GridEXRow> allRows = new List<GridEXRow>();   // loaded, in list order
         private object dataSource;
@@ -31,7 +31,7 @@ namespace Janus.Windows.GridEX
 
         public GridEX()
         {
-            view = new DataGridView
+            view = new InnerView
             {
                 Dock = DockStyle.Fill, VirtualMode = true, AutoGenerateColumns = false, AllowUserToAddRows = false, AllowUserToDeleteRows = false,
                 AllowUserToOrderColumns = true, RowHeadersVisible = false, SelectionMode = DataGridViewSelectionMode.FullRowSelect,
@@ -48,11 +48,12 @@ namespace Janus.Windows.GridEX
             view.SelectionChanged += (s, e) => { if (!building) SelectionChanged?.Invoke(this, EventArgs.Empty); };
             view.CurrentCellChanged += (s, e) =>
             {
-                if (building || syncing) return;
+                if (building || syncing || view.CreatingHandle) return;
                 if (view.CurrentCell != null) current = view.CurrentCell.RowIndex;
                 SyncPosition();
                 CurrentCellChanged?.Invoke(this, EventArgs.Empty);
             };
+            view.HandleMade = SyncCurrent;
             view.ColumnHeaderMouseClick += OnHeaderClick;
             view.ColumnDisplayIndexChanged += (s, e) => { if (!building && e.Column.Tag is GridEXColumn c) { c.Position = e.Column.DisplayIndex; ColumnMoved?.Invoke(this, new ColumnActionEventArgs(c)); } };
             view.ColumnWidthChanged += (s, e) => { if (!building && e.Column.Tag is GridEXColumn c) c.Width = e.Column.Width; };
@@ -247,13 +248,19 @@ namespace Janus.Windows.GridEX
             var list = List;
             allRows.Clear();
             if (list != null)
-                foreach (var item in list)
-                {
-                    var row = new GridEXRow(this, RootTable, item);
-                    LoadingRow?.Invoke(this, new RowLoadEventArgs(row));
-                    allRows.Add(row);
-                }
+                foreach (var item in list) LoadRow(item);
             ApplyView(currentData);
+        }
+
+        /// <summary>Loads a row for the item; a self-referencing table loads the item's child list under it, expanded.</summary>
+        private void LoadRow(object item)
+        {
+            var row = new GridEXRow(this, RootTable, item);
+            LoadingRow?.Invoke(this, new RowLoadEventArgs(row));
+            allRows.Add(row);
+            var childList = RootTable.HierarchicalMode == HierarchicalMode.SelfReferencing ? RootTable.SelfReferencingSettings.ChildListMember : null;
+            if (!string.IsNullOrEmpty(childList) && GridEXRow.Member(item, childList) is IEnumerable children)
+                foreach (var child in children) LoadRow(child);
         }
 
         /// <summary>Shows the loaded rows that pass the filter, in sort order.</summary>
@@ -449,6 +456,21 @@ namespace Janus.Windows.GridEX
                 if (style.FontUnderline != TriState.Empty) fs = style.FontUnderline == TriState.True ? fs | FontStyle.Underline : fs & ~FontStyle.Underline;
                 if (style.FontStrikeout != TriState.Empty) fs = style.FontStrikeout == TriState.True ? fs | FontStyle.Strikeout : fs & ~FontStyle.Strikeout;
                 if (fs != font.Style || style.Font != null) e.CellStyle.Font = new Font(font, fs);
+            }
+        }
+
+        /// <summary>The inner view. Mono's view moves its current cell to the first row when its window is made; the grid keeps its own
+        /// current row then, as the real grid does (a folder tree shown for the first time kept its folder).</summary>
+        private sealed class InnerView : DataGridView
+        {
+            internal bool CreatingHandle;
+            internal Action HandleMade;
+            protected override void OnHandleCreated(EventArgs e)
+            {
+                CreatingHandle = true;
+                try { base.OnHandleCreated(e); }
+                finally { CreatingHandle = false; }
+                HandleMade?.Invoke();
             }
         }
 
