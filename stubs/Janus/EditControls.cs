@@ -305,6 +305,19 @@ namespace Janus.Windows.EditControls
         protected override void OnKeyPress(KeyPressEventArgs e) { if (ReadOnly) e.Handled = true; base.OnKeyPress(e); }
         protected override void OnKeyDown(KeyEventArgs e) { if (ReadOnly && e.KeyCode != Keys.Tab) e.Handled = e.SuppressKeyPress = true; base.OnKeyDown(e); }
 
+        /// <summary>AutoComplete: typed text that equals an item's text selects that item.</summary>
+        protected override void OnTextChanged(EventArgs e)
+        {
+            base.OnTextChanged(e);
+            if (comboStyle == ComboStyle.DropDownList || string.IsNullOrEmpty(Text) || string.Equals(SelectedItem?.Text, Text, StringComparison.CurrentCultureIgnoreCase)) return;
+            var item = Items.FirstOrDefault(i => string.Equals(i.Text, Text, StringComparison.CurrentCultureIgnoreCase));
+            if (item == null) return;
+            int caret = SelectionStart;
+            SelectedIndex = item.Index;
+            SelectionStart = caret;
+            SelectionLength = 0;
+        }
+
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
             base.OnSelectedIndexChanged(e);
