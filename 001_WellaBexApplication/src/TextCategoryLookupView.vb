@@ -354,10 +354,14 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
 End Class
 
 Friend Class TrapEnterButton
+    Implements IMessageFilter
 
     Private WithEvents c As System.Windows.Forms.Control
     Private btnLookup As IButtonControl
     Private prvBackupFormAcceptButton As IButtonControl
+    ' Mono's Form.ProcessDialogKey makes the accept button the active control before clicking it: that throws for
+    ' TextLookupView's ButtonHelper (no parent) and takes the focus from the Find box. There Enter is caught before the form.
+    Private Shared ReadOnly onMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
 
     Public Sub New(ByVal control As System.Windows.Forms.Control, ByVal btn As IButtonControl)
         Me.c = control
@@ -365,6 +369,7 @@ Friend Class TrapEnterButton
     End Sub
 
     Private Sub PanelAdvanced_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c.Enter
+        If onMono Then System.Windows.Forms.Application.AddMessageFilter(Me) : Return
         Dim frm As Form = c.FindForm
         ' Entering again must not overwrite the saved button with the lookup button itself.
         If prvBackupFormAcceptButton IsNot btnLookup Then
@@ -374,6 +379,7 @@ Friend Class TrapEnterButton
     End Sub
 
     Private Sub PanelAdvanced_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles c.Leave
+        If onMono Then System.Windows.Forms.Application.RemoveMessageFilter(Me) : Return
         If c IsNot Nothing Then
             Dim frm As Form = c.FindForm
             If frm IsNot Nothing Then
@@ -382,6 +388,13 @@ Friend Class TrapEnterButton
             End If
         End If
     End Sub
+
+    Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+        ' A key-down of Enter alone in the lookup presses the button, as .NET's form does with its accept button.
+        If m.Msg <> &H100 OrElse m.WParam.ToInt32() <> Keys.Enter OrElse Control.ModifierKeys <> Keys.None OrElse Not c.ContainsFocus Then Return False
+        btnLookup.PerformClick()
+        Return True
+    End Function
 
 End Class
 
