@@ -4,8 +4,8 @@ Imports WellaBex.Integration.Outlook.OutlookSync.ServiceContracts
 
 ''' <summary>
 ''' The program's side of the Outlook sync form (frmOutlookSync asks the service map for it): the local database is
-''' synced with Outlook through the Outlook manager process, which is closed again after a good run (or before the
-''' next run).
+''' synced with Outlook through the Outlook manager process, which is closed again after the run, good or failed (or
+''' before the next run).
 ''' </summary>
 <DefaultService(GetType(IOutlookSyncFormCallback), True)> _
 Public Class OutlookSyncFormCallback
@@ -29,6 +29,10 @@ Public Class OutlookSyncFormCallback
     End Function
 
     Public Sub OnSyncSuccess() Implements IOutlookSyncFormCallback.OnSyncSuccess
+        ReleaseManager()
+    End Sub
+
+    Public Sub OnSyncFailure() Implements IOutlookSyncFormCallback.OnSyncFailure
         ReleaseManager()
     End Sub
 

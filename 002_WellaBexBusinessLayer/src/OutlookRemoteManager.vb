@@ -324,6 +324,7 @@ Partial Public Class OutlookRemoteManager
 
     Public Function CreateWorker() As IOutlookSyncWorker
         With Me
+            Dim ambient As System.Transactions.Transaction = System.Transactions.Transaction.Current
             Dim retVal = .GetSyncWorker()
             Dim targetTimeout = WcfHelper.DefaultTimeout
 
@@ -331,6 +332,9 @@ Partial Public Class OutlookRemoteManager
             If ._syncWorker.InnerChannel.OperationTimeout < targetTimeout Then
                 ._syncWorker.InnerChannel.OperationTimeout = targetTimeout
             End If
+            ' Mono's channel factory leaves its own transaction ambient on the thread that creates a channel (here the
+            ' sync's background thread): the sync's local connections would enlist in it and need a distributed one.
+            If System.Transactions.Transaction.Current IsNot ambient Then System.Transactions.Transaction.Current = ambient
 
             Return retVal
         End With

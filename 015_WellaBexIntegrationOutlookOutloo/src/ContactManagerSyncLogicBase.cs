@@ -442,8 +442,8 @@ namespace WellaBex.Integration.Outlook.OutlookSync
 
             OutlookItems items;
             // The mail system query runs in parallel with caching Clarity objects. An exception
-            // from caching is logged and rethrown before Wait, and the using block then disposes
-            // the task while it may still be running.
+            // from caching is logged and rethrown once the query has ended, so that the using block
+            // disposes a finished task and the caching error is the one that reaches the user.
             using (Task<OutlookItems> task = new Task<OutlookItems>(QueryOutlookForItems))
             {
                 // start querying the outlook container
@@ -478,6 +478,7 @@ namespace WellaBex.Integration.Outlook.OutlookSync
                 catch (Exception ex)
                 {
                     LogService.Log(ex);
+                    ((IAsyncResult)task).AsyncWaitHandle.WaitOne();
                     throw;
                 }
 

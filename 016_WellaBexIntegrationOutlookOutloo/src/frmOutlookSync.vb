@@ -515,6 +515,12 @@ Public Class frmOutlookSync
                 showForm = Me.Visible
             End If
         Else
+            Dim formCallback As IOutlookSyncFormCallback = frmOutlookSync.GetCallbackService()
+
+            If formCallback IsNot Nothing Then
+                formCallback.OnSyncFailure()
+            End If
+
             GCF.LogService.Log(ex, "Outlook sync form")
             ReportProgress(GCF.LogService.GetExceptionMessage(ex, ExceptionContext.UserMessage), TraceLevel.Error)
             Me.SetIsSuspended(True)

@@ -1155,6 +1155,10 @@ namespace GarviZo
 			public void OnSyncSuccess()
 			{
 			}
+
+			public void OnSyncFailure()
+			{
+			}
 		}
 
 		private System.ComponentModel.IContainer components;

@@ -1,6 +1,8 @@
 Imports System.IO
 Imports WellaBex.BusinessLayer
 Imports WellaBex.Integration.Outlook
+Imports WellaBex.Integration.Outlook.OutlookSync.DataContracts
+Imports WellaBex.Integration.Outlook.OutlookSync.ServiceContracts
 Imports Xunit
 
 ''' <summary>
@@ -67,4 +69,57 @@ Public Class OutlookSyncTests
             Environment.SetEnvironmentVariable("OUTLOOK_STANDIN_STORE", Nothing)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CachingFailsWhileOutlookIsStillAsked_TheRunReportsTheCachingError()
+        Using logic = ContactManagerSyncLogic2.CreateNew()
+            ' Caching the program's contacts fails at once (here its progress report does), while Outlook still answers.
+            AddHandler logic.ProgressReported, Sub(sender, e)
+                                                   If CStr(e.State) = "Caching Clarity contacts" Then Throw New ApplicationException("caching failed")
+                                               End Sub
+            Dim failure = Record.Exception(Sub() logic.SyncContactsEx(New SlowMailSystem(), True, True, True, True, True, True, False, False,
+                                                                      False, False, True, True, False, False, True, True, True, True,
+                                                                      False, False, True, False, Nothing))
+
+            Assert.Equal("caching failed", failure.Message)
+        End Using
+    End Sub
+
+    ''' <summary>A mail system that takes two seconds over its first question (the version) and has no items.</summary>
+    Private NotInheritable Class SlowMailSystem
+        Implements IOutlookSyncWorker
+
+        Public Function OutlookSyncVersionInfo() As OutlookSyncVersionInfo Implements IOutlookSyncWorker.OutlookSyncVersionInfo
+            Threading.Thread.Sleep(2000)
+            Return New OutlookSyncVersionInfo()
+        End Function
+
+        Public Function GetItems(ctx As OutlookSyncContextInfo, useCache As Boolean, requestContacts As RequestObjectInfo, requestTasks As RequestObjectInfo,
+                                 requestAppointments As RequestObjectInfo) As OutlookItems Implements IOutlookSyncWorker.GetItems
+            Return New OutlookItems()
+        End Function
+
+        Public Sub DisposeOutlookItemsCache() Implements IOutlookSyncWorker.DisposeOutlookItemsCache
+        End Sub
+
+        Public Sub GetItemsPrepare(ctx As OutlookSyncContextInfo, useCache As Boolean, requestContacts As RequestObjectInfo, requestTasks As RequestObjectInfo,
+                                   requestAppointments As RequestObjectInfo) Implements IOutlookSyncWorker.GetItemsPrepare
+            Throw New NotSupportedException()
+        End Sub
+
+        Public Function GetItemsPick() As OutlookItems Implements IOutlookSyncWorker.GetItemsPick
+            Throw New NotSupportedException()
+        End Function
+
+        Public Function UpdateItems(ByRef responseTasks As ObjectResponseInfo, ByRef responseAppointments As ObjectResponseInfo, ctx As OutlookSyncContextInfo,
+                                    useCache As Boolean, contacts As ObjectInfoUpdate, tasks As ObjectInfoUpdate, appointments As ObjectInfoUpdate,
+                                    updateContacts As OutlookContactInfo(), updateTasks As OutlookTaskInfo(),
+                                    updateAppointments As OutlookAppointmentInfo()) As ObjectResponseInfo Implements IOutlookSyncWorker.UpdateItems
+            Throw New NotSupportedException()
+        End Function
+
+        Public Sub CleanDeleteInfo(ctx As OutlookSyncContextInfo, contacts As Guid(), tasks As Guid(), appointments As Guid()) Implements IOutlookSyncWorker.CleanDeleteInfo
+            Throw New NotSupportedException()
+        End Sub
+    End Class
 End Class
