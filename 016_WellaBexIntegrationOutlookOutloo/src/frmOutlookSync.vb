@@ -578,6 +578,13 @@ Public Class frmOutlookSync
 
     Private Sub ShowSettings()
         Using dlg As New frmOutlookSyncSettings
+            ' .NET keeps a dialog centred on its owner inside the owner's screen; Mono centres it on the owner even
+            ' off the screen, as at the first start, when OnLoad runs while EnsureHandleCreated shows this form at -10000.
+            AddHandler dlg.Shown, Sub()
+                                      Dim area = Screen.FromControl(dlg).WorkingArea
+                                      dlg.Location = New Drawing.Point(Math.Max(area.Left, Math.Min(dlg.Left, area.Right - dlg.Width)),
+                                                                       Math.Max(area.Top, Math.Min(dlg.Top, area.Bottom - dlg.Height)))
+                                  End Sub
             If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 DoFormatSettings()
                 If IsLoggedIn() Then

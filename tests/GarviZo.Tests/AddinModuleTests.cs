@@ -57,6 +57,8 @@ namespace GarviZo.Tests
 			Assert.IsType<OutlookNotificationService>(notification);
 			// Nobody is logged in to WellaBex, so the sync form asks for the connection settings.
 			Assert.Contains(run.StartupDialogs, d => d.StartsWith("Mail System Sync Settings"));
+			// ... on the screen, though the sync form that owns it is shown off the screen while it starts.
+			Assert.All(run.StartupDialogBounds, b => Assert.True(System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Contains(b), b + " is off the screen"));
 		}
 
 		[Fact]

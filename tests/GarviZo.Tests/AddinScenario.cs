@@ -18,6 +18,8 @@ namespace GarviZo.Tests
 	internal sealed class AddinScenario
 	{
 		public readonly List<string> StartupDialogs = new List<string>();
+		/// <summary>Where each startup dialog stood on the screen.</summary>
+		public readonly List<System.Drawing.Rectangle> StartupDialogBounds = new List<System.Drawing.Rectangle>();
 		public readonly List<string> Dialogs = new List<string>();
 		public object ActionResult;
 		public AddinModule Module;
@@ -101,6 +103,8 @@ namespace GarviZo.Tests
 			timer.Tick += delegate {
 				foreach (var box in System.Windows.Forms.Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList()) {
 					(acted ? Dialogs : StartupDialogs).Add(box.Text + ": " + MessageText(box));
+					if (!acted)
+						StartupDialogBounds.Add(box.Bounds);
 					box.Close();
 				}
 				if ((actionDone && Dialogs.Count >= dialogsAfterAction) || DateTime.Now - started > TimeSpan.FromSeconds(30)) {
