@@ -12,7 +12,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins
         {
             IMeetingRequestProvider provider;
             // The provider may come back null, which is reported below rather than thrown.
-            GCF.GetService<IMeetingRequestProvider>(out provider, true);
+            provider = GCF.ServiceMap.GetContextParameter<IMeetingRequestProvider>();
             if (provider != null)
             {
                 var mr = provider.GetActiveMeetingRequest();
