@@ -1,0 +1,63 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports WellaBex.BusinessLayer
+Imports WellaBex.LegacyCOM
+Imports Xunit
+
+''' <summary>
+''' Mail Merge and Print Labels of the Contacts and Leads grids (MailMerge, driving Word through
+''' CreateObject("Word.Application"): here the Word stand-in beside the program, which saves merged documents in
+''' WORD_STANDIN_FOLDER).
+''' </summary>
+<Collection("Local database")>
+Public Class MailMergeTests
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "WordStandIn" & Guid.NewGuid().ToString("N").Substring(0, 8))
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Environment.SetEnvironmentVariable("WORD_STANDIN_FOLDER", folder)
+    End Sub
+
+    Private Shared Function NewContact(ByVal first As String, ByVal last As String, ByVal street As String, ByVal city As String) As Contact
+        Dim contact As Contact = Contact.NewContactByAccountID(Account.NewAccount().AccountId)
+        contact.FirstName = first
+        contact.LastName = last
+        contact.Address1 = street
+        contact.City = city
+        Return contact
+    End Function
+
+    ''' <summary>The text of a .docx part.</summary>
+    Private Shared Function ReadPart(ByVal docx As String, ByVal part As String) As String
+        Using zip As ZipArchive = ZipFile.OpenRead(docx), reader As New StreamReader(zip.GetEntry(part).Open())
+            Return reader.ReadToEnd()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub PrintLabels_WithoutATemplate_MergesEachContactsNameAndAddressIntoOneDocument()
+        Dim contacts As New List(Of IContactInfo) From {
+            NewContact("Ada", "Lovelace", "12 Analytical Row", "London"), NewContact("Alan", "Turing", "3 Bletchley Lane", "Milton")}
+
+        Call New MailMerge().PrintLabels(contacts, New MailMergeArguments())
+
+        Dim merged As String = ReadPart(Assert.Single(Directory.GetFiles(folder, "Labels*.docx")), "word/document.xml")
+        For Each text As String In {"Ada Lovelace", "12 Analytical Row", "London", "Alan Turing", "3 Bletchley Lane", "Milton"}
+            Assert.Contains(text, merged)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NewMailMergeTemplate_IsSavedBoundToTheContactsDataFile()
+        Dim template As String = Path.Combine(folder, "Letter.docx")
+        Dim merge As New MailMerge()
+        merge.Init(Nothing, {NewContact("Grace", "Hopper", "1 Harbor Way", "Arlington")}, Nothing)
+
+        merge.CreateAndOpenNewMailMergeTemplate(New MailMergeArguments With {.FileName = template})
+
+        Dim settings As String = ReadPart(template, "word/settings.xml")
+        Assert.Contains("formLetters", settings)
+        Dim dataFile As String = Path.Combine(Path.GetTempPath(), "WellaBex", "MailMergeData.csv")
+        Assert.Contains(dataFile, settings)
+        Assert.Contains("Grace", File.ReadAllText(dataFile))
+    End Sub
+End Class
