@@ -1,4 +1,4 @@
-// Stand-in for SQL Server: CREATE/ALTER/DROP of databases, tables, indexes and views, rewritten for SQLite.
+// Stand-in for SQL Server: CREATE/ALTER/DROP of databases, tables, indexes, views and stored procedures, rewritten for SQLite.
 // Column types are kept as written (SQLite keeps them as declared types), which is how results get typed.
 using System;
 using System.Collections.Generic;
@@ -86,7 +86,21 @@ namespace WellaBex.SqlServerStandIn
                     if (k0 != "CREATE") DropUserObject(k0 == "DROP" ? t : t.Take(t.FindIndex(x => x.IsOp("(") || x.Is("RETURNS"))).ToList(), what);
                     if (k0 != "DROP") CreateUserObject(t, what);
                     o.Done(inProc, 0, 0, false); return true;
-                case "TRIGGER": case "PROC": case "PROCEDURE":
+                case "PROC": case "PROCEDURE":
+                    {
+                        // kept as its parameters' and body's text in the database; EXEC runs it (Session.RunProc)
+                        int at = i + 1; string name = null;
+                        for (; at < t.Count && (t[at].IsName && !t[at].Is("AS") || t[at].IsOp(".")); at++) if (t[at].IsName) name = t[at].Text;
+                        if (k0 != "CREATE") Rows("DELETE FROM main.__standin_functions WHERE name = $0 AND kind = 'proc'", name);
+                        if (k0 != "DROP")
+                        {
+                            if (Rows("SELECT 1 FROM main.__standin_functions WHERE name = $0", name).Count > 0) throw new SqlErr(2714, "There is already an object named '" + name + "' in the database.");
+                            int asAt = t.FindIndex(at, x => x.Is("AS"));
+                            Rows("INSERT INTO main.__standin_functions(name, kind, params, body) VALUES ($0, 'proc', $1, $2)", name, TSql.Text(t.GetRange(at, asAt - at)), TSql.Text(t.Skip(asAt + 1)));
+                        }
+                        o.Done(inProc, 0, 0, false); return true;
+                    }
+                case "TRIGGER":
                     if (k0 == "DROP") { o.Done(inProc, 0, 0, false); return true; }
                     throw new SqlErr(50000, k0 + " " + what + " is not supported by the SQL Server stand-in.");
             }

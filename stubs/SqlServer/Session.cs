@@ -120,11 +120,16 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             if (!IsCurrentDb(LoginDb) && TranCount == 0 && DbExists(LoginDb)) Open(LoginDb);
         }
 
-        void DropTempTables()
+        List<string> TempTables()
         {
             var names = new List<string>();
             using (var c = cn.CreateCommand()) { c.CommandText = "SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name LIKE '#%'"; using (var r = c.ExecuteReader()) while (r.Read()) names.Add(r.GetString(0)); }
-            foreach (var n in names) Raw("DROP TABLE temp." + TSql.Q(n));
+            return names;
+        }
+
+        void DropTempTables(ICollection<string> keep = null)
+        {
+            foreach (var n in TempTables()) if (keep == null || !keep.Contains(n)) Raw("DROP TABLE temp." + TSql.Q(n));
         }
 
         // ---- running ----
@@ -157,10 +162,15 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
             if (st is IfStmt f)
             {
                 var cond = new List<Tok> { W("SELECT"), W("CASE"), W("WHEN") }; cond.AddRange(f.Cond); cond.AddRange(new[] { W("THEN"), new Tok(K.Num, "1"), W("ELSE"), new Tok(K.Num, "0"), W("END") });
-                var r = Query(Translate(cond, out _), null);
-                bool yes = r.Rows.Count > 0 && Convert.ToInt64(r.Rows[0][0]) == 1;
-                var next = yes ? f.Then : f.Else;
-                return next == null || Exec(next, inProc);
+                do // WHILE runs its statement again as long as the condition holds
+                {
+                    var r = Query(Translate(cond, out _), null);
+                    bool yes = r.Rows.Count > 0 && Convert.ToInt64(r.Rows[0][0]) == 1;
+                    var next = yes ? f.Then : f.Else;
+                    if (next != null && !Exec(next, inProc)) return false;
+                    if (!yes) return true;
+                } while (f.Loop);
+                return true;
             }
             var t = ((Simple)st).T;
             if (TranCount == 0) CtStatement = System.Threading.Interlocked.Increment(ref tranSeq);
@@ -420,7 +430,43 @@ CREATE TEMP VIEW sys_foreign_keys AS SELECT name, (SELECT rowid FROM main.sqlite
                         var saved = pars; Run(stmt, p, inProc); pars = saved; return true;
                     }
             }
-            throw new SqlErr(2812, "Could not find stored procedure '" + proc + "'.");
+            var stored = Rows("SELECT params, body FROM main.__standin_functions WHERE name = $0 AND kind = 'proc'", proc).FirstOrDefault();
+            if (stored == null) throw new SqlErr(2812, "Could not find stored procedure '" + proc + "'.");
+            RunProc(proc, TSql.Lex((string)stored[0]), (string)stored[1], TSql.SplitArgs(t, pi + 1, t.Count).Where(a => a.Count > 0).ToList(), inProc);
+            return true;
+        }
+
+        /// <summary>A stored procedure's body run as SQL Server runs it: its parameters from the arguments (by position, or
+        /// @name = value), else the RPC's parameters of their names, else their defaults; its own variables; the #temp tables
+        /// it made dropped at its end.</summary>
+        void RunProc(string proc, List<Tok> decl, string body, List<List<Tok>> args, bool inProc)
+        {
+            var p = new Dictionary<string, object>(); var types = new Dictionary<string, string>();
+            var ps = TSql.SplitArgs(decl, 0, decl.Count).Select(d => d.Where(x => !x.IsOp("(") && !x.IsOp(")")).ToList()).Where(d => d.Count > 1 && d[0].Kind == K.Var).ToList();
+            for (int n = 0; n < ps.Count; n++)
+            {
+                string name = ps[n][0].Text.ToLowerInvariant(); int eq = ps[n].FindIndex(x => x.IsOp("="));
+                var named = args.FirstOrDefault(a => a.Count > 2 && a[1].IsOp("=") && a[0].Text.Equals(name, StringComparison.OrdinalIgnoreCase));
+                if (named != null) p[name] = Value(named.Skip(2).ToList());
+                else if (n < args.Count && !(args[n].Count > 2 && args[n][1].IsOp("="))) p[name] = Value(args[n]);
+                else if (pars.TryGetValue(name, out var v)) p[name] = v;
+                else if (eq > 0) p[name] = Value(ps[n].Skip(eq + 1).ToList());
+                else throw new SqlErr(201, "Procedure or function '" + proc + "' expects parameter '" + ps[n][0].Text + "', which was not supplied.");
+                types[name] = ps[n][ps[n][1].Is("AS") ? 2 : 1].Text.ToLowerInvariant();
+            }
+            var saved = (pars, new Dictionary<string, object>(vars), new Dictionary<string, string>(varTypes));
+            var temps = TempTables();
+            vars.Clear(); varTypes.Clear();
+            foreach (var x in types) varTypes[x.Key] = x.Value;
+            try { Run(body, p, true); }
+            finally
+            {
+                DropTempTables(temps);
+                pars = saved.Item1; vars.Clear(); varTypes.Clear();
+                foreach (var x in saved.Item2) vars[x.Key] = x.Value;
+                foreach (var x in saved.Item3) varTypes[x.Key] = x.Value;
+            }
+            o.Done(inProc, 0, 0, false);
         }
 
         object Value(List<Tok> e) => e.Count == 1 && e[0].Kind == K.Str ? e[0].Text : Scalar(e);

@@ -21,7 +21,7 @@ namespace WellaBex.SqlServerStandIn
 
     abstract class Stmt { }
     sealed class Simple : Stmt { public List<Tok> T = new List<Tok>(); }
-    sealed class IfStmt : Stmt { public List<Tok> Cond = new List<Tok>(); public Stmt Then, Else; }
+    sealed class IfStmt : Stmt { public List<Tok> Cond = new List<Tok>(); public Stmt Then, Else; public bool Loop; } // Loop: WHILE
     sealed class Block : Stmt { public List<Stmt> Body = new List<Stmt>(); }
 
     static class TSql
@@ -73,7 +73,7 @@ namespace WellaBex.SqlServerStandIn
         }
 
         // ---- statements ----
-        internal static readonly HashSet<string> Starts = new HashSet<string> { "SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "IF", "DECLARE", "SET", "BEGIN", "COMMIT", "ROLLBACK", "SAVE", "USE", "EXEC", "EXECUTE", "PRINT", "WITH", "GO", "TRUNCATE", "RETURN", "ELSE", "END", "RECONFIGURE", "CHECKPOINT", "DBCC" };
+        internal static readonly HashSet<string> Starts = new HashSet<string> { "SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "IF", "DECLARE", "SET", "BEGIN", "COMMIT", "ROLLBACK", "SAVE", "USE", "EXEC", "EXECUTE", "PRINT", "WITH", "GO", "TRUNCATE", "RETURN", "ELSE", "END", "RECONFIGURE", "CHECKPOINT", "DBCC", "WHILE" };
 
         public static List<Stmt> Parse(List<Tok> t)
         {
@@ -87,11 +87,12 @@ namespace WellaBex.SqlServerStandIn
             while (i < t.Count && (t[i].IsOp(";") || t[i].Is("GO"))) i++;
             if (i >= t.Count) return null;
             if (t[i].Is("END") || t[i].Is("ELSE")) { i++; return null; } // stray
-            if (t[i].Is("IF"))
+            if (t[i].Is("IF") || t[i].Is("WHILE"))
             {
-                var s = new IfStmt(); i++;
+                var s = new IfStmt { Loop = t[i].Is("WHILE") }; i++;
                 ReadUntilStart(t, ref i, s.Cond, true);
                 s.Then = ParseStmt(t, ref i);
+                if (s.Loop) return s;
                 while (i < t.Count && t[i].IsOp(";")) i++;
                 if (i < t.Count && t[i].Is("ELSE")) { i++; s.Else = ParseStmt(t, ref i); }
                 return s;
@@ -156,6 +157,9 @@ namespace WellaBex.SqlServerStandIn
 
         // ---- translation to SQLite ----
         public static readonly HashSet<string> StringTypes = new HashSet<string> { "char", "varchar", "nchar", "nvarchar", "text", "ntext", "xml", "sysname" };
+
+        /// <summary>Tokens written back as T-SQL (a stored procedure's text).</summary>
+        public static string Text(IEnumerable<Tok> t) => string.Join(" ", t.Select(k => k.Kind == K.Str ? "N'" + k.Text.Replace("'", "''") + "'" : k.Kind == K.Name ? "[" + k.Text.Replace("]", "]]") + "]" : k.Kind == K.Blob ? "0x" + k.Text : k.Text));
 
         public static string Q(string name) => "\"" + name.Replace("\"", "\"\"") + "\"";
 

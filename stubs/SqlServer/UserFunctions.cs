@@ -1,6 +1,7 @@
 // Stand-in for SQL Server: user functions of a database. CREATE ASSEMBLY + CREATE FUNCTION/AGGREGATE ... EXTERNAL NAME
 // run the assembly's CLR code (as SQL Server's CLR integration does); CREATE FUNCTION ... AS BEGIN RETURN expr END runs
-// the expression. Kept in side tables of the database and registered on SQLite at each open.
+// the expression. Kept in side tables of the database and registered on SQLite at each open (the functions' table also
+// keeps the stored procedures, kind 'proc', Ddl.cs).
 using System;
 using System.Collections.Generic;
 using System.Data.SqlTypes;
@@ -31,7 +32,7 @@ namespace WellaBex.SqlServerStandIn
 
         void RegisterUserFunctions()
         {
-            foreach (var f in Rows("SELECT name, kind, asm, cls, method, params, body FROM main.__standin_functions"))
+            foreach (var f in Rows("SELECT name, kind, asm, cls, method, params, body FROM main.__standin_functions WHERE kind <> 'proc'"))
                 try { Register((string)f[0], (string)f[1], f[2] as string, f[3] as string, f[4] as string, f[5] as string, f[6] as string); }
                 catch (Exception e) { Console.Error.WriteLine("function " + f[0] + " not registered: " + e.Message); }
         }
