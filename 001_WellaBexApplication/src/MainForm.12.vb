@@ -65,6 +65,14 @@ Partial Public Class MainForm
         Next
     End Function
 
+    ''' <summary>
+    ''' script.sql's stored procedures, which the open-database scripts bring to a database made before they were in it
+    ''' (a database that has one refuses it again, which they ignore).
+    ''' </summary>
+    Friend Shared Function ScriptProcedures() As IEnumerable(Of String)
+        Return CollectScriptsFromFileName("script").Where(Function(s) s.StartsWith("CREATE PROCEDURE", StringComparison.OrdinalIgnoreCase))
+    End Function
+
 #End Region
 
 #Region "Refreshable Objects"

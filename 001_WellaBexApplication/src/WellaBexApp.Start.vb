@@ -244,14 +244,14 @@ Partial Public Class WellaBexApp
 #Region "Database"
 
     ''' <summary>
-    ''' Runs the engine's open-database scripts on the current local database: once per database
-    ''' in a session, or again when forced.
+    ''' Runs the engine's open-database scripts on the current local database, with script.sql's stored
+    ''' procedures: once per database in a session, or again when forced.
     ''' </summary>
     Public Shared Sub UpgradeDatabase(ByVal force As Boolean)
         If Not ConnectionManager.IsConnection() Then Return
         Dim dbName As String = BusinessLayer.Settings.GetLocalDatabase().DbName.Name
         If Not force AndAlso String.Equals(dbName, _upgradedDatabase, StringComparison.OrdinalIgnoreCase) Then Return
-        ConnectionManager.RunScriptsOnOpenDb(False, Nothing)
+        ConnectionManager.RunScriptsOnOpenDb(False, MainForm.ScriptProcedures())
         _upgradedDatabase = dbName
     End Sub
 

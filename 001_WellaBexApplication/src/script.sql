@@ -1534,6 +1534,57 @@ CREATE FUNCTION [dbo].[ParseDateTime] (@arg nvarchar(4000)) RETURNS datetime AS 
 CREATE FUNCTION [dbo].[ParseMoney] (@arg nvarchar(4000)) RETURNS money AS EXTERNAL NAME [WellaBex.SqlClr].[UserDefinedFunctions].[ParseMoney]
 ;
 
+/* The access cache of a user whose data access is not All (ConnectionManager.RebuildAccessCache, before a folder's grid
+   reads its per-user view): Objects_AccessCache's rows of the user and object type, HasAccess by the rules of
+   DatabaseHelper.GetCachedData and FillUserIdList. The users whose data he sees: none for Terminated, himself for
+   Individual (and a custom profile), with his team's members for Team, with those reporting to him down the ReportsTo
+   chain for Manager. Accounts: owned by them, private ones with no enabled permission row or one for him, and those of
+   contacts they own. Contacts: owned by them or of their and the private accounts. Leads: their EmployeeID. Tasks:
+   assigned to them or of those contacts. */
+;
+CREATE PROCEDURE [dbo].[RebuildAccessCache] @UserID uniqueidentifier, @ObjectTypeID uniqueidentifier
+AS
+BEGIN
+	DECLARE @Profile nvarchar(64), @TeamID uniqueidentifier
+	SELECT @Profile = [Profile], @TeamID = [UserTeamId] FROM [Users] WHERE [UserId] = @UserID
+	CREATE TABLE #Seen ([UserId] uniqueidentifier NOT NULL PRIMARY KEY)
+	IF ISNULL(@Profile, '') <> 'Terminated' INSERT INTO #Seen ([UserId]) VALUES (@UserID)
+	IF @Profile = 'Team' INSERT INTO #Seen ([UserId]) SELECT [UserId] FROM [Users] WHERE [UserTeamId] = @TeamID AND [UserId] <> @UserID
+	IF @Profile = 'Manager'
+	BEGIN
+		INSERT INTO #Seen ([UserId]) SELECT [UserId] FROM [Users] WHERE [ReportsTo] = @UserID AND [UserId] <> @UserID
+		WHILE @@ROWCOUNT > 0
+			INSERT INTO #Seen ([UserId]) SELECT DISTINCT u.[UserId] FROM [Users] u INNER JOIN #Seen s ON u.[ReportsTo] = s.[UserId]
+			WHERE NOT EXISTS (SELECT * FROM #Seen x WHERE x.[UserId] = u.[UserId])
+	END
+	CREATE TABLE #Acc ([AccountId] uniqueidentifier NOT NULL PRIMARY KEY)
+	IF EXISTS (SELECT * FROM #Seen)
+		INSERT INTO #Acc ([AccountId]) SELECT a.[AccountId] FROM [Accounts] a
+		WHERE a.[OwnerId] IN (SELECT [UserId] FROM #Seen) OR (a.[IsPrivate] = 1
+			AND (NOT EXISTS (SELECT * FROM [ObjectPermissions] p WHERE p.[PermissionID] = '736e8cdf-6f73-45af-869d-84da02a61576' AND p.[ObjectID] = a.[AccountId] AND p.[Enabled] = 1)
+			OR EXISTS (SELECT * FROM [ObjectPermissions] p WHERE p.[PermissionID] = '736e8cdf-6f73-45af-869d-84da02a61576' AND p.[ObjectID] = a.[AccountId] AND p.[UserID] = @UserID AND p.[Enabled] = 1)))
+	DELETE FROM [Objects_AccessCache] WHERE [UserID] = @UserID AND [ObjectTypeID] = @ObjectTypeID
+	IF @ObjectTypeID = '736e8cdf-6f73-45af-869d-84da02a61576' /* AccountID */
+		INSERT INTO [Objects_AccessCache] ([UserID], [ObjectTypeID], [ObjectID], [HasAccess])
+		SELECT @UserID, @ObjectTypeID, a.[AccountId], CASE WHEN a.[AccountId] IN (SELECT [AccountId] FROM #Acc)
+			OR EXISTS (SELECT * FROM [Contacts] c WHERE c.[AccountId] = a.[AccountId] AND c.[OwnerID] IN (SELECT [UserId] FROM #Seen)) THEN 1 ELSE 0 END
+		FROM [Accounts] a
+	IF @ObjectTypeID = 'cdf5d8e2-3483-4648-ac3b-d81690f4b31a' /* ContactID */
+		INSERT INTO [Objects_AccessCache] ([UserID], [ObjectTypeID], [ObjectID], [HasAccess])
+		SELECT @UserID, @ObjectTypeID, c.[ContactId], CASE WHEN c.[OwnerID] IN (SELECT [UserId] FROM #Seen) OR c.[AccountId] IN (SELECT [AccountId] FROM #Acc) THEN 1 ELSE 0 END
+		FROM [Contacts] c
+	IF @ObjectTypeID = '6ee5af81-8a96-4f92-ab97-ecbb660aecb6' /* LeadID */
+		INSERT INTO [Objects_AccessCache] ([UserID], [ObjectTypeID], [ObjectID], [HasAccess])
+		SELECT @UserID, @ObjectTypeID, l.[LeadID], CASE WHEN l.[EmployeeID] IN (SELECT [UserId] FROM #Seen) THEN 1 ELSE 0 END
+		FROM [Leads] l
+	IF @ObjectTypeID = 'b4377b57-5ecc-44c4-95dc-25276147df3d' /* TaskID */
+		INSERT INTO [Objects_AccessCache] ([UserID], [ObjectTypeID], [ObjectID], [HasAccess])
+		SELECT @UserID, @ObjectTypeID, t.[TaskId], CASE WHEN t.[AssignedToId] IN (SELECT [UserId] FROM #Seen)
+			OR t.[ContactId] IN (SELECT c.[ContactId] FROM [Contacts] c WHERE c.[OwnerID] IN (SELECT [UserId] FROM #Seen) OR c.[AccountId] IN (SELECT [AccountId] FROM #Acc)) THEN 1 ELSE 0 END
+		FROM [Tasks] t
+END
+;
+
 /* Views the snapshot helpers join (AccountsSnapshotHelper, ContactsSnapshotHelper, LeadSnapshotHelper) */
 ;
 CREATE VIEW [dbo].[MVUsers] AS
