@@ -1,6 +1,6 @@
 // Stand-in for the WellaBex server's log-on: the user name and password headers the client sends (SyncTypes.vb,
 // namespace http://www.crm-host.example/headers), the user name string "db_user_version_localId_;Key=Value;..."
-// parsed, and user and password checked against the server database's Users table.
+// parsed, and user and password checked against the server database's Users table (a user no longer active refused).
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
@@ -91,7 +91,7 @@ namespace WellaBex.ServerStandIn
             using (var cmd = cn.CreateCommand())
             {
                 cn.Open();
-                cmd.CommandText = "SELECT [UserId], [Password], [IsInactive] FROM [Users] WHERE [UserName] = @UserName";
+                cmd.CommandText = "SELECT [UserId], [Password], [IsInactive], [Profile] FROM [Users] WHERE [UserName] = @UserName";
                 cmd.Parameters.AddWithValue("@UserName", c.UserName);
                 using (var r = cmd.ExecuteReader())
                 {
@@ -99,8 +99,9 @@ namespace WellaBex.ServerStandIn
                     while (r.Read() && !ok)
                     {
                         string stored = r.IsDBNull(1) ? "" : r.GetString(1);
-                        bool inactive = !r.IsDBNull(2) && Convert.ToBoolean(r.GetValue(2), CultureInfo.InvariantCulture);
-                        if (stored == c.Password && !inactive) { ok = true; c.UserId = r.GetGuid(0); }
+                        // a user no longer active (inactive, or of the Terminated profile: CUser.DetermineIsActive) is refused
+                        var user = new WellaBex.CommonData.CUser { IsInactive = !r.IsDBNull(2) && Convert.ToBoolean(r.GetValue(2), CultureInfo.InvariantCulture), Profile = r.IsDBNull(3) ? null : r.GetString(3) };
+                        if (stored == c.Password && user.DetermineIsActive()) { ok = true; c.UserId = r.GetGuid(0); }
                     }
                     if (!ok)
                     {

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports WellaBex.BusinessLayer
 Imports Xunit
 
@@ -9,9 +10,11 @@ Imports Xunit
 Public Class ServerLogOnTests
     Implements IDisposable
 
+    Private ReadOnly db As LocalDatabase
     Private ReadOnly server As ServerStandIn
 
     Public Sub New(db As LocalDatabase)
+        Me.db = db
         server = New ServerStandIn(db.Server.Port)
     End Sub
 
@@ -40,5 +43,22 @@ Public Class ServerLogOnTests
         Dim result = SyncHelper.TryLogin(info, ServiceManagerInitParameters.Create(True))
         Assert.False(result.LoginResult.Success)
         Assert.Equal("UNKNOWNDATABASE", result.LoginResult.ErrorCode)
+    End Sub
+
+    <Fact>
+    Public Sub TryLogin_TerminatedUserIsRefused()
+        Assert.True(SyncHelper.TryLogin(server.LocalInfo(ServerStandIn.Admin, ServerStandIn.AdminPassword), ServiceManagerInitParameters.Create(True)).LoginResult.Success)
+        Using cn As New SqlConnection(server.ServerDatabaseConnection(db.Server))
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = "INSERT INTO [Users] ([UserId],[UserName],[Password],[Profile],[IsInactive],[LastEditDate],[CreationDate]) VALUES (@id,'ted',@pw,'Terminated',0,GETUTCDATE(),GETUTCDATE())"
+                cmd.Parameters.AddWithValue("@id", Guid.NewGuid())
+                cmd.Parameters.AddWithValue("@pw", New UserPassword("tedpw").Encoded)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim result = SyncHelper.TryLogin(server.LocalInfo("ted", "tedpw"), ServiceManagerInitParameters.Create(True))
+        Assert.False(result.LoginResult.Success)
+        Assert.Equal("LOGINFAILED", result.LoginResult.ErrorCode)
     End Sub
 End Class
