@@ -18,6 +18,10 @@ Public Class UserDataControl
 
         chkSupervisesGroups.GetValueDelegate = Function() (GlobalCache.Instance.GetNamedObjects(ObjectTypeID.UserGroupID))
         chkSupervisesUsers.GetValueDelegate = Function() (GlobalCache.Instance.GetUserListFull)
+        ' Reports To lists the users by name, valued by id (the form binds its SelectedValue to ReportsTo).
+        For Each u As UserInfo In GlobalCache.Instance.GetUserListFull
+            cmbReportsTo.Items.Add(u.FullName, u.Id)
+        Next
     End Sub
 
     Protected Overrides Sub OnLoad(e As EventArgs)
