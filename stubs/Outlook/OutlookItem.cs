@@ -106,10 +106,17 @@ namespace Microsoft.Office.Interop.Outlook
             return Wrap(session, copy);
         }
 
-        /// <summary>The stand-in draws no window: displaying an item makes it the active inspector's item.</summary>
+        /// <summary>
+        /// The stand-in draws no window: displaying an item makes it the active inspector's item, and an item never saved is
+        /// kept in its folder (a new mail in Drafts, a new meeting in the Calendar), as Outlook's AutoSave keeps an open item.
+        /// </summary>
         public void Display()
         {
             Application.activeInspector = new Inspector(this);
+            if (!MapiData.IsSaved)
+            {
+                Save();
+            }
         }
 
         public void Display(object Modal)
