@@ -15,7 +15,7 @@ Public Class AskSyncCredentialsForm
     ''' sync attempt failed due to invalid credentials or missing (new) password
     ''' </summary>
     ''' <param name="lastException">Exception which occured</param>
-    ''' <remarks>To be called in main screen when "sync with different credentials" menu icon/button is clicked</remarks>
+    ''' <remarks>Called when the main screen's sync status panel, showing such a failure, is double-clicked</remarks>
     Public Shared Sub CreateAndDisplay(lastException As Exception)
         ' A disposed instance is dropped so a closed dialog is recreated. While one is open,
         ' further calls do nothing and never show a second dialog.
@@ -104,6 +104,7 @@ Public Class AskSyncCredentialsForm
             Dim loginRes = svc.FullLogin(True)
             If loginRes.Success Then
                 args.LocalDb.UpdateAndPersist()
+                ConnectionManager.AcceptedServerInfo = args.LocalDb.ServerDbInfo
             End If
 
             e.Result = loginRes

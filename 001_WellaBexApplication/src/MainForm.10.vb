@@ -136,9 +136,19 @@ Partial Public Class MainForm
     Private Sub uisbMainForm_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles uisbMainForm.DoubleClick
     End Sub
 
+    ''' <summary>The failure the sync status panel shows (WellaBexApp.RegisterSyncException), Nothing after a success.</summary>
+    Friend syncException As Exception
+
     Private Sub uisbMainForm_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles uisbMainForm.MouseDoubleClick
         Dim pnl As UIStatusBarPanel = uisbMainForm.GetPanelAt
         If pnl Is Nothing Then
+            Return
+        End If
+
+        ' A synchronization refused for its credentials asks for others.
+        Dim refused = TryCast(syncException, NotifyUserException)
+        If pnl.Key = "SyncStatus" AndAlso pnl.ImageIndex = 4 AndAlso refused IsNot Nothing AndAlso (refused.ErrorCode = "FailedAuthentication" OrElse refused.ErrorCode = "LOGINFAILED") Then
+            AskSyncCredentialsForm.CreateAndDisplay(refused)
             Return
         End If
 

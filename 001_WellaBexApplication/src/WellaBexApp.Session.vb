@@ -109,6 +109,7 @@ Partial Public Class WellaBexApp
         End If
         Dim panel = form.uisbMainForm.Panels("SyncStatus")
         If panel Is Nothing Then Return
+        form.syncException = ex
         If ex Is Nothing Then
             panel.ImageIndex = 1
             panel.Text = ""

@@ -787,6 +787,12 @@ Public Class ConnectionManager
         Return False
     End Function
 
+    ''' <summary>
+    ''' The server info whose credentials the server accepted in AskSyncCredentialsForm: while it is the session's, the
+    ''' synchronization uses it although the local user row holds another password.
+    ''' </summary>
+    Public Shared Property AcceptedServerInfo As ServerDbInfo
+
     Public Shared Function GetLocalDatabaseSettings() As LocalDbInfo
         Return GetLocalDatabaseSettings(False)
     End Function

@@ -180,7 +180,12 @@ Public Class ServiceManager(Of T As IClientServiceBase)
     End Function
     Public Sub New(useMtom As Boolean?, parameters As ServiceManagerInitParameters)
         _parameters = parameters
-        Initialize(ConnectionManager.GetLocalDatabaseSettings(True), useMtom)
+        Dim info = ConnectionManager.GetLocalDatabaseSettings(True)
+        ' No server info: the session's password is not the local user's (changed since the log-on), unless the server
+        ' took these credentials in AskSyncCredentialsForm.
+        If info Is Nothing AndAlso ConnectionManager.AcceptedServerInfo IsNot Nothing AndAlso ConnectionManager.AcceptedServerInfo Is ConnectionManager.Instance.LocalDbInfo.ServerInfo Then info = ConnectionManager.Instance.LocalDbInfo
+        If info Is Nothing Then Throw New NotifyUserException("Login failed.", "The local database holds another password for this user.") With {.ErrorCode = "FailedAuthentication"}
+        Initialize(info, useMtom)
     End Sub
     Public Sub New(dbInfo As LocalDbInfo, useMtom As Boolean?, parameters As ServiceManagerInitParameters)
         _parameters = parameters

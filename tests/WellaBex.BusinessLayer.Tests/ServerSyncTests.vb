@@ -98,4 +98,29 @@ Public Class ServerSyncTests
         Dim path As String = AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "minutes.txt")
         Assert.Equal(IO.File.ReadAllText(source), IO.File.ReadAllText(path))
     End Sub
+
+    ''' <summary>
+    ''' The local user's password changed since the log-on (Customize > Users): the synchronization fails as a login
+    ''' failure, and goes through once the server took the session's credentials (AskSyncCredentialsForm).
+    ''' </summary>
+    <Fact>
+    Public Sub Synchronize_AfterTheLocalPasswordChanged_FailsAsALoginFailure_UntilTheServerTookTheCredentials()
+        Assert.True(SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True)).LoginResult.Success)
+        SetAdminPassword(New UserPassword("newpass1").Encoded)
+        Try
+            Assert.Equal("FailedAuthentication", Assert.Throws(Of NotifyUserException)(Sub() SyncHelper.SyncInBackground()).ErrorCode)
+            ConnectionManager.AcceptedServerInfo = ConnectionManager.Instance.LocalDbInfo.ServerInfo
+            SyncHelper.SyncInBackground()
+        Finally
+            ConnectionManager.AcceptedServerInfo = Nothing
+            SetAdminPassword(db.Password.Encoded)
+        End Try
+    End Sub
+
+    Private Shared Sub SetAdminPassword(encoded As String)
+        Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
+            cmd.AddParameter("@p", encoded)
+            cmd.ExecuteNonQuery("UPDATE [Users] SET [Password] = @p WHERE [UserName] = 'admin'")
+        End Using
+    End Sub
 End Class
