@@ -57,7 +57,7 @@ Public NotInheritable Class AttachmentsHelper
         ' wins and the old one is deleted. Move and delete errors are not caught; only the
         ' final folder removal is logged and ignored.
         If Directory.Exists(f) Then
-            f = f & "\" & ConnectionManager.Instance.LocalDbInfo.ServerInfo.Database
+            f = IO.Path.Combine(f, ConnectionManager.Instance.LocalDbInfo.ServerInfo.Database)
             If Directory.Exists(f) Then
                 For Each fn As String In Directory.GetFiles(f)
                     Dim p As String = IO.Path.Combine(d, IO.Path.GetFileName(fn))
@@ -95,7 +95,7 @@ Public NotInheritable Class AttachmentsHelper
     Public Shared Sub Save(ByVal attachmentId As Guid, ByVal type As AttachmentType, ByVal fi As FileInfo)
         Dim tempFilesPath As String = ""
         Try
-            tempFilesPath = String.Format("{0}\{1}", GetTempFolder(), GetTempFileName(attachmentId, type))
+            tempFilesPath = IO.Path.Combine(GetTempFolder(), GetTempFileName(attachmentId, type))
             ' The compressed file is complete only after this Using block ends, and the length
             ' comparison below runs after that point.
             Using fz As DisposableHolder(Of GZipStream) = File.Create(tempFilesPath).Wrap().Wrap(Function(x) New GZipStream(x, IO.Compression.CompressionMode.Compress))
@@ -379,10 +379,12 @@ Public NotInheritable Class AttachmentsHelper
                 End Try
             Catch ex As Exception
                 ' The cache file is deleted so that a partial file is not returned by the
-                ' cache check on a later call.
+                ' cache check on a later call, and so is a failed download in "Z", which the
+                ' check before the download would take for a finished one.
                 Try
                     ' Invalidate cache
                     File.Delete(tempFilesPath)
+                    If Not expectSrcNearTarget Then File.Delete(srcFolderPath)
                 Catch
                 End Try
                 Throw
@@ -397,7 +399,7 @@ Public NotInheritable Class AttachmentsHelper
             If Not Directory.Exists(backupPath) Then
                 Directory.CreateDirectory(backupPath)
             End If
-            backupPath &= "\" + fileName 'try to copy the attachement using its real name into Files foldder
+            backupPath = IO.Path.Combine(backupPath, fileName) 'try to copy the attachement using its real name into Files foldder
 
             'Check for already downloaded file into files
             If File.Exists(backupPath) Then

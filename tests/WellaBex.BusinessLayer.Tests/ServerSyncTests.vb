@@ -98,4 +98,30 @@ Public Class ServerSyncTests
         Dim path As String = AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "minutes.txt")
         Assert.Equal(IO.File.ReadAllText(source), IO.File.ReadAllText(path))
     End Sub
+
+    <Fact>
+    Public Sub Attachment_EmptyCopyLeftByAFailedDownload_IsDroppedSoTheNextTryFetchesIt()
+        ' A download tried before the upload leaves an empty copy in the Z folder: opening fails on it once, then
+        ' fetches the uploaded file.
+        Dim login = SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True))
+        Assert.True(login.LoginResult.Success, login.LoginResult.ErrorDescription)
+        Dim id As Guid = Guid.NewGuid()
+        Dim source As String = IO.Path.Combine(IO.Path.GetTempPath(), id.ToString("N") & ".txt")
+        IO.File.WriteAllText(source, "Agenda " & id.ToString())
+        AttachmentsHelper.Save(id, AttachmentType.VariousObject, New IO.FileInfo(source))
+        Dim comp As ComponentModel.IComponent = Nothing
+        Dim lr As Wcf.ServiceContracts.LoginResult = Nothing
+        Dim failed As Integer
+        Dim client = SyncHelper.GetServiceObject(comp, lr, ServiceManagerInitParameters.Create(True))
+        Using comp
+            Assert.Equal(1, SyncHelper.UploadAttachments(client, True, failed))
+        End Using
+        Dim zipFolder As String = IO.Path.Combine(AttachmentsHelper.GetTempFolder(), "Z")
+        IO.Directory.CreateDirectory(zipFolder)
+        IO.File.WriteAllBytes(IO.Path.Combine(zipFolder, AttachmentsHelper.GetTempFileName(id, AttachmentType.VariousObject)), New Byte() {})
+
+        Assert.Throws(Of NotifyUserException)(Function() AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "agenda.txt"))
+        Dim path As String = AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "agenda.txt")
+        Assert.Equal(IO.File.ReadAllText(source), IO.File.ReadAllText(path))
+    End Sub
 End Class
