@@ -414,6 +414,9 @@ Partial Public Class MainForm
                         Return
 
                     Case cmdCloseDatabase.Key
+                        If Settings.SyncOnClose AndAlso ConnectionManager.IsConnection Then
+                            Synchronize(ClaritySyncMode.ForceExclusive, False)
+                        End If
                         CloseDatabase()
                         Return
 

@@ -557,6 +557,12 @@ Partial Public Class MainForm
         Exit Sub
       End If
     End If
+    ' Sync On Close synchronizes first, waiting for its end, as Sync On Open does on open; the
+    ' closing form refreshes no view after it.
+    If BusinessLayer.Settings.SyncOnClose AndAlso ConnectionManager.IsConnection Then
+      closeStarted = True
+      Synchronize(ClaritySyncMode.ForceExclusive, False)
+    End If
     ' IsShuttingDown is set before the current folder is saved, and saving passes False for
     ' updateBindings.
     WellaBexApp.IsShuttingDown = True

@@ -403,7 +403,7 @@ Partial Public Class MainForm
                 localDb.UpdateAndPersist()
             End If
 
-            If Not failed AndAlso Not firstSync AndAlso initialized AndAlso Not WellaBexApp.IsShuttingDown AndAlso
+            If Not failed AndAlso Not firstSync AndAlso initialized AndAlso Not WellaBexApp.IsShuttingDown AndAlso Not closeStarted AndAlso
                 (frm.AnyDownloaded OrElse WellaBexApp.RefreshMeetings) Then
                 FullUpdate(RefreshMode.Normal, WellaBexApp.RefreshMeetings)
             End If
