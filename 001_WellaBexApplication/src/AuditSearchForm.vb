@@ -44,6 +44,18 @@ Public Class AuditSearchForm
         Me.dateMin.MaxDate = dateMax.Value
     End Sub
 
+    ' The details box shows the selected entry's text, as AuditObjectDataForm does.
+    Private Sub OnSelectionChanged(sender As Object, e As EventArgs) Handles AuditDataTabPageControl.SelectionChanged
+        Dim result = Me.AuditDataTabPageControl.CurrentObject
+        If result Is Nothing Then
+            Me.txtCurrent.Text = "No information from the server"
+        ElseIf TypeOf result Is WellaBex.Wcf.ServiceContracts.AuditObjectData Then
+            Me.txtCurrent.Text = DirectCast(result, WellaBex.Wcf.ServiceContracts.AuditObjectData).Data
+        Else
+            Me.txtCurrent.Text = result.ToString()
+        End If
+    End Sub
+
     Private Sub btnSearch_Click(sender As System.Object, e As EventArgs) Handles btnSearch.Click
         Dim searchData As String = Me.txtSearchFor.Text.Trim
         If String.IsNullOrEmpty(searchData) Then
