@@ -238,7 +238,9 @@ Friend MustInherit Class SendMailProcessData
                                     Directory.Exists(_mgFolder) AndAlso
                                     IO.File.Exists(response.MessagePath) Then
                                     Dim mhtAttachmentItem = attachments.AddNew()
-                                    mhtAttachmentItem.Path = response.MessagePath
+                                    ' Buffered for upload as the Attachments tab does: the folder goes below.
+                                    AttachmentsHelper.Save(mhtAttachmentItem.AttachmentID, AttachmentType.VariousObject, New FileInfo(response.MessagePath))
+                                    mhtAttachmentItem.Path = Path.GetFileName(response.MessagePath)
                                     mhtAttachmentItem.Title = "email"
                                 End If
 
@@ -254,9 +256,8 @@ Friend MustInherit Class SendMailProcessData
 
                             activityItem.SaveObject()
 
-                            ' Runs after SaveObject because the archived message attachment points
-                            ' into this folder. The folder is removed even when it was not
-                            ' attached, and delete errors are ignored.
+                            ' The archived message is buffered above, so its folder goes. The folder
+                            ' is removed even when it was not attached, and delete errors are ignored.
                             If Not String.IsNullOrEmpty(_mgFolder) Then
                                 Try
                                     IO.Directory.Delete(_mgFolder, True)

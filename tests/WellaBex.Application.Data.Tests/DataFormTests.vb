@@ -10,7 +10,7 @@ Imports Xunit
 ''' the folders show them (a new object, a bind host, DataSource, ShowDialog), their OK button clicked while open.
 ''' </summary>
 <Collection("Local database")>
-Public Class DataFormTests
+Partial Public Class DataFormTests
     Private ReadOnly db As LocalDatabase
 
     Public Sub New(ByVal db As LocalDatabase)
