@@ -27,8 +27,8 @@ Public Class QuotationReportForm
     Private _reportName As String = "Quotation Report"
     Private _folderName As String = "QuotationReports"
     Private _quote As Quotation
-    Private Shared xmlSer As XmlSerializer
-    Private Shared ReadOnly TemplateId As Guid
+    Private Shared xmlSer As New XmlSerializer(GetType(QuotationReportInfoTemplate))
+    Private Shared ReadOnly TemplateId As New Guid("44FF4470-137E-4F4D-B8C5-73ECF128678F")
 
     ''' <summary>
     ''' Contact details come from the per-user template stored under TemplateId. My.Settings is used
