@@ -159,7 +159,11 @@ namespace DevExpress.XtraGrid
 
 namespace DevExpress.XtraGrid.Localization
 {
-    public enum GridStringId { CustomizationCaption, MenuColumnColumnCustomization, FindControlFindButton }
+    public enum GridStringId
+    {
+        CustomizationCaption, MenuColumnColumnCustomization, FindControlFindButton, MenuColumnSortAscending, MenuColumnSortDescending,
+        MenuColumnGroup, MenuColumnUnGroup, MenuColumnRemoveColumn, MenuColumnBestFit, MenuColumnFilterEditor,
+    }
 
     public class GridLocalizer
     {
@@ -172,6 +176,13 @@ namespace DevExpress.XtraGrid.Localization
             {
                 case GridStringId.CustomizationCaption: return "Customization";
                 case GridStringId.MenuColumnColumnCustomization: return "Column Chooser";
+                case GridStringId.MenuColumnSortAscending: return "Sort Ascending";
+                case GridStringId.MenuColumnSortDescending: return "Sort Descending";
+                case GridStringId.MenuColumnGroup: return "Group By This Column";
+                case GridStringId.MenuColumnUnGroup: return "UnGroup";
+                case GridStringId.MenuColumnRemoveColumn: return "Hide This Column";
+                case GridStringId.MenuColumnBestFit: return "Best Fit";
+                case GridStringId.MenuColumnFilterEditor: return "Filter Editor...";
                 default: return id.ToString();
             }
         }

@@ -146,8 +146,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             var h = Table.HitTest(pt.X, pt.Y);
             if (h.Type == DataGridViewHitTestType.Cell || h.Type == DataGridViewHitTestType.RowHeader)
             {
-                hi.RowHandle = h.RowIndex;
-                hi.HitTest = h.Type == DataGridViewHitTestType.Cell ? GridHitTest.RowCell : GridHitTest.RowIndicator;
+                hi.RowHandle = HandleAt(h.RowIndex);
+                hi.HitTest = hi.RowHandle < 0 ? GridHitTest.Row : h.Type == DataGridViewHitTestType.Cell ? GridHitTest.RowCell : GridHitTest.RowIndicator;
             }
             else if (h.Type == DataGridViewHitTestType.ColumnHeader) hi.HitTest = GridHitTest.Column;
             else if (h.Type == DataGridViewHitTestType.None) hi.HitTest = GridHitTest.EmptyRow;
@@ -163,32 +163,50 @@ namespace DevExpress.XtraGrid.Views.Grid
             var hi = CalcHitInfo(e.Location);
             var args = new PopupMenuShowingEventArgs(hi);
             PopupMenuShowing?.Invoke(this, args);
-            // The grid's own column header menu, when the handler allows it (its column chooser item); it
-            // takes the place of the control's context menu, as the suite's own menus do.
+            // The grid's own column header menu, when the handler allows it (its items for sorting, grouping, hiding,
+            // the column chooser, best fit and the filter editor); it takes the place of the control's context menu,
+            // as the suite's own menus do.
             Table.ContextMenuStrip = null;
             if (!args.Allow || !hi.InColumnPanel) return;
             var menu = new ContextMenuStrip();
-            menu.Items.Add(Localization.GridLocalizer.Active.GetLocalizedString(Localization.GridStringId.MenuColumnColumnCustomization), null, (s, a) => ShowCustomization());
+            void Add(Localization.GridStringId id, Action click) => menu.Items.Add(Localization.GridLocalizer.Active.GetLocalizedString(id), null, (s, a) => click());
+            var col = hi.Column;
+            if (col != null)
+            {
+                if (col.OptionsColumn.AllowSort)
+                {
+                    Add(Localization.GridStringId.MenuColumnSortAscending, () => SortInfo.ClearAndAddRange(new[] { new GridColumnSortInfo(col, ColumnSortOrder.Ascending) }));
+                    Add(Localization.GridStringId.MenuColumnSortDescending, () => SortInfo.ClearAndAddRange(new[] { new GridColumnSortInfo(col, ColumnSortOrder.Descending) }));
+                }
+                if (col.GroupIndex < 0) Add(Localization.GridStringId.MenuColumnGroup, col.Group);
+                else Add(Localization.GridStringId.MenuColumnUnGroup, col.UnGroup);
+                if (col.OptionsColumn.AllowShowHide) Add(Localization.GridStringId.MenuColumnRemoveColumn, () => col.Visible = false);
+            }
+            Add(Localization.GridStringId.MenuColumnColumnCustomization, ShowCustomization);
+            if (col != null) Add(Localization.GridStringId.MenuColumnBestFit, col.BestFit);
+            Add(Localization.GridStringId.MenuColumnFilterEditor, () => ShowFilterEditor(col));
             Table.ContextMenuStrip = menu;
         }
 
         protected override void OnRowCellClick(DataGridViewCellMouseEventArgs e)
         {
             var col = Table.Columns[e.ColumnIndex].Tag as GridColumn;
-            RowCellClick?.Invoke(this, new RowCellClickEventArgs(new MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, 0), e.RowIndex, col, GetRowCellValue(e.RowIndex, col)));
+            int h = HandleAt(e.RowIndex);
+            if (h >= 0) RowCellClick?.Invoke(this, new RowCellClickEventArgs(new MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, 0), h, col, GetRowCellValue(h, col)));
         }
 
         // Row and cell styles: alternating rows through the RowStyle/RowCellStyle handlers, then the format conditions, whose
         // colours and font (one other than the default) rank above the even/odd row appearances, as in the suite.
         protected override void OnCellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
         {
-            if (e.RowIndex < 0 || e.ColumnIndex < 0 || !(Table.Columns[e.ColumnIndex].Tag is GridColumn col)) return;
-            var state = (e.RowIndex % 2 == 0 ? GridRowCellState.Even : GridRowCellState.Odd) | (e.RowIndex == FocusedRowHandle ? GridRowCellState.Focused : 0);
+            int h = HandleAt(e.RowIndex);
+            if (h < 0 || e.ColumnIndex < 0 || !(Table.Columns[e.ColumnIndex].Tag is GridColumn col)) return;
+            var state = (h % 2 == 0 ? GridRowCellState.Even : GridRowCellState.Odd) | (h == FocusedRowHandle ? GridRowCellState.Focused : 0);
             var app = new Utils.AppearanceObject();
-            RowStyle?.Invoke(this, new RowStyleEventArgs(e.RowIndex, state, app));
-            RowCellStyle?.Invoke(this, new RowCellStyleEventArgs(e.RowIndex, col, state, app));
+            RowStyle?.Invoke(this, new RowStyleEventArgs(h, state, app));
+            RowCellStyle?.Invoke(this, new RowCellStyleEventArgs(h, col, state, app));
             foreach (var fc in FormatConditions)
-                if (fc.Enabled && (fc.ApplyToRow || fc.Column == col) && fc.Column != null && fc.Fits(GetRowCellValue(e.RowIndex, fc.Column)))
+                if (fc.Enabled && (fc.ApplyToRow || fc.Column == col) && fc.Column != null && fc.Fits(GetRowCellValue(h, fc.Column)))
                 {
                     if (!fc.Appearance.BackColor.IsEmpty) app.BackColor = fc.Appearance.BackColor;
                     if (!fc.Appearance.ForeColor.IsEmpty) app.ForeColor = fc.Appearance.ForeColor;
@@ -234,7 +252,7 @@ namespace DevExpress.XtraGrid.Views.Grid
 
 namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 {
-    public enum GridHitTest { None, Column, ColumnEdge, RowCell, RowIndicator, EmptyRow, GroupPanel, RowPreview }
+    public enum GridHitTest { None, Column, ColumnEdge, RowCell, RowIndicator, EmptyRow, GroupPanel, RowPreview, Row }
 
     public class GridHitInfo
     {
@@ -242,7 +260,7 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public int RowHandle { get; set; } = ColumnView.GridControl_InvalidRowHandle;
         public GridColumn Column { get; set; }
         public Point HitPoint { get; set; }
-        public bool InRow => HitTest == GridHitTest.RowCell || HitTest == GridHitTest.RowIndicator || HitTest == GridHitTest.RowPreview;
+        public bool InRow => HitTest == GridHitTest.RowCell || HitTest == GridHitTest.RowIndicator || HitTest == GridHitTest.RowPreview || HitTest == GridHitTest.Row;
         public bool InRowCell => HitTest == GridHitTest.RowCell;
         public bool InColumn => HitTest == GridHitTest.Column;
         public bool InColumnPanel => HitTest == GridHitTest.Column || HitTest == GridHitTest.ColumnEdge;

@@ -1,6 +1,7 @@
 // Stand-in for DevExpress.XtraGrid.Views.Base and XtraGrid.Columns (BaseView, ColumnView, options, GridColumn, sort info;
 // DevExpress 13.2). A view shows the bound rows (declared columns, or every field when none are declared) in its
-// GridControl's DataGridView; row handles are display positions; values read back are the bound objects' values.
+// GridControl's DataGridView; row handles are data rows' display positions (grouped, a row per group value comes
+// before each group's rows, with a negative handle); values read back are the bound objects' values.
 // Look-only options and appearances are stored, not painted.
 using System;
 using System.Collections;
@@ -43,6 +44,7 @@ namespace DevExpress.XtraGrid.Columns
     {
         private bool _visible;
         private int _visibleIndex = -1;
+        private int _groupIndex = -1;
         private ColumnFilterInfo _filter = ColumnFilterInfo.Empty;
 
         public string Name { get; set; }
@@ -59,7 +61,7 @@ namespace DevExpress.XtraGrid.Columns
         /// <summary>Custom: the view's CustomColumnSort compares the column's values.</summary>
         public ColumnSortMode SortMode { get; set; }
         public UnboundColumnType UnboundType { get; set; }
-        public int GroupIndex { get; set; } = -1;
+        public int GroupIndex { get => _groupIndex; set { _groupIndex = value; View?.ApplySort(); } }
         public ColumnSortOrder SortOrder { get; set; }
         public Views.Base.ColumnView View { get; internal set; }
         internal PropertyDescriptor Property;
@@ -84,7 +86,7 @@ namespace DevExpress.XtraGrid.Columns
         }
 
         public void BestFit() => View?.BestFitColumn(this);
-        public void Group() { GroupIndex = 0; }
+        public void Group() { if (GroupIndex < 0) GroupIndex = View?.GroupedColumns.Count() ?? 0; }
         public void UnGroup() { GroupIndex = -1; }
         internal string GetCaption() => string.IsNullOrEmpty(Caption) ? FieldName : Caption;
         public override string ToString() => GetCaption();
@@ -252,6 +254,8 @@ namespace DevExpress.XtraGrid.Views.Base
     public abstract partial class ColumnView : BaseView
     {
         private readonly List<object> _rows = new List<object>();
+        private readonly List<int> _tableRows = new List<int>();
+        private readonly List<string> _groupTexts = new List<string>();
         private IList _source = new ArrayList();
         private PropertyDescriptorCollection _props = new PropertyDescriptorCollection(null);
         private int _focused = GridControl_InvalidRowHandle;
@@ -352,7 +356,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal void RefreshRowFromSource(int sourceIndex) => LoadData();
 
         public void RefreshData() => LoadData();
-        public void RefreshRow(int rowHandle) { if (IsValidRowHandle(rowHandle) && Table != null && rowHandle < Table.Rows.Count) FillRow(Table.Rows[rowHandle], rowHandle); }
+        public void RefreshRow(int rowHandle) { int r = TableRowOf(rowHandle); if (r >= 0) FillRow(Table.Rows[r], rowHandle); }
         public void BeginUpdate() => _update++;
         public void EndUpdate() { if (_update > 0 && --_update == 0) LayoutChanged(); }
 
@@ -426,14 +430,15 @@ namespace DevExpress.XtraGrid.Views.Base
             if (handle == _focused && !force) return;
             int prev = _focused;
             _focused = handle;
-            if (Table != null && IsValidRowHandle(handle) && handle < Table.Rows.Count && !_filling)
+            int r = TableRowOf(handle);
+            if (r >= 0 && !_filling)
             {
                 _filling = true;
                 try
                 {
-                    var cell = Table.Rows[handle].Cells.Cast<DataGridViewCell>().FirstOrDefault(c => c.Visible);
+                    var cell = Table.Rows[r].Cells.Cast<DataGridViewCell>().FirstOrDefault(c => c.Visible);
                     if (cell != null) Table.CurrentCell = cell;
-                    if (!OptionsSelection.MultiSelect) { Table.ClearSelection(); Table.Rows[handle].Selected = true; }
+                    if (!OptionsSelection.MultiSelect) { Table.ClearSelection(); Table.Rows[r].Selected = true; }
                 }
                 finally { _filling = false; }
             }
@@ -449,11 +454,15 @@ namespace DevExpress.XtraGrid.Views.Base
         public int[] GetSelectedRows()
         {
             if (Table == null) return new int[0];
-            var sel = Table.SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index).OrderBy(i => i).ToArray();
+            var sel = Table.SelectedRows.Cast<DataGridViewRow>().Select(r => HandleAt(r.Index)).Where(IsValidRowHandle).OrderBy(i => i).ToArray();
             return sel.Length == 0 && IsValidRowHandle(_focused) ? new[] { _focused } : sel;
         }
 
-        public void SelectRow(int rowHandle) { if (Table != null && IsValidRowHandle(rowHandle) && rowHandle < Table.Rows.Count) Table.Rows[rowHandle].Selected = true; }
+        public void SelectRow(int rowHandle) { int r = TableRowOf(rowHandle); if (r >= 0) Table.Rows[r].Selected = true; }
+
+        // The table row that shows a data row, and the row handle a table row shows (a group row's is negative).
+        internal int TableRowOf(int handle) => Table != null && IsValidRowHandle(handle) && handle < _tableRows.Count && _tableRows[handle] < Table.Rows.Count ? _tableRows[handle] : -1;
+        internal int HandleAt(int tableRow) => Table != null && tableRow >= 0 && tableRow < Table.Rows.Count && Table.Rows[tableRow].Tag is int h ? h : GridControl_InvalidRowHandle;
         public void SelectAll() => Table?.SelectAll();
         public void ClearSelection() => Table?.ClearSelection();
         public void MoveFirst() => FocusedRowHandle = 0;
@@ -471,10 +480,14 @@ namespace DevExpress.XtraGrid.Views.Base
             SetFocused(h >= 0 ? h : 0, true);
         }
 
+        // Grouped columns sort first (in group order), then the sort keys of the other columns.
+        internal IEnumerable<GridColumn> GroupedColumns => Columns.Where(c => c.GroupIndex >= 0).OrderBy(c => c.GroupIndex);
+
         private void SortRows()
         {
-            if (SortInfo.Count == 0) return;
-            var keys = SortInfo.ToList();
+            var keys = GroupedColumns.Select(c => new GridColumnSortInfo(c, c.SortOrder == ColumnSortOrder.Descending ? c.SortOrder : ColumnSortOrder.Ascending))
+                .Concat(SortInfo.Where(k => k.Column.GroupIndex < 0)).ToList();
+            if (keys.Count == 0) return;
             var indexed = _rows.Select((r, i) => new KeyValuePair<int, object>(i, r)).ToList();
             indexed.Sort((a, b) =>
             {
@@ -559,10 +572,28 @@ namespace DevExpress.XtraGrid.Views.Base
                     if (c.SortOrder != ColumnSortOrder.None) dc.HeaderCell.SortGlyphDirection = c.SortOrder == ColumnSortOrder.Ascending ? SortOrder.Ascending : SortOrder.Descending;
                     t.Columns.Add(dc);
                 }
+                _tableRows.Clear();
+                _groupTexts.Clear();
                 if (t.Columns.Count == 0) return;
+                var groups = GroupedColumns.ToList();
+                object[] last = null;
                 for (int i = 0; i < _rows.Count; i++)
                 {
+                    // A group row for each grouped column whose value differs from the previous row's (and the ones below it).
+                    var key = groups.Select(c => GetRowCellValue(i, c)).ToArray();
+                    int level = 0;
+                    while (last != null && level < key.Length && Equals(key[level], last[level])) level++;
+                    for (int l = level; l < key.Length; l++)
+                    {
+                        _groupTexts.Add(new string(' ', 4 * l) + groups[l].GetCaption() + ": " + DisplayText(groups[l], key[l]));
+                        int g = t.Rows.Add();
+                        t.Rows[g].Tag = -_groupTexts.Count;
+                        t.Rows[g].ReadOnly = true;
+                    }
+                    last = key;
                     int idx = t.Rows.Add();
+                    t.Rows[idx].Tag = i;
+                    _tableRows.Add(idx);
                     FillRow(t.Rows[idx], i);
                 }
             }
@@ -593,6 +624,7 @@ namespace DevExpress.XtraGrid.Views.Base
             t.CellValueChanged += OnCellValueChanged;
             t.CurrentCellDirtyStateChanged += OnDirty;
             t.CellFormatting += OnCellFormatting;
+            t.RowPostPaint += OnRowPostPaint;
             HookMore(t);
         }
 
@@ -604,6 +636,7 @@ namespace DevExpress.XtraGrid.Views.Base
             t.CellValueChanged -= OnCellValueChanged;
             t.CurrentCellDirtyStateChanged -= OnDirty;
             t.CellFormatting -= OnCellFormatting;
+            t.RowPostPaint -= OnRowPostPaint;
             UnhookMore(t);
         }
 
@@ -613,7 +646,7 @@ namespace DevExpress.XtraGrid.Views.Base
         private void OnCurrentCellChanged(object sender, EventArgs e)
         {
             if (_filling || Table.CurrentCell == null) return;
-            SetFocused(Table.CurrentCell.RowIndex, false);
+            SetFocused(HandleAt(Table.CurrentCell.RowIndex), false);
         }
 
         private void OnSelectionChanged(object sender, EventArgs e)
@@ -638,8 +671,20 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             if (_filling || e.RowIndex < 0 || e.ColumnIndex < 0) return;
             var c = (GridColumn)Table.Columns[e.ColumnIndex].Tag;
-            try { SetRowCellValue(e.RowIndex, c, Table.Rows[e.RowIndex].Cells[e.ColumnIndex].Value); }
-            catch (Exception ex) when (ex is FormatException || ex is InvalidCastException) { RefreshRow(e.RowIndex); }
+            int h = HandleAt(e.RowIndex);
+            try { SetRowCellValue(h, c, Table.Rows[e.RowIndex].Cells[e.ColumnIndex].Value); }
+            catch (Exception ex) when (ex is FormatException || ex is InvalidCastException) { RefreshRow(h); }
+        }
+
+        // A group row shows its column's caption and value across the row.
+        private void OnRowPostPaint(object sender, DataGridViewRowPostPaintEventArgs e)
+        {
+            if (!(Table.Rows[e.RowIndex].Tag is int h) || h >= 0) return;
+            var r = e.RowBounds;
+            if (Table.RowHeadersVisible) { r.X += Table.RowHeadersWidth; r.Width -= Table.RowHeadersWidth; }
+            e.Graphics.FillRectangle(SystemBrushes.Control, r);
+            using (var f = new Font(Table.Font, FontStyle.Bold))
+                TextRenderer.DrawText(e.Graphics, _groupTexts[-h - 1], f, r, SystemColors.ControlText, TextFormatFlags.VerticalCenter | TextFormatFlags.Left);
         }
 
         protected virtual void OnCellFormatting(object sender, DataGridViewCellFormattingEventArgs e) { }
