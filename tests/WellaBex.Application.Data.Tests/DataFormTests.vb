@@ -18,14 +18,14 @@ Public Class DataFormTests
     End Sub
 
     ''' <summary>A Friend member of a form or control (the designer's controls), read by reflection.</summary>
-    Private Shared Function Member(Of T)(ByVal owner As Object, ByVal name As String) As T
+    Friend Shared Function Member(Of T)(ByVal owner As Object, ByVal name As String) As T
         Return DirectCast(owner.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(owner), T)
     End Function
 
     ''' <summary>The one UI thread of the run, with its message loop (WinForms on Mono serves one thread per process).</summary>
-    Private Shared uiThread As Control
+    Friend Shared uiThread As Control
 
-    Private Shared Sub EnsureUiThread()
+    Friend Shared Sub EnsureUiThread()
         If uiThread IsNot Nothing Then Return
         Dim ready As New ManualResetEvent(False)
         Dim thread As New Thread(

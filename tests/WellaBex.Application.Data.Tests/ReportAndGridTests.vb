@@ -1,0 +1,142 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports WellaBex.Application
+Imports WellaBex.BusinessLayer
+Imports Xunit
+
+''' <summary>
+''' Quotations > Quotation Report and the folders' DevExpress grid, on the UI thread of DataFormTests, their buttons and
+''' menus handled as a click runs them; the dialogs they open are answered from a timer.
+''' </summary>
+<Collection("Local database")>
+Public Class ReportAndGridTests
+
+    ''' <summary>
+    ''' Runs the action on the UI thread; each timer tick closes the message boxes (errors of a run without the main
+    ''' window, as the forms' style setting) and gives the next step the dialog that is up.
+    ''' </summary>
+    Private Shared Sub OnUi(ByVal action As Action, ByVal ParamArray dialogs As Action(Of Form)())
+        DataFormTests.EnsureUiThread()
+        Dim err As Exception = Nothing
+        DataFormTests.uiThread.Invoke(New Action(
+            Sub()
+                Dim nextDialog As Integer = 0
+                Using timer As New Timer With {.Interval = 300}
+                    AddHandler timer.Tick,
+                        Sub()
+                            For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Visible AndAlso o.Modal).ToList()
+                                If f.GetType().Name = "MessageBoxForm" Then
+                                    f.Close()
+                                ElseIf nextDialog < dialogs.Length Then
+                                    nextDialog += 1
+                                    dialogs(nextDialog - 1)(f)
+                                End If
+                            Next
+                        End Sub
+                    timer.Start()
+                    Try
+                        action()
+                    Catch ex As Exception
+                        err = ex
+                    End Try
+                End Using
+            End Sub))
+        If err IsNot Nothing Then Throw New TargetInvocationException(err)
+    End Sub
+
+    ''' <summary>A button's Click handler of the form, as its click runs it.</summary>
+    Private Shared Sub Click(ByVal form As Form, ByVal handler As String)
+        form.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {form, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub QuotationReport_PreviewKeepsMyDetails_ForTheNextReportForm()
+        Dim quote As Quotation = Quotation.NewQuotation()
+        Dim company As String = "Contoso " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim shown As String = Nothing
+
+        OnUi(Sub()
+                 Using first As New QuotationReportForm(quote)
+                     DataFormTests.Member(Of Control)(first, "txtCompany").Text = company
+                     Click(first, "btnPrintReport_Click")
+                 End Using
+                 Using second As New QuotationReportForm(quote)
+                     GetType(Form).GetMethod("OnLoad", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(second, {EventArgs.Empty})
+                     shown = DataFormTests.Member(Of Control)(second, "txtCompany").Text
+                 End Using
+             End Sub)
+
+        Assert.Equal(company, shown)
+    End Sub
+
+    <Fact>
+    Public Sub QuotationReport_NewReport_DesignsTheQuotationsItems_AndSavesTheLayoutUnderItsName()
+        Dim name As String = "Layout " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim folder As String = WellaBexApp.GetTemplatesFolder("QuotationReports", True)
+        Dim file As String = Path.Combine(folder, name & ".repx")
+        ' The reports folder, as the form's list makes it when it loads.
+        Directory.CreateDirectory(folder)
+        Try
+            OnUi(Sub()
+                     Using form As New QuotationReportForm(Quotation.NewQuotation())
+                         Click(form, "btnNewReport_Click")
+                     End Using
+                 End Sub,
+                 Sub(dialog)
+                     DirectCast(dialog, CreateSimpleItemForm).ItemName = name
+                     dialog.AcceptButton.PerformClick()
+                 End Sub,
+                 Sub(dialog)
+                     DirectCast(dialog.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems(0).PerformClick()
+                     dialog.Close()
+                 End Sub)
+
+            Dim layout As String = IO.File.ReadAllText(file)
+            Assert.Contains("DataMember=""QuotationItemDetails""", layout)
+            Assert.Contains("<Field>ItemName</Field>", layout)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AccountsGrid_HeaderMenu_GroupsByTheColumn_AndBestFitWidensIt()
+        Dim captions As New List(Of String)
+        Dim width As Integer
+        Dim bestWidth As Integer
+
+        OnUi(Sub()
+                 Using host As New Form With {.Size = New Drawing.Size(800, 400)}, view As New AccountsDevXGridView With {.Dock = DockStyle.Fill}
+                     Dim grid = DataFormTests.Member(Of DevExpress.XtraGrid.GridControl)(view, "GridEX")
+                     Dim gridView = DataFormTests.Member(Of DevExpress.XtraGrid.Views.Grid.GridView)(view, "GridView")
+                     Dim name = gridView.Columns.AddVisible("Name")
+                     gridView.Columns.AddVisible("Website")
+                     Dim rows As New DataTable()
+                     rows.Columns.Add("Name")
+                     rows.Columns.Add("Website")
+                     rows.Rows.Add("Alpha", "example.com")
+                     rows.Rows.Add("Gamma Industries International Holdings", "other.org")
+                     rows.Rows.Add("Beta", "example.com")
+                     grid.DataSource = rows
+                     host.Controls.Add(view)
+                     host.Show()
+                     Dim table = grid.Controls.OfType(Of DataGridView)().Single()
+                     ' A right click on a column's header shows the grid's column menu; its item is clicked.
+                     Dim menuItem = Function(column As Integer, text As String)
+                                        Dim header = table.GetCellDisplayRectangle(column, -1, False)
+                                        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, {New MouseEventArgs(MouseButtons.Right, 1, header.X + 5, header.Y + 5, 0)})
+                                        Return table.ContextMenuStrip.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = text)
+                                    End Function
+                     menuItem(1, "Group By This Column").PerformClick()
+                     captions.AddRange(table.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(If(r.Cells(0).Value, "group"))))
+                     width = table.Columns(0).Width
+                     menuItem(0, "Best Fit").PerformClick()
+                     bestWidth = name.Width
+                 End Using
+             End Sub)
+
+        Assert.Equal({"group", "Alpha", "Beta", "group", "Gamma Industries International Holdings"}, captions)
+        Assert.True(bestWidth > width, String.Format("Best Fit width {0}, before {1}", bestWidth, width))
+    End Sub
+End Class
