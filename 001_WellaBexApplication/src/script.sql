@@ -1491,6 +1491,19 @@ CREATE TABLE [dbo].[Tasks_Ext] (
 )
 ;
 
+/* The packet upload service's changes (DataLayer.DbUploadPacketService): table, key and operation of each
+   change registered since the last synchronization; the row with an empty TableName holds the change
+   tracking version of the last upload. */
+;
+CREATE TABLE [dbo].[UploadPackets] (
+	[TableName] nvarchar(128) NOT NULL,
+	[ObjectId] nvarchar(50) NOT NULL,
+	[Operation] int NOT NULL,
+	[Stamp] uniqueidentifier NOT NULL,
+	CONSTRAINT [PK_UploadPackets] PRIMARY KEY ([TableName], [ObjectId])
+)
+;
+
 /* Functions the code's SQL calls: dbo.GetFullName, dbo.GuidToStr, dbo.ToGuids (T-SQL; ToGuids is the LINQ
    function ClarityGridDataContext.AsLargeList calls), dbo.StringJoin, dbo.ParseDateTime,
    dbo.ParseMoney (CLR, from WellaBex.SqlClr.dll in Scripts\SqlDlls; %ASMPATH% is that folder). */

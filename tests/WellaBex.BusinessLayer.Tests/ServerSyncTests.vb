@@ -76,6 +76,39 @@ Public Class ServerSyncTests
     End Sub
 
     <Fact>
+    Public Sub Synchronize_UploadsAChangeToADownloadedAccount()
+        ' An account another client put on the server comes down; its phone changed here goes up with the next
+        ' synchronization (a downloaded row is no change-tracking upload: the packet upload service sends it).
+        Dim login = SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True))
+        Assert.True(login.LoginResult.Success, login.LoginResult.ErrorDescription)
+        Dim id As Guid = Guid.NewGuid()
+        Using cn As New SqlConnection(server.ServerDatabaseConnection(db.Server))
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = "INSERT INTO [Accounts] ([AccountId],[Name],[CoreName],[CompanyPhone],[OwnerId],[IsPrivate],[LastEditDate],[CreationDate]) VALUES (@id,'Fabrikam','Fabrikam','111',@owner,0,DATEADD(minute,-5,GETUTCDATE()),DATEADD(minute,-5,GETUTCDATE()))"
+                cmd.Parameters.AddWithValue("@id", id)
+                cmd.Parameters.AddWithValue("@owner", LocalDatabase.AdminId)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        SyncHelper.SyncInBackground()
+        Dim account As Account = Account.GetAccount(id)
+        account.CompanyPhone = "222"
+        account.SaveObject()
+
+        SyncHelper.SyncInBackground()
+
+        Using cn As New SqlConnection(server.ServerDatabaseConnection(db.Server))
+            cn.Open()
+            Using cmd = cn.CreateCommand()
+                cmd.CommandText = "SELECT [CompanyPhone] FROM [Accounts] WHERE [AccountId] = @id"
+                cmd.Parameters.AddWithValue("@id", id)
+                Assert.Equal("222", CStr(cmd.ExecuteScalar()))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Attachment_UploadsAndDownloadsThroughTheServer()
         ' Saved to the attachment buffer as the Attachments tab does, uploaded as the synchronization does; with the
         ' local copy gone it is fetched back by id (GetAttachmentInfo, chunks, hash) and unpacked.
