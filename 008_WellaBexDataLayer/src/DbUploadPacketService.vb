@@ -81,7 +81,7 @@ Public NotInheritable Class DbUploadPacketService
         cmd.ClearParameters()
         cmd.AddParameter("@TableName", tableName)
         Dim keys As String() = (From r As DataRow In cmd.ExecuteDataSet("SELECT k.COLUMN_NAME FROM INFORMATION_SCHEMA.TABLE_CONSTRAINTS c INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE k ON k.CONSTRAINT_NAME = c.CONSTRAINT_NAME AND k.TABLE_NAME = c.TABLE_NAME WHERE c.CONSTRAINT_TYPE = 'PRIMARY KEY' AND c.TABLE_NAME = @TableName ORDER BY k.ORDINAL_POSITION").Tables(0).Rows Select CStr(r(0))).ToArray()
-        ' A name that is no table of the local database (e.g. "TasksActionPlan") has nothing to send.
+        ' A name that is no table of the local database (e.g. "ObjectFeaturesIds") has nothing to send.
         If keys.Length = 0 Then Return 0
         Dim target As DataTable = tableFactory(tableName, operation)
         Dim name As String = "[" & tableName.Replace("]", "]]") & "]"

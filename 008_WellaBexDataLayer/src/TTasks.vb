@@ -482,7 +482,7 @@ Public NotInheritable Class TTasks
                 "(@i_TaskId,@i_ActionPlanId,@LastEdit,@Creation)", CommandType.Text, ret)
 
 
-            DataSyncHelper.RegisterSubObject("TasksActionPlan", TaskId, actionPlanId)
+            DataSyncHelper.RegisterSubObject("ActionPlanTasks", TaskId, actionPlanId)
             Return ret
         End Using
     End Function
