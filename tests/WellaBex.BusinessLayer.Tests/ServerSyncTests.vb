@@ -85,7 +85,7 @@ Public Class ServerSyncTests
         Using cn As New SqlConnection(server.ServerDatabaseConnection(db.Server))
             cn.Open()
             Using cmd = cn.CreateCommand()
-                cmd.CommandText = "INSERT INTO [Accounts] ([AccountId],[Name],[CoreName],[CompanyPhone],[OwnerId],[IsPrivate],[LastEditDate],[CreationDate]) VALUES (@id,'Fabrikam','Fabrikam','111',@owner,0,DATEADD(minute,-5,GETUTCDATE()),DATEADD(minute,-5,GETUTCDATE()))"
+                cmd.CommandText = "INSERT INTO [Accounts] ([AccountId],[Name],[CoreName],[CompanyPhone],[OwnerId],[IsPrivate],[LastEditDate],[CreationDate]) VALUES (@id,'Fabrikam','Fabrikam','111',@owner,0,GETUTCDATE(),GETUTCDATE())"
                 cmd.Parameters.AddWithValue("@id", id)
                 cmd.Parameters.AddWithValue("@owner", LocalDatabase.AdminId)
                 cmd.ExecuteNonQuery()
