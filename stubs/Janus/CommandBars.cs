@@ -15,7 +15,8 @@ namespace Janus.Windows.UI.CommandBars
     public enum CommandBarType { ToolBar, Menu }
     public enum CommandMergeType { Add, MergeItems, Replace, Remove }
     public enum CommandStyle { Default, Image, Text, TextImage, ImageOnly, ImageOnlyOnMenu, ComboOnly }
-    public enum CommandType { Command, Separator, ToggleButton, Container, Combo, ComboBoxCommand, TextBox, Text, ColorPicker, MdiWindowList, ControlContainer }
+    // Janus's values as the designers cast them: ToggleButton 1 (a checked menu entry), Separator 10.
+    public enum CommandType { Command, ToggleButton, Container, Combo, ComboBoxCommand, TextBox, Text, ColorPicker, MdiWindowList, ControlContainer, Separator }
     public enum FrequencyMode { InheritFromCommandManager, UsageData, AlwaysFrequent }
 
     public class CommandEventArgs : EventArgs
@@ -272,9 +273,20 @@ namespace Janus.Windows.UI.CommandBars
             var imgs = m.Manager?.ImageList;
             item.Image = m.Image ?? link.Image ?? (imgs != null && m.ImageIndex >= 0 && m.ImageIndex < imgs.Images.Count ? imgs.Images[m.ImageIndex]
                 : imgs != null && !string.IsNullOrEmpty(m.ImageKey) && imgs.Images.ContainsKey(m.ImageKey) ? imgs.Images[m.ImageKey] : null);
+            // An image-only command whose image shows nothing (the tree's pictures are blank placeholders) shows its text.
+            if (item.DisplayStyle == ToolStripItemDisplayStyle.Image && !Shows(item.Image)) item.DisplayStyle = ToolStripItemDisplayStyle.Text;
             var isChecked = m.Checked != InheritableBoolean.Default ? m.Checked == InheritableBoolean.True : link.Checked == InheritableBoolean.True;
             if (item is ToolStripMenuItem mi) mi.Checked = isChecked;
             else if (item is ToolStripButton b) b.Checked = isChecked;
+        }
+
+        private static bool Shows(Image image)
+        {
+            if (!(image is Bitmap b)) return image != null;
+            for (int x = 0; x < b.Width; x++)
+                for (int y = 0; y < b.Height; y++)
+                    if (b.GetPixel(x, y).A > 0) return true;
+            return false;
         }
     }
 

@@ -146,7 +146,12 @@ namespace Janus.Windows.GridEX
         public InheritableBoolean AllowEdit
         {
             get => allowEdit;
-            set { allowEdit = value; StructureChanged(); }
+            set
+            {
+                // Only the columns' editability changes: the rows, current cell and an edit in progress stay.
+                allowEdit = value;
+                foreach (DataGridViewColumn col in view.Columns) if (col.Tag is GridEXColumn c) col.ReadOnly = IsReadOnly(c);
+            }
         }
         private InheritableBoolean allowDelete = InheritableBoolean.Default;
         /// <summary>True lets the Delete key remove the selected rows from the bound list.</summary>
@@ -322,7 +327,7 @@ namespace Janus.Windows.GridEX
                 col.Width = Math.Max(c.Width, 5);
                 col.Tag = c;
                 col.SortMode = DataGridViewColumnSortMode.Programmatic;
-                col.ReadOnly = !c.ActAsSelector && (AllowEdit != InheritableBoolean.True || c.EditType == EditType.NoEdit || c.ColumnType == ColumnType.Image);
+                col.ReadOnly = IsReadOnly(c);
                 col.ToolTipText = c.HeaderToolTip;
                 if (c.TextAlignment == TextAlignment.Far) col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight;
                 else if (c.TextAlignment == TextAlignment.Center) col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
@@ -334,6 +339,8 @@ namespace Janus.Windows.GridEX
             building = false;
             view.Invalidate();
         }
+
+        private bool IsReadOnly(GridEXColumn c) => !c.ActAsSelector && (AllowEdit != InheritableBoolean.True || c.EditType == EditType.NoEdit || c.ColumnType == ColumnType.Image);
 
         internal void ColumnChanged(GridEXColumn column, bool visibility)
         {

@@ -32,7 +32,8 @@ namespace Janus.Windows.GridEX.EditControls
     public class IntegerUpDown : NumericUpDown
     {
         public IntegerUpDown() { base.Maximum = int.MaxValue; base.Minimum = int.MinValue; }
-        public new int Value { get => (int)base.Value; set => base.Value = Math.Max(base.Minimum, Math.Min(base.Maximum, value)); }
+        /// <summary>The typed text counts once it is read (Mono's box does not mark typed text as a user edit).</summary>
+        public new int Value { get { ValidateEditText(); return (int)base.Value; } set => base.Value = Math.Max(base.Minimum, Math.Min(base.Maximum, value)); }
         public new int Maximum { get => (int)base.Maximum; set => base.Maximum = value; }
         public new int Minimum { get => (int)base.Minimum; set => base.Minimum = value; }
         public new int Increment { get => (int)base.Increment; set => base.Increment = value; }
@@ -195,7 +196,7 @@ namespace Janus.Windows.GridEX.EditControls
             Controls.Add(button);
             Height = box.PreferredHeight;
             DropDownList = new GridEXDropDown();
-            DropDownList.RowsLoaded += () => { checkedRows.IntersectWith(DropDownList.GetRows()); ShowText(); };
+            DropDownList.RowsLoaded += () => { checkedRows.IntersectWith(DropDownList.GetRows()); CheckValuesOfSource(); ShowText(); };
             button.Click += (s, e) => OnDropDown(EventArgs.Empty);
             button.Paint += (s, e) => ControlPaint.DrawComboButton(e.Graphics, button.ClientRectangle, ButtonState.Normal);
             box.Click += (s, e) => OnDropDown(EventArgs.Empty);
@@ -212,9 +213,21 @@ namespace Janus.Windows.GridEX.EditControls
         public string DropDownDisplayMember { get => DropDownList.DisplayMember; set { DropDownList.DisplayMember = value; ShowText(); } }
         public string DropDownValueMember { get => DropDownList.ValueMember; set => DropDownList.ValueMember = value; }
         public object DropDownDataSource { get => dropDownSource; set { dropDownSource = value; DropDownList.SetDataBinding(value, ""); } }
-        public object ValuesDataSource { get; set; }
+        /// <summary>The list whose items hold the checked values (their ValueItemDataMember field, else the items themselves).</summary>
+        public object ValuesDataSource { get => valuesSource; set { valuesSource = value; CheckValuesOfSource(); } }
         public string ValuesDataMember { get; set; }
         public string ValueItemDataMember { get; set; }
+        private object valuesSource;
+
+        private void CheckValuesOfSource()
+        {
+            if (!(ListBindingHelper.GetList(valuesSource, ValuesDataMember ?? "") is IEnumerable list)) return;
+            var values = new List<object>();
+            foreach (var i in list) values.Add(string.IsNullOrEmpty(ValueItemDataMember) ? i : TypeDescriptor.GetProperties(i).Find(ValueItemDataMember, true)?.GetValue(i));
+            checkedRows.Clear();
+            checkedRows.UnionWith(DropDownList.GetRows().Where(r => values.Any(v => GridEXRow.Compare(DropDownList.ValueOf(r), v) == 0)));
+            ShowText();
+        }
 
         /// <summary>Values (DropDownValueMember) of the checked rows; Nothing when none is checked.</summary>
         public object[] CheckedValues

@@ -118,12 +118,11 @@ namespace Janus.Windows.UI.Tab
             SelectedTabChanged?.Invoke(this, new TabEventArgs(lastSelected));
         }
 
-        /// <summary>Writes the keys of the pages in their order and visibility.</summary>
+        /// <summary>Writes Janus's tab layout file: UITabLayoutFile/TabPages, one element per page in order with its ID and TabVisible.</summary>
         public void SaveLayoutFile(Stream stream)
         {
-            var w = new StreamWriter(stream);
-            foreach (var p in TabPages) w.WriteLine((p.TabVisible ? "+" : "-") + p.Key);
-            w.Flush();
+            new System.Xml.Linq.XElement("UITabLayoutFile", new System.Xml.Linq.XElement("TabPages", TabPages.Select(p =>
+                new System.Xml.Linq.XElement("TabPage", new System.Xml.Linq.XAttribute("ID", p.Key ?? ""), new System.Xml.Linq.XElement("TabVisible", p.TabVisible.ToString()))))).Save(stream);
         }
 
         // Between BeginInit and EndInit (the designer's InitializeComponent, before the pages have their keys) the

@@ -5,6 +5,7 @@ namespace Janus.Windows.UI
     /// <summary>True/False share the values of Visual Basic's True/False, so a plain Boolean assignment keeps its meaning.</summary>
     public enum InheritableBoolean { Default = 1, True = -1, False = 0 }
     public enum BorderStyle { None, Flat, RaisedLight3D, Sunken3D }
-    public enum TriState { Empty, True, False }
+    /// <summary>Janus's values: the code casts 2 for a bold caption (True) and 0 for none set (Empty).</summary>
+    public enum TriState { Empty, False, True }
     public enum BackgroundGradientMode { UseBackGradientMode, Forward, Backward }
 }
