@@ -45,14 +45,13 @@ Partial Public Class DecisionTeamMembersDataTabPageControl
 
         Dim item As Object = CurrentContextItem
 
-        ' Without an IOpportunitySubObject as context item, Nothing is returned and no member is
-        ' created.
-        If item IsNot Nothing AndAlso TypeOf (item) Is IOpportunitySubObject Then
+        ' Without an opportunity as context item, Nothing is returned and no member is created.
+        If item IsNot Nothing AndAlso TypeOf (item) Is IOpportunity Then
 
             Dim decProcess As DecisionTeamMember = DecisionTeamMember.NewDecisionTeamMember()
 
             ' The member is tied to the opportunity of the current context item.
-            decProcess.OpportunityId = DirectCast(item, IOpportunitySubObject).OpportunityID
+            decProcess.OpportunityId = DirectCast(item, IOpportunity).OpportunityID
 
             Return decProcess
 

@@ -213,4 +213,22 @@ Public Class DataFormTests
         Assert.Equal("Edited", stored.Description)
         Assert.Equal(contact.ContactId, stored.ContactId)
     End Sub
+
+    <Fact>
+    Public Sub DecisionTeamTab_OnAnOpportunity_AddNewMakesAMemberOfThatOpportunity()
+        Dim opportunity As Opportunity = Opportunity.NewOpportunity()
+        Dim newItem As Object = Nothing
+
+        EnsureUiThread()
+        uiThread.Invoke(New Action(
+            Sub()
+                ' The tab on a data form of the opportunity, as the opportunity's form and folder hold it.
+                Using form As New DataForm(DataFormMode.Edit) With {.DataSource = opportunity}, page As New DecisionTeamMembersDataTabPageControl()
+                    form.Controls.Add(page)
+                    newItem = page.GetType().GetMethod("GetNewItem", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(page, Nothing)
+                End Using
+            End Sub))
+
+        Assert.Equal(opportunity.OpportunityID, Assert.IsType(Of DecisionTeamMember)(newItem).OpportunityId)
+    End Sub
 End Class
