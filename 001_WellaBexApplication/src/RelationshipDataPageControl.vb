@@ -81,10 +81,10 @@ Public Class RelationshipDataPageControl
     End Sub
 
     Friend Overrides Function GetNewItem() As BusinessLayer.ICslaTransition
-        ' DataSource must be a Relationships collection, or DirectCast throws. AddNew adds the new
-        ' item to that collection.
+        ' DataSource must be a Relationships collection, or DirectCast throws. The new item joins
+        ' that collection when the form is accepted (AddNew).
         Dim relationships As BusinessLayer.Relationships = DirectCast(Me.DataSource, BusinessLayer.Relationships)
-        Dim relationship As BusinessLayer.Relationship = relationships.AddNew()
+        Dim relationship As BusinessLayer.Relationship = relationships.CreateNew()
         relationship.IgnoreBindingErrors = True
 
         Return relationship

@@ -507,6 +507,15 @@ Public Class Relationships
 		MarkAsChild()
 	End Sub
 
+	''' <summary>
+	''' A new link starts from this list's object, so its other side is the entity.
+	''' </summary>
+	Protected Overrides Function DataPortalCreate() As Relationship
+		Dim item As New Relationship(Me, True)
+		item.FromObjectID = SourceObjectID
+		Return item
+	End Function
+
 	Public ReadOnly Property SourceObjectID As Guid Implements WellaBex.BusinessLayer.ISubObject.SourceObjectID
 		Get
 			Return _OriginalObjectID

@@ -69,13 +69,15 @@ Public Structure TRelationshipTypes
         End If
     End Sub
 
-    Public Shared ReadOnly RelType_UserID As Guid
-    Public Shared ReadOnly RelType_UserTeamID As Guid
-    Public Shared ReadOnly RelType_UserGroup As Guid
-    Public Shared ReadOnly RelType_ManagesGroup As Guid
-    Public Shared ReadOnly RelType_ManagesUser As Guid
-    Public Shared ReadOnly RelType_GroupMemberOfGroup As Guid
-    Public Shared ReadOnly RelType_UserMemberOfGroup As Guid
+    ' The built-in link types of users, teams and groups: the tree names no ids for them, so each has a
+    ' fixed id of its own here (the same on every client and the server).
+    Public Shared ReadOnly RelType_UserID As Guid = New Guid("8E696FFC-BC86-421B-B0BC-424102DBB993")
+    Public Shared ReadOnly RelType_UserTeamID As Guid = New Guid("3A3D21C7-4AA9-4F14-937A-5ECE177920A5")
+    Public Shared ReadOnly RelType_UserGroup As Guid = New Guid("8F99AC75-A8CB-4237-8F37-03E7116F87A7")
+    Public Shared ReadOnly RelType_ManagesGroup As Guid = New Guid("548A97FC-4D44-4959-B7D8-7472FFD74848")
+    Public Shared ReadOnly RelType_ManagesUser As Guid = New Guid("42126347-B2BB-4D6C-8A21-E19E47A4E11C")
+    Public Shared ReadOnly RelType_GroupMemberOfGroup As Guid = New Guid("675C21D0-2E24-4329-9E17-EB881171196F")
+    Public Shared ReadOnly RelType_UserMemberOfGroup As Guid = New Guid("B338D186-E46C-44BB-A6F7-088D23FB5669")
     Friend Shared ReadOnly ObjectType_AccountID As Guid
 
 
