@@ -275,7 +275,7 @@ Public NotInheritable Class TDecisionRoles
         Dim dr As ExclusiveDataReader
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_DecisionRoleId", decisionRoleId)
-            dr = command.ExecuteReader("SELECT [DecisionRoleId],[DecisionRole] FROM [DecisionRoles] WHERE [DecisionRoleId]=@i_DecisionRoleId", CommandType.Text, bReturn)
+            dr = command.ExecuteReader("SELECT [DecisionRoleId],[DecisionRole],[LastEditDate],[CreationDate] FROM [DecisionRoles] WHERE [DecisionRoleId]=@i_DecisionRoleId", CommandType.Text, bReturn)
         End Using
         Return dr
     End Function
@@ -288,7 +288,7 @@ Public NotInheritable Class TDecisionRoles
         Dim dr As ExclusiveDataReader
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' The tab is plain whitespace between FROM and the table name.
-            dr = command.ExecuteReader("SELECT [DecisionRoleId],[DecisionRole] FROM" & ControlChars.Tab & "[DecisionRoles]", CommandType.Text, bReturn)
+            dr = command.ExecuteReader("SELECT [DecisionRoleId],[DecisionRole],[LastEditDate],[CreationDate] FROM" & ControlChars.Tab & "[DecisionRoles]", CommandType.Text, bReturn)
         End Using
         Return dr
     End Function
