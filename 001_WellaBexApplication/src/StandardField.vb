@@ -284,7 +284,7 @@ Public Class StandardField
     ' Here % is unquoted, so .NET multiplies the value by 100. A stored 0.075 shows as "7.50%".
     fields.Add(New StandardField("TaxRate", "Tax Rate", "Number", "0.00%"))
     fields.Add(New StandardField("Tax", "Tax", "Currency", "C"))
-    fields.Add(New StandardField("TotalAmount", "Total", "Currency", "C"))
+    fields.Add(New StandardField("Total", "Total", "Currency", "C"))
     ' *** Hidden fields
     fields.Add(New StandardField("BtAddress1", "Bill Address line") With {.DefaultHidden = True})
     fields.Add(New StandardField("BtAddress2", "Bill Address line 2") With {.DefaultHidden = True})
