@@ -51,6 +51,13 @@ Public Class AccountsDevXGridView
                     Using table = GetXlsExportTable("Accounts", -1)
                         ActionHelper.ExportToXls(table, ParentForm)
                     End Using
+                Case cmdDuplicate.Key
+                    Dim helper As AccountViewActionHelper = ListActionHelper()
+                    Dim ids = DuplicateWithUi(Of Account)(AddressOf helper.DuplicateAccount, AddressOf helper.CreateDuplicateForm)
+                    If ids.Any Then
+                        WellaBexApp.RootFolder.AccountsFolder.Invalidate(True)
+                        WellaBexApp.RootFolder.UpdateViewsCascade(ids, BusinessObjectType.Account, ObjectUpdateMode.AddToView)
+                    End If
             End Select
         Catch ex As Exception
             GCF.LogService.ShowEx(ex)
