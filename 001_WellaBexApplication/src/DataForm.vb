@@ -796,6 +796,11 @@ Partial Public Class DataForm
         MyBase.OnFormClosed(e)
         If Not IsNormalItem() Then Return
         If DialogResult = DialogResult.OK Then
+            ' OK keeps this form's edits: the edit level its BeginEdit opened ends here, so a later
+            ' form's cancel cannot undo the object past what was saved.
+            For Each v As VisitedObject In _visitedObjects
+                If TypeOf v.CoreObject Is IEditableObject Then DirectCast(v.CoreObject, IEditableObject).EndEdit()
+            Next
             ' The Select is deferred and reads _visitedObjects when it is enumerated, not at this
             ' point.
             objectsToNotify = _visitedObjects.Select(Function(v) v.CoreObject)
