@@ -174,6 +174,51 @@ Public Class DataFormTests
     End Sub
 
     <Fact>
+    Public Sub NewCampaign_SavedWithOk_StaysSaved_WhenALaterEditIsCancelled()
+        Dim campaign As Campaign = Campaign.NewCampaign()
+        campaign.IsInteractive = True
+        campaign.Name = "Spring " & Guid.NewGuid().ToString("N").Substring(0, 8)
+
+        Using bindHost As New UiBindHost()
+            ShowDialogWithSteps(
+                Function() New CampaignsDataForm(DataFormMode.AddNew) With {.UIBindHost = bindHost, .Text = "New Campaign", .DataSource = campaign},
+                Sub(form) form.AcceptButton.PerformClick())
+            ShowDialogWithSteps(
+                Function() New CampaignsDataForm(DataFormMode.Edit) With {.UIBindHost = bindHost, .Text = "Campaign", .DataSource = campaign},
+                Sub(form)
+                    campaign.Description = "Edited"
+                    form.CancelButton.PerformClick()
+                End Sub)
+        End Using
+
+        Assert.False(campaign.IsNew)
+        Assert.Equal("", campaign.Description)
+    End Sub
+
+    <Fact>
+    Public Sub SaleSidePanel_ShowsTheSalesTotal()
+        Dim sale As Sale = Sale.NewSale
+        sale.ShipmentAndHandling = 25D
+        Dim shown As FieldViewControl = Nothing
+
+        ShowDialogWithSteps(
+            Function()
+                Dim form As New Form()
+                Dim panel As New SaleDetailControl With {.Dock = DockStyle.Fill}
+                form.Controls.Add(panel)
+                panel.DataSource = sale
+                Return form
+            End Function,
+            Sub(form)
+                Dim panel As SaleDetailControl = DirectCast(form.Controls(0), SaleDetailControl)
+                panel.UpdateControls()
+                shown = Member(Of FieldListViewControl)(panel, "SaleFieldListView1").GetFieldViewControl("Total")
+            End Sub)
+
+        Assert.Equal(25D, CDec(shown.Value))
+    End Sub
+
+    <Fact>
     Public Sub SavedSale_OpensWithItsAccountAndContact_AndOkSavesItWithThem()
         Dim account As Account = Account.NewAccount()
         account.CoreName = "Fabrikam " & Guid.NewGuid().ToString("N").Substring(0, 8)

@@ -100,6 +100,38 @@ namespace WellaBex.BusinessLayer.Services.Tests
         }
 
         [Fact]
+        public void ContactRows_WriteTheirMappedFields_OverTheAccountsPhone()
+        {
+            var acme = new CAccount { AccountId = Guid.NewGuid(), Name = "Acme", CoreName = "Acme", CompanyPhone = "555-0000" };
+            accounts.Stored[acme.AccountId] = acme;
+            cache.Accounts["Acme"] = acme.AccountId;
+            var contacts = new FakeContactFactory();
+            var ownership = new FakeOwnership();
+            GCF.ServiceMap.RegisterService(new ContactImportManager(accounts, contacts, security, ownership, new ContactNameParser(),
+                new DefaultConversionManager(accounts, contacts, null, security, null, fields, ownership)));
+            // The columns of the wizard's contact mapping, the two characteristics right after Last Name.
+            var rows = new DataTable("Contacts");
+            foreach (var column in new[] { "Account", "Site", "First Name", "Last Name", "Type C1", "Type C2", "Title", "Email", "Phone", "Mobile", "City" })
+                rows.Columns.Add(column, typeof(string));
+            rows.Rows.Add("Acme", null, "Jane", "Doe", null, null, "CTO", "jane@acme.example", "555-1000", "555-9000", "Springfield");
+
+            var worker = new ImportWorker(new DataRowProcessingLogic(null));
+            worker.PrepareImport(rows);
+            worker.PreprocessTable(rows, TableKind.Contact);
+            worker.PreprocessFinalize();
+            worker.ImportContacts(rows);
+
+            Assert.Equal(1, worker.ImportStatistics.Contacts.Imported);
+            CContact jane = contacts.Stored.Values.Single();
+            Assert.Equal(acme.AccountId, jane.AccountId);
+            Assert.Equal("CTO", jane.Title);
+            Assert.Equal("jane@acme.example", jane.Email);
+            Assert.Equal("555-1000", jane.Phone);
+            Assert.Equal("555-9000", jane.Mobile);
+            Assert.Equal("Springfield", jane.Address.City);
+        }
+
+        [Fact]
         public void WithoutCreateRight_NewAccountsAreErrors_ExistingOnesAreUpdatedWhenOverwriting()
         {
             security.MayCreate = false;

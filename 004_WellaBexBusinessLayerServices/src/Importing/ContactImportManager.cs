@@ -127,6 +127,11 @@ namespace WellaBex.BusinessLayer.Services.Importing
             return result;
         }
 
+        public IObjectWrapper<CContact> GetContactWrapper(Guid id)
+        {
+            return contactFactory.Load(id);
+        }
+
         public CAccount GetAccount(Guid id)
         {
             // Throws NullReferenceException for Guid.Empty, because GetAccountWrapper returns null

@@ -44,6 +44,17 @@ namespace WellaBex.BusinessLayer.Services.Importing
 		static readonly ImportFieldInfo FieldName_AccountWebsite = new ImportFieldInfo("Website", 64);
 		static readonly ImportFieldInfo FieldName_AccountDescription = new ImportFieldInfo("Description", MAX_NOTE_SIZE);
 
+		// The contact fields of the wizard's contact mapping, with the lengths of their columns
+		static readonly ImportFieldInfo FieldName_ContactTitle = new ImportFieldInfo("Title", 64);
+		static readonly ImportFieldInfo FieldName_ContactSalutation = new ImportFieldInfo("Salutation", 100);
+		static readonly ImportFieldInfo FieldName_ContactEmail = new ImportFieldInfo("Email", 128);
+		static readonly ImportFieldInfo FieldName_MiddleName = new ImportFieldInfo("Middle Name", 32);
+		static readonly ImportFieldInfo FieldName_PrefixName = new ImportFieldInfo("Prefix Name", 32);
+		static readonly ImportFieldInfo FieldName_SuffixName = new ImportFieldInfo("Suffix Name", 12);
+		static readonly ImportFieldInfo FieldName_ContactPhoneExt = new ImportFieldInfo("Phone Ext", 6);
+		static readonly ImportFieldInfo FieldName_ContactMobile = new ImportFieldInfo("Mobile", 32);
+		static readonly ImportFieldInfo FieldName_ContactFax = new ImportFieldInfo("Fax", 32);
+
 		// Names of the flat fields for Address
 		static readonly ImportFieldInfo FieldName_Address1 = new ImportFieldInfo("Address1", 64);
 		static readonly ImportFieldInfo FieldName_Address2 = new ImportFieldInfo("Address2", 64);
@@ -368,6 +379,10 @@ namespace WellaBex.BusinessLayer.Services.Importing
 				typeName = "Shipping Address - {0}: {1}";
 			else if (field.ObjectTypeId == AccountBillingAddressTypeId)
 				typeName = "Billing Address - {0}: {1}";
+			else if (field.Id == ObjectTypeID.CoordTypeID_ContactHomeAddress)
+				typeName = "Home {1}";
+			else if (field.ObjectTypeId == ObjectTypeID.RELID_COORD_ADDRESS)
+				typeName = "Address - {0}: {1}";
 			else
 				throw new NotSupportedException(string.Format(CultureInfo.CurrentCulture, "Unsupported ObjectTypeID: {0}", field.ObjectTypeId));
 
@@ -784,7 +799,90 @@ namespace WellaBex.BusinessLayer.Services.Importing
 		public ImportRecordResult ImportContactRow()
 		{
 			// The row's contact is found by name under the row's account, or made there.
-			return cm.ParseContact(logic.DataRow) == Guid.Empty ? ImportRecordResult.Skipped : ImportRecordResult.Imported;
+			Guid contactId = cm.ParseContact(logic.DataRow);
+			if (contactId == Guid.Empty)
+			{
+				return ImportRecordResult.Skipped;
+			}
+
+			IObjectWrapper<CContact> contactWrapper = cm.GetContactWrapper(contactId);
+			CContact contact = contactWrapper.CommonObject;
+
+			// As for accounts, empty values leave what the contact has (a new one has its account's
+			// phone and address).
+			AssignNonEmpty(FieldName_ContactTitle, value => contact.Title = value);
+			AssignNonEmpty(FieldName_ContactSalutation, value => contact.Salutation = value);
+			AssignNonEmpty(FieldName_ContactEmail, value => contact.Email = value);
+			AssignNonEmpty(FieldName_MiddleName, value => contact.MiddleName = value);
+			AssignNonEmpty(FieldName_PrefixName, value => contact.PrefixName = value);
+			AssignNonEmpty(FieldName_SuffixName, value => contact.SuffixName = value);
+			AssignNonEmpty(FieldName_AccountPhone, value => contact.Phone = value);
+			AssignNonEmpty(FieldName_ContactPhoneExt, value => contact.PhoneExt = value);
+			AssignNonEmpty(FieldName_ContactMobile, value => contact.Mobile = value);
+			AssignNonEmpty(FieldName_ContactFax, value => contact.Fax = value);
+
+			CAddressInfo address = contact.Address.Clone();
+			ImportAddress(address, null);
+			if (!contact.Address.Equals(address))
+			{
+				contact.Address = address;
+			}
+
+			logic.SetLeadSourceId(contact);
+			// The wizard puts the owner's user id in OwnerID, as DataRowProcessingLogic.SetOwner reads it.
+			DataRow row = logic.DataRow;
+			if (row.Table.Columns.Contains("OwnerID") && !row.IsNull("OwnerID") && (Guid)row["OwnerID"] != Guid.Empty)
+			{
+				contact.OwnerId = (Guid)row["OwnerID"];
+			}
+
+			if (!cm.Update(contactWrapper))
+			{
+				return ImportRecordResult.Skipped;
+			}
+
+			IContactExtendedFieldProvider provider = extendedFieldProviderFactory.ExtendContact(contact);
+			ImportCustomFields(provider, ObjectTypeID.TypeInfoContact);
+
+			if (provider.HasExtraCooords)
+			{
+				// The wizard names the second e-mail "Email2" and the home phone "Home Phone"; other
+				// types of advanced fields are "Email: name" and "Phone: name".
+				foreach (CNamedObject type in businessCache.GetNamedObjects(ObjectTypeID.RELID_COORD_EMAIL))
+				{
+					ImportExtraCoord(provider, type.Id, type.Id == ObjectTypeID.CoordTypeID_ContactEmail2 ? "Email2" : "Email: " + type.Name);
+				}
+				foreach (CNamedObject type in businessCache.GetNamedObjects(ObjectTypeID.RELID_COORD_PHONE))
+				{
+					ImportExtraCoord(provider, type.Id, type.Id == ObjectTypeID.CoordTypeID_ContactHomePhone ? "Home Phone" : "Phone: " + type.Name);
+				}
+				RunImportAddress(provider, ObjectTypeID.RELID_COORD_ADDRESS);
+			}
+
+			ImportNotes(TableKind.Contact, provider);
+
+			ImportCharacteristics(TableKind.Contact, provider, contactCharacteristics1, 1);
+			ImportCharacteristics(TableKind.Contact, provider, contactCharacteristics2, 2);
+
+			return ImportRecordResult.Imported;
+		}
+
+		void AssignNonEmpty(ImportFieldInfo field, Action<string> assign)
+		{
+			string value = GetStr(field);
+			if (!IsEmpty(value))
+			{
+				assign(value);
+			}
+		}
+
+		void ImportExtraCoord(IExtraCoordsProvider provider, Guid coordId, string fieldName)
+		{
+			string value = GetStr(fieldName, MAX_NOTE_SIZE);
+			if (!IsEmpty(value))
+			{
+				provider.SetExtraCoord(coordId, value, false);
+			}
 		}
 
 		/// <summary>
