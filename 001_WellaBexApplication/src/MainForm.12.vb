@@ -66,11 +66,12 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' script.sql's stored procedures, which the open-database scripts bring to a database made before they were in it
-    ''' (a database that has one refuses it again, which they ignore).
+    ''' script.sql's stored procedures and the packet upload service's table, which the open-database scripts bring to a
+    ''' database made before they were in it (a database that has one refuses it again, which they ignore).
     ''' </summary>
     Friend Shared Function ScriptProcedures() As IEnumerable(Of String)
-        Return CollectScriptsFromFileName("script").Where(Function(s) s.StartsWith("CREATE PROCEDURE", StringComparison.OrdinalIgnoreCase))
+        Return CollectScriptsFromFileName("script").Where(Function(s) s.StartsWith("CREATE PROCEDURE", StringComparison.OrdinalIgnoreCase) OrElse
+                                                              s.StartsWith("CREATE TABLE [dbo].[UploadPackets]", StringComparison.OrdinalIgnoreCase))
     End Function
 
 #End Region

@@ -24,6 +24,10 @@ Public Class SyncStatusPanelTests
             scenario.RunUntil(
                 Sub()
                     WellaBexApp.RegisterSyncException(New NotifyUserException("Login failed.", "refused") With {.ErrorCode = errorCode})
+                    ' The window inside xvfb-run's 640x480 screen, so that the pointer can be put on its status bar (a size saved
+                    ' by an earlier run may reach below the screen).
+                    scenario.Form.WindowState = FormWindowState.Normal
+                    scenario.Form.Bounds = New Rectangle(0, 0, 600, 400)
                     Dim bar = DirectCast(GetType(MainForm).GetProperty("uisbMainForm", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(scenario.Form), UIStatusBar)
                     Dim panel As UIStatusBarPanel = bar.Panels("SyncStatus")
                     ' The pointer on the panel, then the double-click there.
