@@ -89,6 +89,10 @@ namespace WellaBex
                     comMail = processor.CreateComMail();
                     IMailWrapper wrapper;
                     object mailObject = WrapAndPopulate(comMail, out wrapper, message);
+                    if (wrapper == null)
+                    {
+                        throw new InvalidOperationException("The message has no recipient that Outlook accepts");
+                    }
                     using (wrapper)
                     {
                         processor.Send(wrapper, ref mailObject, comMail, contact);
@@ -127,7 +131,8 @@ namespace WellaBex
 
         /// <summary>
         /// Fills the mail from the message (subject, body, attachments) and adds its recipients. Returns the
-        /// item to send; mailObj is its wrapper, which the caller disposes.
+        /// item to send; mailObj is its wrapper, which the caller disposes, or null when no recipient was taken
+        /// (nothing to send: a meeting request without attendees is only displayed).
         /// </summary>
         protected object WrapAndPopulate(object comMail, out IMailWrapper mailObj, EmailMessageBaseProcessor message)
         {
@@ -140,12 +145,14 @@ namespace WellaBex
                 {
                     recipients.Add(r.Key, r.Value);
                 }
-                if (!recipients.HasAny())
+                if (recipients.HasAny())
                 {
-                    throw new InvalidOperationException("The message has no recipient that Outlook accepts");
+                    recipients.ResolveAll();
+                    return comMail;
                 }
-                recipients.ResolveAll();
             }
+            mailObj.Dispose();
+            mailObj = null;
             return comMail;
         }
 

@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Threading;
 using WellaBex.Integration.Outlook.OutlookSync.DataContracts;
 using Xunit;
 
@@ -224,6 +225,25 @@ namespace WellaBex.Integration.Outlook.Tests
                 Assert.Equal("Quotation", (string)sent.Subject);
                 Assert.True((bool)sent.Sent);
                 Assert.Equal("ada@example.com", (string)sent.Recipients.Item(1).Address);
+            }
+        }
+
+        [Fact]
+        public void SendInvitesDisplaysAMeetingWithoutAttendeesInTheCalendar()
+        {
+            using (var store = new OutlookStoreFixture())
+            {
+                var worker = new OutlookWorker();
+                var meeting = new MeetingRequest { Subject = "Budget review", Location = "Room 4", Start = MeetingStart, End = MeetingStart.AddHours(1) };
+
+                // A failure is shown in a message box, which would hold the test: the display runs aside and has to end.
+                var display = new Thread(() => worker.DisplayMeetingRequest(meeting, false, false)) { IsBackground = true };
+                display.Start();
+
+                Assert.True(display.Join(TimeSpan.FromSeconds(60)), "Send Invites showed an error instead of the meeting");
+                dynamic calendar = ((dynamic)OutlookWorker.GetOutlookApp()).GetNamespace("MAPI").GetDefaultFolder(9).Items; // olFolderCalendar
+                Assert.Equal(1, (int)calendar.Count);
+                Assert.Equal("Budget review", (string)calendar.Item(1).Subject);
             }
         }
     }
