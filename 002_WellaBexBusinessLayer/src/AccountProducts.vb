@@ -140,6 +140,6 @@ Public Class AccountProducts
     End Sub
 
     Private Function GetEnumerator() As IEnumerator(Of ICharacteristic) Implements System.Collections.Generic.IEnumerable(Of ICharacteristic).GetEnumerator
-        Return Me.Cast(Of ICharacteristic)().GetEnumerator()
+        Return Items.Cast(Of ICharacteristic)().GetEnumerator()
     End Function
 End Class

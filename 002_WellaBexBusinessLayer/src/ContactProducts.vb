@@ -141,6 +141,6 @@ Implements ICharacteristicCollection
     ''' Lets the collection be enumerated as ICharacteristic for the interface.
     ''' </summary>
     Private Function GetEnumerator1() As System.Collections.Generic.IEnumerator(Of ICharacteristic) Implements System.Collections.Generic.IEnumerable(Of ICharacteristic).GetEnumerator
-        Return Me.Cast(Of ICharacteristic)().GetEnumerator()
+        Return Items.Cast(Of ICharacteristic)().GetEnumerator()
     End Function
 End Class

@@ -17,6 +17,16 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub AccountAndContactTypes2_ListTheirCharacteristics()
+        ' The Account Types #2 and Contact Types #2 pages read their lists as characteristic collections.
+        For Each list As ICharacteristicCollection In New ICharacteristicCollection() {AccountProducts.GetAccountProducts(), ContactProducts.GetContactProducts()}
+            Dim name As String = "Type " & Guid.NewGuid().ToString("N").Substring(0, 6)
+            list.AddNew(name)
+            Assert.Contains(name, list.Select(Function(c) c.Name).ToList())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub NewUser_IsSavedWithThePasswordTyped()
         Dim name As String = "clerk" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim newUser As User = Users.GetUsers().CreateNew()
