@@ -68,7 +68,7 @@ Public NotInheritable Class TDecisionCriteria
         Dim dr As ExclusiveDataReader
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_DecisionCriteriaId", decisionCriteriaId)
-            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId] FROM [DecisionCriteria] WHERE [DecisionCriteriaId]=@i_DecisionCriteriaId")
+            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId],[LastEditDate],[CreationDate] FROM [DecisionCriteria] WHERE [DecisionCriteriaId]=@i_DecisionCriteriaId")
         End Using
         Return dr
     End Function
@@ -79,7 +79,7 @@ Public NotInheritable Class TDecisionCriteria
     Public Shared Function SelectAll() As ExclusiveDataReader
         Dim dr As ExclusiveDataReader
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId] FROM [DecisionCriteria]")
+            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId],[LastEditDate],[CreationDate] FROM [DecisionCriteria]")
         End Using
         Return dr
     End Function
@@ -95,7 +95,7 @@ Public NotInheritable Class TDecisionCriteria
             ' The parameter is declared as Object, so the value goes in unconverted and a Guid or
             ' a database null can be passed.
             command.AddParameter("@i_DecisionTeamMemberId", teamMemberId)
-            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId] FROM [DecisionCriteria] WHERE [DecisionTeamMemberId]=@i_DecisionTeamMemberId")
+            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId],[LastEditDate],[CreationDate] FROM [DecisionCriteria] WHERE [DecisionTeamMemberId]=@i_DecisionTeamMemberId")
         End Using
         Return dr
     End Function
@@ -112,7 +112,7 @@ Public NotInheritable Class TDecisionCriteria
             ' Criteria are matched through their team member's opportunity. A criterion whose team
             ' member has no DecisionTeamMembers row is not returned, and IN yields each criterion
             ' at most once.
-            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId] FROM [DecisionCriteria] WHERE [DecisionTeamMemberId] IN (SELECT [DecisionTeamMemberId] " & _
+            dr = command.ExecuteReader("SELECT [DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId],[LastEditDate],[CreationDate] FROM [DecisionCriteria] WHERE [DecisionTeamMemberId] IN (SELECT [DecisionTeamMemberId] " & _
                                                                                 "FROM [DecisionTeamMembers] WHERE [OpportunityId] = @i_OpportunityId)")
         End Using
         Return dr

@@ -69,4 +69,16 @@ Public Class RecordLinkTests
 
         Assert.Contains(DecisionRoles.GetDecisionRoles().Cast(Of DecisionRole)(), Function(r) r.DecisionRole = name)
     End Sub
+
+    <Fact>
+    Public Sub DecisionCriteria_IsSavedAndReadBack()
+        Dim criteria As DecisionCriteria = DecisionCriteria.NewDecisionCriteria(Guid.NewGuid())
+        criteria.Description = "Price under budget"
+        criteria.Rank = 2
+        criteria.Save()
+
+        Dim stored As DecisionCriteria = DecisionCriteria.GetDecisionCriteria(criteria.Id)
+        Assert.Equal("Price under budget", stored.Description)
+        Assert.Equal(2, stored.Rank)
+    End Sub
 End Class
