@@ -128,7 +128,7 @@ Public NotInheritable Class TContactProducts
         Dim RowsAffected As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            ' Ordered by Name, not Order. Unlike SelectOne and SelectForContact, this also returns
+            ' Ordered by Name, not Order. Unlike SelectForContact, this also returns
             ' LastEditDate and CreationDate.
             dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled],LastEditdate,CreationDate FROM [ContactProducts] ORDER BY [Name]", CommandType.Text, RowsAffected)
         End Using
@@ -177,7 +177,7 @@ Public NotInheritable Class TContactProducts
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             CH.AddParameter("@i_ContactProductId", contactProductId)
-            dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled] FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, RowsAffected)
+            dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled],LastEditDate,CreationDate FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, RowsAffected)
         End Using
         Return dr
     End Function

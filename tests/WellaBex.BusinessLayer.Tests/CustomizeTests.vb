@@ -27,6 +27,16 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub ContactType2_IsReadBackOne()
+        ' Contact Types #2's Edit and Cancel read a saved type by its id.
+        Dim product As ContactProduct = ContactProduct.NewContactProduct(False)
+        product.Name = "Partner"
+        product.Save()
+
+        Assert.Equal("Partner", ContactProduct.GetContactProduct(product.ContactProductId).Name)
+    End Sub
+
+    <Fact>
     Public Sub NewUser_IsSavedWithThePasswordTyped()
         Dim name As String = "clerk" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim newUser As User = Users.GetUsers().CreateNew()
