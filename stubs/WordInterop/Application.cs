@@ -20,7 +20,7 @@ namespace Microsoft.Office.Interop.Word
 
         public Documents Documents { get; private set; }
 
-        public Document ActiveDocument { get; internal set; }
+        internal Document ActiveDocument { get; set; }
 
         /// <summary>Word's window shown or hidden; the stand-in has none.</summary>
         public bool Visible { get; set; }
@@ -91,11 +91,11 @@ namespace Microsoft.Office.Interop.Word
 
         internal XWPFDocument Content { get; private set; }
 
-        public Application Application { get { return application; } }
+        internal Application Application { get { return application; } }
 
-        public string Name { get; private set; }
+        internal string Name { get; private set; }
 
-        public string FullName { get; internal set; }
+        internal string FullName { get; set; }
 
         public MailMerge MailMerge { get; private set; }
 

@@ -108,15 +108,16 @@ Public Class ServerSyncTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub Attachment_UploadsAndDownloadsThroughTheServer()
-        ' Saved to the attachment buffer as the Attachments tab does, uploaded as the synchronization does; with the
-        ' local copy gone it is fetched back by id (GetAttachmentInfo, chunks, hash) and unpacked.
+    ''' <summary>
+    ''' A text file saved to the attachment buffer as the Attachments tab does and uploaded as the synchronization does;
+    ''' returns the file's path.
+    ''' </summary>
+    Private Shared Function SaveAndUploadAttachment(ByVal text As String, ByRef id As Guid) As String
         Dim login = SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True))
         Assert.True(login.LoginResult.Success, login.LoginResult.ErrorDescription)
-        Dim id As Guid = Guid.NewGuid()
+        id = Guid.NewGuid()
         Dim source As String = IO.Path.Combine(IO.Path.GetTempPath(), id.ToString("N") & ".txt")
-        IO.File.WriteAllText(source, "Minutes of the meeting " & id.ToString())
+        IO.File.WriteAllText(source, text & " " & id.ToString())
         AttachmentsHelper.Save(id, AttachmentType.VariousObject, New IO.FileInfo(source))
 
         Dim comp As ComponentModel.IComponent = Nothing
@@ -127,6 +128,14 @@ Public Class ServerSyncTests
             Assert.Equal(1, SyncHelper.UploadAttachments(client, True, failed))
         End Using
         Assert.Equal(0, failed)
+        Return source
+    End Function
+
+    <Fact>
+    Public Sub Attachment_UploadsAndDownloadsThroughTheServer()
+        ' With the local copy gone the uploaded file is fetched back by id (GetAttachmentInfo, chunks, hash) and unpacked.
+        Dim id As Guid
+        Dim source As String = SaveAndUploadAttachment("Minutes of the meeting", id)
 
         Dim path As String = AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "minutes.txt")
         Assert.Equal(IO.File.ReadAllText(source), IO.File.ReadAllText(path))
@@ -161,19 +170,8 @@ Public Class ServerSyncTests
     Public Sub Attachment_EmptyCopyLeftByAFailedDownload_IsDroppedSoTheNextTryFetchesIt()
         ' A download tried before the upload leaves an empty copy in the Z folder: opening fails on it once, then
         ' fetches the uploaded file.
-        Dim login = SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True))
-        Assert.True(login.LoginResult.Success, login.LoginResult.ErrorDescription)
-        Dim id As Guid = Guid.NewGuid()
-        Dim source As String = IO.Path.Combine(IO.Path.GetTempPath(), id.ToString("N") & ".txt")
-        IO.File.WriteAllText(source, "Agenda " & id.ToString())
-        AttachmentsHelper.Save(id, AttachmentType.VariousObject, New IO.FileInfo(source))
-        Dim comp As ComponentModel.IComponent = Nothing
-        Dim lr As Wcf.ServiceContracts.LoginResult = Nothing
-        Dim failed As Integer
-        Dim client = SyncHelper.GetServiceObject(comp, lr, ServiceManagerInitParameters.Create(True))
-        Using comp
-            Assert.Equal(1, SyncHelper.UploadAttachments(client, True, failed))
-        End Using
+        Dim id As Guid
+        Dim source As String = SaveAndUploadAttachment("Agenda", id)
         Dim zipFolder As String = IO.Path.Combine(AttachmentsHelper.GetTempFolder(), "Z")
         IO.Directory.CreateDirectory(zipFolder)
         IO.File.WriteAllBytes(IO.Path.Combine(zipFolder, AttachmentsHelper.GetTempFileName(id, AttachmentType.VariousObject)), New Byte() {})
