@@ -46,7 +46,10 @@ Public Class RelationshipsDataForm
         Me.AddBinding(Me.RelationshipDataControl1, "TargetObject", "EntityMoniker")
         ' The From combo binds to OriginalRelationshipTypeID and the To combo to
         ' RelationshipTypeID.
-        Me.AddBinding(Me.RelationshipDataControl1.cmbRelTypeFrom, "SelectedValue", "OriginalRelationshipTypeID")
+        ' With no type picked the From combo writes no type (Guid.Empty): Mono's binding writes its Nothing back on
+        ' leaving it, which a Guid refuses, holding the focus and the Cancel button.
+        Dim fromType As Binding = Me.AddBinding(Me.RelationshipDataControl1.cmbRelTypeFrom, "SelectedValue", "OriginalRelationshipTypeID")
+        If fromType IsNot Nothing Then fromType.DataSourceNullValue = Guid.Empty
         Me.AddBinding(Me.RelationshipDataControl1.cmbRelTypeTo, "SelectedValue", "RelationshipTypeID")
         Me.AddBinding(Me.RelationshipDataControl1.txtNote, "Text", "Note")
 

@@ -203,6 +203,7 @@ namespace Janus.Windows.EditControls
         private object dataSource;
         private string displayMember = "", valueMember = "";
         private bool sorted;
+        private object unpickedValue;
 
         public UIComboBox()
         {
@@ -232,13 +233,19 @@ namespace Janus.Windows.EditControls
             set => SelectedIndex = value == null ? -1 : Items.IndexOf(value);
         }
 
+        /// <summary>
+        /// The picked item's value; with none picked, the value last given that no item holds. Bound, the data source
+        /// then keeps its value while the user picks nothing, as under .NET's binding, which writes back only a changed
+        /// value (Mono's writes on every validation, and Nothing refuses to go into a Guid and holds the focus).
+        /// </summary>
         public new object SelectedValue
         {
-            get => SelectedItem?.Value;
+            get => SelectedItem != null ? SelectedItem.Value : unpickedValue;
             set
             {
                 var item = Items.FirstOrDefault(i => Equals(i.Value, value) || (i.Value != null && value != null && i.Value.ToString() == value.ToString() && i.Value.GetType() == value.GetType()));
                 SelectedIndex = item == null ? -1 : item.Index;
+                unpickedValue = item == null ? value : null;
                 // an editable combo shows a value that no item holds as its text (a combo whose list is filled later keeps it)
                 if (item == null && comboStyle != ComboStyle.DropDownList) Text = Convert.ToString(value);
             }
@@ -320,6 +327,7 @@ namespace Janus.Windows.EditControls
 
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
+            if (SelectedIndex >= 0) unpickedValue = null;
             base.OnSelectedIndexChanged(e);
             SelectedItemChanged?.Invoke(this, EventArgs.Empty);
         }

@@ -261,7 +261,9 @@ namespace Janus.Windows.GridEX.EditControls
         protected virtual void OnDropDown(EventArgs e)
         {
             var rows = DropDownList.GetRows();
-            var list = new CheckedListBox { CheckOnClick = true, BorderStyle = System.Windows.Forms.BorderStyle.None, IntegralHeight = false };
+            // The rows show in the box's font; the host keeps it (a drop-down otherwise gives its own, larger font once
+            // shown, and the list is then shorter than the rows it was sized for).
+            var list = new CheckedListBox { CheckOnClick = true, BorderStyle = System.Windows.Forms.BorderStyle.None, IntegralHeight = false, Font = Font };
             foreach (var r in rows) list.Items.Add(DropDownList.TextOf(r), checkedRows.Contains(r));
             list.Size = new Size(Math.Max(Width, DropDownList.Width > 0 ? DropDownList.Width : 0), Math.Min(Math.Max(rows.Length, 1) * list.ItemHeight + 4, 300));
             list.ItemCheck += (s, a) =>
@@ -271,7 +273,7 @@ namespace Janus.Windows.GridEX.EditControls
                 CheckedValuesChanged?.Invoke(this, EventArgs.Empty);
             };
             var drop = new ToolStripDropDown { Padding = Padding.Empty };
-            drop.Items.Add(new ToolStripControlHost(list) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = list.Size });
+            drop.Items.Add(new ToolStripControlHost(list) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = list.Size, Font = Font });
             drop.Closed += (s, a) => drop.Dispose();
             drop.Show(this, new Point(0, Height));
         }

@@ -97,8 +97,13 @@ namespace Janus.Windows.UI.Tab
             var selected = SelectedTab;
             syncing = true;
             SuspendLayout();
-            base.TabPages.Clear();
-            base.TabPages.AddRange(visible);
+            // As the real tab does, only the pages shown or hidden come or go; the others, and the focus in the current
+            // one, stay (Mono's TabControl fails when the focused current page is dropped). A hidden current page gives
+            // the selection to the first page shown.
+            var first = base.TabPages.Cast<TabPage>().FirstOrDefault(p => visible.Contains(p));
+            if (selected != null && !visible.Contains(selected) && first != null) base.SelectedTab = first;
+            foreach (var p in base.TabPages.Cast<TabPage>().Except(visible).ToArray()) base.TabPages.Remove(p);
+            for (int i = 0; i < visible.Length; i++) if (base.TabPages.IndexOf(visible[i]) != i) base.TabPages.Insert(i, visible[i]);
             if (selected != null && visible.Contains(selected)) base.SelectedTab = selected;
             ResumeLayout();
             syncing = false;
