@@ -31,7 +31,7 @@ namespace GarviZo.Clarity
 		void PostProcessBackgroundOperation();
 
 		/// <summary>
-		/// Null when no action was taken (every item was already saved, or the user cancelled).
+		/// Null when no action was taken (every item was already saved); CountOk 0 and CountError 0 when the user cancelled.
 		/// </summary>
 		DoSaveResult Result { get; }
 	}

@@ -41,6 +41,7 @@ namespace GarviZo.Clarity
 		private readonly List<string> tempFiles = new List<string>();
 		private SynchronizationContext uiContext;
 		private string ownAddress;
+		private bool userCancelled;
 
 		public SaveToClarityProviderBase(Outlook._Application outlookApplication)
 		{
@@ -136,7 +137,7 @@ namespace GarviZo.Clarity
 				countError = entries.Count - countOk;
 				errors.Add(ex.Message);
 			}
-			if (countOk == 0 && countError == 0) {
+			if (countOk == 0 && countError == 0 && !userCancelled) {
 				Result = null;
 			} else {
 				Result = new DoSaveResult {
@@ -191,8 +192,10 @@ namespace GarviZo.Clarity
 						}
 					}
 				});
-				if (!confirmed)
+				if (!confirmed) {
+					userCancelled = true;
 					return "";
+				}
 			}
 			// With no one to ask, a mail from an unknown address goes to a new contact.
 			if (contact == null)
