@@ -221,9 +221,9 @@ Public Class FieldListViewControl
                 ' LINQ tables are left unbound but still enable the control.
                 If Not BizUtils.IsLinqTable(dataSourceObj) Then
 
-                    Dim bind As System.Windows.Forms.Binding = control.DataBindings.Add(propertyName, dataSourceObj, dataMember)
-                    ' A one-way, read-only display. ReadValue fills the value at once.
-                    bind.DataSourceUpdateMode = DataSourceUpdateMode.Never
+                    ' A one-way, read-only display from the start: Mono keeps a binding whose Add failed on the control's
+                    ' Validating, and closing the window validates every control. ReadValue fills the value at once.
+                    Dim bind As System.Windows.Forms.Binding = control.DataBindings.Add(propertyName, dataSourceObj, dataMember, False, DataSourceUpdateMode.Never)
                     bind.ReadValue()
 
                 End If
