@@ -518,6 +518,9 @@ Partial Public Class DataTabsControl
         Else
             Try
                 If Not BizUtils.IsLinqTable(mDataSource) Then
+                    ' The page binds through this control's BindingContext (the list's, set after the pages were made; Mono
+                    ' keeps a child's first context), so it follows the current row.
+                    control.BindingContext = Me.BindingContext
                     Dim bind As System.Windows.Forms.Binding = control.DataBindings.Add(propertyName, mDataSource, dataMember)
                     'Disables Data Source Update Mode
                     If String.IsNullOrEmpty(dataMember) Then

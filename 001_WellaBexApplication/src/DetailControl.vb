@@ -148,6 +148,8 @@ Public Class DetailControl
             End If
             'Don't bind ITables - will lead to problems
             If Not BizUtils.IsLinqTable(mDataSource) Then
+                ' As in DataTabsControl.AddBinding: the control follows the current row of this control's BindingContext.
+                control.BindingContext = Me.BindingContext
                 bn = control.DataBindings.Add(propertyName, mDataSource, dataMember)
                 ' Edits in the control are never written back to the data source through this
                 ' binding.

@@ -11,6 +11,14 @@
     CoordTypeID_AccountShipmentAddress) as members of their groups (ObjectTypeID.CoordTypeId_AccountBillingAddressTypeId /
     CoordTypeId_AccountShippingAddressTypeId): Coords.GetCoord finds a stored address only when its type is
     a NamedObjects member of the group, so without them a saved shipping address reads back as Nothing.
+  - the user defined fields that Tools > Customize reads and saves by id (UserDefinedField.GetUserDefinedField):
+    the Account Types #1/#2 and Contact Types #1/#2 display names 21, 22, 41, 42, named as
+    UserDefinedFieldList.GetUserDefinedFieldList names them for a database that has none, and the task category
+    captions 31, 32 (ItemsEditorControl), named as the reports' columns; without a row the fetch gives an empty
+    field (id 0) whose save writes nothing;
+  - the lead statuses ObjectTypeID.GetKnownLeadStatusID names (Working, Closed, Converted; New is no row) as
+    NamedObjects of type ObjectTypeID.LeadStatusID: LeadsView takes a lead's status name from them by id, so
+    without them every lead lists as New.
   Each comment stands alone between ';' lines.
 */
 ;
@@ -31,4 +39,22 @@ INSERT INTO [ActivityTypes] ([ActivityTypeId], [Name], [Order], [Enabled], [Last
 INSERT INTO [NamedObjects] ([ID], [ObjectTypeID], [Name], [Order], [Enabled], [LastEditDate], [CreationDate]) VALUES ('454AC600-93DE-4452-961B-C678E86F92D7', '4EE88E82-0B04-48AA-B186-BA685D4AD743', 'Billing Address', 1, 1, '19000101', '19000101')
 ;
 INSERT INTO [NamedObjects] ([ID], [ObjectTypeID], [Name], [Order], [Enabled], [LastEditDate], [CreationDate]) VALUES ('0B55A52A-4FB8-4E7D-8E93-FB8E69902F90', '51DE3357-FAE5-4BAC-9634-C641DDAEDC24', 'Shipping Address', 1, 1, '19000101', '19000101')
+;
+INSERT INTO [UserDefinedFields] ([UserDefinedFieldId], [Name], [LastEditDate], [CreationDate]) VALUES (21, 'Type A1', '19000101', '19000101')
+;
+INSERT INTO [UserDefinedFields] ([UserDefinedFieldId], [Name], [LastEditDate], [CreationDate]) VALUES (22, 'Type A2', '19000101', '19000101')
+;
+INSERT INTO [UserDefinedFields] ([UserDefinedFieldId], [Name], [LastEditDate], [CreationDate]) VALUES (41, 'Type C1', '19000101', '19000101')
+;
+INSERT INTO [UserDefinedFields] ([UserDefinedFieldId], [Name], [LastEditDate], [CreationDate]) VALUES (42, 'Type C2', '19000101', '19000101')
+;
+INSERT INTO [UserDefinedFields] ([UserDefinedFieldId], [Name], [LastEditDate], [CreationDate]) VALUES (31, 'Category 1', '19000101', '19000101')
+;
+INSERT INTO [UserDefinedFields] ([UserDefinedFieldId], [Name], [LastEditDate], [CreationDate]) VALUES (32, 'Category 2', '19000101', '19000101')
+;
+INSERT INTO [NamedObjects] ([ID], [ObjectTypeID], [Name], [Order], [Enabled], [LastEditDate], [CreationDate]) VALUES ('E082E8A2-87B9-40B1-8807-0D8A49D6CADE', '5C2FA2A0-26F4-4C8B-A8F0-40130F19C9D2', 'Working', 2, 1, '19000101', '19000101')
+;
+INSERT INTO [NamedObjects] ([ID], [ObjectTypeID], [Name], [Order], [Enabled], [LastEditDate], [CreationDate]) VALUES ('6C94DB85-4148-4EB4-ADC5-8975423A0ABB', '5C2FA2A0-26F4-4C8B-A8F0-40130F19C9D2', 'Closed', 3, 1, '19000101', '19000101')
+;
+INSERT INTO [NamedObjects] ([ID], [ObjectTypeID], [Name], [Order], [Enabled], [LastEditDate], [CreationDate]) VALUES ('756CCD8D-2C2C-4B8C-8CBE-3142816E1185', '5C2FA2A0-26F4-4C8B-A8F0-40130F19C9D2', 'Converted', 4, 1, '19000101', '19000101')
 ;

@@ -297,8 +297,8 @@ Public NotInheritable Class Lead
     ''' <summary>
     ''' Converts the lead into a new contact owned by ownerId: the account comes from EnsureAccount (found
     ''' by company name or created), the contact takes the lead's name, phones, e-mail, address and custom
-    ''' field values and refers back to the lead, and the lead is bound to it (ContactID), which shows it
-    ''' as converted. The contact is saved; the lead is left for the caller to save.
+    ''' field values and refers back to the lead, and the lead is bound to it (ContactID) and takes the Converted
+    ''' status (which sets its close time). The contact is saved; the lead is left for the caller to save.
     ''' </summary>
     Public Function CreateContact(ByVal ownerId As Guid) As Contact
         Dim account As Account = EnsureAccount(ownerId)
@@ -319,6 +319,7 @@ Public NotInheritable Class Lead
         newContact.DetailDatas.Import(Me.DetailDatas)
         newContact.SaveObject()
         Me.ContactID = newContact.ContactId
+        Me.LeadStatusID = CommonData.ObjectTypeID.LeadStatusID_Converted
         Return newContact
     End Function
 
