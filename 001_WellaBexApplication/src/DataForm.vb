@@ -198,6 +198,8 @@ Partial Public Class DataForm
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        ' .NET binds the controls again when the form is made, after its user controls loaded their lists (Mono does not).
+        UpdateBindings()
         MyBase.OnLoad(e)
         FixLayout()
     End Sub

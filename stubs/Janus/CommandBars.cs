@@ -85,7 +85,8 @@ namespace Janus.Windows.UI.CommandBars
         public InheritableBoolean Checked { get => check; set { check = value; Changed(); } }
         public bool IsEnabled { get => Enabled != InheritableBoolean.False; set => Enabled = value ? InheritableBoolean.True : InheritableBoolean.False; }
         public bool IsVisible { get => Visible != InheritableBoolean.False; set => Visible = value ? InheritableBoolean.True : InheritableBoolean.False; }
-        public bool IsChecked { get => Checked == InheritableBoolean.True; set => Checked = value ? InheritableBoolean.True : InheritableBoolean.False; }
+        /// <summary>A link left at Default is checked as the manager's command is (the View menu's copy of a pane command).</summary>
+        public bool IsChecked { get => Checked == InheritableBoolean.Default && Master != this ? Master.IsChecked : Checked == InheritableBoolean.True; set => Checked = value ? InheritableBoolean.True : InheritableBoolean.False; }
 
         public object ControlValue
         {
