@@ -54,6 +54,7 @@ namespace Janus.Windows.GridEX
                 CurrentCellChanged?.Invoke(this, EventArgs.Empty);
             };
             view.HandleMade = SyncCurrent;
+            view.ValuePushed = () => { if (view.RowCount != rows.Count) ApplyView(CurrentRow?.DataRow); };
             view.ColumnHeaderMouseClick += OnHeaderClick;
             view.ColumnDisplayIndexChanged += (s, e) => { if (!building && e.Column.Tag is GridEXColumn c) { c.Position = e.Column.DisplayIndex; ColumnMoved?.Invoke(this, new ColumnActionEventArgs(c)); } };
             view.ColumnWidthChanged += (s, e) => { if (!building && e.Column.Tag is GridEXColumn c) c.Width = e.Column.Width; };
@@ -278,13 +279,16 @@ namespace Janus.Windows.GridEX
             foreach (var r in rows) FormattingRow?.Invoke(this, new RowLoadEventArgs(r));
             building = true;
             var oldCount = view.RowCount;
-            view.RowCount = 0;
-            view.RowCount = rows.Count;
+            // While the view pushes an edited value its rows and current cell stay (they catch up after it, see InnerView);
+            // a view without columns (a disposed one) holds no rows: Mono's would add a column and throw.
+            if (!view.Pushing) { view.RowCount = 0; if (view.Columns.Count > 0) view.RowCount = rows.Count; }
             building = false;
             if (oldCount != rows.Count) RowCountChanged?.Invoke(this, EventArgs.Empty);
-            var index = currentData == null ? -1 : rows.FindIndex(r => Equals(r.DataRow, currentData));
+            // A grid bound again to its list takes the list's binding position as its current row, as the real grid does.
+            var shown = currentData ?? BoundCurrent();
+            var index = rows.FindIndex(r => Equals(r.DataRow, shown));
             current = index >= 0 ? index : rows.Count > 0 ? 0 : -1;
-            SyncCurrent();
+            if (!view.Pushing) SyncCurrent();
             SyncPosition();
             view.Invalidate();
             RowsLoaded?.Invoke();
@@ -470,8 +474,17 @@ namespace Janus.Windows.GridEX
         /// current row then, as the real grid does (a folder tree shown for the first time kept its folder).</summary>
         private sealed class InnerView : DataGridView
         {
-            internal bool CreatingHandle;
-            internal Action HandleMade;
+            internal bool CreatingHandle, Pushing;
+            internal Action HandleMade, ValuePushed;
+            /// <summary>A value pushed to the list while the view commits a cell (Enter, Tab or a click moving on): Mono's view
+            /// goes on with the cell it moves to, so the rows stay until the value is in (a tab rebinding the grid then).</summary>
+            protected override void OnCellValuePushed(DataGridViewCellValueEventArgs e)
+            {
+                Pushing = true;
+                try { base.OnCellValuePushed(e); }
+                finally { Pushing = false; }
+                ValuePushed?.Invoke();
+            }
             protected override void OnHandleCreated(EventArgs e)
             {
                 CreatingHandle = true;
@@ -503,6 +516,9 @@ namespace Janus.Windows.GridEX
                 SyncPosition();
             }
         }
+
+        private object BoundCurrent() => dataSource != null && BindingContext?[dataSource, dataMember] is CurrencyManager cm
+            && cm.Position >= 0 && cm.Position < cm.Count ? cm.List[cm.Position] : null;
 
         private void SyncCurrent()
         {
@@ -603,9 +619,11 @@ namespace Janus.Windows.GridEX
         /// <summary>Adds a row of its own whose values follow the column order.</summary>
         public GridEXRow AddItem(params object[] values)
         {
-            items.Add(values);
+            // The row keeps its own copy: a caller may fill the same array for its next row.
+            var row = (object[])values.Clone();
+            items.Add(row);
             if (DataSource != items) SetDataBinding(items, ""); else Refetch();
-            return allRows.FirstOrDefault(r => r.DataRow == values);
+            return allRows.FirstOrDefault(r => r.DataRow == row);
         }
 
         public GridEXColumn ColumnFromPoint() { var p = PointToClient(Cursor.Position); return ColumnFromPoint(p.X, p.Y); }
