@@ -324,7 +324,7 @@ namespace Janus.Windows.GridEX
                     case ColumnType.CheckBox: col = new DataGridViewCheckBoxColumn(); break;
                     case ColumnType.Image: col = new DataGridViewImageColumn { ImageLayout = DataGridViewImageCellLayout.Normal }; col.DefaultCellStyle.NullValue = null; break;
                     case ColumnType.Link: col = new DataGridViewLinkColumn(); break;
-                    default: col = new DataGridViewTextBoxColumn(); break;
+                    default: col = new DataGridViewTextBoxColumn { CellTemplate = new ListCell() }; break;
                 }
                 col.Name = c.Key;
                 col.HeaderText = c.Caption ?? c.Key;
@@ -344,7 +344,8 @@ namespace Janus.Windows.GridEX
             view.Invalidate();
         }
 
-        private bool IsReadOnly(GridEXColumn c) => !c.ActAsSelector && (AllowEdit != InheritableBoolean.True || c.EditType == EditType.NoEdit || c.ColumnType == ColumnType.Image);
+        /// <summary>A grid whose AllowEdit is left at Default edits its cells, as the real grid does; False keeps them read-only.</summary>
+        private bool IsReadOnly(GridEXColumn c) => !c.ActAsSelector && (AllowEdit == InheritableBoolean.False || c.EditType == EditType.NoEdit || c.ColumnType == ColumnType.Image);
 
         internal void ColumnChanged(GridEXColumn column, bool visibility)
         {
@@ -476,6 +477,22 @@ namespace Janus.Windows.GridEX
         {
             internal bool CreatingHandle, Pushing;
             internal Action HandleMade, ValuePushed;
+            private readonly Timer clickEdit = new Timer { Interval = SystemInformation.DoubleClickTime };
+            private Point clickedCell;
+
+            internal InnerView() => clickEdit.Tick += (s, e) => { clickEdit.Stop(); if (!IsDisposed && CurrentCellAddress == clickedCell) BeginEdit(true); };
+
+            /// <summary>Mono starts the edit of the current cell at once when it is clicked again; the real grid raises DoubleClick
+            /// for a double-click there, so the edit starts once the double-click time has passed without a second click.</summary>
+            protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
+            {
+                var again = throughMouseClick && CurrentCellAddress == new Point(columnIndex, rowIndex);
+                if (!base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick && !again)) return false;
+                if (again) { clickedCell = CurrentCellAddress; clickEdit.Stop(); clickEdit.Start(); }
+                return true;
+            }
+
+            protected override void OnDoubleClick(EventArgs e) { clickEdit.Stop(); base.OnDoubleClick(e); }
             /// <summary>A value pushed to the list while the view commits a cell (Enter, Tab or a click moving on): Mono's view
             /// goes on with the cell it moves to, so the rows stay until the value is in (a tab rebinding the grid then).</summary>
             protected override void OnCellValuePushed(DataGridViewCellValueEventArgs e)
@@ -492,6 +509,29 @@ namespace Janus.Windows.GridEX
                 finally { CreatingHandle = false; }
                 HandleMade?.Invoke();
             }
+        }
+
+        /// <summary>A cell of a column whose EditType is Combo or DropDownList edits in a combo box listing the column's EditValueList
+        /// (else its ValueList), as the real grid's combo cells do; a picked item's text gives its value.</summary>
+        private sealed class ListCell : DataGridViewTextBoxCell
+        {
+            private GridEXValueListItemCollection List => OwningColumn?.Tag is GridEXColumn c && (c.EditType == Janus.Windows.GridEX.EditType.Combo || c.EditType == Janus.Windows.GridEX.EditType.DropDownList)
+                ? (c.EditValueList?.Count > 0 ? c.EditValueList : c.ValueList) : null;
+            public override Type EditType => List != null ? typeof(DataGridViewComboBoxEditingControl) : base.EditType;
+
+            public override void InitializeEditingControl(int rowIndex, object initialFormattedValue, DataGridViewCellStyle dataGridViewCellStyle)
+            {
+                if (!(DataGridView.EditingControl is ComboBox box)) { base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle); return; }
+                box.DropDownStyle = ((GridEXColumn)OwningColumn.Tag).EditType == Janus.Windows.GridEX.EditType.DropDownList ? ComboBoxStyle.DropDownList : ComboBoxStyle.DropDown;
+                box.Items.Clear();
+                box.Items.AddRange(List.Select(i => (object)i.Text).ToArray());
+                box.SelectedItem = initialFormattedValue;
+                if (box.DropDownStyle == ComboBoxStyle.DropDown) box.Text = Convert.ToString(initialFormattedValue);
+            }
+
+            public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle, TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter) =>
+                List?.FirstOrDefault(i => i.Text == Convert.ToString(formattedValue)) is GridEXValueListItem item ? item.Value
+                    : base.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter);
         }
 
         private static bool Matches(GridEXFormatCondition f, GridEXRow row) =>
