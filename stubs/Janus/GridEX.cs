@@ -408,6 +408,8 @@ namespace Janus.Windows.GridEX
         {
             var c = ColumnAt(e.ColumnIndex);
             if (c == null || e.RowIndex >= rows.Count) return;
+            // A column made NoEdit after the view's columns were made (the import wizard's field names) is not edited.
+            if (IsReadOnly(c)) { e.Cancel = true; return; }
             var args = new EditingCellEventArgs(c, rows[e.RowIndex].Cells[c].Value);
             EditingCell?.Invoke(this, args);
             e.Cancel = args.Cancel;

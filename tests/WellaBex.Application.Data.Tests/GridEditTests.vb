@@ -42,6 +42,7 @@ Public Class GridEditTests
             WellaBex.Excel.ExcelHelper.WriteDataTableToExcelFile(rows, stream, WellaBex.Excel.ExcelWorkbookFormat.Legacy2003)
         End Using
         Dim found As String = Nothing
+        Dim nameEdited As Boolean = True
 
         ' The main window the wizard takes its looks from when it loads (WellaBexApp.MainForm); made here, it also takes the
         ' notifications and the foreground context, given back after.
@@ -59,8 +60,11 @@ Public Class GridEditTests
                          Dim wizard = DataFormTests.Member(Of Wizard)(form, "wizard1")
                          wizard.Next()
                          wizard.Next()
-                         ' On the accounts' mapping page: F2 on the Account row's CRM-field cell, "Company" picked from its list.
+                         ' On the accounts' mapping page: F2 on the Account row's field name (not editable), then on its CRM-field
+                         ' cell, "Company" picked from its list.
                          Dim mapping = Table(DataFormTests.Member(Of GridEX)(form, "gridAccountMapping"))
+                         mapping.CurrentCell = mapping(0, 0)
+                         nameEdited = mapping.BeginEdit(True)
                          mapping.CurrentCell = mapping(1, 0)
                          mapping.BeginEdit(True)
                          DirectCast(mapping.EditingControl, ComboBox).SelectedItem = "Company"
@@ -82,6 +86,7 @@ Public Class GridEditTests
             File.Delete(sheet)
         End Try
 
+        Assert.False(nameEdited)
         Assert.Equal("Fabrikam Gear", found)
     End Sub
 
