@@ -476,7 +476,9 @@ Partial Public Class LeadsDevXGridView
         Try
             Select Case e.Command.Key
                 Case cmdConvertLead.Key
-                    ListActionHelper.ConvertLead()
+                    ' The list reloads, so the converted lead's row shows its new status.
+                    Dim converted As Lead = ListActionHelper.ConvertLead()
+                    If converted IsNot Nothing Then Refetch(converted)
                 Case cmdLogActivity.Key
                     ListActionHelper.LogActivity()
                 Case cmdMailMerge.Key
