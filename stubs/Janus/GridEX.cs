@@ -504,6 +504,15 @@ namespace Janus.Windows.GridEX
                 finally { Pushing = false; }
                 ValuePushed?.Invoke();
             }
+            /// <summary>A value read while the view paints may rebind the grid (a document line fills its item number on its
+            /// first read and raises a change, its tab rebinds): the rows stay until the paint is done, as while a value is pushed.</summary>
+            protected override void OnPaint(PaintEventArgs e)
+            {
+                Pushing = true;
+                try { base.OnPaint(e); }
+                finally { Pushing = false; }
+                ValuePushed?.Invoke();
+            }
             protected override void OnHandleCreated(EventArgs e)
             {
                 CreatingHandle = true;
