@@ -26,11 +26,6 @@ Public Class GridEditTests
         If err IsNot Nothing Then Throw New TargetInvocationException(err)
     End Sub
 
-    ''' <summary>The grid's own table (the inner view that takes the mouse and the keys).</summary>
-    Private Shared Function Table(ByVal grid As GridEX) As DataGridView
-        Return grid.Controls.OfType(Of DataGridView)().Single()
-    End Function
-
     <Fact>
     Public Sub ImportWizard_SheetColumnMappedByHandToTheAccount_IsImportedAsTheAccountName()
         ' A sheet whose header "Company" matches no account field.
@@ -44,15 +39,10 @@ Public Class GridEditTests
         Dim found As String = Nothing
         Dim nameEdited As Boolean = True
 
-        ' The main window the wizard takes its looks from when it loads (WellaBexApp.MainForm); made here, it also takes the
-        ' notifications and the foreground context, given back after.
-        Dim mainWindow = GetType(WellaBexApp).GetField("_mainForm", BindingFlags.NonPublic Or BindingFlags.Static)
-        Dim notifications = GCF.NotificationService
-        Dim foreground = Csla.ApplicationContext.GetForegroundContext
+        ' The wizard takes its looks from the main window when it loads (WellaBexApp.MainForm).
         Try
             OnUi(Sub()
-                     Using main As New MainForm(), form As New ImportForm()
-                         mainWindow.SetValue(Nothing, main)
+                     Using form As Form = DataFormTests.UnderMainWindow(New ImportForm())
                          form.Show()
                          Dim types = DataFormTests.Member(Of ListView)(form, "lvImportType")
                          types.Items.Cast(Of ListViewItem)().Single(Function(i) CStr(i.Tag) = "excel").Selected = True
@@ -62,7 +52,7 @@ Public Class GridEditTests
                          wizard.Next()
                          ' On the accounts' mapping page: F2 on the Account row's field name (not editable), then on its CRM-field
                          ' cell, "Company" picked from its list.
-                         Dim mapping = Table(DataFormTests.Member(Of GridEX)(form, "gridAccountMapping"))
+                         Dim mapping = DataFormTests.View(DataFormTests.Member(Of GridEX)(form, "gridAccountMapping"))
                          mapping.CurrentCell = mapping(0, 0)
                          nameEdited = mapping.BeginEdit(True)
                          mapping.CurrentCell = mapping(1, 0)
@@ -80,9 +70,6 @@ Public Class GridEditTests
                      End Using
                  End Sub)
         Finally
-            mainWindow.SetValue(Nothing, Nothing)
-            GCF.NotificationService = notifications
-            Csla.ApplicationContext.GetForegroundContext = foreground
             File.Delete(sheet)
         End Try
 
@@ -108,7 +95,7 @@ Public Class GridEditTests
                      host.Show()
                      Dim grid = DataFormTests.Member(Of GridEX)(editor, "dgvItems")
                      grid.MoveTo(grid.GetRows().Single(Function(r) CStr(r.Cells("Name").Value) = "Individual"))
-                     Dim view = Table(grid)
+                     Dim view = DataFormTests.View(grid)
                      Dim cell = view.GetCellDisplayRectangle(0, grid.Row, False)
                      Dim at As New Drawing.Point(cell.X + 5, cell.Y + 5)
                      Cursor.Position = view.PointToScreen(at)

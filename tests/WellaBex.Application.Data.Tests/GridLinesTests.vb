@@ -9,7 +9,7 @@ Imports Xunit
 Partial Public Class DataFormTests
 
     ''' <summary>The form, made while the program's main window is up (the data forms' tabs update its bindings after a change).</summary>
-    Private Shared Function UnderMainWindow(ByVal form As Form) As Form
+    Friend Shared Function UnderMainWindow(ByVal form As Form) As Form
         Dim mainForm As FieldInfo = GetType(WellaBexApp).GetField("_mainForm", BindingFlags.Static Or BindingFlags.NonPublic)
         Dim notifications = GCF.NotificationService
         Dim foreground = Csla.ApplicationContext.GetForegroundContext
@@ -25,7 +25,7 @@ Partial Public Class DataFormTests
     End Function
 
     ''' <summary>The grid's inner view, where the user clicks and types.</summary>
-    Private Shared Function View(ByVal grid As Control) As DataGridView
+    Friend Shared Function View(ByVal grid As Control) As DataGridView
         Return grid.Controls.OfType(Of DataGridView)().Single()
     End Function
 
