@@ -497,19 +497,14 @@ namespace Janus.Windows.GridEX
             protected override void OnDoubleClick(EventArgs e) { clickEdit.Stop(); base.OnDoubleClick(e); }
             /// <summary>A value pushed to the list while the view commits a cell (Enter, Tab or a click moving on): Mono's view
             /// goes on with the cell it moves to, so the rows stay until the value is in (a tab rebinding the grid then).</summary>
-            protected override void OnCellValuePushed(DataGridViewCellValueEventArgs e)
-            {
-                Pushing = true;
-                try { base.OnCellValuePushed(e); }
-                finally { Pushing = false; }
-                ValuePushed?.Invoke();
-            }
+            protected override void OnCellValuePushed(DataGridViewCellValueEventArgs e) => HoldingRows(() => base.OnCellValuePushed(e));
             /// <summary>A value read while the view paints may rebind the grid (a document line fills its item number on its
             /// first read and raises a change, its tab rebinds): the rows stay until the paint is done, as while a value is pushed.</summary>
-            protected override void OnPaint(PaintEventArgs e)
+            protected override void OnPaint(PaintEventArgs e) => HoldingRows(() => base.OnPaint(e));
+            private void HoldingRows(Action action)
             {
                 Pushing = true;
-                try { base.OnPaint(e); }
+                try { action(); }
                 finally { Pushing = false; }
                 ValuePushed?.Invoke();
             }
