@@ -96,8 +96,11 @@ namespace WellaBex.ServerStandIn
                                 AnswerJson(ctx, Query(cn, table[0], ctx.Request.QueryString));
                             return true;
                         case "POST":
-                            // POST to the controller, or to its action (activities/CreateEmail), makes the record.
-                            AnswerJson(ctx, Write(cn, table[0], table[1], Body(ctx), Guid.Empty, user));
+                            // POST to the controller, or to its action (activities/CreateEmail), makes the record; a mail
+                            // is filed as the program files one (Activity.NewActivityFromEmail): started at its date, completed.
+                            var body = Body(ctx);
+                            if ("CreateEmail".Equals(action, StringComparison.OrdinalIgnoreCase)) { object date; body.TryGetValue("CompletedDate", out date); body["StartDate"] = date; body["Status"] = "Completed"; }
+                            AnswerJson(ctx, Write(cn, table[0], table[1], body, Guid.Empty, user));
                             return true;
                         case "PUT":
                             AnswerJson(ctx, Write(cn, table[0], table[1], Body(ctx), id, user));

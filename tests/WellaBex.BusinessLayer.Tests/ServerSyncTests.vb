@@ -1,6 +1,8 @@
 Imports System.Data.SqlClient
 Imports WellaBex.BusinessLayer
 Imports WellaBex.DataLayer
+Imports WellaBex.Integration.ApiSyncClient.Factories
+Imports WellaBex.Integration.Outlook.OutlookSync
 Imports Xunit
 
 ''' <summary>
@@ -180,4 +182,41 @@ Public Class ServerSyncTests
         Dim path As String = AttachmentsHelper.GetPath(id, AttachmentType.VariousObject, False, "agenda.txt")
         Assert.Equal(IO.File.ReadAllText(source), IO.File.ReadAllText(path))
     End Sub
+
+    ''' <summary>
+    ''' A mail filed through the add-in (ApiSyncClient's activities/CreateEmail on the server) comes down with the next
+    ''' synchronization as the program files a mail itself (Activity.NewActivityFromEmail): started at its date, completed.
+    ''' </summary>
+    <Fact>
+    Public Sub MailFiledThroughTheAddin_ComesDownStartedAtItsDate()
+        Assert.True(SyncHelper.TryLogin(ConnectionManager.Instance.LocalDbInfo, ServiceManagerInitParameters.Create(True)).LoginResult.Success)
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Litware"
+        account.OwnerId = LocalDatabase.AdminId
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.LastName = "Lovelace"
+        contact.SaveObject()
+        SyncHelper.SyncInBackground()
+        GCF.ServiceMap.RegisterService(Of IServerConnectivityData)(New AddinSettings With {.BaseUri = New Uri(server.Address)}, True)
+        Dim factory As New OutlookSyncUploadActivityFactory()
+        Dim id As Guid = Guid.NewGuid(), sent As New Date(2026, 3, 4, 9, 30, 0)
+        Assert.False(factory.InsertEmail(New ActivityData With {.Id = id, .Subject = "Your quote", .CompletedDate = sent,
+            .ActivityTypeId = ActivityType.GetKnownType(ActivityKnownType.Email).ActivityTypeId}, factory.LoadContact(contact.ContactId), Nothing).HasValue)
+
+        SyncHelper.SyncInBackground()
+
+        Dim filed As Activity = Activity.GetActivity(id)
+        Assert.Equal(sent, filed.StartDate)
+        Assert.Equal("Completed", filed.Status)
+    End Sub
+
+    ''' <summary>The add-in's settings: the server stand-in's address, its database and any API key.</summary>
+    Private Class AddinSettings
+        Implements IServerConnectivityData
+        Public Property BaseUri As Uri Implements IServerConnectivityData.BaseUri
+        Public ReadOnly Property DatabaseName As String = ServerStandIn.Database Implements IServerConnectivityData.DatabaseName
+        Public ReadOnly Property ApiKey As String = "key" Implements IServerConnectivityData.ApiKey
+        Public ReadOnly Property ConnectionMode As ServerConnectionMode = ServerConnectionMode.Live Implements IServerConnectivityData.ConnectionMode
+    End Class
 End Class
