@@ -327,15 +327,14 @@ Partial Public Class DataForm
                 ' currentBindingContext is WithEvents, so this assignment moves the CurrentChanged
                 ' handler to the new data source's manager. Assigning Nothing unhooks it.
                 currentBindingContext = Me.BindingDataSourceContext
-                If mEditMode = DataFormMode.AddNew Then boundObject = TryCast(value, INotifyPropertyChanged)
+                boundObject = TryCast(value, INotifyPropertyChanged)
                 OnDataSourceChanged()
             End If
         End Set
     End Property
 
-    ' .NET's bindings to a single object follow its PropertyChanged (a new sale's totals as its lines change); Mono's do not.
-    ' Only a new object's form follows here: an edited object's Cancel undoes through the CSLA stand-in, which keeps the
-    ' row object behind the properties by reference, so the fields' old values are what give a cancelled edit back.
+    ' .NET's bindings to a single object follow its PropertyChanged (a new sale's totals as its lines change, an edited
+    ' record's fields as Cancel undoes it, before Mono's close validates them back into it); Mono's do not.
     Private WithEvents boundObject As INotifyPropertyChanged
     Private Sub boundObject_PropertyChanged(ByVal sender As Object, ByVal e As PropertyChangedEventArgs) Handles boundObject.PropertyChanged
         If IsDisposed Then Return
