@@ -246,9 +246,23 @@ namespace Janus.Windows.EditControls
                 var item = Items.FirstOrDefault(i => Equals(i.Value, value) || (i.Value != null && value != null && i.Value.ToString() == value.ToString() && i.Value.GetType() == value.GetType()));
                 SelectedIndex = item == null ? -1 : item.Index;
                 unpickedValue = item == null ? value : null;
-                // an editable combo shows a value that no item holds as its text (a combo whose list is filled later keeps it)
+                // a value that no item holds shows as the text (a combo whose list is filled later keeps it): an editable box holds it, a drop-down list's Text gives it
                 if (item == null && comboStyle != ComboStyle.DropDownList) Text = Convert.ToString(value);
             }
+        }
+
+        /// <summary>With no item picked, a drop-down list gives and draws the value that no item holds (Mono's list keeps no text of its own).</summary>
+        public override string Text
+        {
+            get => comboStyle == ComboStyle.DropDownList && SelectedIndex < 0 && unpickedValue != null ? Convert.ToString(unpickedValue) : base.Text;
+            set => base.Text = value;
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (comboStyle == ComboStyle.DropDownList && SelectedIndex < 0)
+                TextRenderer.DrawText(e.Graphics, Text, Font, new Rectangle(3, 0, Width - SystemInformation.VerticalScrollBarWidth - 4, Height), Focused ? SystemColors.HighlightText : ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
         }
 
         public new bool Sorted

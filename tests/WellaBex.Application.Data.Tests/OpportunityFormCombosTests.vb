@@ -1,0 +1,68 @@
+Imports System.ComponentModel
+Imports System.Windows.Forms
+Imports Janus.Windows.EditControls
+Imports WellaBex.Application
+Imports WellaBex.BusinessLayer
+Imports Xunit
+
+''' <summary>A saved opportunity's Sales Stage, Lead Source and Probability on its form, opened with Edit (issue 37).</summary>
+Partial Public Class DataFormTests
+
+    <Fact>
+    Public Sub SavedOpportunity_ShowsStageSourceAndProbability_KeepsThemWhenAListIsClosedUnchosen_AndSavesAnotherChosen()
+        Dim suffix As String = " " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim stage As SalesStage = SalesStage.NewSalesStage()
+        stage.Name = "Proposal" & suffix
+        stage.Probability = 60
+        stage.Enabled = True
+        stage.SaveObject()
+        Dim tradeFair As Guid = GlobalCache.Instance.GetLeadSources().EnsureIdForName("Trade Fair" & suffix)
+        Dim webForm As Guid = GlobalCache.Instance.GetLeadSources().EnsureIdForName("Web Form" & suffix)
+        GlobalCache.ClearCache()
+        Dim saved As Opportunity = Opportunity.NewOpportunity()
+        saved.Title = "Combos" & suffix
+        saved.SalesStageId = stage.SalesStageId
+        saved.LeadSourceId = webForm
+        saved.SaveObject()
+        Dim shown As String() = Nothing
+        Dim leadSource As UIComboBox = Nothing
+        ' Opened with Edit from the Opportunities folder; steps on the form's fields.
+        Dim edit As Func(Of Action(Of Control)(), Boolean) =
+            Function(steps)
+                Using bindHost As New UiBindHost()
+                    Dim opportunity As Opportunity = Opportunity.GetOpportunity(saved.OpportunityID)
+                    Return ShowDialogWithSteps(
+                        Function()
+                            Dim form As DataForm = UnderMainWindow(New OpportunitiesDataForm(DataFormMode.Edit) With {.UIBindHost = bindHost, .Text = "Opportunity"})
+                            form.DataSource = New BindingList(Of Opportunity)({opportunity})
+                            Return form
+                        End Function,
+                        steps.Select(Function(s) New Action(Of Form)(Sub(form) s(Member(Of Control)(form, "OpportunityMainDataControl1")))).
+                            Concat({Sub(form As Form) form.AcceptButton.PerformClick()}).ToArray()) = DialogResult.OK
+                End Using
+            End Function
+
+        ' Shown, then the Lead Source list opened and closed with nothing chosen.
+        Assert.True(edit({
+            Sub(fields)
+                shown = {"cmbSalesStage", "cmbLeadSource", "txtProbability"}.Select(Function(n) Member(Of Control)(fields, n).Text).ToArray()
+                leadSource = Member(Of UIComboBox)(Member(Of Control)(fields, "cmbLeadSource"), "Combo")
+                leadSource.Focus()
+                leadSource.DroppedDown = True
+            End Sub,
+            Sub(fields) leadSource.DroppedDown = False}))
+        Assert.Equal({"Proposal" & suffix, "Web Form" & suffix, "60%"}, shown)
+        Assert.Equal(stage.SalesStageId, Opportunity.GetOpportunity(saved.OpportunityID).SalesStageId)
+        Assert.Equal(webForm, Opportunity.GetOpportunity(saved.OpportunityID).LeadSourceId)
+
+        ' Another source chosen.
+        Assert.True(edit({
+            Sub(fields)
+                leadSource = Member(Of UIComboBox)(Member(Of Control)(fields, "cmbLeadSource"), "Combo")
+                leadSource.Focus()
+            End Sub,
+            Sub(fields) leadSource.SelectedItem = leadSource.Items.First(Function(i) i.Text = "Trade Fair" & suffix),
+            Sub(fields) Member(Of Control)(fields, "txtOpportunity").Focus()}))
+        Assert.Equal(tradeFair, Opportunity.GetOpportunity(saved.OpportunityID).LeadSourceId)
+    End Sub
+End Class
