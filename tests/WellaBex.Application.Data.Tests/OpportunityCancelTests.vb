@@ -10,6 +10,15 @@ Partial Public Class DataFormTests
 
     <Fact>
     Public Sub OpportunityWithTwoLines_QtyTypedAgainUnchanged_Cancel_LeavesNothingToSave()
+        CancelledQtyEdit("1", True)
+    End Sub
+
+    <Fact>
+    Public Sub OpportunityWithLinesFirstReadInItsForm_QtyChanged_Cancel_LeavesNothingToSave()
+        CancelledQtyEdit("5", False)
+    End Sub
+
+    Private Sub CancelledQtyEdit(qty As String, linesReadBefore As Boolean)
         Dim opportunity As Opportunity = Opportunity.NewOpportunity()
         opportunity.Title = "Cancelled " & Guid.NewGuid().ToString("N").Substring(0, 8)
         For Each price As Decimal In {80D, 90D}
@@ -23,7 +32,7 @@ Partial Public Class DataFormTests
         opportunity.SaveObject()
         ' Read again, with its lines read as the folder's Products & Services tab reads them.
         opportunity = Opportunity.GetOpportunity(opportunity.OpportunityID)
-        Assert.Equal(2, opportunity.Items.Count)
+        If linesReadBefore Then Assert.Equal(2, opportunity.Items.Count)
 
         Using bindHost As New UiBindHost()
             ShowDialogWithSteps(
@@ -39,7 +48,7 @@ Partial Public Class DataFormTests
                     ' The first line's Qty typed again as it stands, then Tab; then Cancel.
                     lines.CurrentCell = lines.Rows(0).Cells("RawQty")
                     lines.BeginEdit(True)
-                    lines.EditingControl.Text = "1"
+                    lines.EditingControl.Text = qty
                     GetType(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lines, {Keys.Tab})
                     form.CancelButton.PerformClick()
                 End Sub)

@@ -329,9 +329,12 @@ namespace Csla.Core
                 while (EditLevel > toLevel)
                 {
                     UndoingChanges();
-                    UndoSnapshot.Restore(this, _stateStack.Pop());
+                    // the object's own fields (its dirty flag among them) are written back after its children's undo,
+                    // so a change notice raised by a child's undo does not leave it dirty
+                    var state = _stateStack.Pop();
                     foreach (var child in UndoSnapshot.Children(this))
                         child.UndoChanges(EditLevel, false);
+                    UndoSnapshot.Restore(this, state);
                     UndoChangesComplete();
                 }
                 if (EditLevel == 0) _bindingEdit = false;

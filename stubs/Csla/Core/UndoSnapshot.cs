@@ -13,7 +13,7 @@ namespace Csla.Core
     /// Takes and restores the values of an object's instance fields (all classes of its hierarchy).
     /// Fields marked [NotUndoable] or [NonSerialized] and delegate fields (event handlers) are left out.
     /// A field declared as an undoable type (a child object or child list) is not taken: the undo operation
-    /// is passed on to the object it holds.
+    /// is passed on to the object it holds (an empty one is taken as empty).
     /// The values are kept as a serialized copy, as CSLA keeps its snapshot, so an object that the setters change
     /// in place comes back as it was. Within the copy, business objects (their undo is their own), delegates and
     /// objects of types that are not serializable stay the same objects.
@@ -64,6 +64,9 @@ namespace Csla.Core
             }
             var state = new Dictionary<FieldInfo, object>();
             for (var i = 0; i < fields.Count; i++) state[fields[i]] = values[i];
+            // a child field still empty (a list read on first use) is emptied again on undo
+            foreach (var f in GetFields(obj.GetType()))
+                if (IsChildField(f) && f.GetValue(obj) == null) state[f] = null;
             return state;
         }
 
