@@ -262,7 +262,8 @@ namespace Janus.Windows.EditControls
         {
             base.OnPaint(e);
             if (comboStyle == ComboStyle.DropDownList && SelectedIndex < 0)
-                TextRenderer.DrawText(e.Graphics, Text, Font, new Rectangle(3, 0, Width - SystemInformation.VerticalScrollBarWidth - 4, Height), Focused ? SystemColors.HighlightText : ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
+                using (var brush = new SolidBrush(Focused ? SystemColors.HighlightText : ForeColor)) // where and as Mono's list draws a picked item
+                    e.Graphics.DrawString(Text, Font, brush, new RectangleF(2, 2, Width - SystemInformation.VerticalScrollBarWidth - 4, Height - 4), new StringFormat(StringFormatFlags.LineLimit));
         }
 
         public new bool Sorted
@@ -322,6 +323,9 @@ namespace Janus.Windows.EditControls
             base.OnDropDown(e);
             if (args.Cancel) BeginInvoke((Action)(() => DroppedDown = false));
         }
+
+        /// <summary>Escape and Enter in the open list close the list only (Mono's ComboBox leaves them to the form's Cancel and Accept buttons).</summary>
+        protected override bool IsInputKey(Keys keyData) => DroppedDown && (keyData == Keys.Escape || keyData == Keys.Return) || base.IsInputKey(keyData);
 
         protected override void OnKeyPress(KeyPressEventArgs e) { if (ReadOnly) e.Handled = true; base.OnKeyPress(e); }
         protected override void OnKeyDown(KeyEventArgs e) { if (ReadOnly && e.KeyCode != Keys.Tab) e.Handled = e.SuppressKeyPress = true; base.OnKeyDown(e); }
