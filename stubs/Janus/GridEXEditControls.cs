@@ -41,7 +41,8 @@ namespace Janus.Windows.GridEX.EditControls
         public VisualStyle VisualStyle { get; set; }
     }
 
-    /// <summary>A text box holding a number: Value is a Decimal (or per NullBehavior when empty); shown in the FormatMask's format when not focused.</summary>
+    /// <summary>A text box holding a number: Value is a Decimal (or per NullBehavior when empty); shown in the FormatMask's format when not focused.
+    /// With the Percent mask Value is a fraction: 0.1 shows as "10.000 %" (10 while focused), and typed 10 gives 0.1.</summary>
     public class NumericEditBox : TextBox
     {
         private object value = 0m;
@@ -88,7 +89,7 @@ namespace Janus.Windows.GridEX.EditControls
             switch (mask)
             {
                 case NumericEditFormatMask.Currency: return d.ToString("C" + digits, CultureInfo.CurrentCulture);
-                case NumericEditFormatMask.Percent: return (d / 100m).ToString("P" + digits, CultureInfo.CurrentCulture);
+                case NumericEditFormatMask.Percent: return d.ToString("P" + digits, CultureInfo.CurrentCulture);
                 case NumericEditFormatMask.Numeric: return d.ToString("N" + digits, CultureInfo.CurrentCulture);
                 default: return decimalDigits >= 0 ? d.ToString("F" + digits, CultureInfo.CurrentCulture) : d.ToString(CultureInfo.CurrentCulture);
             }
@@ -97,7 +98,7 @@ namespace Janus.Windows.GridEX.EditControls
         private void ShowValue()
         {
             updating = true;
-            Text = Focused && value is decimal d ? d.ToString(CultureInfo.CurrentCulture) : Format();
+            Text = Focused && value is decimal d ? (mask == NumericEditFormatMask.Percent ? d * 100m : d).ToString(CultureInfo.CurrentCulture) : Format();
             updating = false;
         }
 
@@ -106,7 +107,7 @@ namespace Janus.Windows.GridEX.EditControls
             base.OnTextChanged(e);
             if (updating) return;
             var t = Text.Replace(CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol, "").Replace(CultureInfo.CurrentCulture.NumberFormat.PercentSymbol, "").Trim();
-            object v = t.Length == 0 ? EmptyValue : decimal.TryParse(t, NumberStyles.Number, CultureInfo.CurrentCulture, out var d) ? (object)d : value;
+            object v = t.Length == 0 ? EmptyValue : decimal.TryParse(t, NumberStyles.Number, CultureInfo.CurrentCulture, out var d) ? (object)(mask == NumericEditFormatMask.Percent ? d / 100m : d) : value;
             if (Equals(v, value)) return;
             value = v;
             ValueChanged?.Invoke(this, EventArgs.Empty);
