@@ -49,6 +49,7 @@ namespace Janus.Windows.GridEX.EditControls
         private NumericEditFormatMask mask = NumericEditFormatMask.GeneralNumber;
         private int decimalDigits = -1;
         private bool updating;
+        private bool editing;
 
         public NumericEditBox() { TextAlign = HorizontalAlignment.Right; ShowValue(); }
 
@@ -98,7 +99,7 @@ namespace Janus.Windows.GridEX.EditControls
         private void ShowValue()
         {
             updating = true;
-            Text = Focused && value is decimal d ? (mask == NumericEditFormatMask.Percent ? d * 100m : d).ToString(CultureInfo.CurrentCulture) : Format();
+            Text = editing && value is decimal d ? (mask == NumericEditFormatMask.Percent ? d * 100m : d).ToString(CultureInfo.CurrentCulture) : Format();
             updating = false;
         }
 
@@ -113,8 +114,9 @@ namespace Janus.Windows.GridEX.EditControls
             ValueChanged?.Invoke(this, EventArgs.Empty);
         }
 
-        protected override void OnEnter(EventArgs e) { base.OnEnter(e); ShowValue(); }
-        protected override void OnLeave(EventArgs e) { base.OnLeave(e); ShowValue(); }
+        // Mono raises Enter before the box has the focus and Leave (and the binding's write-back) while it still has it.
+        protected override void OnEnter(EventArgs e) { editing = true; base.OnEnter(e); ShowValue(); }
+        protected override void OnLeave(EventArgs e) { editing = false; base.OnLeave(e); ShowValue(); }
     }
 
     internal class ComboRow
