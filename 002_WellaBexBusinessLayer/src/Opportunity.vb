@@ -87,6 +87,7 @@ Partial Public NotInheritable Class Opportunity
         childrens.AddRange(Me.DetailDatas.OfType(Of IEditableObject))
         childrens.AddRange(Me.OptionDatas.OfType(Of IEditableObject))
         childrens.AddRange(Me.TabDatas.OfType(Of IEditableObject))
+        childrens.Add(Me.Items)
         Return childrens
     End Function
 
