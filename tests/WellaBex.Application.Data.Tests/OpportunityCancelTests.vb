@@ -42,9 +42,7 @@ Partial Public Class DataFormTests
                     Return form
                 End Function,
                 Sub(form)
-                    Dim tabs As Control = Member(Of Control)(form, "OpportunityDataTabsControl1")
-                    Dim products As Control = DirectCast(GetType(OpportunityDataTabsControl).GetField("productsDataPageControl", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(tabs), Control)
-                    Dim lines As DataGridView = View(Member(Of Control)(products, "GridEX"))
+                    Dim lines As DataGridView = View(Member(Of Control)(ProductLines(form), "GridEX"))
                     ' The first line's Qty typed again as it stands, then Tab; then Cancel.
                     lines.CurrentCell = lines.Rows(0).Cells("RawQty")
                     lines.BeginEdit(True)
