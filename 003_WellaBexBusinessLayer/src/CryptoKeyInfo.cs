@@ -133,12 +133,15 @@ namespace WellaBex.BusinessLayer
                                 {
                                     var bytes = new byte[input.Length];
                                     int read = cs.Read(bytes, 0, bytes.Length);
-                                    var output = System.Text.Encoding.UTF8.GetString(bytes, 0, read);
+                                    var output = new System.Text.UTF8Encoding(false, true).GetString(bytes, 0, read);
                                     return new KeyValuePair<T, string>(key, output);
                                 }
                             }
                         }
                         catch (CryptographicException)
+                        {
+                        }
+                        catch (ArgumentException)
                         {
                         }
                     }
