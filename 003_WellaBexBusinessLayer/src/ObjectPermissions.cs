@@ -75,12 +75,12 @@ namespace WellaBex.BusinessLayer
             // An empty array, unlike null, removes every visible user.
             if (ids == null) return; //do not make changes
 
-            // The diff is always taken against users who currently pass the Visible level,
-            // whatever level is being set.
+            // The removal diff is taken against users who currently pass the Visible level,
+            // whatever level is being set; the add diff against users who pass the level being set.
             var oldIds = UserIdsHaveAccess(AccessPermissionLevels.Visible);
 
             var toRemove = oldIds.Except(ids);
-            var toAdd = ids.Except(oldIds);
+            var toAdd = ids.Except(UserIdsHaveAccess(accessLevel));
 
             // A null argument disallows every entry this user has on the object, not only those of
             // this level.
