@@ -103,7 +103,7 @@ namespace WellaBex.BusinessLayer.Services
             {
                 foreach (DataRow row in table.Rows.Cast<DataRow>().ToArray())
                 {
-                    bool permitted = false;
+                    bool permitted = permissionsOnFields.Any(p => p.Value.PermissionRestricted == PermissionRestricted.Unrestricted);
                     foreach (KeyValuePair<DataColumn, IPermissionRestrictions> pair in perms)
                     {
                         if (!row.IsNull(pair.Key) && pair.Value.Contains((Guid)row[pair.Key]))
