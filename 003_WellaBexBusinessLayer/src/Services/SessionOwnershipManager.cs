@@ -377,7 +377,7 @@ namespace WellaBex.BusinessLayer.Services
                 default: throw new NotSupportedException();
             }
             // Along with delete or edit, one should have access to the module too:
-            bool result = HasAccessToModule(ObjectTypeID.AccountID, false, ObjectPermissions.ResolvePermissionLevels(checkLevel));
+            bool result = HasAccessToModule(moduleId, false, ObjectPermissions.ResolvePermissionLevels(checkLevel));
             return result;
         }
 
