@@ -290,10 +290,10 @@ namespace WellaBex.BusinessLayer.Services
                         c.Phone = account.CompanyPhone;
                     if (accountHq != null && (changed & ContactUpdatedFlags.Address) == ContactUpdatedFlags.Address)
                         c.Address = accountHq;
-                    // The lead is inherited from the account only when exactly Lead is forced, or
+                    // The lead is inherited from the account only when Lead is forced, or
                     // when the contact has no lead yet. Passing Lead together with other flags
-                    // does not count as forced.
-                    if (forceUpdate == ContactUpdatedFlags.Lead || !c.LeadId.HasValue)
+                    // also counts as forced.
+                    if ((forceUpdate & ContactUpdatedFlags.Lead) == ContactUpdatedFlags.Lead || !c.LeadId.HasValue)
                         if (SetLead(contact, account))
                             changed |= ContactUpdatedFlags.Lead;
                 }
