@@ -369,6 +369,10 @@ namespace WellaBex.BusinessLayer.Services.Importing
                                               accountName.FullName,
                                               _accountId));
                     }        
+                        if (!sessionSecurityManager.HasAccessToModule(ObjectTypeID.ContactID, AccessPermissionLevels.Append))
+                        {
+                            throw new UnauthorizedAccessException("No access to create new objects of type Contact");
+                        }
                         var contact = contactFactory.CreateStub(g);
                         CContact item = contact.CommonObject;
 
@@ -443,7 +447,7 @@ namespace WellaBex.BusinessLayer.Services.Importing
                     }
 
                     // A contact is created only when none was found and skipping is off. Contact
-                    // Append permission is checked only at this point.
+                    // Append permission is checked before creating it.
                     if (result == null && !ImportSkipRowsOnNoContact)
                     {
 
