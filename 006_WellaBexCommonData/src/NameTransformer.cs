@@ -120,6 +120,8 @@ namespace WellaBex.CommonData
                             Suffix = Suffix.Substring(0, maxSuffixLength).Trim();
 
                         CoreName = CoreName.Substring(0, fieldLength).Trim();
+                        if (result.Length > MetaData.UniqueFieldNameLength)
+                            result = CoreName + suffixSep + Suffix;
                     }
                 }
 
