@@ -57,9 +57,9 @@ namespace WellaBex.CommonData
             if (type == null)
                 throw new ArgumentNullException("type");
 
-            // Stores FullName, without the assembly, so ResolveObjectType can only find types in
-            // the calling assembly or mscorlib.
-            objectTypeName = type.FullName;
+            // Stores the assembly-qualified name, so ResolveObjectType can find types defined in
+            // other assemblies.
+            objectTypeName = type.AssemblyQualifiedName;
             objectTypeId = typeId;
         }
     }
