@@ -152,6 +152,11 @@ namespace WellaBex.DataLayer
 		{
 			return name.DbInfo;
 		}
+
+		private static string QuoteConnectionValue(string value)
+		{
+			return "\"" + (value ?? "").Replace("\"", "\"\"") + "\"";
+		}
 		public override bool DetachDb(DbName name)
 		{
 			ExecuteInServerContext(name, DropDbStatements, null, GetDbName(name));
@@ -165,9 +170,9 @@ namespace WellaBex.DataLayer
 			if (UseDbNameInsteadOfAttach)
 			{
 				return SqlExpressionHelper.Format("Data Source={1};Initial Catalog={0};User Id={2};Password={3};Integrated Security={4};Persist Security Info=true;",
-					db.DbInfo, SqlServerName, UseLogin, password == null ? "" : password.Plain, (UseIntegratedSecurity) ? "true" : "false");
+					db.DbInfo, SqlServerName, UseLogin, QuoteConnectionValue(password == null ? "" : password.Plain), (UseIntegratedSecurity) ? "true" : "false");
 			}
-			return SqlExpressionHelper.Format("Data Source={1}; AttachDbFilename={0};user instance={5};User Id={2};Password={3};Integrated Security={4};Persist Security Info=true;Pooling=true;Min Pool Size=1;Max Pool Size=10;", db.DbInfo, SqlServerName, UseLogin, password == null ? "" : password.Plain, (UseIntegratedSecurity) ? "true" : "false", (UserInstance) ? "true" : "false");
+			return SqlExpressionHelper.Format("Data Source={1}; AttachDbFilename={0};user instance={5};User Id={2};Password={3};Integrated Security={4};Persist Security Info=true;Pooling=true;Min Pool Size=1;Max Pool Size=10;", db.DbInfo, SqlServerName, UseLogin, QuoteConnectionValue(password == null ? "" : password.Plain), (UseIntegratedSecurity) ? "true" : "false", (UserInstance) ? "true" : "false");
 
 
 		}
