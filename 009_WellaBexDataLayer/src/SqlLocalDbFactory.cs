@@ -141,6 +141,7 @@ namespace WellaBex.DataLayer
 				// A timestamp suffix such as "WellaBex201301311530" gives a fresh instance name;
 				// the old corrupt instance is left in place.
 				preferredInstanceName = preferredInstanceNameCore + DateTime.Now.ToString("yyyyMMddHHmmss");
+				instance = null;
 				Initialize();
 				return true;
 			}
