@@ -153,10 +153,10 @@ namespace WellaBex.Excel.Reporting
             //Single contextual information.
             if (data.AdditionalData != null && data.AdditionalData.Tables.Count > 0)
             {
-                // Starts at 1 and skips sheet 0, which in Worksheet mode is still the template at
+                // In Worksheet mode sheet 0 is skipped, because it is still the template at
                 // this point. Each sheet is matched by name to a table called "Single_" plus the
                 // sheet name, so the sheet "Merge2" reads from "Single_Merge2".
-                for (var j = 1; j < wb.Worksheets.Count; j++)
+                for (var j = topLevel.MergeMode == MergeMode.Worksheet ? 1 : 0; j < wb.Worksheets.Count; j++)
                 {
                     var ws = wb.Worksheets[j];
 
@@ -442,10 +442,10 @@ namespace WellaBex.Excel.Reporting
 				{
 					var fo = cell.Formula;
 					// Only references that end in this cell's own row number are made relative;
-					// for example "=A5*B3" read on row 5 becomes "=A@row@*B3". The pattern is not
-					// anchored at a word boundary, so on row 5 the reference "A15" is also matched
-					// through its trailing "5".
-					if (fo != null) return "ExcelFormula:" + Regex.Replace(fo.ToString(), @"(?<p>\w+)" + (cell.RowIndex + 1).ToString(System.Globalization.CultureInfo.InvariantCulture), fAdd);
+					// for example "=A5*B3" read on row 5 becomes "=A@row@*B3". The row number must
+					// follow the column letters directly and end there, so on row 5 the reference
+					// "A15" is left alone.
+					if (fo != null) return "ExcelFormula:" + Regex.Replace(fo.ToString(), @"(?<p>\b[A-Za-z]+)" + (cell.RowIndex + 1).ToString(System.Globalization.CultureInfo.InvariantCulture) + @"(?!\d)", fAdd);
 					return cell.Value;
 				}
 
