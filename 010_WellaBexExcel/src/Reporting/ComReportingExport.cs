@@ -585,7 +585,7 @@ namespace WellaBex.Excel.Reporting
                 {
                     Excel.Range row = (Excel.Range)rows[i];
                     var formats = new RowFormatInfo();
-                    formats.Height = row.Height;
+                    formats.Height = Convert.ToInt32(row.Height, System.Globalization.CultureInfo.InvariantCulture);
                     retList.Add(formats);
                     Marshal.ReleaseComObject(row);
                 }
