@@ -46,17 +46,17 @@ namespace WellaBex.Excel.Reporting
             bool b;
             if (bool.TryParse(value, out b))
                 return b;
-            DateTime dt;
-            // Literals are tried in a fixed order: quoted text, bool, invariant date, int, then
-            // double, and the first that parses decides the type.
-            if (DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.NoCurrentDateDefault, out dt))
-                return dt;
             int i;
             if (int.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, out i))
                 return i;
             double d;
             if (double.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, out d))
                 return d;
+            DateTime dt;
+            // Literals are tried in a fixed order: quoted text, bool, int, double, then
+            // invariant date, and the first that parses decides the type.
+            if (DateTime.TryParse(value, CultureInfo.InvariantCulture, DateTimeStyles.NoCurrentDateDefault, out dt))
+                return dt;
 
             throw new InvalidOperationException(string.Format(CultureInfo.CurrentCulture, Resources.UnableToParse, value));
         }
@@ -124,7 +124,7 @@ namespace WellaBex.Excel.Reporting
                         }
                         sb.Append(mmm);
                     }
-                    i = j;
+                    i = (j + 1 < template.Length && template[j + 1] == '.') ? j + 1 : j;
                     result = RunMethod(currentObject, m.Value, parameters.ToArray());
                     break;
             }
