@@ -388,7 +388,7 @@ namespace WellaBex.Excel.Reporting
                             // A cell whose whole text is %name% takes the typed field value. A
                             // cell with mixed text gets the values substituted as strings further
                             // down.
-                            if (Regex.IsMatch(val, @"^%.*%$"))
+                            if (Regex.IsMatch(val, @"^%[^%]*%$"))
                             {
                                 string valueKey = val.Trim('%');
                                 // Extended fields are read from the object that matches the
@@ -413,7 +413,7 @@ namespace WellaBex.Excel.Reporting
                                 }
                                 else
                                 {
-                                    value = data[valueKey];
+                                    value = data != null ? data[valueKey] : null;
                                 }
                                 // Field values are collected even outside detail rows, so footers
                                 // and summaries can aggregate over header values too.
@@ -457,7 +457,7 @@ namespace WellaBex.Excel.Reporting
                                     value = Regex.Replace(val, @"%.+?%",
                                         m =>
                                         {
-                                            var v = data[m.Value.Trim('%')];
+                                            var v = data != null ? data[m.Value.Trim('%')] : null;
                                             return v == null ? "" : v.ToString();
                                         });
                             }
@@ -519,15 +519,17 @@ namespace WellaBex.Excel.Reporting
                         var m_ObjType = objKVP.Key;
                         // The top level looks up the object using the key fields of the first data
                         // row. Nested levels use the keys passed down from the parent.
+                        if ((objKVP.Value || !parentLevel.HasValue) && dt.Rows.Count == 0)
+                            continue;
                         object[] keys = (objKVP.Value || !parentLevel.HasValue) ? Array.ConvertAll(currentLevel.FieldKeys, s => dt.Rows[0][s]) : keyValues;
                         object obj = dataInfo.GetAssociatedObject(keys);
+                        foreach (var col in m_ObjType.Columns)
+                        {
+                            if (!keyValuesTable.Columns.Contains(col.Name))
+                                keyValuesTable.Columns.Add(col.Name, typeof(Object)).AllowDBNull = true;
+                        }
                         if (obj != null)
                         {
-                            foreach (var col in m_ObjType.Columns)
-                            {
-                                if (!keyValuesTable.Columns.Contains(col.Name))
-                                    keyValuesTable.Columns.Add(col.Name, typeof(Object)).AllowDBNull = true;
-                            }
                             // SELF and SELFADD use the object itself as the only item. Any other
                             // method name is called through reflection with "()" removed and must
                             // return an object array.
@@ -608,21 +610,25 @@ namespace WellaBex.Excel.Reporting
                     dtView.Sort = currentLevel.Sort;
 
                     DataRowView[] rows;
-                    // Rows are kept when any non-null key matches the column at the same position.
-                    // A row can be added more than once if several positions match.
+                    // Rows are kept when every non-null key matches the column at the same position.
+                    // Each row is added at most once.
                     if (keyValuesTable == null && keyValues != null && keyValues.Any(v => v != null))
                     {
                         List<DataRowView> filteredRows = new List<DataRowView>();
                         foreach (DataRowView rv in dtView)
                         {
                             var currentRow2 = rv.Row.ItemArray;
+                            bool matches = true;
                             for (int p = 0; p < keyValues.Length; p++ )
                             {
-                                if(keyValues[p]!=null && currentRow2[p]!=null
-                                && currentRow2[p].Equals(keyValues[p])) {
-                                    filteredRows.Add(rv);
+                                if(keyValues[p]!=null && (currentRow2[p]==null
+                                || !currentRow2[p].Equals(keyValues[p]))) {
+                                    matches = false;
+                                    break;
                                 }
                             }
+                            if (matches)
+                                filteredRows.Add(rv);
                         }
                         rows = filteredRows.ToArray();
                     }
@@ -632,12 +638,13 @@ namespace WellaBex.Excel.Reporting
 
                     // keyIndices marks which columns decide whether a row is a new group. If no
                     // FieldKeys are set, every column counts, so only duplicate rows are merged.
-                    bool[] keyIndices = new bool[dt.Columns.Count];
+                    DataTable keyTable = keyValuesTable ?? dt;
+                    bool[] keyIndices = new bool[keyTable.Columns.Count];
 
 
                     if (currentLevel.FieldKeys == null || !currentLevel.FieldKeys.Any())
                     {
-                        for (int i = 0; i < dt.Columns.Count; i++)
+                        for (int i = 0; i < keyTable.Columns.Count; i++)
                         {
                             keyIndices[i] = true;
                         }
@@ -646,9 +653,9 @@ namespace WellaBex.Excel.Reporting
                     {
                         foreach (string key in currentLevel.FieldKeys)
                         {
-                            if (dt.Columns.Contains(key))
+                            if (keyTable.Columns.Contains(key))
                             {
-                                keyIndices[dt.Columns[key].Ordinal] = true;
+                                keyIndices[keyTable.Columns[key].Ordinal] = true;
                             }
                             else
                             {
