@@ -83,6 +83,8 @@ namespace WellaBex.GoogleApi {
             internal set { this[PROPID_ID] = value.ToString("n"); }
         }
         private static EventCalendarDate CreateNullableDate(Google.Apis.Calendar.v3.Data.EventDateTime evt) {
+            if (evt == null)
+                return GoogleCalendarWorker.EmptyEventCalendarDate;
             if (string.IsNullOrEmpty(evt.DateTime)) {
                 return CreateNullableAllDate(evt);
             }
