@@ -171,6 +171,7 @@ namespace WellaBex.GoogleApi
 				if (!String.IsNullOrEmpty(evt.Date)) {
 					return new EventCalendarDate {
 						AllDay = DateTime.ParseExact(evt.Date, "yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture),
+						IsSet = true,
 					};
 				} else {
 					DateTime dt;
@@ -224,10 +225,10 @@ namespace WellaBex.GoogleApi
 			allEventRequest.SingleEvents = true;
 			allEventRequest.ShowDeleted = true;
 			if (dateMin != null) {
-				allEventRequest.TimeMin = FmtString(dateMin.Value, true);
+				allEventRequest.TimeMin = FmtString(dateMin.Value.ToUniversalTime(), true);
 			}
 			if (dateMax != null) {
-				allEventRequest.TimeMax = FmtString(dateMax.Value, true);
+				allEventRequest.TimeMax = FmtString(dateMax.Value.ToUniversalTime(), true);
 			}
 			HashSet<string> pageTokenCache = new HashSet<string>();
 			while (true) {
