@@ -31,7 +31,7 @@ namespace WellaBex.Integration.ApiSyncClient
             if (record != null && record.SyncIds != null)
             {
                 foreach (var syncId in record.SyncIds)
-                    if (syncId.SyncTypeRefId == remoteIdRelType && !string.IsNullOrEmpty(syncId.RemoteId))
+                    if (syncId.SyncWithId == remoteIdRelType && !string.IsNullOrEmpty(syncId.RemoteId))
                     {
                         return new ObjectRef { RemoteId = syncId.RemoteId, LastSyncUtc = syncId.LastSyncUtc };
                     }
@@ -48,8 +48,8 @@ namespace WellaBex.Integration.ApiSyncClient
 
         public void Set(Guid objectId, ObjectRef objectRef)
         {
-            // Sends a single sync-id entry for this relation type. Set writes with coreRelTypeId,
-            // while Get matches on remoteIdRelType, so the two values must be chosen to line up.
+            // Sends a single sync-id entry for this relation type. Set writes remoteIdRelType as
+            // SyncWithId, which is the field Get matches on, so the entry is found again.
             var resultState = apiReader.Put(objectId, new SyncIdRefObject
                 {
                     SyncIds = new[]
