@@ -378,7 +378,8 @@ namespace WellaBex.Integration.ApiSyncClient
                 {
                     // Each incoming field is matched by id and then by name.
                     var oField = FindExtendedField(field.FieldInfo);
-                    oField.Value = field.Value;
+                    if (oField != null)
+                        oField.Value = field.Value;
                 }
             }
         }
