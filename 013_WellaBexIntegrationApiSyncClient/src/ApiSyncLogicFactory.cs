@@ -37,8 +37,8 @@ namespace WellaBex.Integration.ApiSyncClient
         public string GetLogFolderPath()
         {
             // Candidates are tried in order and the first folder that exists or can be created
-            // wins; only IOException moves on to the next one, so any other exception from a
-            // candidate escapes to the caller.
+            // wins; only IOException or UnauthorizedAccessException moves on to the next one, so
+            // any other exception from a candidate escapes to the caller.
             foreach (string candidate in LogFoldersCandidatePaths)
             {
                 try
@@ -53,10 +53,13 @@ namespace WellaBex.Integration.ApiSyncClient
                 catch (System.IO.IOException)
                 {
                 }
+                catch (System.UnauthorizedAccessException)
+                {
+                }
             }
 
-            // Null means every candidate failed with an IOException; Create then falls back to the
-            // no-op listener.
+            // Null means every candidate failed with an IOException or UnauthorizedAccessException;
+            // Create then falls back to the no-op listener.
             return null;
         }
 
