@@ -120,6 +120,7 @@ namespace WellaBex.Integration.Outlook
 					}
 
 					Marshal.ReleaseComObject(oAttachmentsToAdd);
+					oAttachmentsToAdd = null;
 				}
 				catch (Exception ex)
 				{
