@@ -45,7 +45,7 @@ namespace WellaBex.Integration.Outlook.OutlookSync
         readonly OutlookItemBase item;
 
         /// <summary>
-        /// Shared across threads with no locking, keyed by processor type.
+        /// Shared across threads and locked on itself, keyed by processor type.
         /// </summary>
         static readonly Dictionary<Type, MappingInfo> cachedProps = new Dictionary<Type, MappingInfo>();
 
@@ -251,6 +251,7 @@ namespace WellaBex.Integration.Outlook.OutlookSync
         /// </summary>
         static MappingInfo GetMappingByType(Type t, Type fieldsType)
         {
+            lock (cachedProps)
             if (cachedProps.ContainsKey(t))
             {
                 return cachedProps[t];
@@ -264,8 +265,8 @@ namespace WellaBex.Integration.Outlook.OutlookSync
                     AdditionalMappings = new Dictionary<ItemValidateResult, HashSet<PropertyInfo>>(),
                 };
 
-                // Added to the cache before it is filled, so another caller of the same type in
-                // the meantime would get a partly built mapping.
+                // Added to the cache before it is filled; other callers wait on the lock until
+                // the mapping is complete.
                 cachedProps.Add(t, mi);
 
                 var essentialFields = from f in fieldsType.GetProperties()
