@@ -870,8 +870,8 @@ namespace WellaBex.Integration.Outlook
         [STAOperationBehavior]
         public void SendMeetingRequest(MeetingRequest rawMeeting)
         {
-            // Unlike DisplayMeetingRequest, this does not call EnsureOutlookApp; outlookApp must
-            // already be held. Every failure is shown to the user and nothing is thrown to the
+            // Like DisplayMeetingRequest, this calls EnsureOutlookApp before creating the
+            // session. Every failure is shown to the user and nothing is thrown to the
             // caller. A MailClass other than the two handled below sends nothing.
             var meetingChecked = new MeetingRequestProcessor(rawMeeting);
             try
