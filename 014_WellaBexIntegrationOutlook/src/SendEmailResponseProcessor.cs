@@ -14,8 +14,8 @@ namespace WellaBex.Integration.Outlook
 		public SendEmailResponseProcessor(SendEmailResponse data)
 		{
 			this._data = data;
-			// The local flag starts false; it is only read while ErrorCode is Unset.
-			this.ok = false;
+			// The local flag starts from the wrapped flag; it is only read while ErrorCode is Unset.
+			this.ok = data != null && data.Ok;
 		}
 
 		private static SendEmailResponse CreateResponse(SendEmailErrorCode code)
