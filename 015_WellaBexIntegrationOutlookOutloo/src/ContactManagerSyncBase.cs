@@ -198,9 +198,12 @@ namespace WellaBex.Integration.Outlook.OutlookSync
 
                 if (SyncParameters.DeleteInOutlook)
                 {
-                    // This replaces, rather than merges with, any deletions queued by AddToDelete
-                    // during Import.
-                    this.updateInfo.DeleteObjects = this.Worker.DetectObjectsToDeleteInContactManager();
+                    // This merges with any deletions queued by AddToDelete during Import.
+                    var detected = this.Worker.DetectObjectsToDeleteInContactManager();
+                    if (detected != null)
+                    {
+                        this.AddToDelete(detected.Select(d => d.ID).ToArray());
+                    }
                 }
             }
         }
