@@ -155,6 +155,12 @@ namespace WellaBex.Services
 							Directory.CreateDirectory(tempPath);
 						}
 						path = Path.Combine(tempPath, Path.GetFileName(attachment.FileName));
+						if (File.Exists(path))
+						{
+							string subDir = Path.Combine(tempPath, Path.GetRandomFileName());
+							Directory.CreateDirectory(subDir);
+							path = Path.Combine(subDir, Path.GetFileName(attachment.FileName));
+						}
 						wasWritten = true;
 						File.WriteAllBytes(path, attachment.FileBytes);
 					}
@@ -180,7 +186,7 @@ namespace WellaBex.Services
 					if (autoClearCache && keyPair.Value)
 						fileInfo.Delete();
 					else
-						fileCache.Add(ResolvePath(file), keyPair);
+						fileCache[ResolvePath(file)] = keyPair;
 				}
 			}
 		}
