@@ -5,6 +5,7 @@ using StructureMap.Graph;
 using StructureMap;
 using System;
 using System.Diagnostics;
+using System.Runtime.CompilerServices;
 
 namespace WellaBex.Services
 {
@@ -14,10 +15,23 @@ namespace WellaBex.Services
 
         /// <summary>
         /// Fallback registrations kept aside during scanning, keyed by attribute, until
-        /// ApplyFallbackTypes runs against a built container. The same attribute on a second type
-        /// replaces the earlier entry.
+        /// ApplyFallbackTypes runs against a built container. Each attribute instance is its own
+        /// entry, so an equal attribute on a second type does not replace the earlier entry.
         /// </summary>
-        private static readonly Dictionary <DefaultServiceAttribute, Type> fallbackTypes = new Dictionary <DefaultServiceAttribute, Type>();
+        private static readonly Dictionary <DefaultServiceAttribute, Type> fallbackTypes = new Dictionary <DefaultServiceAttribute, Type>(new AttributeReferenceComparer());
+
+        private sealed class AttributeReferenceComparer : IEqualityComparer<DefaultServiceAttribute>
+        {
+            public bool Equals(DefaultServiceAttribute x, DefaultServiceAttribute y)
+            {
+                return ReferenceEquals(x, y);
+            }
+
+            public int GetHashCode(DefaultServiceAttribute obj)
+            {
+                return RuntimeHelpers.GetHashCode(obj);
+            }
+        }
 
         public static void ApplyFallbackTypes(IContainer container)
         {
