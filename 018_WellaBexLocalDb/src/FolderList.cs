@@ -82,8 +82,8 @@ namespace WellaBex.LocalDb
                 s.parent = this;
             }
             base.SetItem(index, item);
-            // A replacement is reported as ItemAdded at the same index, not as ItemChanged.
-            OnListChanged(new ListChangedEventArgs(ListChangedType.ItemAdded, index));
+            // A replacement is reported as ItemChanged at the same index.
+            OnListChanged(new ListChangedEventArgs(ListChangedType.ItemChanged, index));
         }
 
         #endregion
