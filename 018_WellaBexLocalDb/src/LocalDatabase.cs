@@ -617,7 +617,7 @@ internal Dictionary<Type, XmlDataManager<TrackObject>> TrackManagers { get { ret
                 return new NullSerializer<T>();
             string folderPath = GetFullPathFromFilesFolder(folderName);
             // For example, fileName "a" becomes "a.xml" in the folder's cached path.
-            return new XmlSerializerHelper<T>(Path.Combine(folderPath, Path.ChangeExtension(fileName, "xml")));
+            return new XmlSerializerHelper<T>(Path.Combine(folderPath, fileName + ".xml"));
         }
 
         /// <summary>
