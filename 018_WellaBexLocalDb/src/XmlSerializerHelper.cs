@@ -22,12 +22,12 @@ namespace WellaBex.LocalDb
 
         public DateTime LastWriteDateUtc
         {
-            get { return _cachedInfo.LastWriteTimeUtc; }
+            get { return (_cachedInfo ?? new FileInfo(_filePath)).LastWriteTimeUtc; }
         }
 
         public DateTime CreatedUtc
         {
-            get { return _cachedInfo.CreationTimeUtc; }
+            get { return (_cachedInfo ?? new FileInfo(_filePath)).CreationTimeUtc; }
         }
 
         public XmlSerializerHelper(string filePath)
