@@ -851,7 +851,10 @@ namespace GarviZo
 
 					saveProvider.PostProcessBackgroundOperation();
 					DoSaveResult doResult = saveProvider.Result;
-					if (!string.IsNullOrEmpty(doResult.ErrorMessage)) {
+					if (doResult == null) {
+						MessageBox.Show(CurrentWindow, "Action not taken, most probably because of error or duplicate information - please check logs for details", this.AddinName,
+							MessageBoxButtons.OK, MessageBoxIcon.Warning);
+					} else if (!string.IsNullOrEmpty(doResult.ErrorMessage)) {
 						MessageBox.Show(CurrentWindow, doResult.ErrorMessage, 
 								this.AddinName,
 								MessageBoxButtons.OK, MessageBoxIcon.Error);
