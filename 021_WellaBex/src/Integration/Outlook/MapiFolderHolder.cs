@@ -106,9 +106,9 @@ namespace WellaBex.Integration.Outlook
             var startDate = restrict.DateMinUtc ?? DateTime.UtcNow.AddDays(-30d);
             var startDateLoc = startDate.ToLocalTime();
             var endDate = (restrict.DateMaxUtc ?? DateTime.UtcNow.AddDays(30d)).ToLocalTime();
-            // The "d" format keeps only the date, so both bounds are whole days in the current
-            // culture's short date form.
-            var filter = string.Format("([Start] >= '{0:d}' AND [Start] <= '{1:d}')", startDateLoc, endDate);
+            // The "d" format keeps only the date, so the start bound is a whole day in the current
+            // culture's short date form; the "g" format keeps the end bound's time as well.
+            var filter = string.Format("([Start] >= '{0:d}' AND [Start] <= '{1:g}')", startDateLoc, endDate);
             LogService.LogInformation("Applying filter on Calendar items: {0}", filter);
             // The setter releases the sorted collection before keeping the restricted one, so only
             // the restricted collection stays referenced.
