@@ -358,12 +358,13 @@ namespace WellaBex
                             // A type of 0 keeps the default recipient type that Outlook assigns.
                             if (type != 0)
                                 SetProperty(comRecipient, "Type", type);
-                            // A recipient that cannot be resolved is logged and deleted, but the
-                            // method still returns true because the Add call itself succeeded.
+                            // A recipient that cannot be resolved is logged and deleted, and the
+                            // method returns false.
                             if (!(bool)RunMethod(comRecipient, "Resolve"))
                             {
                                 GCF.LogService.Log("Cannot resolve recipient '{0}', type {1}", emailAddress, type);
                                 RunMethod(comRecipient, "Delete");
+                                return false;
                             }
                             return true;
                         }
