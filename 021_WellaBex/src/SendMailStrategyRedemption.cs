@@ -109,8 +109,8 @@ namespace WellaBex
                         emailAddress,
                         "SMTP",
                         type == 0 ? Type.Missing : (Object)type);
-                    // The recipient is released here and again in finally, so on the success path
-                    // ReleaseComObject runs twice on the same object.
+                    // The recipient is released here and the reference cleared, so finally only
+                    // releases it when an exception interrupted this block.
                     if (recipient != null)
                     {
                         if (recipient.Resolved)
@@ -124,6 +124,7 @@ namespace WellaBex
                             recipient.Delete();
                         }
                         Marshal.ReleaseComObject(recipient);
+                        recipient = null;
                     }
                 }
                 catch (Exception ex)
@@ -441,6 +442,7 @@ namespace WellaBex
                             recipient.Delete();
                         }
                         Marshal.ReleaseComObject(recipient);
+                        recipient = null;
                     }
                 }
                 catch (Exception ex)
