@@ -78,9 +78,9 @@ namespace WellaBex.WinControls
 
         public void SetStatusPercentCompleted(int percent)
         {
-            // Writes the field directly, so no Status change event is raised; 42 becomes "42%" in
+            // Goes through Status, so a Status change event is raised; 42 becomes "42%" in
             // every culture.
-            this.status = percent.ToString(CultureInfo.InvariantCulture) + "%";
+            this.Status = percent.ToString(CultureInfo.InvariantCulture) + "%";
         }
 
         public string Status
