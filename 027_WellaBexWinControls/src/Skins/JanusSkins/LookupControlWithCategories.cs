@@ -255,6 +255,11 @@ namespace WellaBex.WinControls.Skins.JanusSkins
          EventHandler eventHandler = (EventHandler)Events[EventKeyCommandTextChanged];
          if (eventHandler != null) eventHandler(this, EventArgs.Empty);
       }
+      private void chbAutoListAll_CheckedChanged(object sender, EventArgs e)
+      {
+         EventHandler eventHandler = (EventHandler)Events[EventKeyListAllChanged];
+         if (eventHandler != null) eventHandler(this, EventArgs.Empty);
+      }
 
       public IButtonControl FindButton
       {
@@ -352,6 +357,7 @@ namespace WellaBex.WinControls.Skins.JanusSkins
          this.chbAutoListAll.Text = "Auto List All";
          this.chbAutoListAll.Visible = false;
          this.chbAutoListAll.VisualStyle = Janus.Windows.UI.VisualStyle.Office2007;
+         this.chbAutoListAll.CheckedChanged += new System.EventHandler(this.chbAutoListAll_CheckedChanged);
          // 
          // btnAdvancedSearch
          // 
