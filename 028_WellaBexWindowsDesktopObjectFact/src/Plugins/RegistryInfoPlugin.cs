@@ -43,7 +43,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins
                 // The "u" format gives a sortable universal form such as 2020-01-31 14:05:00Z,
                 // without local culture effects.
                 userKey.SetValue("CurrentLoginDatetime",
-                    DateTime.Now.ToString("u", CultureInfo.InvariantCulture));
+                    DateTime.UtcNow.ToString("u", CultureInfo.InvariantCulture));
 
                 // Stores an empty string when there is no server user name, because the registry
                 // cannot store a null value.
