@@ -77,6 +77,8 @@ namespace WellaBex.Windows
 
 		private void CollectFromFolder(XmlElement rootNode, string folder, Dictionary<string, VersionedValue> dictValues)
 		{
+			if (!Directory.Exists(folder))
+				return;
 			// Each "%AppDataFolder%\WellaBex\WellaBex.Application.x.x.x.x\user.config" is candidate for migration.
 			foreach (var foldername in Directory.GetDirectories(folder, "WellaBex.Application.*"))
 			{
