@@ -87,6 +87,18 @@ namespace WellaBex.BusinessLayer.Core.Tests
         }
 
         [Fact]
+        public void OwnContact_NeedsTheContactModulesRight_NotTheAccountModules()
+        {
+            scenario.Allow(ObjectTypeID.ContactID, ObjectPermissions.PERMISSION_MODULE_VISIBLE);
+            scenario.Allow(ObjectTypeID.ContactID, ObjectPermissions.PERMISSION_MODULE_DATA_EDIT_OWN);
+            var contactId = Guid.NewGuid();
+            scenario.Restrictions.Ids.Add(contactId);
+            scenario.Objects.ContactOwner = scenario.UserId;
+
+            Assert.Equal(CheckCanPerformAttemptResult.Success, scenario.Ownership().IsOwnerOfContact(contactId, OwnershipMode.Edit));
+        }
+
+        [Fact]
         public void IsOwner_ReportsMissingModuleAccess_AndTheParentAccountCause()
         {
             var account = scenario.AddAccount(scenario.UserId);

@@ -117,7 +117,9 @@ namespace WellaBex.BusinessLayer.Core.Tests
         }
 
         public AccountOwnershipInfo GetOwnerId(IAccountRefObject account) { return Accounts[account.AccountId]; }
-        public Guid GetOwnerId(IContactRefObject contact) { return Guid.Empty; }
+        public Guid ContactOwner;
+
+        public Guid GetOwnerId(IContactRefObject contact) { return ContactOwner; }
         public Guid GetOwnerId(object source) { return Guid.Empty; }
         public IAccountRefObject GetAccountRefObject(IContactRefObject contact) { return null; }
         public IAccountRefObject GetAccountRefObject(object source) { return source as IAccountRefObject; }
