@@ -79,7 +79,7 @@ namespace WellaBex.BusinessLayer.Core.Tests
 
         public IObjectWrapper<CObjectPermission> Wrap(CObjectPermission value) { return new ObjectWrapper<CObjectPermission>(value, null); }
         public IObjectWrapper<CObjectPermission> Load(Guid id) { throw new NotSupportedException(); }
-        public IObjectWrapper<CObjectPermission> CreateStub(Guid id) { throw new NotSupportedException(); }
+        public IObjectWrapper<CObjectPermission> CreateStub(Guid id) { return Wrap(new CObjectPermission { Id = id }); }
         public ValidationResult Save(IObjectWrapper<CObjectPermission> value) { return ValidationResult.BuildSuccess(); }
         public ValidationResult Insert(IObjectWrapper<CObjectPermission> value) { Items.Add(value.CommonObject); return ValidationResult.BuildSuccess(); }
     }
