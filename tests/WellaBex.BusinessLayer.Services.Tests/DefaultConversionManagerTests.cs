@@ -127,6 +127,19 @@ namespace WellaBex.BusinessLayer.Services.Tests
         }
 
         [Fact]
+        public void SetContactAccount_WithLeadAmongTheForcedFlags_TakesTheAccountsLead()
+        {
+            var acme = new CAccount { AccountId = Guid.NewGuid(), Name = "Acme", LeadId = Guid.NewGuid() };
+            accounts.Stored[acme.AccountId] = acme;
+            var contact = new CContact { ContactId = Guid.NewGuid(), LeadId = Guid.NewGuid() };
+
+            ContactUpdatedFlags? changed = manager.SetContactAccount(new ObjectWrapper<CContact>(contact, null), acme.AccountId, ContactUpdatedFlags.All, null);
+
+            Assert.Equal(acme.LeadId, contact.LeadId);
+            Assert.Equal(ContactUpdatedFlags.Lead, changed);
+        }
+
+        [Fact]
         public void SetLead_KeepsATargetsSourceForANewLead_AndReportsChanges()
         {
             var source = Guid.NewGuid();
