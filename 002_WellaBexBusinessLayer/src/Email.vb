@@ -592,6 +592,11 @@ Public Structure SmtpMailInfo
                             End If
 
                             Dim tempFile = System.IO.Path.Combine(tempDir, System.IO.Path.GetFileName(item.FileName))
+                            If System.IO.File.Exists(tempFile) Then
+                                Dim subDir = System.IO.Path.Combine(tempDir, System.IO.Path.GetRandomFileName())
+                                System.IO.Directory.CreateDirectory(subDir)
+                                tempFile = System.IO.Path.Combine(subDir, System.IO.Path.GetFileName(item.FileName))
+                            End If
                             System.IO.File.WriteAllBytes(tempFile, item.FileBytes)
                             item.FileName = tempFile
                         End If
