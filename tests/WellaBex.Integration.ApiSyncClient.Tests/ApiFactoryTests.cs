@@ -81,6 +81,17 @@ namespace WellaBex.Integration.ApiSyncClient.Tests
         }
 
         [Fact]
+        public void RemoteIdIsReadBackWhenCoreAndRemoteRelationTypesDiffer()
+        {
+            var objectId = Guid.NewGuid();
+            var worker = new ApiRelationWorker("other-key", new Uri(Server.BaseUri, "api/contactrelations").AbsoluteUri, Guid.NewGuid(), Guid.NewGuid());
+
+            worker.Set(objectId, new ObjectRef { RemoteId = "OL-7" });
+
+            Assert.Equal("OL-7", worker.Get(objectId).RemoteId);
+        }
+
+        [Fact]
         public void PermissionsAreReadWithTheirQueryAndMapped()
         {
             var objectId = Guid.NewGuid();
