@@ -15,7 +15,7 @@ namespace WellaBex.Integration.Outlook
         public SendEmailResponseProcessor(SendEmailResponse data)
         {
             _data = data;
-            this.ok = false;
+            this.ok = data != null && data.Ok;
         }
 
         /// <summary>
