@@ -174,6 +174,25 @@ namespace GarviZo.Tests
 		}
 
 		[Fact]
+		public void FileOnSendOfAMailAlreadySavedSendsItWithANotice()
+		{
+			var factory = RegisterUploadFactory();
+			var run = new AddinScenario();
+			var mail = (MailItem)run.Outlook.CreateItem(0);
+			mail.Recipients.Add("erin@example.com");
+			mail.Subject = "Quote";
+			TagForFilingOnSend(mail, Guid.NewGuid());
+			run.Run(module => module.OnItemSend(mail), 0);
+
+			var second = new AddinScenario(true);
+			second.Run(module => module.OnItemSend(mail), 1);
+
+			Assert.Single(factory.Inserted);
+			Assert.Equal(false, second.ActionResult);
+			Assert.StartsWith("Wellabex Microsoft Office Addin: Action not taken", Assert.Single(second.Dialogs));
+		}
+
+		[Fact]
 		public void TheExplorerRibbonHidesTheOldCommandBar()
 		{
 			var run = new AddinScenario();
