@@ -209,6 +209,22 @@ namespace WellaBex.Integration.Outlook.Tests
         }
 
         [Fact]
+        public void AppointmentOnTheLastDayOfTheWindowIsFound()
+        {
+            using (var store = new OutlookStoreFixture())
+            {
+                var worker = new OutlookWorker();
+                var ctx = new OutlookSyncContextInfo { Url = store.ContextUrl };
+                var appointment = Review();
+                ObjectResponseInfo contactsResponse, appointmentsResponse;
+                Put(worker, ctx, null, new[] { appointment }, out contactsResponse, out appointmentsResponse);
+
+                var window = new RequestObjectInfo { Restrictions = new RequestObjectInfoRestrictions { DateMinUtc = DateTime.UtcNow.AddDays(-1), DateMaxUtc = MeetingStart.AddHours(1).ToUniversalTime() } };
+                Assert.Equal(appointment.Id, Assert.Single(worker.GetItems(ctx, false, null, null, window).Appointments).Id);
+            }
+        }
+
+        [Fact]
         public void SentMailIsFiledInSentItems()
         {
             using (var store = new OutlookStoreFixture())
