@@ -1,2 +1,0 @@
-Partial Public Class ContactDataTabsControl
-End Class

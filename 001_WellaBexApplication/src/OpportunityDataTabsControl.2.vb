@@ -1,2 +1,0 @@
-Partial Public Class OpportunityDataTabsControl
-End Class
