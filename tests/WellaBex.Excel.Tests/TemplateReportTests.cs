@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.IO;
+using System.Linq;
 using NPOI.HSSF.UserModel;
 using NPOI.SS.UserModel;
 using NPOI.XSSF.UserModel;
@@ -42,19 +43,23 @@ namespace WellaBex.Excel.Tests
         }
 
         /// <summary>
-        /// Row 1 is the header, row 2 repeats per data row, row 3 totals the amounts.
+        /// By default row 1 is the header, row 2 repeats per data row, row 3 totals the amounts. A
+        /// cell text that starts with "=" is written as a formula.
         /// </summary>
-        private string WriteTemplate(string extension)
+        private string WriteTemplate(string extension, string[][] cells = null, GroupLevel settings = null)
         {
             IWorkbook wb = extension == "xls" ? (IWorkbook)new HSSFWorkbook() : new XSSFWorkbook();
             ISheet sheet = wb.CreateSheet("Report");
-            string[][] cells = { new[] { "Customer", "Amount" }, new[] { "%Name%", "%Amount%" }, new[] { "Total", "[SUM(Amount)]" } };
+            cells = cells ?? new[] { new[] { "Customer", "Amount" }, new[] { "%Name%", "%Amount%" }, new[] { "Total", "[SUM(Amount)]" } };
             for (int r = 0; r < cells.Length; r++)
             {
                 IRow row = sheet.CreateRow(r);
                 for (int c = 0; c < cells[r].Length; c++)
                 {
-                    row.CreateCell(c).SetCellValue(cells[r][c]);
+                    if (cells[r][c].StartsWith("="))
+                        row.CreateCell(c).SetCellFormula(cells[r][c].Substring(1));
+                    else
+                        row.CreateCell(c).SetCellValue(cells[r][c]);
                 }
             }
             string path = Path.Combine(folder, templateName + "." + extension);
@@ -63,12 +68,27 @@ namespace WellaBex.Excel.Tests
                 wb.Write(stream);
             }
 
-            var settings = new GroupLevel { HeaderRegion = "A1:B1", ItemRepeatRegion = "A2:B2", FooterRegion = "A3:B3" };
+            settings = settings ?? new GroupLevel { HeaderRegion = "A1:B1", ItemRepeatRegion = "A2:B2", FooterRegion = "A3:B3" };
             using (var stream = File.Create(Path.Combine(folder, templateName + ".s.xml")))
             {
                 GroupLevel.XmlSerializer.Serialize(stream, settings);
             }
             return path;
+        }
+
+        /// <summary>Merges data into the template as the report command does and opens the result's sheet.</summary>
+        private ISheet MergeReport(DataTable dt, string template, Converter<object[], object> resolve = null)
+        {
+            IExcelReportingFactory factory;
+            GCF.GetService(out factory);
+            using (var data = new DataInfo { DataTable = dt, SourceTemplate = template, GetAssociatedObject = resolve })
+            {
+                resultPath = factory.Merge(data);
+            }
+            using (var stream = File.OpenRead(resultPath))
+            {
+                return WorkbookFactory.Create(stream).GetSheetAt(0);
+            }
         }
 
         [Theory]
@@ -106,6 +126,70 @@ namespace WellaBex.Excel.Tests
             Assert.Equal(49.5, sheet.GetRow(3).GetCell(1).NumericCellValue);
             Assert.Equal("Total", sheet.GetRow(4).GetCell(0).StringCellValue);
             Assert.Equal(400, sheet.GetRow(4).GetCell(1).NumericCellValue);
+        }
+
+        [Fact]
+        public void CellWithTwoFieldsGetsBothValues()
+        {
+            var dt = new DataTable("Contacts");
+            dt.Columns.Add("First", typeof(string));
+            dt.Columns.Add("Last", typeof(string));
+            dt.Rows.Add("Anna", "Berg");
+            var settings = new GroupLevel { ItemRepeatRegion = "A1:A1" };
+
+            ISheet sheet = MergeReport(dt, WriteTemplate("xls", new[] { new[] { "%First% %Last%" } }, settings));
+
+            Assert.Equal("Anna Berg", sheet.GetRow(0).GetCell(0).StringCellValue);
+        }
+
+        [Fact]
+        public void ItemRowFormulaKeepsReferenceToOtherRowEndingInTheSameDigit()
+        {
+            var dt = new DataTable("Sales");
+            dt.Columns.Add("Amount", typeof(decimal));
+            dt.Rows.Add(100m);
+            dt.Rows.Add(250m);
+            var settings = new GroupLevel { ItemRepeatRegion = "A2:B2" };
+
+            ISheet sheet = MergeReport(dt, WriteTemplate("xls", new[] { new[] { "Amount", "Net" }, new[] { "%Amount%", "=A2*$E$12" } }, settings));
+
+            Assert.Equal("A3*$E$12", sheet.GetRow(2).GetCell(1).CellFormula);
+        }
+
+        [Fact]
+        public void ThreeLevelGroupsListOnlyTheirOwnRows()
+        {
+            var dt = new DataTable("Contacts");
+            dt.Columns.Add("Region", typeof(string));
+            dt.Columns.Add("Account", typeof(string));
+            dt.Columns.Add("Contact", typeof(string));
+            dt.Rows.Add("North", "Acme", "Ann");
+            dt.Rows.Add("North", "Acme", "Bob");
+            dt.Rows.Add("North", "Beta", "Cid");
+            var contacts = new GroupLevel { FieldKeys = new[] { "Contact" }, ItemRepeatRegion = "A3:C3" };
+            var accounts = new GroupLevel { FieldKeys = new[] { "Account" }, ItemRepeatRegion = "A2:C2", NestedLevels = new[] { new ChildGroupLevel { Child = contacts } } };
+            var settings = new GroupLevel { FieldKeys = new[] { "Region" }, ItemRepeatRegion = "A1:C1", NestedLevels = new[] { new ChildGroupLevel { Child = accounts } } };
+            string[][] cells = { new[] { "%Region%", "", "" }, new[] { "", "%Account%", "" }, new[] { "", "", "%Contact%" } };
+
+            ISheet sheet = MergeReport(dt, WriteTemplate("xls", cells, settings));
+
+            var listed = Enumerable.Range(0, sheet.LastRowNum + 1).SelectMany(r => sheet.GetRow(r).Cells).Select(c => c.StringCellValue);
+            Assert.Equal("North Acme Ann Bob Beta Cid", string.Join(" ", listed.Where(v => v != "")));
+        }
+
+        [Fact]
+        public void ObjectColumnCallsMethodWithDecimalArgumentAndReadsPropertyOfResult()
+        {
+            var dt = new DataTable("Tasks");
+            dt.Columns.Add("Name", typeof(string));
+            dt.Rows.Add("Call Anna");
+            var due = new ObjectSource { Method = "SELF", Columns = new[] { new ObjectColumn { Name = "DueDay", Source = "AddDays(1.5).Day" } } };
+            var settings = new GroupLevel { FieldKeys = new[] { "Name" }, ItemRepeatRegion = "A1:B1", FillByObject = new[] { due } };
+
+            ISheet sheet = MergeReport(dt, WriteTemplate("xls", new[] { new[] { "%Name%", "%DueDay%" } }, settings),
+                keys => new DateTime(2026, 3, 10));
+
+            Assert.Equal(11, sheet.GetRow(0).GetCell(1).NumericCellValue);
         }
     }
 }
