@@ -127,6 +127,16 @@ namespace WellaBex.GoogleApi.Tests {
         }
 
         [Fact]
+        public void GetAppointments_TakesBoundsOfUnspecifiedKindAsLocalTime() {
+            AddCalendar("Work");
+            Assert.True(worker.Preauthenticate());
+            var created = worker.Save(NewMeeting("Call Mr Smith", 9), null);
+            var from = new DateTime(Day.Year, Day.Month, Day.Day);
+
+            Assert.Equal(created.Id, worker.GetAppointments(from, from.AddDays(1)).Single().Id);
+        }
+
+        [Fact]
         public void GetAppointments_ReadsEveryPage() {
             AddCalendar("Work");
             Assert.True(worker.Preauthenticate());
