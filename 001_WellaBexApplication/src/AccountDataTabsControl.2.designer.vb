@@ -1,5 +1,0 @@
-Partial Class AccountDataTabsControl
-    Inherits DataTabsControl
-
-
-End Class

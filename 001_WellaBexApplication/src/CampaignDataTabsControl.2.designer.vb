@@ -1,4 +1,0 @@
-Partial Class CampaignDataTabsControl
-    Inherits DataTabsControl
-
-End Class

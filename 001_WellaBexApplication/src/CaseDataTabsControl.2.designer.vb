@@ -1,4 +1,0 @@
-Partial Class CaseDataTabsControl
-    Inherits DataTabsControl
-
-End Class

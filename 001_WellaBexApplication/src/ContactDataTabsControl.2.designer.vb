@@ -1,4 +1,0 @@
-Partial Class ContactDataTabsControl
-    Inherits DataTabsControl
-
-End Class

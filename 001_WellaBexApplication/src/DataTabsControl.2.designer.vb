@@ -1,5 +1,0 @@
-Partial Class DataTabsControl
-    Inherits SafeUserControl
-
-
-End Class

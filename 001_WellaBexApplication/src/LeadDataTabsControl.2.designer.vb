@@ -1,4 +1,0 @@
-Partial Class LeadDataTabsControl
-    Inherits DataTabsControl
-
-End Class

@@ -1,4 +1,0 @@
-Partial Class OpportunityDataTabsControl
-    Inherits DataTabsControl
-
-End Class

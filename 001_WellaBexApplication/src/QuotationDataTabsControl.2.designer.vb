@@ -1,4 +1,0 @@
-Partial Class QuotationDataTabsControl
-    Inherits DataTabsControl
-
-End Class
