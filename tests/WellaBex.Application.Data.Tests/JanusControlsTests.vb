@@ -5,7 +5,7 @@ Imports WellaBex.Application
 Imports WellaBex.BusinessLayer
 Imports Xunit
 
-''' <summary>The data forms' tab menu, checked type combo and Reports To combo, used as a user does (issue 32).</summary>
+''' <summary>The data forms' tab menu, checked type combo and Reports To combo, used as a user does.</summary>
 Partial Public Class DataFormTests
 
     ''' <summary>Sees the check boxes of a drop-down list by the messages its window gets.</summary>

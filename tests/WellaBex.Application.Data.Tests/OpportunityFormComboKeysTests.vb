@@ -5,7 +5,7 @@ Imports WellaBex.Application
 Imports WellaBex.BusinessLayer
 Imports Xunit
 
-''' <summary>Escape and Enter in an open list of the opportunity form (near issue 37).</summary>
+''' <summary>Escape and Enter in an open list of the opportunity form.</summary>
 Partial Public Class DataFormTests
 
     <Fact>

@@ -5,7 +5,7 @@ Imports WellaBex.Application
 Imports WellaBex.BusinessLayer
 Imports Xunit
 
-''' <summary>A saved opportunity's Sales Stage, Lead Source and Probability on its form, opened with Edit (issue 37).</summary>
+''' <summary>A saved opportunity's Sales Stage, Lead Source and Probability on its form, opened with Edit.</summary>
 Partial Public Class DataFormTests
 
     <Fact>
