@@ -184,7 +184,7 @@ Partial Public Class AddressBoxGeneric
                 bClearStateAndProvince = True
             End If
             If bClearStateAndProvince Then
-                'Force any bindings to update from the controls to prevent #698 pattern, only those related to country
+                'Force any bindings to update from the controls, only those related to country
                 For index As Integer = 0 To CountrySelector.DataBindings.Count - 1
                     ' Bindings are written in order: country first, then the cleared province,
                     ' then this control's own bindings.
@@ -194,7 +194,7 @@ Partial Public Class AddressBoxGeneric
                 ' Both code and text are cleared, since free text could otherwise remain.
                 cmbProvince.SelectedCode = ""
                 cmbProvince.Text = ""
-                'Force any bindings to update from the controls to prevent #698 pattern, only those related to state
+                'Force any bindings to update from the controls, only those related to state
 
                 For index As Integer = 0 To cmbProvince.DataBindings.Count - 1
                     cmbProvince.DataBindings.Item(index).WriteValue()

@@ -87,7 +87,7 @@ Partial Public Class FieldListEditControl
                     mDataSource.GetItem(DirectCast(field, CommonData.ICustomFieldRef).FieldId)
 
                 If fieldValue Is Nothing Then
-                    'this code is only to fix ticket 1997... this needs refactoring.
+                    'this code is only a fix for fields missing from the descriptors... this needs refactoring.
                     'Might need to recreate the whole code.
                     'this code assumes that all the fields will exist in the descriptors collection and
                     'that is not always true.

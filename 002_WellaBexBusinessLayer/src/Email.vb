@@ -50,7 +50,7 @@ Partial Public Class EmailContactsModule
                                              ByVal images As DataContracts.FileData(),
                                              Optional ByVal senderAddress As String = "") As MailMessage
 
-        ' BUG 674: Email address validation
+        ' Email address validation
 
         If String.IsNullOrEmpty(senderAddress) Then
             ' The sender is chosen in this order: the explicit address, then the current
@@ -107,7 +107,7 @@ Partial Public Class EmailContactsModule
 
                 Try
 
-                    ' Issue #780 - exception when trying to open a zero byte file
+                    ' Opening a zero byte file can throw, so each image is tried on its own
 
                     Dim imageId As String = Nothing
                     Dim imageContent As Stream = Nothing
@@ -170,7 +170,7 @@ Partial Public Class EmailContactsModule
 
         End If
 
-        'BUG 321: Email messages should contain formatted message body and html only
+        'Email messages should contain formatted message body and html only
         Dim alt As AlternateView = System.Net.Mail.AlternateView.CreateAlternateViewFromString(htmlBody, New System.Net.Mime.ContentType("text/html"))
         ' Linked resources must sit in the same view as the HTML that references their cid, or
         ' the images do not display inline.
@@ -396,7 +396,7 @@ Partial Public Class EmailContactsModule
                     data.Images = (From x In Images Select New DataContracts.FileData(x)).ToArray
                 End If
 
-                'BUG 321: Email messages should contain formatted message body and html only
+                'Email messages should contain formatted message body and html only
                 data.HtmlBody = ProcessTemplate(BodyTemplate, obj, True)
                 data.PlainBody = ProcessTemplate(BodyTemplateText, obj, False)
 
