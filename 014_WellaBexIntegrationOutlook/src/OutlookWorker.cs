@@ -214,11 +214,11 @@ namespace WellaBex.Integration.Outlook
                     if (knownDeletedFolders == null)
                     {
                         knownDeletedFolders = new HashSet<string>();
-                        object tstp = RunMethod(ns, "GetDefaultFolder", DELETE_ITEMS_FOLDERID);
-                        if (tstp != null)
+                        object deletedItemsFolder = RunMethod(ns, "GetDefaultFolder", DELETE_ITEMS_FOLDERID);
+                        if (deletedItemsFolder != null)
                         {
-                            knownDeletedFolders.Add((string)GetProperty(tstp, "EntryID"));
-                            Marshal.ReleaseComObject(tstp);
+                            knownDeletedFolders.Add((string)GetProperty(deletedItemsFolder, "EntryID"));
+                            Marshal.ReleaseComObject(deletedItemsFolder);
                         }
                     }
                     CollectEntries(pFold, all);
@@ -525,12 +525,12 @@ namespace WellaBex.Integration.Outlook
             try
             {
                 html = (string)GetProperty(mailItem, "HTMLBody");
-                using (SendMailStrategyInlineSession tst = new SendMailStrategyInlineSession())
+                using (SendMailStrategyInlineSession inlineSession = new SendMailStrategyInlineSession())
                 {
-                    tst.Init(GetMapiSession());
-                    tst.OutlookApp = outlookApp;
-                    using (var tstmail = tst.WrapMail(mailItem, MailClass.MailItem))
-                    using (AttachmentsExplorer res = new AttachmentsExplorer(tstmail))
+                    inlineSession.Init(GetMapiSession());
+                    inlineSession.OutlookApp = outlookApp;
+                    using (var wrappedMail = inlineSession.WrapMail(mailItem, MailClass.MailItem))
+                    using (AttachmentsExplorer res = new AttachmentsExplorer(wrappedMail))
                     {
                         // Each match is a whole <img> tag. The src group covers "cid:name@host"
                         // and the cid group only "name", which is looked up by attachment file
@@ -674,15 +674,15 @@ namespace WellaBex.Integration.Outlook
             {
                 RunMethod(outlookNamespace, "SendAndReceive", true);
             }
-            Redemption.IMAPIUtils tststst = Redemption.RedemptionLoader.new_MAPIUtils();
+            Redemption.IMAPIUtils mapiUtils = Redemption.RedemptionLoader.new_MAPIUtils();
             try
             {
-                tststst.DeliverNow(0, 0);
+                mapiUtils.DeliverNow(0, 0);
                 LogService.LogInformation("DeliverNow executed successfully");
             }
             finally
             {
-                Marshal.ReleaseComObject(tststst);
+                Marshal.ReleaseComObject(mapiUtils);
             }
         }
         [STAOperationBehavior]
@@ -798,9 +798,9 @@ namespace WellaBex.Integration.Outlook
             {
                 if (useRedemption && allowThirdParties)
                 {
-                    var tst111 = new SendMailStrategyRedemption();
-                    tst111.Init(GetMapiSession());
-                    thirdParty = tst111;
+                    var redemptionStrategy = new SendMailStrategyRedemption();
+                    redemptionStrategy.Init(GetMapiSession());
+                    thirdParty = redemptionStrategy;
                 }
             }
             catch (Exception ex)
@@ -819,10 +819,10 @@ namespace WellaBex.Integration.Outlook
             // Without it, both strategies are yielded, Redemption first.
             if (!firstOnly || thirdParty == null)
             {
-                var tst112 = new SendMailStrategyInlineSession();
-                tst112.Init(GetMapiSession());
-                OnStrategyCreated(tst112);
-                yield return tst112;
+                var inlineStrategy = new SendMailStrategyInlineSession();
+                inlineStrategy.Init(GetMapiSession());
+                OnStrategyCreated(inlineStrategy);
+                yield return inlineStrategy;
             }
         }
 
@@ -1266,11 +1266,11 @@ namespace WellaBex.Integration.Outlook
                             // The property holds "recipient\rtag", split at the first carriage
                             // return. Without one, the whole value is the recipient and Tag stays
                             // unset. An unreadable value ends this block through the outer catch.
-                            var tst = to.Split(new[] { '\r' }, 2);
-                            if (tst.Length == 2)
+                            var parts = to.Split(new[] { '\r' }, 2);
+                            if (parts.Length == 2)
                             {
-                                to = tst[0];
-                                info.Tag = tst[1];
+                                to = parts[0];
+                                info.Tag = parts[1];
                             }
                         }
                     }
@@ -2029,14 +2029,14 @@ namespace WellaBex.Integration.Outlook
                             // Sensitivity value counts as public.
                             if (outlook.Appointments != null)
                             {
-                                foreach (var tstap in outlook.Appointments)
+                                foreach (var appointment in outlook.Appointments)
                                 {
-                                    if (tstap.Sensitivity.GetValueOrDefault(Sensitivity.Normal) != Sensitivity.Normal)
+                                    if (appointment.Sensitivity.GetValueOrDefault(Sensitivity.Normal) != Sensitivity.Normal)
                                     {
-                                        tstap.Body = "(unavailable)";
-                                        tstap.Subject = "(unavailable)";
-                                        tstap.Location = "(unavailable)";
-                                        tstap.Recipients = new EmailRecipientInfo[] { };
+                                        appointment.Body = "(unavailable)";
+                                        appointment.Subject = "(unavailable)";
+                                        appointment.Location = "(unavailable)";
+                                        appointment.Recipients = new EmailRecipientInfo[] { };
                                     }
                                 }
                             }
@@ -2208,20 +2208,20 @@ namespace WellaBex.Integration.Outlook
                 {
                     eman = null;
                 }
-                object tst = RunMethod(outlookApp, "GetNamespace", "MAPI");
+                object mapiNamespace = RunMethod(outlookApp, "GetNamespace", "MAPI");
                 var syncContext = new OutlookSyncContext(outlookApp);
 
                 using (ISendMailStrategy strategy = CreateMailStrategy())
                 {
 
-                    UpdateItems<OutlookContactInfo, OutlookContactInfoProcessor, _ContactItem>(tst, syncContext, strategy, MapiFolderType.Contact, MapiItemType.olContactItem, settings.ContactFolder,
+                    UpdateItems<OutlookContactInfo, OutlookContactInfoProcessor, _ContactItem>(mapiNamespace, syncContext, strategy, MapiFolderType.Contact, MapiItemType.olContactItem, settings.ContactFolder,
                         ctx, contacts, updateContacts, ref responseContacts, contactCache, settings, contacts.Restrictions, c => new OutlookContactInfoProcessor(c), ItemValidateResult.MustSkip);
-                    UpdateItems<OutlookTaskInfo, OutlookTaskInfoProcessor, _TaskItem>(tst, syncContext, strategy, MapiFolderType.Task, MapiItemType.olTaskItem, settings.TaskFolder,
+                    UpdateItems<OutlookTaskInfo, OutlookTaskInfoProcessor, _TaskItem>(mapiNamespace, syncContext, strategy, MapiFolderType.Task, MapiItemType.olTaskItem, settings.TaskFolder,
                         ctx, tasks, updateTasks, ref responseTasks, taskCache, settings, tasks.Restrictions, t => new OutlookTaskInfoProcessor(t), ItemValidateResult.TimeOnly);
-                    UpdateItems<OutlookAppointmentInfo, OutlookAppointmentInfoProcessor, _AppointmentItem>(tst, syncContext, strategy, MapiFolderType.Appointment, MapiItemType.olAppointmentItem, settings.AppointmentFolder,
+                    UpdateItems<OutlookAppointmentInfo, OutlookAppointmentInfoProcessor, _AppointmentItem>(mapiNamespace, syncContext, strategy, MapiFolderType.Appointment, MapiItemType.olAppointmentItem, settings.AppointmentFolder,
                         ctx, appointments, updateAppointments, ref responseAppointments, appointmentCache, settings, appointments.Restrictions, a => new OutlookAppointmentInfoProcessor(a), ItemValidateResult.TimeOnly);
                 }
-                Marshal.ReleaseComObject(tst);
+                Marshal.ReleaseComObject(mapiNamespace);
             }
             catch (Exception ex)
             {
@@ -2486,10 +2486,10 @@ namespace WellaBex.Integration.Outlook
                     {
                         object comObject = null;
                         //check stored items first
-                        var tst1 = mgr.Load(matchingObject.Id);
-                        if (tst1 != null)
+                        var stored = mgr.Load(matchingObject.Id);
+                        if (stored != null)
                         {
-                            T infoBase = wrapper(tst1);
+                            T infoBase = wrapper(stored);
                             comObject = infoBase.Deserialize(ns);
                         }
                         if (comObject == null)
