@@ -275,7 +275,7 @@ Public NotInheritable Class BWorker
     rwLock.EnterWriteLock()
 
     Dim elType As Type = el.WorkerBatchType
-    Dim noAdd As Boolean = True
+    Dim mustAdd As Boolean = True
 
     If elType IsNot Nothing Then
       Dim elList As List(Of Guid)
@@ -284,18 +284,18 @@ Public NotInheritable Class BWorker
 
         For Each id In elList
           If queueEls.ContainsKey(id) Then
-            For Each luel In queueEls(id)
-              Dim lustoredBatch As BWorkerBatch = TryCast(luel, BWorkerBatch)
-              If lustoredBatch IsNot Nothing _
-                  AndAlso lustoredBatch.TryAccept(el) Then
+            For Each queuedEl In queueEls(id)
+              Dim queuedBatch As BWorkerBatch = TryCast(queuedEl, BWorkerBatch)
+              If queuedBatch IsNot Nothing _
+                  AndAlso queuedBatch.TryAccept(el) Then
                 ' Absorbed by a queued batch, so el is not stored separately.
-                noAdd = False
+                mustAdd = False
                 Exit For
               End If
             Next
           End If
 
-          If Not noAdd Then Exit For
+          If Not mustAdd Then Exit For
         Next
 
       Else
@@ -303,7 +303,7 @@ Public NotInheritable Class BWorker
         queueBatches.Add(elType, elList)
       End If
 
-      If noAdd Then
+      If mustAdd Then
         Dim elBatch As BWorkerBatch = el.CreateWorkerBatch
         If elBatch IsNot Nothing Then
           ' The new batch is queued in place of the element and indexed under its type.
@@ -314,7 +314,7 @@ Public NotInheritable Class BWorker
     End If
 
     Dim id2 As Guid = el.CoreObjectRef
-    If noAdd Then
+    If mustAdd Then
       If queueEls.ContainsKey(id2) Then
         ' Same CoreObjectRef: runs after the elements already queued for it.
         queueEls(id2).Add(el)
