@@ -451,12 +451,12 @@ Partial Public Class GridDevXViewBase
             Return
         End If
 
-        Dim zzzz = SelectedItems
-        If zzzz.Length = 0 Then Return
+        Dim toDelete = SelectedItems
+        If toDelete.Length = 0 Then Return
 
         Dim msg As String
         ' The question is worded for one object or for several.
-        If zzzz.Length > 1 Then
+        If toDelete.Length > 1 Then
             msg = WellaBexApp.DeleteCollectionQuestion
         Else
             msg = WellaBexApp.DeleteQuestion
@@ -467,7 +467,7 @@ Partial Public Class GridDevXViewBase
         Dim idTestObject As Object
         Dim id As Guid
         Dim businessObject As Csla.Core.BusinessBase
-        For Each idTestObject In zzzz
+        For Each idTestObject In toDelete
             If idTestObject IsNot Nothing Then
                 If TypeOf idTestObject Is IHasId Then
                     id = CType(idTestObject, IHasId).Id
@@ -488,7 +488,7 @@ Partial Public Class GridDevXViewBase
         Next
 
         ' Reloads the grid so deleted rows disappear.
-        RefetchBatch(zzzz)
+        RefetchBatch(toDelete)
     End Sub
 
     Public Overrides ReadOnly Property ControlCommandManager As Janus.Windows.UI.CommandBars.UICommandManager

@@ -397,9 +397,9 @@ UpdateCalendarsList:
             For Each obj As Object In sourceObj.Reference
 
                 Try
-                    Dim xxx As WellaBex.BusinessLayer.IContactTasksContainer = TryCast(obj, WellaBex.BusinessLayer.IContactTasksContainer)
-                    If Not xxx Is Nothing Then
-                        taskList = xxx.GetTasks
+                    Dim tasksContainer As WellaBex.BusinessLayer.IContactTasksContainer = TryCast(obj, WellaBex.BusinessLayer.IContactTasksContainer)
+                    If Not tasksContainer Is Nothing Then
+                        taskList = tasksContainer.GetTasks
 
                         If Not taskList Is Nothing Then
                             newTask = taskList.CreateNew

@@ -1821,11 +1821,11 @@ Partial Public Class Account
                                        di.DropDownValues, di.GetDropDownValueList(), di.SortOrder, di.Enabled)).ToArray()
         For Each sourceData In source.DetailDatas
             If sourceData.Value.HasNonEmptyValue Then
-                Dim odie = oldDatas.FirstOrDefault(Function(x) x.FieldId = sourceData.FieldId)
-                If odie Is Nothing Then
+                Dim targetData = oldDatas.FirstOrDefault(Function(x) x.FieldId = sourceData.FieldId)
+                If targetData Is Nothing Then
                     Continue For
                 End If
-                odie.ImportValue(sourceData.Value)
+                targetData.ImportValue(sourceData.Value)
             End If
         Next
         Me._detailDatas = New AccountDetailDatas(oldDatas)

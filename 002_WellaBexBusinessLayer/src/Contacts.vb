@@ -318,20 +318,20 @@ Imports WellaBex.CommonData.UserFields
                command.AddParameter("@t", coord.CoordTypeID)
                Dim where As String = "ObjectTypeID=@o and CoordTypeID=@t"
                command.AddLikeParameter("Coord", coord.Coord, where)
-               Dim blah As New HashSet(Of Guid)
+               Dim coordIds As New HashSet(Of Guid)
 
                Using dr = command.ExecuteReader("Select ObjectID From Coords Where " & where)
                   Do While dr.Reader.Read
-                     blah.Add(dr.Reader.GetGuid(0))
+                     coordIds.Add(dr.Reader.GetGuid(0))
                   Loop
                End Using
 
                If idList Is Nothing Then
                   'We have our very first range
-                  idList = blah
+                  idList = coordIds
                Else
                   'Now we need to intersect again.
-                  idList.RemoveWhere(Function(x) Not blah.Contains(x))
+                  idList.RemoveWhere(Function(x) Not coordIds.Contains(x))
                   If idList.Any = False Then Exit For
                End If
 

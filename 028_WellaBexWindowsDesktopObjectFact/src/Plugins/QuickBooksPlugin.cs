@@ -33,11 +33,11 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins
         {
             try
             {
-                using (RegistryKey rk = Registry.CurrentUser.OpenSubKey(sdlds))
+                using (RegistryKey rk = Registry.CurrentUser.OpenSubKey(HandoffKeyPath))
                 {
                     if (rk != null)
                     {
-                        Registry.CurrentUser.DeleteSubKeyTree(sdlds);
+                        Registry.CurrentUser.DeleteSubKeyTree(HandoffKeyPath);
                     }
                 }
             }
@@ -95,7 +95,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins
         }
 
         private string foundAtPath;
-        private const string sdlds = "SOFTWARE\\CSQB";
+        private const string HandoffKeyPath = "SOFTWARE\\CSQB";
         const string publisher_name = "WellaBex";
         const string suffice_name = "WellaBex";
         const string product_name = "WellaBex QB";
@@ -180,7 +180,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Plugins
             // The old key is cleared first, so every value the helper finds comes from this
             // launch.
             CleanRegistryInfo();
-            using (RegistryKey rk = OpenForWrite(sdlds))
+            using (RegistryKey rk = OpenForWrite(HandoffKeyPath))
             {
                 rk.SetValue("param", param);
                 rk.SetValue("CurrentConnectionString", ConnectionManager.GetLocalConnectionStringStatic(true));
