@@ -37,13 +37,13 @@ Public Class frmConfigureWcfLogging
             If diagTrace IsNot Nothing Then
                 Dim diagTraceType As System.Type = diagTrace.GetType()
                 If diagTraceType IsNot Nothing Then
-                    Dim tooProperty As System.Reflection.PropertyInfo = diagTraceType.GetProperty("TraceSource")
-                    If tooProperty IsNot Nothing Then
-                        Dim toos As System.Diagnostics.TraceSource = tooProperty.GetValue(diagTrace, Nothing)
+                    Dim traceSourceProperty As System.Reflection.PropertyInfo = diagTraceType.GetProperty("TraceSource")
+                    If traceSourceProperty IsNot Nothing Then
+                        Dim traceSource As System.Diagnostics.TraceSource = traceSourceProperty.GetValue(diagTrace, Nothing)
                         ' TraceSource flushes its listeners after every event while
                         ' Trace.AutoFlush is set, so the log file fills as events occur.
                         Trace.AutoFlush = True
-                        Return toos
+                        Return traceSource
                     End If
                 End If
             End If

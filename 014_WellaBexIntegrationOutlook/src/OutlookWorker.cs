@@ -724,9 +724,9 @@ namespace WellaBex.Integration.Outlook
                 OpenConnection();
                 return true;
             }
-            catch (Exception trem)
+            catch (Exception ex)
             {
-                LogService.Log(trem, "Exception during IsRunning call");
+                LogService.Log(ex, "Exception during IsRunning call");
                 throw;
             }
         }
