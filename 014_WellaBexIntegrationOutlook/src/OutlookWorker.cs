@@ -1293,30 +1293,30 @@ namespace WellaBex.Integration.Outlook
                             // a, b]. With no match, a synthetic recipient is put first.
                             for (int i = 0; i < recipients.Count; i++)
                             {
-                                var tes = recipients[i];
-                                if (string.Equals(tes.Email, to, StringComparison.CurrentCultureIgnoreCase) ||
-                                    string.Equals(tes.Name, to, StringComparison.CurrentCultureIgnoreCase))
+                                var recipient = recipients[i];
+                                if (string.Equals(recipient.Email, to, StringComparison.CurrentCultureIgnoreCase) ||
+                                    string.Equals(recipient.Name, to, StringComparison.CurrentCultureIgnoreCase))
                                 {
                                     //target is ok!
                                     to = null;
                                     if (i > 0 && recipients.Count > 1)
                                     {
                                         recipients.RemoveAt(i);
-                                        recipients.Insert(0, tes);
+                                        recipients.Insert(0, recipient);
                                     }
                                     break;
                                 }
                             }
                             if (!string.IsNullOrEmpty(to))
                             {
-                                var tes = new EmailRecipientInfo();
-                                tes.Email = to;
-                                tes.Name = to;
+                                var recipient = new EmailRecipientInfo();
+                                recipient.Email = to;
+                                recipient.Name = to;
                                 if (recipients.Count > 0)
                                 {
-                                    recipients.Insert(0, tes); //put at first place
+                                    recipients.Insert(0, recipient); //put at first place
                                 }
-                                else recipients.Add(tes);
+                                else recipients.Add(recipient);
                             }
                         }
                         // Any failure while collecting recipients leaves ToCcBcc null.
@@ -1398,10 +1398,10 @@ namespace WellaBex.Integration.Outlook
                     {
                         try
                         {
-                            var og = comRec as Redemption.ISafeRecipient;
-                            if (og != null)
+                            var safeRecipient = comRec as Redemption.ISafeRecipient;
+                            if (safeRecipient != null)
                             {
-                                var ade = og.AddressEntry;
+                                var ade = safeRecipient.AddressEntry;
                                 if (ade != null)
                                 {
                                     rec.Email = ade.SMTPAddress;
@@ -1410,10 +1410,10 @@ namespace WellaBex.Integration.Outlook
                             }
                             else
                             {
-                                var og2 = comRec as Redemption.RDORecipient;
-                                if (og2 != null)
+                                var rdoRecipient = comRec as Redemption.RDORecipient;
+                                if (rdoRecipient != null)
                                 {
-                                    var ade = og2.AddressEntry;
+                                    var ade = rdoRecipient.AddressEntry;
                                     if (ade != null)
                                     {
                                         rec.Email = ade.SMTPAddress;
