@@ -1212,8 +1212,8 @@ Partial Public Class Account
                     Next
                 End If
             Else
-                For Each kkt In Me.AccountTypes
-                    uniqueNames.Add(kkt.Name)
+                For Each assignedType In Me.AccountTypes
+                    uniqueNames.Add(assignedType.Name)
                 Next
             End If
             ' Names are de-duplicated, then sorted ignoring case. For example "Retail",
@@ -1259,8 +1259,8 @@ Partial Public Class Account
                     Next
                 End If
             Else
-                For Each kkt In Me.AccountProducts
-                    uniqueNames.Add(kkt.Name)
+                For Each assignedProduct In Me.AccountProducts
+                    uniqueNames.Add(assignedProduct.Name)
                 Next
             End If
             If uniqueNames.Any() Then

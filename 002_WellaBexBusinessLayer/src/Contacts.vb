@@ -165,15 +165,15 @@ Imports WellaBex.CommonData.UserFields
 
 
    Public Shared Function ValidateCachedSnapshot() As Boolean
-      Using sss As New ContactsSnapshotHelper
-         sss.PrepareFields()
-         Return sss.ValidateSnapshotFields
+      Using snapshotHelper As New ContactsSnapshotHelper
+         snapshotHelper.PrepareFields()
+         Return snapshotHelper.ValidateSnapshotFields
       End Using
    End Function
 
    Public Shared Sub CreateCachedSnapshot()
-      Using sss As New ContactsSnapshotHelper
-         sss.DoWork()
+      Using snapshotHelper As New ContactsSnapshotHelper
+         snapshotHelper.DoWork()
       End Using
    End Sub
 

@@ -481,9 +481,9 @@ Public Class ServiceManager(Of T As IClientServiceBase)
                 If clockSkew <= TimeSpan.Zero Then clockSkew = SyncHelper.DefaultClockSkew
                 security.LocalClientSettings.MaxClockSkew = clockSkew
                 security.LocalServiceSettings.MaxClockSkew = clockSkew
-                Dim ttt As SecurityTokenParameters = DirectCast(security, SymmetricSecurityBindingElement).ProtectionTokenParameters
-                If TypeOf ttt Is SecureConversationSecurityTokenParameters Then
-                    Dim protectionToken As SecureConversationSecurityTokenParameters = DirectCast(ttt, SecureConversationSecurityTokenParameters)
+                Dim tokenParameters As SecurityTokenParameters = DirectCast(security, SymmetricSecurityBindingElement).ProtectionTokenParameters
+                If TypeOf tokenParameters Is SecureConversationSecurityTokenParameters Then
+                    Dim protectionToken As SecureConversationSecurityTokenParameters = DirectCast(tokenParameters, SecureConversationSecurityTokenParameters)
                     protectionToken.BootstrapSecurityBindingElement.LocalClientSettings.MaxClockSkew = clockSkew
                     protectionToken.BootstrapSecurityBindingElement.LocalServiceSettings.MaxClockSkew = clockSkew
                 End If

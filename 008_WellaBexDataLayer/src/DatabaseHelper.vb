@@ -1473,9 +1473,9 @@ Partial Public NotInheritable Class DatabaseHelper
                                             End If
 
                                             If uIdsToSkip.Any() Then
-                                                Dim sss As String = ""
-                                                AppendWhereIDs(sss, "OwnerId", uIdsToSkip)
-                                                CombineWhereOr(userIdsWhere, sss)
+                                                Dim skippedOwnersWhere As String = ""
+                                                AppendWhereIDs(skippedOwnersWhere, "OwnerId", uIdsToSkip)
+                                                CombineWhereOr(userIdsWhere, skippedOwnersWhere)
                                             End If
                                         End If
                                     End If
