@@ -7,7 +7,7 @@ Public Class DbfFileConnectionControl
         If String.IsNullOrEmpty(txtPassword.Text) Then
             Return String.Format("User ID={0};", txtUserName.Text)
         End If
-        Return String.Format("User ID={0};Password={1};", txtUserName.Text, txtPassword.Text)
+        Return String.Format("User ID={0};Password=""{1}"";", txtUserName.Text, txtPassword.Text.Replace("""", """"""))
 
     End Function
     Private Function GetDataBase() As String
