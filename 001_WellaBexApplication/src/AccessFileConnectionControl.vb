@@ -10,7 +10,7 @@ Public Class AccessFileConnectionControl
         If String.IsNullOrEmpty(txtPassword.Text) Then
             Return String.Format("User ID={0};", txtUserName.Text)
         Else
-            Return String.Format("User ID={0};Password={1};", txtUserName.Text, txtPassword.Text)
+            Return String.Format("User ID={0};Password=""{1}"";", txtUserName.Text, txtPassword.Text.Replace("""", """"""))
         End If
     End Function
 
