@@ -22,8 +22,8 @@ Public Class SQLDatabaseFileConnectionControl
         If (rbSSPI.Checked) Then
             Return "Integrated Security=True;User Instance=True"
         Else
-            Return String.Format("User ID={0};Password={1};Persist Security Info=true" & _
-                                 ";User Instance=True", txtUserName.Text, txtPassword.Text)
+            Return String.Format("User ID={0};Password=""{1}"";Persist Security Info=true" & _
+                                 ";User Instance=True", txtUserName.Text, txtPassword.Text.Replace("""", """"""))
         End If
     End Function
 
