@@ -95,6 +95,14 @@ namespace WellaBex.CommonData.Tests
         }
 
         [Fact]
+        public void AccountName_CoreLongerThanTheNameWithoutBranch_IsCutToFit()
+        {
+            NameTransformer t = ForAccount(new string('A', 70) + "-Branch", null);
+
+            Assert.Equal(new string('A', 48) + "-Branch", t.CreateFullName());
+        }
+
+        [Fact]
         public void ContactName_IsEditableNameColonSuffix()
         {
             MetaDataTableInfo contacts = provider.GetMetaDataInfo(ObjectTypeID.TypeInfoContact);
