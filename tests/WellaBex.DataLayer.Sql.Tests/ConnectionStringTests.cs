@@ -83,5 +83,13 @@ namespace WellaBex.DataLayer.Sql.Tests
             Assert.True(cs.IntegratedSecurity);
             Assert.Equal("", cs.Password);
         }
+
+        [Fact]
+        public void SqlExpressKeepsAPasswordWithASemicolon()
+        {
+            var factory = new SqlExpressAttachedDbFactory { SqlServerName = "srv", UseLogin = "sa", UseIntegratedSecurity = false };
+            var cs = new SqlConnectionStringBuilder(factory.GetLocalConnectionString(new DbName { DbInfo = @"C:\Data\Crm.mdf" }, new Password("my;pass")));
+            Assert.Equal("my;pass", cs.Password);
+        }
     }
 }
