@@ -95,34 +95,34 @@ namespace WellaBex.Excel.Reporting
                     // whitespace outside quotes is dropped from arguments.
                     for (j = i + 1; ; j++)
                     {
-                        var mmm = template[j];
-                        if (char.IsWhiteSpace(mmm))
+                        var character = template[j];
+                        if (char.IsWhiteSpace(character))
                             continue;
-                        if (mmm == '"')
+                        if (character == '"')
                         {
                             // Text between quotes, including commas and ')', is copied unchanged
                             // into the current argument.
-                            int matchId = template.IndexOf(mmm, j + 1);
+                            int matchId = template.IndexOf(character, j + 1);
                             if (matchId <= j)
                                 throw new InvalidOperationException("Unbalanced quotation mark");
                             sb.Append(template.Substring(j, matchId - j + 1));
                             j = matchId;
                             continue;
                         }
-                        if (mmm == ',')
+                        if (character == ',')
                         {
                             // An empty argument between commas becomes null.
                             parameters.Add(EvaluateStringLiteral(sb.ToString()));
                             sb = new StringBuilder();
                             continue;
                         }
-                        if (mmm == ')')
+                        if (character == ')')
                         {
                             if (sb.Length > 0)
                                 parameters.Add(EvaluateStringLiteral(sb.ToString()));
                             break;
                         }
-                        sb.Append(mmm);
+                        sb.Append(character);
                     }
                     i = (j + 1 < template.Length && template[j + 1] == '.') ? j + 1 : j;
                     result = RunMethod(currentObject, m.Value, parameters.ToArray());
