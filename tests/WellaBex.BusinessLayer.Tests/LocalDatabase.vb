@@ -76,7 +76,7 @@ Public NotInheritable Class LocalDatabase
     ''' first synchronization would bring him (his password stored encoded).
     ''' </summary>
     Private Shared Function CreateScripts(ByVal password As UserPassword) As List(Of String)
-        Dim folder As String = Path.Combine(StandInServer.RepoRoot, "001_WellaBexApplication", "src")
+        Dim folder As String = Path.Combine(StandInServer.RepoRoot, "WellaBex.Application")
         Dim splitter As New Regex("^\s*;", RegexOptions.Multiline)
         Dim scripts As New List(Of String)
         For Each name In {"script.sql", "values.sql"}
