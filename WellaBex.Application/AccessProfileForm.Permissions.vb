@@ -175,9 +175,9 @@ Partial Public Class AccessProfileForm
 
         If profileObj.IsNew Then
             ' A new profile has no ID yet, so Guid.Empty is passed to the name validator.
-            _fieldValidator.ValueId = Guid.Empty
+            NameValidator.ValueId = Guid.Empty
         Else
-            _fieldValidator.ValueId = profileObj.ID
+            NameValidator.ValueId = profileObj.ID
         End If
         cbxDataAccess.Enabled = profileEditor.AllowCustomizeDataAccess
         actionsEditor = profileEditor.GetActionPermissionEditor()
@@ -188,6 +188,7 @@ Partial Public Class AccessProfileForm
 
         ' Clearing first lets Init build the helpers again without a duplicate-key error from Add.
         allHelpers.Clear()
+        actionCheckBoxes.Clear()
 
         allHelpers.Add(ObjectTypeID.AccountID, New CheckHelper(profileEditor, ObjectTypeID.AccountID, chkAccountVisible, chkAccountView, chkAccountCreate, chkAccountEditOwn, chkAccountDeleteOwn, chkAccountEditShared, chkAccountDeleteShared))
         allHelpers.Add(ObjectTypeID.ContactID, New CheckHelper(profileEditor, ObjectTypeID.ContactID, chkContactVisible, chkContactView, chkContactCreate, chkContactEditOwn, chkContactDeleteOwn, chkContactEditShared, chkContactDeleteShared))
