@@ -136,15 +136,18 @@ Public Class AccountActivitiesDataTabPageControl
                 Else
                     cont.GetTasks().Remove(tsk)
                 End If
-                ' Both the object delete and the stored delete are tried, and failures of either
-                ' are ignored.
+                ' The object delete of a child task throws and is ignored; a failure of the stored
+                ' delete puts the task back on its contact, is shown, and returns False.
                 Try
                     tsk.Delete()
                 Catch
                 End Try
                 Try
                     BusinessLayer.Task.DeleteTask(tsk)
-                Catch
+                Catch ex As Exception
+                    cont.GetTasks().AddItem(tsk)
+                    WellaBexApp.Show(ex.Message, WellaBexApp.MessageCaption)
+                    Return False
                 End Try
             ElseIf TypeOf taskOrActivity Is BusinessLayer.Activity Then
                 Dim act As BusinessLayer.Activity = CType(taskOrActivity, BusinessLayer.Activity)
@@ -155,7 +158,9 @@ Public Class AccountActivitiesDataTabPageControl
                 End Try
                 Try
                     BusinessLayer.Activity.DeleteActivity(act.ActivityId)
-                Catch
+                Catch ex As Exception
+                    WellaBexApp.Show(ex.Message, WellaBexApp.MessageCaption)
+                    Return False
                 End Try
 
                 ' The activity is removed from its contact only after the delete attempts.
