@@ -24,6 +24,7 @@ Public Class AccountTabsEditorControl
                 BindTabs()
             End If
         Catch ex As Exception
+            WellaBexApp.ShowEx(ex)
         End Try
     End Sub
 
@@ -84,6 +85,7 @@ Public Class AccountTabsEditorControl
     End Sub
 
     Public Overrides Sub Cancel()
+        If _oldTabList Is Nothing Then Exit Sub
         Dim tabList As AccountTabList = AccountTabList.GetTabList()
 
         ' First pass: tabs that existed at open get their name and columns written back. Tabs
@@ -91,7 +93,7 @@ Public Class AccountTabsEditorControl
         For Each tabInfo As AccountTabInfo In tabList
             If _oldTabList.Contains(tabInfo.TabId) Then
                 Dim tab As AccountTab = AccountTab.GetAccountTab(tabInfo.TabId)
-                Dim oldTab As AccountTab = AccountTab.GetAccountTab(tabInfo.TabId)
+                Dim oldTab As AccountTabInfo = _oldTabList.GetItem(tabInfo.TabId)
                 tab.Name = oldTab.Name
                 tab.Columns = oldTab.Columns
                 tab.Column2 = oldTab.Column2
