@@ -298,6 +298,7 @@ Public Class AccountViewActionHelper
                     sharedPerm = actform.AccountMainDataControl1.selShared.SelectedIDs
 
                     ActionHelper.ShowWait("Please wait...", ParentForm)
+                    Try
                     ' The contact-owner prompt appears only when the user turned owner changing on
                     ' and picked a real owner different from the starting one.
                     If masterAccount.OwnerId <> origAcctOwnerId AndAlso masterAccount.OwnerId <> Guid.Empty AndAlso ownerChanged Then
@@ -489,6 +490,10 @@ Public Class AccountViewActionHelper
 
                         End Using
                     End Using
+                    Catch
+                        Call ActionHelper.CloseWait()
+                        Throw
+                    End Try
                 Else
                     Return False
                 End If
