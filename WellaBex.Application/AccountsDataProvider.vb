@@ -201,6 +201,7 @@ Public Class AccountsDataProvider
     End Function
 
     Protected Overrides Function DeleteCore(ByVal item As Account) As Boolean
+        If Me.mAccounts Is Nothing Then Return False
         Return Me.mAccounts.Remove(item)
     End Function
 
