@@ -37,7 +37,7 @@ Friend MustInherit Class ActionHelperBase(Of T As {IHasDetailDatas, IBusinessObj
             ' Only details given a non-empty value are merged, so fields left blank keep each
             ' target's own value.
             If Not item.FieldValue.HasNonEmptyValue Then Continue For
-            Dim targetItem = target.First(Function(x) x.DetailFieldId = item.DetailFieldId)
+            Dim targetItem = target.FirstOrDefault(Function(x) x.DetailFieldId = item.DetailFieldId)
             If targetItem Is Nothing Then Continue For
             targetItem.ReplaceValueForGroupEditMerge(item, defaultObject.First(Function(x) x.DetailFieldId = item.DetailFieldId))
         Next
