@@ -20,6 +20,7 @@ Public Class ActionPlanTypeItemsEditorControl
     End Sub
 
     Public Sub New()
+        InitializeComponent()
         ' This runs before the DesignMode check, so the Order column is hidden in every case.
         dgvItems.RootTable.Columns("Order").Visible = False
         If DesignMode Then Return
