@@ -63,7 +63,7 @@ Public Class ActionPlanTypesComboBox
 		Set(ByVal Value As Object)
 
 			' Assigning the current value again returns early and raises no change event.
-			If _objId.Equals(Value) Then
+			If SelectedActionPlanTypeId.Equals(Value) Then
 				Return
 			End If
 			' Anything that is not a Guid, Nothing included, clears the stored id.
