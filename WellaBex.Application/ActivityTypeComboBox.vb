@@ -119,7 +119,7 @@ Partial Public Class ActivityTypeComboBox
 
                End If
 
-               If Me.SelectedItem Is Nothing Then
+               If Me.SelectedItem Is Nothing AndAlso activityType IsNot Nothing Then
                   Me.SelectedItem = Me.Items.Add(activityType)
                End If
             End If
