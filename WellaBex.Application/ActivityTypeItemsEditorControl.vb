@@ -15,6 +15,7 @@ Public Class ActivityTypeItemsEditorControl
     End Sub
 
     Public Sub New()
+        InitializeComponent()
         If DesignMode = True Then
             Return
         End If
