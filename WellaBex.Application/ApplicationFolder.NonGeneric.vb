@@ -115,7 +115,9 @@ Public MustInherit Class ApplicationFolder
         Set(ByVal value As Boolean)
             _enabled = value
             ' Only this folder's own panel is toggled, never one inherited from a parent.
-            mNavigatorPanel.Visible = value
+            If mNavigatorPanel IsNot Nothing Then
+                mNavigatorPanel.Visible = value
+            End If
         End Set
     End Property
 
@@ -162,7 +164,7 @@ Public MustInherit Class ApplicationFolder
             Me.UpdateViewsCascade(obj.ContactId, WellaBex.BusinessLayer.BusinessObjectType.Contact, ObjectUpdateMode.Update, obj)
         End If
         If obj.AccountId <> Guid.Empty Then
-            Me.UpdateViewsCascade(obj.AccountId, WellaBex.BusinessLayer.BusinessObjectType.Contact, ObjectUpdateMode.Update, obj)
+            Me.UpdateViewsCascade(obj.AccountId, WellaBex.BusinessLayer.BusinessObjectType.Account, ObjectUpdateMode.Update, obj)
         End If
     End Sub
     Public Sub UpdateViewsCascade(ByVal obj As Sale, ByVal updateMode As ObjectUpdateMode)
@@ -174,7 +176,7 @@ Public MustInherit Class ApplicationFolder
             Me.UpdateViewsCascade(obj.ContactId, WellaBex.BusinessLayer.BusinessObjectType.Contact, ObjectUpdateMode.Update, obj)
         End If
         If obj.AccountId <> Guid.Empty Then
-            Me.UpdateViewsCascade(obj.AccountId, WellaBex.BusinessLayer.BusinessObjectType.Contact, ObjectUpdateMode.Update, obj)
+            Me.UpdateViewsCascade(obj.AccountId, WellaBex.BusinessLayer.BusinessObjectType.Account, ObjectUpdateMode.Update, obj)
         End If
     End Sub
     Public Sub UpdateViewsCascade(ByVal obj As Quotation, ByVal updateMode As ObjectUpdateMode)
@@ -829,7 +831,7 @@ Public MustInherit Class ApplicationFolder
                 If mDataProvider.Seed > 0 Then
                     ConnectionManager.DatabaseHelperInstance.CancelBackgroundLoadJobs(New Integer() {mDataProvider.Seed})
                 End If
-                mDataProvider.Fill(Nothing, Me.mContentViewControl.GetExtendedConditions())
+                mDataProvider.Fill(Nothing, If(Me.mContentViewControl IsNot Nothing, Me.mContentViewControl.GetExtendedConditions(), Nothing))
                 If TypeOf mContentViewControl Is ISearchResultBanners Then
                     'Set banner
                     Dim banner As Boolean = False
