@@ -83,6 +83,7 @@ Partial Public Class AssignedToComboBox
 
 	   If UIUtils.IsDesignMode(Me) Then Return
 
+		Dim selId As Guid = SelectedUserId
 		Items.Clear()
 
 		If _emptyUserAllowed Then
@@ -117,9 +118,9 @@ Partial Public Class AssignedToComboBox
 			End If
 		Next
 
-	' Reapplies the id stored before filling, so a SelectedUserId set before the control was
+	' Reapplies the id selected or stored before filling, so a SelectedUserId set before the control was
 	' created takes effect once items exist.
-	SelectedUserId = _usrId
+	SelectedUserId = selId
 	filled = True
 
 	End Sub
