@@ -445,6 +445,12 @@ Public Class AttachmentsDataTabPageControl
         ' nothing.
         If filePaths IsNot Nothing AndAlso filePaths.Length > 0 Then
             If WellaBexApp.Show(String.Format("Attach {0:#,##0} file(s)?", filePaths.Length), "Confirm attach files", MessageBoxButtons.OKCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = DialogResult.OK Then
+                AssertAttachmentType()
+
+                If EnsureSaved() = False Then
+                    Exit Sub
+                End If
+
                 AddFiles(filePaths)
             End If
         End If
