@@ -170,7 +170,7 @@ Public Class AuditDataTabPageControl
             currentArg.Paging = response.PagingInfo
             ' With StartRecord 50, Length 50 and 120 records in total, the label reads "Record(s)
             ' 51-100 of 120".
-            lblRecordPos.Text = String.Format(recordPosMask, currentArg.Paging.StartRecord + 1, currentArg.Paging.StartRecord + currentArg.Paging.Length, currentArg.TotalRecords)
+            lblRecordPos.Text = String.Format(recordPosMask, currentArg.Paging.StartRecord + 1, Math.Min(currentArg.Paging.StartRecord + currentArg.Paging.Length, currentArg.TotalRecords), currentArg.TotalRecords)
             lblRecordPos.Visible = True
 
             btnPageBack.Enabled = currentArg.Paging.StartRecord > 0
