@@ -73,7 +73,7 @@ Public Class BaseReportForm
         Me.UpdateDetailColumns()
         Me.GridEX.DataSource = Me.GetData()
         Me.filterEditor.Reload()
-        If Me.GridEX.RowCount > 1 Then
+        If Me.GridEX.RowCount > 0 Then
             Me.GridEX.Row = 0
         End If
     End Sub
@@ -243,7 +243,12 @@ Public Class BaseReportForm
             End If
             ' RenameFile takes a bare file name, so the file stays in the reports folder; it
             ' throws if that name already exists.
-            My.Computer.FileSystem.RenameFile(filePath, e.Label + ".repx")
+            Try
+                My.Computer.FileSystem.RenameFile(filePath, e.Label + ".repx")
+            Catch ex As Exception
+                WellaBexApp.ShowEx(ex)
+                Return
+            End Try
             Me.LoadReports()
         End If
     End Sub
