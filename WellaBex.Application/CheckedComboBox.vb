@@ -79,9 +79,11 @@ Public Class CheckedComboBox
         ' GetDropDownDataSource is used.
         If UseDirectDataSource Then
             Me.InnerControl.DropDownList.ClearItems()
-            For Each item In DataSource
-                InnerControl.DropDownList.AddItem(item.Id, item.Name)
-            Next
+            If DataSource IsNot Nothing Then
+                For Each item In DataSource
+                    InnerControl.DropDownList.AddItem(item.Id, item.Name)
+                Next
+            End If
 
             Return
         End If
@@ -334,7 +336,7 @@ Public Class CheckedComboBox
     ''' without an ITypeList source, outside a DataForm, and on advanced-search forms.
     ''' </summary>
     Private Sub CheckedComboBox1_Validating(sender As Object, e As CancelEventArgs) Handles InnerControl.Validating
-        Dim typeList As ITypeList = CType(mDataSource, ITypeList)
+        Dim typeList As ITypeList = TryCast(mDataSource, ITypeList)
 
         If typeList Is Nothing Then
             Return
