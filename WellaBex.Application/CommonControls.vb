@@ -454,6 +454,7 @@ Public Class TimeDropDown
     End Property
 
     Private Sub TimeDropDown_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SelectedIndexChanged
+        If Me.SelectedItem IsNot Nothing Then _value = CType(Me.SelectedItem.Value, Date).TimeOfDay
         OnValueChanged()
     End Sub
 
