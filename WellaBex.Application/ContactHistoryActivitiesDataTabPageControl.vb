@@ -63,7 +63,7 @@ Public Class ContactHistoryActivitiesDataTabPageControl
                             frm.Text = "Edit Activity"
                             frm.Task = tsk
                             ' The contact field is required only when the container is a contact.
-                            If CType(DirectCast(prvContact, IObjectMoniker).ObjectTypeId, Guid) = ObjectTypeID.ContactID Then
+                            If prvContact IsNot Nothing AndAlso CType(DirectCast(prvContact, IObjectMoniker).ObjectTypeId, Guid) = ObjectTypeID.ContactID Then
                                 frm.SetContactRequired(True)
                             End If
                             Dim result As DialogResult = frm.ShowDialog(Me.ParentForm)
@@ -190,7 +190,7 @@ Public Class ContactHistoryActivitiesDataTabPageControl
             If TypeOf obj Is Task Then
                 Dim tsk As Task = DirectCast(obj, Task)
                 ConnectionManager.AuthorizeDelete(tsk.TaskId, msg)
-                Dim coll As Tasks = prvContact.GetTasks
+                Dim coll As Tasks = If(prvContact IsNot Nothing, prvContact.GetTasks, Nothing)
                 If coll IsNot Nothing Then
                     If tsk.IsMeeting Then
                         ' Meetings are removed through the schedule view. A refusal stops the
