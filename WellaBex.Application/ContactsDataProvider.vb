@@ -230,6 +230,8 @@ Public Class ContactsDataProvider
   End Sub
 
   Protected Overrides Function DeleteCore(item As Contact) As Boolean
+    If mContacts Is Nothing Then Return False
+
     Return mContacts.Remove(item)
   End Function
 
