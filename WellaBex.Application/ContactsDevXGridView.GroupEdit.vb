@@ -35,7 +35,7 @@ Partial Public Class ContactsDevXGridView
         Dim dataBeforeUserChange As Contact = Contact.NewContact()
         ' The first selected contact seeds the template. Later contacts can only narrow it.
         Dim currentContact As Contact = currentObjects(0)
-        EnsureLoadInSync(data)
+        EnsureLoadInSync(currentContact)
 
         GlobalCache.Instance.Initialize()
 
@@ -79,6 +79,7 @@ Partial Public Class ContactsDevXGridView
             oldOptOutFromMassMail = currentContact.OptOutFromMassMail
 
             .OwnerID = currentContact.OwnerID
+            .LeadSourceID = currentContact.LeadSourceID
 
             ' Copy details from current contact
             If currentContact.GetDetailDatas().Count > 0 Then
