@@ -23,7 +23,7 @@ Partial Public Class ContentViewControl
                 Yield db.GetLayoutXmlPath(key)
             End If
             Yield WellaBexApp.GetLayoutPath(key & ".xml")
-            Dim attributes As Object() = Me.GetType().GetCustomAttributes(GetType(DefaultLayoutFileNameAttribute), True)
+            Dim attributes As Object() = owner.GetType().GetCustomAttributes(GetType(DefaultLayoutFileNameAttribute), True)
             If attributes IsNot Nothing Then
                 For Each attribute As DefaultLayoutFileNameAttribute In attributes
                     Yield WellaBexApp.GetLayoutPath(attribute.FileName & ".xml")
