@@ -158,7 +158,7 @@ Partial Public Class ContentViewControl
 		If reportID IsNot Nothing OrElse lst IsNot Nothing AndAlso lst.Any() Then
 			Dim HasData As Boolean
 			'refresh data to ensure we include everything
-			DataProvider.Update()
+			If DataProvider IsNot Nothing Then DataProvider.Update()
 			Dim grid As IGridAdapter = Me.GetGridAdapter()
 			' This first pass exports at most one row, only to learn whether there is anything to
 			' report. The table is disposed and the real export follows below.
@@ -853,7 +853,7 @@ Partial Public Class ContentViewControl
                 If Not viewFile = "Default" Then
                     For Each filename As String In folderview.Filenames
                         If (Me._parent.FolderView Is Nothing _
-                                    OrElse Not String.IsNullOrEmpty(filename) And (includeOptional OrElse Not filename.EndsWith("~"c))) Then
+                                    OrElse String.IsNullOrEmpty(filename) OrElse includeOptional OrElse Not filename.EndsWith("~"c)) Then
                             sfile = If(String.IsNullOrEmpty(filename), viewFile, filename)
                             Yield baseDir & "\"c & If(sfile.EndsWith("~"c), sfile.Substring(0, sfile.Length - 1) & ".xml", sfile & ".xml")
                         End If
@@ -1327,7 +1327,7 @@ Partial Public Class ContentViewControl
         Dim frmExportFields As New frmExportFields
         Dim grid As IGridAdapter = Me.GetGridAdapter()
 
-        Using frm As New frmExportFields
+        Using frmExportFields
             ' Cancelling the field dialog returns Nothing, and so does choosing no fields.
             If frmExportFields.ShowDialog(grid, Me.ParentForm, extraFields) <> DialogResult.OK Then
                 Return Nothing
