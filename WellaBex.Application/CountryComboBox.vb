@@ -33,10 +33,14 @@ Public Class CountryComboBox
             Return innerCombo.SelectedIndex
         End Get
         Set(value As Integer)
+            Dim oldIndex As Integer = innerCombo.SelectedIndex
             innerCombo.SelectedIndex = value
 
-            ' Raised even when the assigned index equals the current one.
-            RaiseEvent ValueChanged(Me, EventArgs.Empty)
+            ' Raised even when the assigned index equals the current one; a change raises it
+            ' through SelectedIndexChanged.
+            If innerCombo.SelectedIndex = oldIndex Then
+                RaiseEvent ValueChanged(Me, EventArgs.Empty)
+            End If
         End Set
     End Property
 
@@ -150,7 +154,7 @@ Public Class CountryComboBox
         Dim useCodeInCombo As Boolean = False
         If ProvinceMode Then
             Dim dbCountry As NamedObject = GlobalCache.Instance.GetNamedObjects(ObjectTypeID.CountryID).
-                Where(Function(x) x.Code = dbCountryCode).FirstOrDefault()
+                Where(Function(x) String.Equals(x.Code, dbCountryCode, StringComparison.CurrentCultureIgnoreCase)).FirstOrDefault()
             If Not dbCountry Is Nothing Then
                 Dim countryInfo As New XmlCountryInfo
                 dbCountry.ReadData(countryInfo)
@@ -349,7 +353,10 @@ Public Class CountryComboBox
                 innerCombo.Items.Add(separatorItem)
             Else
                 Dim cbItem As New UIComboBoxItem(country.Name, country.Code)
-                dictItems.Add(country.Code, cbItem)
+                Dim cbKey As String = If(String.IsNullOrEmpty(country.Code), country.Name, country.Code)
+                If Not cbKey Is Nothing AndAlso Not dictItems.ContainsKey(cbKey) Then
+                    dictItems.Add(cbKey, cbItem)
+                End If
                 innerCombo.Items.Add(cbItem)
                 ' Clearing Items drops the selection, so the entry whose name equals the original
                 ' text is reselected.
