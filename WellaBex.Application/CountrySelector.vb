@@ -72,7 +72,7 @@ Public Class CountrySelector
                     Dim otherField = (From f2 In f Where f2.TabIndex > Me.TabIndex Order By f2.TabIndex).FirstOrDefault
                     If otherField Is Nothing Then
                         'didn't find a later tabindex, so find the nearest earlier one
-                        otherField = (From f2 In f Where f2.TabIndex <= Me.TabIndex Order By f2.TabIndex Descending).FirstOrDefault
+                        otherField = (From f2 In f Where f2.TabIndex < Me.TabIndex Order By f2.TabIndex Descending).FirstOrDefault
                     End If
                     If otherField IsNot Nothing Then
                         otherField.Focus()
