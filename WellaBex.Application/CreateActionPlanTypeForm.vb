@@ -116,6 +116,7 @@ Public Class CreateActionPlanTypeForm
             _actionPlanType.ActionPlanTypeActivities.Add(activity)
             BindActivities()
         End If
+        form.Dispose()
     End Sub
 
     Private Sub btnRemoveActivity_Click(sender As System.Object, e As System.EventArgs) Handles btnRemoveActivity.Click
@@ -153,6 +154,7 @@ Public Class CreateActionPlanTypeForm
                         activity.DueAfterDays = form.DueAfterDays
                         BindActivities()
                     End If
+                    form.Dispose()
                 End If
         End Select
     End Sub
