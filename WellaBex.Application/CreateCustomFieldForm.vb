@@ -478,7 +478,7 @@ Public Class CreateCustomFieldForm
     ''' Three cases. Dropping on a sibling puts the dragged node at the target's index after
     ''' removing it: with A,B,C, dropping C on A gives C,A,B, and dropping A on C gives B,A,C.
     ''' Dropping on the node's own parent makes it the sibling right after that parent. Dropping
-    ''' anywhere else makes it the target's last child, after confirmation.
+    ''' anywhere else but below itself makes it the target's last child, after confirmation.
     ''' </summary>
     Private Sub treeViewValues_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles treeViewValues.DragDrop
         Dim ni As TreeNode = Me.treeViewValues.HitTest(Me.treeViewValues.PointToClient(New Point(e.X, e.Y))).Node
@@ -509,7 +509,9 @@ Public Class CreateCustomFieldForm
                 End If
             Else
                 '3. move to further level
-                If MessageBox.Show(Me, String.Format("Are you sure you want to move node {0} to level below {1}?", draggedNode.FullPath, ni.FullPath), Me.Text, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) <> System.Windows.Forms.DialogResult.OK Then
+                If IsDescendantOf(ni, draggedNode) Then
+                    res = Nothing
+                ElseIf MessageBox.Show(Me, String.Format("Are you sure you want to move node {0} to level below {1}?", draggedNode.FullPath, ni.FullPath), Me.Text, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) <> System.Windows.Forms.DialogResult.OK Then
                     res = Nothing
                 Else
                     draggedNode.Remove()
@@ -526,6 +528,17 @@ Public Class CreateCustomFieldForm
         End If
         draggedNode = Nothing
     End Sub
+
+    Private Shared Function IsDescendantOf(ByVal node As TreeNode, ByVal ancestor As TreeNode) As Boolean
+        Dim p As TreeNode = node.Parent
+        While p IsNot Nothing
+            If Object.ReferenceEquals(p, ancestor) Then
+                Return True
+            End If
+            p = p.Parent
+        End While
+        Return False
+    End Function
 
     Private Shared Sub CopyNodes(ByVal nTo As TreeNode, ByVal nFrom As TreeNode)
         For Each x As TreeNode In nFrom.Nodes
