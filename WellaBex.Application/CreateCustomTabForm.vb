@@ -84,6 +84,7 @@ Public Class CreateCustomTabForm
                 lbColumns.SelectedIndex = _columns.Count - 1
             Catch ex As Exception
             End Try
+            index = _columns.Count - 1
         End If
         ' Clearing first forces a rebind, because the list is the same instance and List(Of Col)
         ' raises no change events.
@@ -91,6 +92,8 @@ Public Class CreateCustomTabForm
         lbColumns.DataSource = _columns
         ' Reapplied after rebinding so items show their Name.
         lbColumns.DisplayMember = "Name"
+        ' Rebinding resets the selection, so the index chosen above is applied again.
+        If index >= 0 Then lbColumns.SelectedIndex = index
     End Sub
 
     Private Function CreateSimpleItemForm() As CreateSimpleItemForm
