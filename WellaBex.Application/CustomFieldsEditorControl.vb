@@ -62,6 +62,7 @@ Public Class CustomFieldsEditorControl
 
     Private Sub dgvCustomFields_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles dgvCustomFields.DoubleClick
         Dim area As GridArea = dgvCustomFields.HitTest()
+        If dgvCustomFields.SelectedItems.Count = 0 Then Return
 
         Select Case area
             Case GridArea.Cell, GridArea.Column, GridArea.GroupByBox
