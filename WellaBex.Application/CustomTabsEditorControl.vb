@@ -47,6 +47,7 @@ Public Class CustomTabsEditorControl
         Select Case area
             Case GridArea.Cell, GridArea.Column, GridArea.GroupByBox
                 Dim selRow As GridEXSelectedItem
+                If dgvCustomTabs.SelectedItems.Count = 0 Then Exit Select
                 selRow = dgvCustomTabs.SelectedItems(0)
                 If selRow.RowType = RowType.Record Then
                     Edit(selRow.GetRow.DataRow)
