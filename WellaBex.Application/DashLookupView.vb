@@ -105,7 +105,7 @@ Friend Class DashLookupView
 
     Protected Overrides Sub OnSearchCompleted(ByVal result As Object, ByVal success As Boolean)
         If result IsNot Nothing AndAlso success Then
-            If Not saleRegionCombo.Enabled Then
+            If saleRegionCombo.Enabled Then
                 saleRegionCombo.UncheckAll()
                 termCombo.UncheckAll()
             End If
@@ -154,6 +154,7 @@ Friend Class DashLookupView
                 saleRegionCombo.Enabled = False
                 periodCombo.Enabled = False
                 If useCombos Then
+                    criteria.StatusIDs = termCombo.SelectedIds
                     Dim regions = saleRegionCombo.SelectedIds
                     ' SelectedIds returns Nothing when nothing is checked, so then SalePersons
                     ' stays unset.
