@@ -76,6 +76,7 @@ Partial Public Class DashView
 
         ' A missing file records no usage, but a given chart is still bound to the dataset below.
         If System.IO.File.Exists(Path) Then
+            Try
             ' Parsed separately from the chart so usage can be collected even when chart is
             ' Nothing.
             Dim chartDocBase As System.Xml.XmlDocument = New System.Xml.XmlDocument()
@@ -127,6 +128,9 @@ Partial Public Class DashView
             ' Keyed by file name alone and replaced on each load. Entries are never removed, so
             ' the usage of an opened file still widens later queries.
             dictTableUsage.Item(System.IO.Path.GetFileName(Path)) = usageInfo
+            Catch ex As Exception When String.IsNullOrEmpty(saveFileName)
+                GCF.LogService.Log(ex, String.Format("Cannot load report from '{0}'", Path))
+            End Try
         End If
 
         If chart IsNot Nothing Then
@@ -341,6 +345,7 @@ Partial Public Class DashView
 #Region "Change Chart"
     Public Overrides Function Edit() As Boolean
         ' The first zoomed chart is edited; the click handlers zoom one chart at a time.
+        editChartControl = Nothing
         For Each d In AllDashViews()
             If d.CheckBox.Checked Then
                 editChartControl = d.Chart
