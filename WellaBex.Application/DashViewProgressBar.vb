@@ -8,7 +8,11 @@ Partial Public Class DashViewProgressBar
     ' Invoke cannot run on a disposed form. Errors from setting Value are ignored.
     If Not IsDisposed Then
       If InvokeRequired Then
-        Invoke(New Action(Of Integer)(AddressOf SetProgress), value)
+        Try
+          Invoke(New Action(Of Integer)(AddressOf SetProgress), value)
+        Catch ex As ObjectDisposedException
+        Catch ex As InvalidOperationException
+        End Try
       Else
         Try
           prgPercentComplete.Value = value
