@@ -872,7 +872,7 @@ Partial Public Class DataForm
                     ' Objects are queued for notification only when a grid is attached, but the
                     ' cache is invalidated either way.
                     If proceed Then
-                        GlobalCache.InvalidateCache(pv, GetObjectNotifyState(BusinessLayer.ObjectUpdateMode.Update))
+                        GlobalCache.InvalidateCache(pv, GetObjectNotifyState(pv))
                         If Me.GridEX IsNot Nothing Then
                             toNotify.Add(pv)
                         End If
