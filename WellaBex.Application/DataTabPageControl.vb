@@ -297,6 +297,7 @@ Public Class DataTabPageControl
       AndAlso (ParentObjectTypeID = Guid.Empty OrElse WellaBexApp.HasAccessToModule(ParentObjectTypeID, AccessPermissionLevels.Edit)) Then
       state = ControlEnableState.FullAccessEnabled
     Else : state = ControlEnableState.NoAccessToParent : End If
+    _setEnabled = state
     SetControlEnabled(state)
     GridEX.Refresh()
     ' A second later the tick reapplies the requested state if it differs from the one applied
