@@ -36,20 +36,24 @@ Partial Public Class DataTabsControl
 
     End Sub
 
+    Private ReadOnly pagesHiddenByShowTabPage As New HashSet(Of Janus.Windows.UI.Tab.UITabPage)
     Protected Sub ShowTabPage(ByVal page As Janus.Windows.UI.Tab.UITabPage, ByVal isVisible As Boolean)
-        ' Showing only adds an unparented page and enables it. Hiding keeps the page in the
-        ' collection but disables it, which also drops it from the context menu.
+        ' Showing adds an unparented page, shows it again if hiding here hid it (a page the user hid
+        ' from the menu stays hidden) and enables it. Hiding keeps the page in the collection but
+        ' disables it, which also drops it from the context menu.
         If isVisible Then
             If page.Parent Is Nothing Then
                 contentTabs.TabPages.Add(page)
             End If
 
+            If pagesHiddenByShowTabPage.Remove(page) Then page.TabVisible = True
             page.Enabled = True
         Else
             Me.contentTabs.SuspendLayout()
 
             page.TabVisible = False
             page.Enabled = False
+            pagesHiddenByShowTabPage.Add(page)
 
             Me.contentTabs.ResumeLayout()
         End If
@@ -356,14 +360,15 @@ Partial Public Class DataTabsControl
 
     Private Sub DispatchRunHasData(refreshTabs() As Control, actOnNewRecord As Boolean)
 
-        ' While the worker is busy, only specific controls are queued. A Nothing request is not
-        ' recorded here; RerunHasData starts a full run after completion only if the source object
-        ' changed.
+        ' While the worker is busy, specific controls are queued, and a Nothing request sets the
+        ' all flag; RerunHasData picks either up after completion.
         If Me.bgHasData.IsBusy Then
             If refreshTabs IsNot Nothing Then
                 For Each c As Control In refreshTabs
                     Me.needRefreshHasData.Add(c)
                 Next
+            Else
+                Me.needRefreshHasDataAll = True
             End If
 
             Return
