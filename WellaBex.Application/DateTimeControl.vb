@@ -20,8 +20,13 @@ Public Class DateTimeControl
       If Not value.Equals(GetCompleteDate()) Then
         ' Both child controls get the full value; GetCompleteDate reads only the date part of one
         ' and the time part of the other.
-        jsccDate.Value = value
-        jsccTime.Value = value
+        _isSettingValue = True
+        Try
+          jsccDate.Value = value
+          jsccTime.Value = value
+        Finally
+          _isSettingValue = False
+        End Try
         OnValueChanged()
       End If
     End Set
@@ -58,12 +63,15 @@ Public Class DateTimeControl
 
   Private Sub jscc_DateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles jsccDate.ValueChanged
     OnDateChanged()
+    If Not _isSettingValue Then OnValueChanged()
   End Sub
 
   Private Sub jscc_TimeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles jsccTime.ValueChanged
     OnTimeChanged()
+    If Not _isSettingValue Then OnValueChanged()
   End Sub
 
+  Private _isSettingValue As Boolean = False
   Private _isCustomEdit As Boolean = False
 
   Private Sub jsccDate_DroppingDown(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles jsccDate.DroppingDown
