@@ -30,7 +30,9 @@ Public Class DecisionTeamMembersComboBox
         Me.Items.Add(teamMember)
       Next
 
-      SelectedTeamMemberId = _objId
+      Dim id As Guid = _objId
+      _objId = Guid.Empty
+      SelectedTeamMemberId = id
     End If
   End Sub
 
