@@ -472,10 +472,9 @@ Public Class DictionaryEditorForm
                 Show(e.Node.Name)
             Case "LeadSources"
                 Show(Me.tpLeadSources)
-            ' Uses key "Campaigns", while the CampaignsDetailFields node falls to Case Else. The
-            ' two nodes therefore get separate pages.
-            Case "Campaigns"
-                Show(e.Node.Name)
+            ' Both nodes map to one key, so they share a single page and editor.
+            Case "Campaigns", "CampaignsDetailFields"
+                Show("CampaignsDetailFields")
             Case "LeadSelectables"
                 Show(e.Node.Name)
             Case "LeadStages"
@@ -638,10 +637,12 @@ Public Class DictionaryEditorForm
 
         Using frm As New ConfirmResetCache
             If frm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-                Me.DoCommit()
+                If Not Me.DoCommit() Then
+                    Return
+                End If
 
                 ' The form stays disabled until the worker completes. The completion handler then
-                ' closes the form.
+                ' closes the form, or enables it again if the rebuild failed.
                 Me.Enabled = False
 
                 ' frmWait must be assigned before RunWorkerAsync, because the completion handler
@@ -714,6 +715,11 @@ Public Class DictionaryEditorForm
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         Me.frmWait.Close()
         Me.frmWait.Dispose()
+        If e.Error IsNot Nothing Then
+            Me.Enabled = True
+            GCF.LogService.ShowEx(e.Error)
+            Return
+        End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
 
