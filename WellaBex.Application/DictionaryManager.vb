@@ -23,6 +23,7 @@ Partial Public Class DictionaryManager
     Private _localPath As String
     Private _dirInfo As DirectoryInfo
     Private cacheAttempts As New Dictionary(Of String, DictionaryInfo)
+    Private ReadOnly _loadLock As New Object()
     Private Const DefaultCulture As String = "en-US"
     Private Const DefaultDictionaryName As String = "default"
 
@@ -93,6 +94,7 @@ Partial Public Class DictionaryManager
 
     Public Function LoadDictionary(cultureInfo As Globalization.CultureInfo) As DictionaryInfo
 
+        SyncLock _loadLock
         For Each fileName As String In GetFileNames(cultureInfo)
             'available already
             If cacheAttempts.ContainsKey(fileName) Then
@@ -117,11 +119,12 @@ Partial Public Class DictionaryManager
                 Dim dict As ISpellCheckerDictionary = Nothing
                 Try
                     Using stream As FileStream = File.Open(zipFilePath, FileMode.Open)
-                        Dim archive As ZipArchive = ZipArchive.Read(stream)
+                        Using archive As ZipArchive = ZipArchive.Read(stream)
                         Dim dicFile, affFile, alpFile As Stream
                         dicFile = Nothing
                         affFile = Nothing
                         alpFile = Nothing
+                        Try
                         For Each part As ZipItem In archive
                             Select Case Path.GetExtension(part.Name).Trim("."c).ToLowerInvariant()
                                 Case "aff"
@@ -159,12 +162,15 @@ Partial Public Class DictionaryManager
                             dict = hunspellDic
                         End If
 
+                        Finally
                         Dim streams() As Stream = New Stream() {dicFile, alpFile, affFile}
                         For Each st As Stream In streams
                             If (st IsNot Nothing) Then
                                 st.Close()
                             End If
                         Next
+                        End Try
+                        End Using
                     End Using
 
                 Catch ex As Exception
@@ -215,6 +221,7 @@ Partial Public Class DictionaryManager
 
             cacheAttempts.Add(fileName, Nothing)
         Next
+        End SyncLock
         Return Nothing
 
     End Function
@@ -256,8 +263,10 @@ Partial Public Class DictionaryManager
                 Dim httpResponse As Net.HttpWebResponse = CType(ex.Response, Net.HttpWebResponse)
                 If (httpResponse.StatusCode = Net.HttpStatusCode.NotFound) Then
                     ' The dictionary is not available on the server
+                    Return False
                 End If
             End If
+            GCF.LogService.Log(ex, url)
         Catch ex As Exception
             GCF.LogService.Log(ex, url)
         End Try
