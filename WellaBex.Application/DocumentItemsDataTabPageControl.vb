@@ -278,11 +278,12 @@ Public Class DocumentItemsDataTabPageControl
         Dim obj As IDocumentObject
         obj = GetObjectForUpdateCalculations()
         If obj IsNot Nothing Then
-            ' A failing recalculation is ignored so the cell edit still completes. Price
+            ' A failing recalculation is reported and the cell edit still completes. Price
             ' visibility is refreshed either way.
             Try
                 obj.UpdateCalculations()
-            Catch
+            Catch ex As Exception
+                GCF.LogService.ShowEx(ex)
             End Try
             ' After document recalculation, price may gain the discount, so update visibility.
             UpdatePriceVisibility()
