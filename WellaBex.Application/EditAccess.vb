@@ -418,6 +418,7 @@ Public Class EditAccess
 
     Public Sub Init(ByVal permissions As ObjectPermissions)
         _permissions = permissions
+        _allData = Nothing
 
         ' Changing the checkbox raises CheckedChanged, which enables or disables the grid and
         ' refreshes. The call below refreshes again in case the value did not change.
