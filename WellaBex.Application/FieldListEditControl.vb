@@ -178,7 +178,7 @@ Partial Public Class FieldListEditControl
     ''' <summary>
     ''' Each tick rereads the DataSource binding with _isRefreshing set, forcing a rebuild even for
     ''' the same object. While values are still loading, the rebuild restarts the timer, so polling
-    ''' repeats every 500 ms.
+    ''' repeats every 500 ms. A reread that throws is logged and retried the same way.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim myBind As Binding = Me.DataBindings("DataSource")
@@ -189,6 +189,8 @@ Partial Public Class FieldListEditControl
             Try
                 myBind.ReadValue()
             Catch ex As Exception
+                GCF.LogService.Log(ex, "Unable to read data binding")
+                Timer1.Start()
             Finally
                 Me._isRefreshing = False
             End Try
