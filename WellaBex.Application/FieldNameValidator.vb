@@ -27,7 +27,7 @@ Inherits Component
         If _errorProvider Is Nothing Then
             _errorProvider = New System.Windows.Forms.ErrorProvider()
             ' Adding to the container ties the provider's disposal to the container.
-            Me.Container.Add(_errorProvider)
+            If Me.Container IsNot Nothing Then Me.Container.Add(_errorProvider)
         End If
         Return _errorProvider
     End Get
@@ -98,9 +98,11 @@ Inherits Component
         ElseIf objectTypeId = ObjectTypeID.CampaignID Then
             checkType = GetType(Campaign)
             customFields = CampaignSnapshotHelper.GetCustomFields
+            reservedFieldNames = Nothing
         ElseIf objectTypeId = ObjectTypeID.CaseID Then
             checkType = GetType(CaseGeneral)
             customFields = CaseSnapshotHelper.GetCustomFields
+            reservedFieldNames = Nothing
         ElseIf objectTypeId = ObjectTypeID.LeadID Then
             checkType = GetType(Lead)
             customFields = LeadSnapshotHelper.GetCustomFields
