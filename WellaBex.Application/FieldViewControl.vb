@@ -311,7 +311,7 @@ Public Class FieldViewControl
             With TableLayoutPanel1.ColumnStyles(0)
                 Dim colWidth As Single = .Width
                 newColumnWidth += bufferWidth
-                If Math.Abs(maxHeight - currentHeight) >= 0 OrElse Math.Abs(colWidth - newColumnWidth) >= 0 Then
+                If maxHeight > 0 AndAlso (Math.Abs(maxHeight - currentHeight) > 0 OrElse Math.Abs(colWidth - newColumnWidth) > 0) Then
                     .SizeType = SizeType.Absolute
                     .Width = newColumnWidth
                     ' Setting Height raises Resize and reruns this. With unchanged width and texts
