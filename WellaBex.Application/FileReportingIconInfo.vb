@@ -260,6 +260,7 @@ Public Class QueryField
         End Get
         Set(newValue As Object)
             Me.SetValue(newValue)
+            RaiseEvent ValueChanged(Me, EventArgs.Empty)
         End Set
     End Property
 
