@@ -26,12 +26,14 @@ Public Class GenericListReporting
             Dim parentIDs As HashSet(Of Guid) = New HashSet(Of Guid)
             ' Uses the primary key when it is a single column. Otherwise it falls back to the
             ' first column, so parent tables must keep their ID there.
-            Dim puk = If(sourceTable.PrimaryKey.Length = 1, sourceTable.PrimaryKey(0), sourceTable.Columns(0))
-            For Each row As DataRow In sourceTable.Rows
-                ' The HashSet collapses duplicate parent IDs. Values must convert to Guid. An
-                ' empty source table calls the action with an empty set.
-                parentIDs.Add(row(puk))
-            Next
+            If sourceTable.Columns.Count > 0 Then
+                Dim puk = If(sourceTable.PrimaryKey.Length = 1, sourceTable.PrimaryKey(0), sourceTable.Columns(0))
+                For Each row As DataRow In sourceTable.Rows
+                    ' The HashSet collapses duplicate parent IDs. Values must convert to Guid. An
+                    ' empty source table calls the action with an empty set.
+                    parentIDs.Add(row(puk))
+                Next
+            End If
             ' The loader's table is renamed to tableName, so templates bind by this name whatever
             ' the loader called it.
             Dim fullTable As DataTable = action(parentIDs, Me)
@@ -87,6 +89,7 @@ Public Class GenericListReporting
         Public Sub New(RepxFilePath As String)
             If String.IsNullOrEmpty(RepxFilePath) Then
                 Me.Sample = True
+                Me.HasActivityNotes = True
             Else
                 _CheckString = System.IO.File.ReadAllText(RepxFilePath)
                 ' Activity notes are only loaded when the template quotes "Activities.Notes".
@@ -488,7 +491,7 @@ Public Class GenericListReporting
             IO.File.Delete(filePath)
             LoadReports()
         Catch ex As Exception
-
+            LogService.ShowEx(ex)
         End Try
 
     End Sub
