@@ -20,8 +20,8 @@ Public Structure GridColumnInfo
 			' A saved position past the current column count is skipped. For example, a saved 12
 			' with 10 columns leaves the column where it is.
 			If Me.Position < c.Table.Columns.Count Then
+				If c.Position <> Me.Position Then changed = True
 				c.Position = Me.Position
-				changed = True
 			End If
 		Catch ignore As Exception
 		End Try
@@ -114,7 +114,7 @@ Public Structure FilterCondition
 		If Children IsNot Nothing AndAlso Children.Any() Then
 			For Each cond In Children
 				Dim newGridCond As New GridEXFilterCondition
-				cond.Apply(newGridCond, t)
+				If Not cond.Apply(newGridCond, t) Then Continue For
 				' Each child's own LogicalOperator, taken in New, joins it to this condition.
 				c.AddCondition(CType([Enum].Parse(GetType(LogicalOperator), cond.LogicalOperator), LogicalOperator), newGridCond)
 			Next cond
