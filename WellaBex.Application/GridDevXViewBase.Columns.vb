@@ -215,7 +215,7 @@ Partial Public Class GridDevXViewBase
                 col.Visible = True
             Else
                 col = New DevExpress.XtraGrid.Columns.GridColumn
-                col.FieldName = key
+                col.FieldName = dataMember
                 col.Caption = caption
                 col.Visible = False
                 cols.Add(col)
@@ -258,8 +258,8 @@ Partial Public Class GridDevXViewBase
 
         Dim colNames As New List(Of String)
 
-        ' Field names present before the rebuild. Below, any column whose field name is not in
-        ' this list is removed.
+        ' Field names present before the rebuild. Below, if there were any, a column whose field
+        ' name is not in this list is removed.
         For Each col As DevExpress.XtraGrid.Columns.GridColumn In GridView.Columns
             colNames.Add(col.FieldName)
             isFiltered = True
@@ -274,7 +274,7 @@ Partial Public Class GridDevXViewBase
             Dim removeList As New List(Of DevExpress.XtraGrid.Columns.GridColumn)
             Dim dictExist As New Dictionary(Of String, DevExpress.XtraGrid.Columns.GridColumn)
             For Each col As DevExpress.XtraGrid.Columns.GridColumn In GridView.Columns
-                If colNames.Contains(col.FieldName) = False Then
+                If isFiltered AndAlso colNames.Contains(col.FieldName) = False Then
                     removeList.Add(col)
                     Continue For
                 End If
@@ -324,7 +324,7 @@ Partial Public Class GridDevXViewBase
             SetVisible(cmdReport, visCodition)
             SetVisible(ReportSeparator, visCodition)
 
-            If Not isFiltered Then OnDataProviderChanged()
+            If Not isFiltered AndAlso GridView.Columns.Count > 0 Then OnDataProviderChanged()
         End Using
     End Sub
 
