@@ -265,7 +265,7 @@ Partial Public Class GridDevXViewBase
         Dim row As Object
         ' Errors from GetRow are swallowed and treated as an empty row.
         Try
-            row = GridView.GetRow(handle)
+            row = grid.GetRow(handle)
         Catch
             row = Nothing
         End Try
