@@ -269,9 +269,9 @@ Partial Public Class GridDevXViewBase
                 Catch
                 End Try
             End If
-            ' Values that cannot be compared as T, or that fail conversion, always report x as
-            ' greater. The result is then not symmetric.
-            Return 1
+            ' Values that cannot be compared as T, or that fail conversion, are compared by their
+            ' text.
+            Return String.Compare(xs, ys, StringComparison.CurrentCulture)
 
         End Function
 
