@@ -86,6 +86,10 @@ Partial Public Class GridEXView
     ''' </summary>
     Protected Shared Sub BindGridColumn(ByVal col As Janus.Windows.GridEX.GridEXColumn, ByVal namedObjectTypeID As ObjectTypeID, ByVal addEmpty As Boolean)
         BindGridColumn(Of NamedObject)(col, GlobalCache.Instance.GetNamedObjects(namedObjectTypeID))
+        ' The Guid.Empty entry is always the first one in the value list.
+        If Not addEmpty AndAlso col IsNot Nothing AndAlso col.ValueList IsNot Nothing AndAlso col.ValueList.Count > 0 Then
+            col.ValueList.RemoveAt(0)
+        End If
     End Sub
 
     ''' <summary>
@@ -208,11 +212,11 @@ Partial Public Class GridEXView
                     If allColumns.Contains(gridCol) = False Then
                         allColumns.Add(gridCol)
                     End If
+                End If
 
-                    ' Check for nested criteria
-                    If cond.Conditions IsNot Nothing Then
-                        CollectConditions(cond.Conditions, allColumns)
-                    End If
+                ' Check for nested criteria
+                If cond.Conditions IsNot Nothing Then
+                    CollectConditions(cond.Conditions, allColumns)
                 End If
             End If
         Next
@@ -236,6 +240,8 @@ Partial Public Class GridEXView
                 ' single-condition filter is also covered.
                 If filterColumn IsNot Nothing Then
                     allowedColumns.Add(filterColumn)
+                End If
+                If FilterEditor1.FilterCondition.Conditions IsNot Nothing Then
                     CollectConditions(FilterEditor1.FilterCondition.Conditions, allowedColumns)
                 End If
             End If
