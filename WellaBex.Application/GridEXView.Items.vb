@@ -150,7 +150,7 @@ Partial Public Class GridEXView
                 Catch ex As Exception
                     ' On failure all keys are cleared, leaving the grid unsorted rather than
                     ' partly sorted.
-                    GCF.LogService.Log(ex, String.Format("Unable to restore sort keys: view {0}, keys {1}", Me.GetType.FullName, String.Join(",", Me.lastSortKeys.Select(Function(k) k.Column.Caption).ToArray)))
+                    GCF.LogService.Log(ex, String.Format("Unable to restore sort keys: view {0}, keys {1}", Me.GetType.FullName, String.Join(",", newList.Select(Function(k) k.Column.Caption).ToArray)))
                     keys.Clear()
                 End Try
             End If
