@@ -605,7 +605,9 @@ Partial Class GridEXView
                 End If
 
                 ' From here on, unforced SaveSettings calls write for this layout.
-                Me.lastLayoutLoaded = Me.GridEX.CurrentLayout.Key
+                If Not Me.GridEX.CurrentLayout Is Nothing Then
+                    Me.lastLayoutLoaded = Me.GridEX.CurrentLayout.Key
+                End If
 
                 Dim formInfo As GridFormInfo = CType(GridFormInfo.Load(Me.GetType), GridFormInfo)
                 If Not formInfo Is Nothing Then
