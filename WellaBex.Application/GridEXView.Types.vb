@@ -122,9 +122,8 @@ Partial Public Class GridEXView
 
                 End Try
             End If
-            ' Values that are not both T and cannot be converted always compare as greater,
-            ' whichever side they are on.
-            Return 1
+            ' Values that are not both T and cannot be converted are compared by their text.
+            Return String.CompareOrdinal(strX, strY)
         End Function
 
 #End Region
