@@ -23,10 +23,10 @@ Partial Public Class HtmlDevXRichEditor : Inherits SafeUserControl
 #Region " Formatting Code "
     Private Sub OnChangeFontName()
         ' This sets the document default font, not the selection's.
-        Me.RichEditControl1.Document.DefaultCharacterProperties.FontName = ChangeFontNameItem4.Font.Name
+        Me.RichEditControl1.Document.DefaultCharacterProperties.FontName = CStr(ChangeFontNameItem4.EditValue)
     End Sub
     Private Sub OnChangeFontSize()
-        Me.RichEditControl1.Document.DefaultCharacterProperties.FontSize = ChangeFontNameItem4.Font.Size
+        Me.RichEditControl1.Document.DefaultCharacterProperties.FontSize = Convert.ToSingle(ChangeFontSizeItem3.EditValue)
     End Sub
 #End Region
     <DefaultValue(False)> _
@@ -238,6 +238,9 @@ Partial Public Class HtmlDevXRichEditor : Inherits SafeUserControl
         If img.HasValue Then
             l.Add(img.Value)
             Dim offset As Integer = g.Index - match.Index ' local index
+            If String.IsNullOrEmpty(img.Value.FileName) AndAlso Not String.IsNullOrEmpty(img.Value.FilePath) Then
+                Return t.Remove(offset, g.Length).Insert(offset, EmailContactsModule.FormatFileUri(img.Value.FilePath))
+            End If
             Return t.Remove(offset, g.Length).Insert(offset, "file:///" & img.Value.FileName)
         Else
             Return t
@@ -298,9 +301,10 @@ Partial Public Class HtmlDevXRichEditor : Inherits SafeUserControl
                     ' Only existing file or UNC paths are read. These get FilePath but no
                     ' FileName, and other schemes give Nothing.
                     If parsedUri.IsFile OrElse parsedUri.IsUnc Then
-                        If File.Exists(tUri) Then
-                            Dim i As New ImageData() With {.FilePath = tUri}
-                            i.FileBytes = FileServices.ReadAllBytes(tUri)
+                        Dim localPath As String = parsedUri.LocalPath
+                        If File.Exists(localPath) Then
+                            Dim i As New ImageData() With {.FilePath = localPath}
+                            i.FileBytes = FileServices.ReadAllBytes(localPath)
                             image = i
                         End If
                     End If
