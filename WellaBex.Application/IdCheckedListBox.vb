@@ -24,7 +24,7 @@ Public Class IdCheckedListBox
     Private Sub FillObjects()
         Try
             ' Fills once: skipped while items exist, with no delegate or with no connection. An
-            ' exception from the delegate is swallowed and keeps the items added so far.
+            ' exception from the delegate clears the items added so far and is passed on.
             If GetValueDelegate IsNot Nothing AndAlso Items.Count = 0 AndAlso WellaBex.BusinessLayer.ConnectionManager.IsConnection Then
                 For Each o In GetValueDelegate.Invoke
                     Items.Add(o)
@@ -35,6 +35,8 @@ Public Class IdCheckedListBox
                 End If
             End If
         Catch
+            Items.Clear()
+            Throw
         End Try
     End Sub
 
