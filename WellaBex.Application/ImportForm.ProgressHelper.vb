@@ -209,7 +209,9 @@ Partial Public Class ImportForm
         ''' in every case.
         ''' </summary>
         Public Sub OnCompleted(ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-            If Not e.Cancelled Then
+            If e.Error IsNot Nothing Then
+                lblResult.Text = e.Error.Message
+            ElseIf Not e.Cancelled Then
                 Dim tbl = CType(e.Result, DataTable)
                 lblResult.Text = String.Format(Me.Fmt, tbl.Rows.Count)
                 If tbl.Rows.Count > 0 Then
