@@ -12,17 +12,18 @@ Partial Public Class ImportForm
 
     Private Function OutlookContactsDoWork(ByVal table As DataTable) As Boolean
 
+        Dim outlookApp As Object = Nothing
+        Dim ns As Object = Nothing
+        Dim items As Object = Nothing
+        Dim aItem As Object = Nothing
+
         Try
 
             Me.bgContactsWorker.ReportProgress(50000)
 
-            Dim outlookApp As Object
-            Dim ns As Object
             Dim contactsFolder As Object
-            Dim items As Object
             Dim aProgressStart As Double
             Dim aProgressStep As Double
-            Dim aItem As Object
 
             '  Get and start Outlook (add a reference to the Outlook 11.0 object
             '  library from the COM tab of the Add References dialog to your
@@ -100,7 +101,7 @@ Partial Public Class ImportForm
 
                         Dim fieldObj = CType(Me.gridContactMapping.GetRows()(i).Cells(1).Value, Object)
                         Dim fieldName As String = CStr(IIf(
-                            fieldObj.GetType() = GetType(String), fieldObj, ""))
+                            TypeOf fieldObj Is String, fieldObj, ""))
 
                         aRow.Item(i) = GetContactProperty(aItem, fieldName).Trim()
 
@@ -134,6 +135,7 @@ Partial Public Class ImportForm
                 End If
 
                 NAR(aItem)
+                aItem = Nothing
 
             Next
 
@@ -144,10 +146,17 @@ Partial Public Class ImportForm
             NAR(ns)
             NAR(outlookApp)
 
-            ' False means the run finished. True means it stopped on cancellation.
+            ' False means the run finished. True means it stopped on cancellation or an error.
             Return False
 
-        Catch
+        Catch ex As Exception
+            If aItem IsNot Nothing Then NAR(aItem)
+            If items IsNot Nothing Then NAR(items)
+            If ns IsNot Nothing Then NAR(ns)
+            If outlookApp IsNot Nothing Then NAR(outlookApp)
+            ' As in the Excel readers, the error is shown and the run counts as stopped.
+            WellaBexApp.ShowEx(ex)
+            Return True
         End Try
 
     End Function
