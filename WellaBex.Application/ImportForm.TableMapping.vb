@@ -37,10 +37,12 @@ Partial Public Class ImportForm
         End If
 
 
-        ' The account table is built only on the first call. Later calls keep its existing rows
-        ' and binding, so the notes and advanced-field choices made then stay in it. All other
-        ' tables are rebuilt on every call.
-        If accountMappingTable2 Is Nothing Then 
+        ' The account table is rebuilt on every call, like all other tables. The previous one is
+        ' taken out of the form's container and disposed first.
+        If accountMappingTable2 IsNot Nothing Then
+            components.Remove(accountMappingTable2)
+            accountMappingTable2.Dispose()
+        End If
         accountMappingTable2 = New DataTable("AccountMapping")
 
         If components Is Nothing Then
@@ -126,7 +128,6 @@ Partial Public Class ImportForm
 
          
 
-        End If
 
         
         Dim contactMappingTable As New DataTable("ContactMapping")
