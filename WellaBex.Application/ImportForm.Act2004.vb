@@ -172,6 +172,8 @@ Partial Class ImportForm
             End While
             NAR(activityTable)
         Else
+            act.Close()
+            NAR(act)
             Return Nothing
         End If
 
