@@ -66,9 +66,9 @@ Partial Public Class ImportForm
                     contactId = CStr(act.Data(ActActivities.AF_FirstScheduledWith))
                     id = CStr(act.Data(ActActivities.AF_UniqueID))
 
-                    ' The array order must match the columns added above. The string values are
-                    ' converted back to Int32 and DateTime by the typed columns.
-                    result.Rows.Add(New String() {strRegarding, strDetails, strPriority, strType, strCleared, CStr(actDate), CStr(duration), contactId, id})
+                    ' The array order must match the columns added above. The type string is
+                    ' converted to Int32 by its typed column, and the dates are passed as DateTime.
+                    result.Rows.Add(New Object() {strRegarding, strDetails, strPriority, strType, strCleared, actDate, duration, contactId, id})
 
                     act.MoveNext()
                 Loop
