@@ -189,7 +189,7 @@ Partial Public Class ImportForm
             .Rows.Add(New Object() {"Product", "ProductName"})
             .Rows.Add(New Object() {"Amount", "Amount"})
             .Rows.Add(New Object() {"Entered Date", "EnteredDate"})
-            .Rows.Add(New Object() {"Close Date", "c"})
+            .Rows.Add(New Object() {"Close Date", "CloseDate"})
             .Rows.Add(New Object() {"Title", "Title"})
             .Rows.Add(New Object() {"Description", "Description"})
             .Rows.Add(New Object() {"Sales Stage", "SaleStageName"})
