@@ -339,8 +339,13 @@ Public Class ImportItemsForm
     End Function
     Private Function ExcelItemsDoWork(ByVal table As DataTable) As Boolean
         Try
+            ' Control values are read through Invoke because this runs on the worker thread.
+            Dim fileName As String = CStr(Me.Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+            Dim sheetIndex As Integer = CInt(Me.Invoke(New Func(Of Integer)(Function() cmbItemMappingTable.SelectedIndex)))
+            Dim sheetName As String = CStr(Me.Invoke(New Func(Of String)(Function() cmbItemMappingTable.Text)))
+
             ' A missing file is reported as a cancellation, not as an empty result.
-            If Not IO.File.Exists(txtExcelFileName.Text) Then
+            If Not IO.File.Exists(fileName) Then
                 Return True
             End If
 
@@ -352,8 +357,8 @@ Public Class ImportItemsForm
                 table.Clear()
                 Return True
             End If
-            Dim usedRange As SheetUsedRange = _listSheetUsedRanges(cmbItemMappingTable.SelectedIndex)
-            Dim sheetHeader As List(Of String) = _listSheetHeader(cmbItemMappingTable.SelectedIndex)
+            Dim usedRange As SheetUsedRange = _listSheetUsedRanges(sheetIndex)
+            Dim sheetHeader As List(Of String) = _listSheetHeader(sheetIndex)
 
             Dim MappedColumns As New Dictionary(Of Integer, Integer)
             For i As Integer = 0 To table.Columns.Count - 1
@@ -366,10 +371,10 @@ Public Class ImportItemsForm
             Next
 
 
-            Using stream As IO.FileStream = IO.File.Open(txtExcelFileName.Text, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+            Using stream As IO.FileStream = IO.File.Open(fileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                 Dim td As New Excel.TableData
                 td.DataTable = table
-                td.Name = cmbItemMappingTable.Text
+                td.Name = sheetName
                 td.MappedColumns = MappedColumns
                 Excel.ExcelHelper.ReadDataTables(stream, New Excel.TableData() {td})
             End Using
