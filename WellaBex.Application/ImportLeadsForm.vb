@@ -548,8 +548,10 @@ Partial Public Class ImportLeadsForm
                 table.Clear()
                 Return True
             End If
-            Dim mr As SheetUsedRange = _listSheetUsedRanges(cmbItemMappingTable.SelectedIndex)
-            Dim sheetReader As List(Of String) = _listSheetHeader(cmbItemMappingTable.SelectedIndex)
+            Dim sheetIndex As Integer = CInt(Me.Invoke(New Func(Of Integer)(Function() cmbItemMappingTable.SelectedIndex)))
+            Dim sheetName As String = CStr(Me.Invoke(New Func(Of String)(Function() cmbItemMappingTable.Text)))
+            Dim mr As SheetUsedRange = _listSheetUsedRanges(sheetIndex)
+            Dim sheetReader As List(Of String) = _listSheetHeader(sheetIndex)
 
             Dim dic As New Dictionary(Of Integer, Integer)()
             For i As Integer = 0 To table.Columns.Count - 1
@@ -565,7 +567,7 @@ Partial Public Class ImportLeadsForm
             Using fileStream
                 Dim td As New TableData()
                 td.DataTable = table
-                td.Name = cmbItemMappingTable.Text
+                td.Name = sheetName
                 td.MappedColumns = dic
                 ExcelHelper.ReadDataTables(fileStream, New TableData() {td})
             End Using
