@@ -28,8 +28,8 @@ Public Class JanusComboBox : Inherits Control
 #Region "Control Initialization"
 
     ''' <summary>
-    ''' Only one child is ever docked. It is the label if ReadOnly was set true before the control
-    ''' was created, otherwise the combo.
+    ''' Docks the label if ReadOnly was set true before the control was created, otherwise the
+    ''' combo. A label made later is docked by the ReadOnly setter.
     ''' </summary>
     Protected Overrides Sub OnCreateControl()
         MyBase.OnCreateControl()
@@ -81,17 +81,18 @@ Public Class JanusComboBox : Inherits Control
             If value Then
                 If innerCombo IsNot Nothing Then innerCombo.Visible = False
                 ' The label is made once and kept in components so it is disposed with the
-                ' control. From then on UseLabel is true even after ReadOnly goes back to False,
-                ' so FillObjects no longer fills the combo and SelectedId stops reading it.
+                ' control. While ReadOnly is true, UseLabel is true, so FillObjects does not
+                ' fill the combo and SelectedId does not read it.
                 If lblName Is Nothing Then
                     lblName = New Label : lblName.AutoSize = False : lblName.TextAlign = ContentAlignment.MiddleLeft
                     lblName.Padding = New Padding(0, 1, 0, 0)
                     components.Add(lblName)
+                    If Me.Created Then CreateVisualControl()
                 End If
                 lblName.Visible = True
             Else
                 If innerCombo IsNot Nothing Then innerCombo.Visible = True
-                If lblName IsNot Nothing Then lblName.Visible = False
+                If lblName IsNot Nothing Then lblName.Visible = False : Rebind()
             End If
         End Set
     End Property
@@ -219,7 +220,7 @@ Public Class JanusComboBox : Inherits Control
 
     Private ReadOnly Property UseLabel() As Boolean
         Get
-            Return lblName IsNot Nothing
+            Return lblName IsNot Nothing AndAlso _readOnly
         End Get
     End Property
 
@@ -230,7 +231,7 @@ Public Class JanusComboBox : Inherits Control
    Public Property NullValueAllowed() As Boolean
 
     <DefaultValue("(null)")> _
-    Public Property NullValueText() As String
+    Public Property NullValueText() As String = "(null)"
 
 
     ''' <summary>
