@@ -138,7 +138,7 @@ Public Class LeadActivitiesDataTabPageControl
             dr = frmActivityData.ShowDialog(Me.ParentForm)
             If dr = DialogResult.OK Then
                 Dim bind As Binding
-                Dim activeLead As Lead = GlobalCache.Instance.FetchActiveLead(Me.prvLead.LeadID, False)
+                Dim activeLead As Lead = If(Me.prvLead Is Nothing, Nothing, GlobalCache.Instance.FetchActiveLead(Me.prvLead.LeadID, False))
                 If Not activeLead Is Nothing Then
                     ' The task goes into the cached lead's list, so prvLead's activities have to
                     ' be reloaded on the next bind.
