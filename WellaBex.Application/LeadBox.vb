@@ -27,6 +27,7 @@ Public Class LeadBox
                 If UIUtils.IsDevStudio Then Exit Property
 
                 If value = Guid.Empty Then
+                    txtLead.Text = String.Empty
                     ShowUnlink(True)
                 Else
                     Dim objLead As WellaBex.BusinessLayer.Lead = _
@@ -39,6 +40,7 @@ Public Class LeadBox
                         ShowUnlink(objLead.LeadViewModeID <> BusinessLayer.Leads.ViewModeID.Active)
                     Else
                         _leadID = Guid.Empty
+                        txtLead.Text = String.Empty
                         ShowUnlink(True)
                     End If
                 End If
@@ -58,15 +60,19 @@ Public Class LeadBox
         ' Sources are fetched once; later Value changes reuse this list.
         If Not initUnlink Then
             initUnlink = True
-            Dim unlinkItems As List(Of NameWithId) = _
+            unlinkSources = _
                     WellaBex.BusinessLayer.GlobalCache.Instance.GetUnlinkedLeadSources.ToList
 
-            If Not unlinkItems.Any Then
+            If Not unlinkSources.Any Then
                 noUnlink = True
                 txtLead.Left = 0
                 txtLead.Width = Me.Width
                 txtLead.Enabled = (Value <> Guid.Empty)
-            Else
+            End If
+        End If
+
+        If Not noUnlink Then
+                Dim unlinkItems As List(Of NameWithId) = New List(Of NameWithId)(unlinkSources)
                 Dim itemValue As NameWithId = _
                      New NameWithId With {.Id = _leadID, .Name = txtLead.Text}
                 ' The current lead goes first when absent so the combo can select it.
@@ -79,7 +85,6 @@ Public Class LeadBox
                 End If
                 cmbValue.Items = unlinkItems.ToArray
                 cmbValue.SelectedId = itemValue.Id
-            End If
         End If
 
         ' With no sources the combo never appears; a disabled control always shows the name box.
@@ -95,6 +100,7 @@ Public Class LeadBox
 
     Private initUnlink As Boolean
     Private noUnlink As Boolean
+    Private unlinkSources As List(Of NameWithId)
     Private Sub lnkUnlink_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkUnlink.LinkClicked
         ShowUnlink(True)
     End Sub
