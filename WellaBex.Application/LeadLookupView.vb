@@ -88,9 +88,9 @@ Friend Class LeadLookupView
     Protected Overrides Sub OnSearchCompleted(result As Object, success As Boolean)
         If success Then
 
-            ' The status combo is still disabled only after a search DoSearch started without an
-            ' object set, so clear the stage checks.
-            If Not ContactType1CheckedComboBox1.Enabled Then
+            ' The status combo is still enabled only after a search DoSearch started with an
+            ' object set, where the stage filter does not apply, so clear the stage checks.
+            If ContactType1CheckedComboBox1.Enabled Then
                 ContactType2CheckedComboBox1.InnerControl.UncheckAll()
             End If
 
