@@ -395,6 +395,7 @@ Public Class LeadViewActionHelper
             ActionHelper.ShowWait("Please wait...", ParentForm)
             Dim groupChangeUndo As New List(Of Object)
 
+            Try
             For Each currentLead In leads
 
                 ' A field is written if it is non-empty now or held a shared value before the
@@ -483,9 +484,9 @@ Public Class LeadViewActionHelper
                 If editLead.DetailDatas.Count > 0 Then
                     For Each detailData As ObjectDetailData In editLead.DetailDatas
                         Dim selectedDetailData = detailData
-                        ' Every selected lead must have an item for each detail field in
-                        ' editLead, because First throws when there is no match.
-                        Dim currentDetailData As ObjectDetailData = currentLead.DetailDatas.First(Function(x) x.DetailFieldId = selectedDetailData.DetailFieldId)
+                        ' A selected lead with no item for a detail field in editLead
+                        ' skips that field.
+                        Dim currentDetailData As ObjectDetailData = currentLead.DetailDatas.FirstOrDefault(Function(x) x.DetailFieldId = selectedDetailData.DetailFieldId)
                         If currentDetailData IsNot Nothing Then
                             ' The merge gets both the edited value and the value from before
                             ' the dialog, so a detail field the user did not touch can keep
@@ -497,10 +498,14 @@ Public Class LeadViewActionHelper
                     Next
                 End If
                 ' Each lead is saved on its own. A failure partway leaves the earlier leads
-                ' saved and the wait dialog still open.
+                ' saved and closes the wait dialog.
                 currentLead.SolidifyUpdate(True)
                 currentLead.SaveObject()
             Next
+            Catch
+                ActionHelper.CloseWait()
+                Throw
+            End Try
         End Using
 
         WellaBexApp.MainForm.UpdateCurrentBindings()
