@@ -8,10 +8,12 @@ Public Class LogActivityDataForm
 
     Private _activityObject As Activity
     Private _enableNewContact As Boolean
+    Private _appCreatedFormat As String
 
     Public Sub New()
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        _appCreatedFormat = lblAppCreated.Text
     End Sub
 
     Public Sub DisableContactCombo()
@@ -121,7 +123,7 @@ Public Class LogActivityDataForm
 
                 ' The designer text is the format string: {0:d} takes the creation date as a short
                 ' date and {1} the owner name.
-                lblAppCreated.Text = String.Format(lblAppCreated.Text, value.CreationLocal, value.OwnerName)
+                lblAppCreated.Text = String.Format(_appCreatedFormat, value.CreationLocal, value.OwnerName)
                 lblAppCreated.Visible = True
                 ' Only saved activities that have a contact go through the ownership check. New
                 ' activities and ones without a contact stay editable.
@@ -235,6 +237,8 @@ Public Class LogActivityDataForm
         If cmbActivity.SelectedActivityTypeIndex = Guid.Empty Then
             errorProvider.SetError(cmbActivity, "Activity type is required")
             returnValue = False
+        Else
+            errorProvider.SetError(cmbActivity, "")
         End If
 
         Return returnValue
