@@ -377,6 +377,10 @@ Partial Public Class LoginControl
                         Next
 
                         If Not createdDb Then
+                            If i >= 5 Then
+                                WellaBexApp.Show("Cannot create local database", MessageBoxIcon.Error)
+                                Return False
+                            End If
                             Continue For
                         End If
 
