@@ -43,6 +43,11 @@ Partial Public Class MainForm
         Dim lLastName As String = String.Empty
         Dim leadSourceID As String = String.Empty
         For Each row As DataRow In dtlItems.Rows
+            lCompany = String.Empty
+            lEmail = String.Empty
+            lFirstName = String.Empty
+            lLastName = String.Empty
+            leadSourceID = String.Empty
             Dim str As String = row("CompanyName").ToString()
             If Not String.IsNullOrEmpty(str) Then
                 lCompany = str.ToLower()
@@ -206,7 +211,7 @@ Partial Public Class MainForm
         Get
             ' When condensed fields are switched off in settings, all fields always show, whatever
             ' the check box says.
-            Return Not My.Settings.ShowCondensedDetailFields OrElse chkToggleShow.Checked
+            Return Not My.Settings.ShowCondensedDetailFields OrElse Not chkToggleShow.Checked
         End Get
         Set(ByVal value As Boolean)
             If Not My.Settings.ShowCondensedDetailFields Then
@@ -436,7 +441,7 @@ Partial Public Class MainForm
             Using xw As XmlWriter = XmlWriter.Create(str)
                 Using ds As New DataSet
                     ds.Tables.Add(dt)
-                    ds.WriteXml(xw)
+                    ds.WriteXml(xw, XmlWriteMode.WriteSchema)
                 End Using
             End Using
             TextCore = Path.GetFileNameWithoutExtension(templateFileName)
@@ -463,8 +468,8 @@ Partial Public Class MainForm
             Dim resultPath As String
             Using sr As New StringReader(CStr(parms(1)))
                 Using ds As New DataSet
-                    ' No schema was written with the XML, so ReadXml infers the columns and the
-                    ' values come back as text.
+                    ' The schema was written with the XML, so ReadXml restores the columns and
+                    ' their types.
                     ds.ReadXml(sr)
                     di.DataTable = ds.Tables(0)
                     If parms.Length > 2 Then
@@ -574,7 +579,7 @@ Partial Public Class MainForm
                 ' Loaded once per instance and reused for later lookups.
                 allLeadSource = NamedObjects.GetNamedObjects(ObjectTypeID.LeadSourceTypeID, False)
             End If
-            Dim newLeadSource As NamedObject = (From s As NamedObject In allLeadSource Where s.Name = leadSourceName).FirstOrDefault
+            Dim newLeadSource As NamedObject = (From s As NamedObject In allLeadSource Where String.Equals(s.Name, leadSourceName, StringComparison.OrdinalIgnoreCase)).FirstOrDefault
             ' An unknown name is saved as a new, enabled lead source right away, during the
             ' import.
             If newLeadSource Is Nothing Then
