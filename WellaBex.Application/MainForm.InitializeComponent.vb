@@ -1875,7 +1875,7 @@ Partial Class MainForm
         Me.cmdViewDetailsPane.ImageIndex = 6
         Me.cmdViewDetailsPane.Key = "cmdViewDetailsPane"
         Me.cmdViewDetailsPane.Name = "cmdViewDetailsPane"
-        Me.cmdViewDetailsPane.Shortcut = System.Windows.Forms.Shortcut.AltF1
+        Me.cmdViewDetailsPane.Shortcut = System.Windows.Forms.Shortcut.AltF2
         Me.cmdViewDetailsPane.Text = "Details Pane"
         '
         'cmdViewTabsPane
