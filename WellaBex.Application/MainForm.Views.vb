@@ -483,7 +483,7 @@ Partial Public Class MainForm
         ' changing the folder.
         If treeActivities.Row < 0 Then
             If treeActivities.RowCount >= 1 Then
-                treeActivities.Row = 1
+                treeActivities.Row = Math.Min(1, treeActivities.RowCount - 1)
             End If
             Return
         End If
@@ -584,9 +584,12 @@ Partial Public Class MainForm
         If isLoadingFolder Then Return
 
         isLoadingFolder = True
-        LoadCurrentFolder(True, listCrit)
-        GC.Collect()
-        isLoadingFolder = False
+        Try
+            LoadCurrentFolder(True, listCrit)
+            GC.Collect()
+        Finally
+            isLoadingFolder = False
+        End Try
     End Sub
 
     Public Function GetToolbarImage(ByVal key As String) As Image
