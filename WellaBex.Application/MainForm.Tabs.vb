@@ -81,9 +81,9 @@ Partial Public Class MainForm
                 UpdateActivitiesByFolder(fld)
             Next
         Else
-            ' CurrentFolder must be set here, as UpdateActivitiesByFolder does not check it for
+            ' CurrentFolder is checked here, as UpdateActivitiesByFolder does not check it for
             ' Nothing.
-            UpdateActivitiesByFolder(CurrentFolder)
+            If Not CurrentFolder Is Nothing Then UpdateActivitiesByFolder(CurrentFolder)
         End If
     End Sub
 
