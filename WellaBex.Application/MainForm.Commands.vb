@@ -349,12 +349,15 @@ Partial Public Class MainForm
                     Case cmdSave.Key
                         ' Dashboards save through their own view. Every other folder is saved
                         ' by updating the current folder under a wait cursor.
-                        If CurrentFolder.FolderName = "Dashboards" Then
+                        If CurrentFolder IsNot Nothing AndAlso CurrentFolder.FolderName = "Dashboards" Then
                             Me.mCurrentContentView.Save()
                         Else
                             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-                            UpdateCurrentFolder(True)
-                            Me.Cursor = System.Windows.Forms.Cursors.Default
+                            Try
+                                UpdateCurrentFolder(True)
+                            Finally
+                                Me.Cursor = System.Windows.Forms.Cursors.Default
+                            End Try
                         End If
                         Return
                     Case cmdFillObjectByCombo.Key
