@@ -84,7 +84,7 @@ Partial Public Class MainForm
                     selectedResolvedValues.Add(str)
                 ElseIf entry.FieldInfo.DataType = "DropDownMultiSelect" Then
                     For Each v As String In str.Split(";"c)
-                        selectedResolvedValues.Add(v)
+                        If v.Trim().Length > 0 Then selectedResolvedValues.Add(v.Trim())
                     Next
                 End If
 
@@ -208,9 +208,9 @@ Partial Public Class MainForm
 
                             ' A single value is kept as typed. For several values, each is matched
                             ' trimmed and case-insensitively, then rewritten in the list's own
-                            ' spelling and joined by new lines. For example, "red ; BLUE" becomes
-                            ' "Red" and "Blue" on two lines. One unknown part keeps the original
-                            ' string unchanged.
+                            ' spelling and joined by new lines; empty parts are skipped. For
+                            ' example, "red ; BLUE;" becomes "Red" and "Blue" on two lines. One
+                            ' unknown part keeps the original string unchanged.
                             If parts.Length > 1 Then
                                 Dim SB As New StringBuilder()
 
@@ -221,6 +221,7 @@ Partial Public Class MainForm
 
                                 For Each v As String In parts
                                     Dim v2 As String = v.Trim().ToLower()
+                                    If v2.Length = 0 Then Continue For
                                     If resolvedValues.ContainsKey(v2) Then
                                         If SB.Length > 0 Then
                                             SB.Append(Environment.NewLine)
