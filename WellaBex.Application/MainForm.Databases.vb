@@ -453,8 +453,11 @@ Partial Public Class MainForm
                 ' The form is disabled while the upgrade scripts run, so the user cannot act
                 ' on a half-converted database.
                 Enabled = False
-                ConvertLocalDatabase(file, FindForm(), currentVersionMinusRerunScripts, password)
-                Enabled = True
+                Try
+                    ConvertLocalDatabase(file, FindForm(), currentVersionMinusRerunScripts, password)
+                Finally
+                    Enabled = True
+                End Try
                 Return True
             Else
                 Try
