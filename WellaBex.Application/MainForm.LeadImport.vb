@@ -292,6 +292,7 @@ Partial Public Class MainForm
                 End If
             End If
         Catch ex As Exception
+            GCF.LogService.Log(ex, "")
         End Try
     End Sub
 
