@@ -755,7 +755,7 @@ Partial Public Class MainForm
             If activeWrappers.Any Then
                 hasActiveInfo = True
                 Dim longState As New StringBuilder
-                For i As Integer = 0 To StatusWrapper.AllObjects.Count - 1
+                For i As Integer = 0 To activeWrappers.Length - 1
                     If longState.Length > 0 Then
                         longState.Append("> ")
                     End If
