@@ -349,9 +349,9 @@ Partial Public Class ManageItemsForm
                 If row IsNot Nothing Then
                     Dim group = DirectCast(row.DataRow, ItemGroup)
                     If group IsNot Nothing Then
-                        ' A group with child rows is refused here. DeleteGroup additionally
-                        ' refuses groups that are still a parent in the collection.
-                        If row.Children > 0 Then
+                        ' A group with child rows, or that is still a parent in the collection,
+                        ' is refused here. DeleteGroup additionally refuses such groups.
+                        If row.Children > 0 OrElse _groups.Any(Function(g) g.ParentGroupId = group.ItemGroupId) Then
                             WellaBexApp.Show(Me, "Delete children first", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         ElseIf WellaBexApp.Show(Me, "Delete group '" & group.Group & "'?", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.OK Then
                             row.Delete()
