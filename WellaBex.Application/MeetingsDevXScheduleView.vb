@@ -358,14 +358,18 @@ UpdateCalendarsList:
 
     Private Sub EnableGotoToday()
         If Not Me.cmdToday Is Nothing Then
-            ' The Today command's enabled state follows whether the selected interval holds today.
-            ' It is set only when the data provider changes.
+            ' The Today command is disabled while the selected interval holds today. It is set
+            ' when the data provider or the visible interval changes.
             If Me.Schedule.SelectedInterval.Contains(DateTime.Today) Then
-                Me.cmdToday.Enabled = Janus.Windows.UI.InheritableBoolean.True
-            Else
                 Me.cmdToday.Enabled = Janus.Windows.UI.InheritableBoolean.False
+            Else
+                Me.cmdToday.Enabled = Janus.Windows.UI.InheritableBoolean.True
             End If
         End If
+    End Sub
+
+    Private Sub Schedule_VisibleIntervalChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Schedule.VisibleIntervalChanged
+        EnableGotoToday()
     End Sub
 
     Private Sub AppointmentsView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
