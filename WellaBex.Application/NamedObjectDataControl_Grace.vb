@@ -273,10 +273,17 @@ Public Class NamedObjectDataControl_Grace
       If data IsNot Nothing Then
         For Each gf In data
           If Not newKeys.Contains(gf.Key) Then
-            dict.Remove(gf.Key)
+            If gf.Key IsNot Nothing Then dict.Remove(gf.Key)
             changed = True
           End If
         Next
+      End If
+      Dim cf = CurrentFactor
+      If cf IsNot Nothing Then
+        textBox.Text = cf.SolutionPlan
+        If ratingBox IsNot Nothing Then
+          ratingBox.Text = cf.Rating
+        End If
       End If
       ' When nothing was added or removed, the caller's original array is returned unchanged.
       If changed Then
