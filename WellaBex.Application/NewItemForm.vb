@@ -34,6 +34,8 @@ Public Class NewItemForm
             .txtUofM.Text = editItem.UofM
             .chkNotTax.Checked = editItem.NotTax
             .txtCommission.Value = editItem.CommissionRate
+            .txtUnitQty.Value = editItem.UnitQty
+            .cboUnitQtyMode.SelectedValue = editItem.UnitQtyModeID
         End With
     End Sub
 
