@@ -61,8 +61,16 @@ Public Class OpenHtmlTemplateDialog
         Dim fileName As String = CType(lvTemplates.Items.Item(e.Item).Tag, String)
         ' A null label means the edit was abandoned. A change in letter case alone is ignored.
         If Not String.IsNullOrEmpty(e.Label) AndAlso (Not e.Label.Equals(lvTemplates.Items(e.Item).Text, StringComparison.InvariantCultureIgnoreCase)) Then
-            My.Computer.FileSystem.RenameFile(fileName, e.Label & ".html")
-            LoadTemplates()
+            Try
+                My.Computer.FileSystem.RenameFile(fileName, e.Label & ".html")
+                Dim plainTextFileName As String = Path.ChangeExtension(fileName, ".txt")
+                If File.Exists(plainTextFileName) Then
+                    My.Computer.FileSystem.RenameFile(plainTextFileName, e.Label & ".txt")
+                End If
+                LoadTemplates()
+            Catch ex As Exception
+                GCF.LogService.ShowEx(ex)
+            End Try
         End If
     End Sub
 
@@ -118,6 +126,7 @@ Public Class OpenHtmlTemplateDialog
                 Dim Item As ListViewItem = lvTemplates.SelectedItems(0)
                 If WellaBexApp.Show(Me, String.Format("Do you want to delete template '{0}'?", Path.GetFileName(CType(Item.Tag, String))), Text, MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = DialogResult.OK Then
                     File.Delete(CType(Item.Tag, String))
+                    File.Delete(Path.ChangeExtension(CType(Item.Tag, String), ".txt"))
                     LoadTemplates()
 
                 End If
