@@ -128,7 +128,9 @@ Public Class OpenLocalDatabaseDialog
             Dim item As ListViewItem = lvTemplates.SelectedItems(0)
 
             Me.dbFactory.Delete(CType(item.Tag, DbName))
-            lvTemplates.Items.Remove(item)
+            For Each twin As ListViewItem In lvTemplates.Items.Cast(Of ListViewItem)().Where(Function(x) x.Tag.Equals(item.Tag)).ToList()
+                lvTemplates.Items.Remove(twin)
+            Next
         End If
 
     End Sub
