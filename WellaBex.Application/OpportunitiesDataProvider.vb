@@ -94,6 +94,7 @@ Public Class OpportunitiesDataProvider
     Protected Overrides Function DeleteCore(ByVal item As Opportunity) As Boolean
         ' Uses Collection(Of Opportunity).Remove and returns False when the item is not in the
         ' list.
+        If Me.mOpportunities Is Nothing Then Return False
         Return DirectCast(mOpportunities, Collection(Of Opportunity)).Remove(item)
     End Function
 
