@@ -208,16 +208,18 @@ Public Class OpportunitiesGridEXView
             If objOpportunity.DetailDatas.Count > 0 Then
                 For k As Integer = 0 To objOpportunity.DetailDatas.Count - 1
                     detailData = Nothing
+                    Dim detailIndex As Integer = -1
                     For j As Integer = 0 To newOpportunity.DetailDatas.Count - 1
                         ' Detail fields are matched by FieldName here, not by position.
                         If newOpportunity.DetailDatas(j).FieldName = objOpportunity.DetailDatas(k).FieldName Then
                             detailData = newOpportunity.DetailDatas(j)
+                            detailIndex = j
                             Exit For
                         End If
                     Next
                     If detailData IsNot Nothing Then
                         detailData.ReplaceValueForGroupEditPrepare(objOpportunity.DetailDatas(k).FieldValue)
-                        newOpportunityRef.DetailDatas(k).FieldValue = detailData.FieldValue
+                        newOpportunityRef.DetailDatas(detailIndex).FieldValue = detailData.FieldValue
                     End If
                 Next
             End If
