@@ -79,7 +79,7 @@ Public Class OpportunityDetailFieldsEditorControl
 
     ''' <summary>
     ''' This runs in two passes. The first pass goes over the fields as they are now: ids found in
-    ''' the snapshot are saved again, and ids not found were added on this screen, so they are
+    ''' the snapshot get their snapshot values back, and ids not found were added on this screen, so they are
     ''' deleted together with their show row. The second pass recreates the fields that were deleted
     ''' on this screen.
     ''' </summary>
@@ -91,7 +91,7 @@ Public Class OpportunityDetailFieldsEditorControl
 
                 Dim detailField As OpportunityDetailField = OpportunityDetailField.GetOpportunityDetailField(detailFieldInfo.DetailFieldId)
 
-                Dim oldDetailField As OpportunityDetailField = OpportunityDetailField.GetOpportunityDetailField(detailFieldInfo.DetailFieldId)
+                Dim oldDetailField As OpportunityDetailFieldInfo = _oldDetailFieldList.First(Function(x) x.DetailFieldId = detailFieldInfo.DetailFieldId)
 
                 detailField.Name = oldDetailField.Name
                 detailField.DataType = oldDetailField.DataType
