@@ -74,7 +74,7 @@ Public Class OpportunityTabsEditorControl
     End Sub
 
     ''' <summary>
-    ''' This runs in two passes. Tabs in both lists are saved again, including Column2, which the
+    ''' This runs in two passes. Tabs in both lists get their snapshot values back, including Column2, which the
     ''' forms never set. Tabs that exist only now are deleted. Tabs that exist only in the snapshot
     ''' are recreated under their original TabId.
     ''' </summary>
@@ -83,7 +83,7 @@ Public Class OpportunityTabsEditorControl
         For Each tabInfo As OpportunityTabInfo In tabList
             If _oldTabList.Contains(tabInfo.TabId) Then
                 Dim tab As OpportunityTab = OpportunityTab.GetOpportunityTab(tabInfo.TabId)
-                Dim oldtab As OpportunityTab = OpportunityTab.GetOpportunityTab(tabInfo.TabId)
+                Dim oldtab As OpportunityTabInfo = _oldTabList.GetItem(tabInfo.TabId)
                 tab.Name = oldtab.Name
                 tab.Columns = oldtab.Columns
                 tab.Column2 = oldtab.Column2
