@@ -143,7 +143,13 @@ Partial Public Class PreferenceEditorForm
         frmWait.Close()
         frmWait.Dispose()
 
-        ' A finished rebuild closes the whole dialog with OK, whether or not OK was pressed.
+        If e.Error IsNot Nothing Then
+            Me.Enabled = True
+            WellaBexApp.ShowEx(e.Error)
+            Return
+        End If
+
+        ' A successful rebuild closes the whole dialog with OK, whether or not OK was pressed.
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
 
