@@ -28,8 +28,7 @@ Public Class ProductSettingsEditor
                 .ComboLabel = txtSelectorLabel.Text
                 }
 
-        MyBase.Save()
-        Return True
+        Return MyBase.Save()
     End Function
 
 End Class
