@@ -40,7 +40,8 @@ Public Class ProfileComboBox : Inherits Janus.Windows.EditControls.UIComboBox
                 Me.SelectedIndex = 0
 
             Catch ex As Exception
-
+                GCF.LogService.Log(ex, "Unable to load access profiles")
+                If Me.Items.Count > 0 Then Me.SelectedIndex = 0
             End Try
         End If
 
