@@ -146,7 +146,7 @@ Public Class QuotationDataControl
     Friend Property ShippingAndHandlingValue() As Decimal?
         Get
             Dim val As Object = txtSH.Value
-            If val Is Nothing Then
+            If val Is Nothing OrElse val Is DBNull.Value Then
                 Return Nothing
             End If
             Return CType(val, Decimal?)
@@ -165,7 +165,7 @@ Public Class QuotationDataControl
     Friend Property TaxRateValue() As Decimal?
         Get
             Dim val As Object = txtTaxRate.Value
-            If val Is Nothing Then
+            If val Is Nothing OrElse val Is DBNull.Value Then
                 Return Nothing
             End If
             Return CType(val, Decimal?)
