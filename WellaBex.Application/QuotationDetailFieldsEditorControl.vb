@@ -82,7 +82,7 @@ Public Class QuotationDetailFieldsEditorControl : Inherits CustomFieldsEditorCon
             If _oldDetailFieldList.Contains(d.DetailFieldId) Then
                 ' its an updating
                 Dim field = QuotationDetailField.GetQuotationDetailField(d.DetailFieldId)
-                Dim oldField = QuotationDetailField.GetQuotationDetailField(d.DetailFieldId)
+                Dim oldField = _oldDetailFieldList.First(Function(x) x.DetailFieldId = d.DetailFieldId)
                 field.Name = oldField.Name
                 field.DataType = oldField.DataType
                 field.DataFormat = oldField.DataFormat
