@@ -42,7 +42,9 @@ Public Class QuotationReportExport
         Using st As New IO.MemoryStream()
             _report.ExportToImage(st)
             st.Position = 0
-            PictureBox1.Image = Image.FromStream(st)
+            Using img As Image = Image.FromStream(st)
+                PictureBox1.Image = New Bitmap(img)
+            End Using
         End Using
     End Sub
 
