@@ -266,7 +266,7 @@ Public Class QuotationReportForm
             ' above.
             dtItems.Rows.Add(i, ri.ItemNumber, ri.ItemName, ri.Description,
                              ri.UofM, ri.Quantity, ri.Discount, ri.ListPrice,
-                             ri.DiscountedPrice, ri.TotalPrice, ri.ItemCost, ri.ItemWeight, UnitQtyModeDescription, ri.UnitQty, ri.RawQty, ItemGroupCurrent, ItemGroupPath, ItemGroup1, ItemGroup2, ItemGroup3)
+                             ri.DiscountedPrice, ri.TotalPrice, ri.ItemCost, ri.ItemWeight, UnitQtyModeDescription, ri.RawQty, ri.UnitQty, ItemGroupCurrent, ItemGroupPath, ItemGroup1, ItemGroup2, ItemGroup3)
 
         Next
 
@@ -459,6 +459,7 @@ Public Class QuotationReportForm
                 End If
             End Using
         Catch ex As Exception
+            Cursor = Cursors.Default
             GCF.LogService.ShowEx(ex)
         End Try
     End Sub
@@ -493,6 +494,7 @@ Public Class QuotationReportForm
             LoadReports()
             Cursor = Cursors.Default
         Catch ex As Exception
+            Cursor = Cursors.Default
             GCF.LogService.ShowEx(ex)
         End Try
     End Sub
@@ -532,6 +534,7 @@ Public Class QuotationReportForm
 
             Cursor = Cursors.Default
         Catch ex As Exception
+            Cursor = Cursors.Default
             GCF.LogService.ShowEx(ex)
         End Try
     End Sub
