@@ -67,7 +67,7 @@ Public Class QuotationsDataForm
             Me.QuotationDataControl1.EnableUserUpdates(False)
             Me.QuotationDataControl1.cmbContact.UpdateReadOnly(quote.ContactId, quote.ContactName)
             Me.QuotationDataControl1.cmbAccount.UpdateReadOnly(quote.AccountId, quote.AccountName)
-            Me.QuotationDataControl1.EnableUserUpdates(False)
+            Me.QuotationDataControl1.EnableUserUpdates(True)
         End If
     End Sub
 
