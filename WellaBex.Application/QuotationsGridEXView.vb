@@ -529,9 +529,10 @@ Partial Public Class QuotationsGridEXView
                 hasShipAddress = ContentViewControl.GetChecked(editForm.QuotationDataControl1.chkHasShipTo)
             End If
 
-            ' The wait window stays open through the saves and is closed only at the end of the
-            ' method.
+            ' The wait window stays open through the saves and is closed once they finish or
+            ' fail.
             ActionHelper.ShowWait("Please wait...", Me.ParentForm)
+            Try
 
             Dim taxRate As Decimal? = editForm.QuotationDataControl1.TaxRateValue
             Dim sh As Decimal? = editForm.QuotationDataControl1.ShippingAndHandlingValue
@@ -649,11 +650,14 @@ Partial Public Class QuotationsGridEXView
                 obj.SolidifyUpdate(True)
                 obj.SaveObject()
             Next
+
+            quot.SaveObject()
+            WellaBexApp.MainForm.UpdateCurrentBindings()
+            Finally
+                ActionHelper.CloseWait()
+            End Try
         End Using
 
-        quot.SaveObject()
-        WellaBexApp.MainForm.UpdateCurrentBindings()
-        ActionHelper.CloseWait()
         Return True
     End Function
 
