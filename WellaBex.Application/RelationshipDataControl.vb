@@ -19,6 +19,7 @@ Public Class RelationshipDataControl
         Me.cmbEntityType.Items.Add("(select)")
         Me.cmbEntityType.Items.Add("Account")
         Me.cmbEntityType.Items.Add("Contact")
+        Me.cmbEntityType.Items.Add("Opportunity")
 
     End Sub
     Private _relationshipMode As RelationshipMode
@@ -118,8 +119,9 @@ Public Class RelationshipDataControl
             Return _targetObjectTypeID
         End Get
         Set(ByVal value As WellaBex.CommonData.ObjectTypeID)
-            ' Same type is a no-op, so the To list and its selection are not rebuilt.
-            If _targetObjectTypeID = value Then
+            ' Same type, while the combo still shows a kind, is a no-op, so the To list and its
+            ' selection are not rebuilt.
+            If _targetObjectTypeID = value AndAlso Me.cmbEntityType.SelectedIndex <> 0 Then
                 Exit Property
             End If
             Me.SetTargetObjectType(value, False)
@@ -285,9 +287,9 @@ Public Class RelationshipDataControl
                 Me.TargetObjectTypeID = value.TypeID
             End If
             Me.txtEntityName.Text = value.Name
-            If Me.AccountsComboBox1.Visible Then
+            If Me.cmbEntityType.SelectedIndex = 1 Then
                 Me.AccountsComboBox1.SelectedId = value.ID
-            ElseIf Me.ContactsComboBox1.Visible Then
+            ElseIf Me.cmbEntityType.SelectedIndex = 2 Then
                 Me.ContactsComboBox1.SelectedId = value.ID
             Else
                 Me.txtEntityName.Text = value.Name
