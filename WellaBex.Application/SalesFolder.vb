@@ -60,8 +60,9 @@ Public Class SalesFolder
       End Using
       If ok Then
         AppendToDataProvider(saleItem)
-      Else
         Return True
+      Else
+        Return False
       End If
     End Using
   End Function
