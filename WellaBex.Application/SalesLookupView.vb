@@ -103,7 +103,7 @@ Partial Class SalesLookupView
     Protected Overrides Sub OnSearchCompleted(ByVal result As Object, ByVal success As Boolean)
         If result IsNot Nothing Then
             If success Then
-                If Not saleRegionCombo.Enabled Then
+                If saleRegionCombo.Enabled Then
                     saleRegionCombo.UncheckAll()
                     termCombo.UncheckAll()
                 End If
