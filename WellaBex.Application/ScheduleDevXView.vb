@@ -112,14 +112,18 @@ Partial Public MustInherit Class ScheduleDevXView : Inherits ContentViewControl
         If Not svc Is Nothing AndAlso svc.IsDataRefreshAllowed Then
             Try
                 SchedulerStorage1.RefreshData()
-            Catch
+            Catch ex As Exception
+                LogService.Log(ex)
+                Return False
             End Try
             ' Allowed state is checked again because refreshing the storage can change it. In that
             ' case the control refresh is left for the next retry.
             If svc.IsDataRefreshAllowed Then
                 Try
                     Schedule.RefreshData()
-                Catch
+                Catch ex As Exception
+                    LogService.Log(ex)
+                    Return False
                 End Try
             Else
                 Return False
@@ -721,7 +725,7 @@ Partial Public MustInherit Class ScheduleDevXView : Inherits ContentViewControl
 
     Private Sub tmrRefreshData_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrRefreshData.Tick
         tmrRefreshData.Stop()
-        ' The timer is stopped first and restarted only when the refresh was not allowed, so it
+        ' The timer is stopped first and restarted only when the refresh was not allowed or failed, so it
         ' retries every 500 ms until it succeeds.
         If Not RefreshDataAsync(Me.refreshDataArg) Then
             tmrRefreshData.Start()
