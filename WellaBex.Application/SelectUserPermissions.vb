@@ -160,6 +160,8 @@ Public Class SelectUserPermissions
 
             End If
         Catch ex As Exception
+            usersBound = False
+            GCF.LogService.Log(ex, "")
         End Try
     End Sub
 
@@ -210,6 +212,8 @@ Public Class SelectUserPermissions
                 ' after Edit is cleared.
                 If lvl = BusinessLayer.AccessPermissionLevels.Edit Then
                     crRow.Cells(GetColumn(BusinessLayer.AccessPermissionLevels.Read)).Value = True
+                    ids.SetFlag(CType(crRow.Cells(0).Value, Guid), BusinessLayer.AccessPermissionLevels.Read, True)
+                    _selectedIds = ids
                 End If
 
                 ' Each level has its own column, so only one can match.
