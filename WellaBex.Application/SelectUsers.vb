@@ -114,7 +114,12 @@ Public Class SelectUsers
     Private Sub chkIncludeInactive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIncludeInactive.CheckedChanged
         ' Checked users keep their check across the rebuild. Those hidden by the toggle are kept
         ' only if they were in prevIds.
-        BindUsers(True, GetSeletedIds.ToArray)
+        Dim keep As List(Of Guid) = GetSeletedIds.ToList()
+        If prevIds IsNot Nothing Then
+            Dim listed As List(Of Guid) = (From x As BusinessLayer.UserInfo In cbUsers.Items Select x.UserId).ToList()
+            keep.AddRange(From id As Guid In prevIds Where Not listed.Contains(id))
+        End If
+        BindUsers(True, keep.ToArray)
     End Sub
 
     Private Sub chkAllUsers_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAllUsers.CheckedChanged
