@@ -113,7 +113,7 @@ Friend MustInherit Class SendMailProcessData
                 mailProcess.TextCore = String.Format("Sending email to {0}", contactName)
             End With
         ElseIf contactsArray.Count > 0 Then
-            mailProcess.TextCore = String.Format("Sending emails to {0:#:##,0} recipients",
+            mailProcess.TextCore = String.Format("Sending emails to {0:#,##0} recipients",
                                              contactsArray.Count)
         Else
             mailProcess.TextCore = String.Format("Sending email to {0}", useEmail)
@@ -355,47 +355,48 @@ Friend MustInherit Class SendMailProcessData
 
         Protected Overrides Function RunInner(ByVal obj As Object) As Object
             ' A single client is reused for every recipient.
-            Dim client = Info.CreateSmtpClient
+            Using client = Info.CreateSmtpClient
 
-            Dim contacts = Me.Data.GetData()
+                Dim contacts = Me.Data.GetData()
 
-            Dim c = 0
-            For Each recipient In contacts
-                Dim response As New SendEmailResponse
-                Try
-                    Using nativeMessage = EmailContactsModule.CreateSmtpMessage(recipient, Info.From)
-                        client.Send(nativeMessage)
-                    End Using
-                    response.Ok = True
-                Catch ex As SmtpException
-                    response.ErrorCode = SendEmailErrorCode.ServerUnavailable
-                    response.Ok = False
-                    response.Error = "Cannot send SMTP message, check connection to the server." & Environment.NewLine & WellaBexApp.GetExceptionMessage(ex, True)
-                Catch ex As Exception
-                    response.Ok = False
-                    Dim msg = WellaBexApp.GetExceptionMessage(ex, True)
-                    ' Exceptions whose message mentions SMTP are classed as connection failures.
-                    If msg.Contains("SMTP") Then
-                        response.Error = "Cannot send SMTP message, check connection to the server." & Environment.NewLine & msg
+                Dim c = 0
+                For Each recipient In contacts
+                    Dim response As New SendEmailResponse
+                    Try
+                        Using nativeMessage = EmailContactsModule.CreateSmtpMessage(recipient, Info.From)
+                            client.Send(nativeMessage)
+                        End Using
+                        response.Ok = True
+                    Catch ex As SmtpException
                         response.ErrorCode = SendEmailErrorCode.ServerUnavailable
-                    Else
-                        response.Error = String.Format("Unable to send email to {0}: {1}", recipient.Email, WellaBexApp.GetExceptionMessage(ex, True))
-                    End If
-                Finally
-                    ' Set in Finally so both successes and failures carry a time, which becomes
-                    ' the activity's start and completed date.
-                    response.Date = DateTime.Now
-                End Try
-                ' A failure while recording one result does not stop the remaining recipients. c
-                ' must stay aligned with AllToFile indexes, because ReportProgress looks data up
-                ' by position.
-                Try
-                    ReportProgress(c, response)
-                Catch ex As Exception
-                    WellaBexApp.NotifyError(ex, "")
-                End Try
-                c += 1
-            Next
+                        response.Ok = False
+                        response.Error = "Cannot send SMTP message, check connection to the server." & Environment.NewLine & WellaBexApp.GetExceptionMessage(ex, True)
+                    Catch ex As Exception
+                        response.Ok = False
+                        Dim msg = WellaBexApp.GetExceptionMessage(ex, True)
+                        ' Exceptions whose message mentions SMTP are classed as connection failures.
+                        If msg.Contains("SMTP") Then
+                            response.Error = "Cannot send SMTP message, check connection to the server." & Environment.NewLine & msg
+                            response.ErrorCode = SendEmailErrorCode.ServerUnavailable
+                        Else
+                            response.Error = String.Format("Unable to send email to {0}: {1}", recipient.Email, WellaBexApp.GetExceptionMessage(ex, True))
+                        End If
+                    Finally
+                        ' Set in Finally so both successes and failures carry a time, which becomes
+                        ' the activity's start and completed date.
+                        response.Date = DateTime.Now
+                    End Try
+                    ' A failure while recording one result does not stop the remaining recipients. c
+                    ' must stay aligned with AllToFile indexes, because ReportProgress looks data up
+                    ' by position.
+                    Try
+                        ReportProgress(c, response)
+                    Catch ex As Exception
+                        WellaBexApp.NotifyError(ex, "")
+                    End Try
+                    c += 1
+                Next
+            End Using
             Return Nothing
         End Function
 
