@@ -137,7 +137,8 @@ Public Class SynchronizationForm
                     AddHandler syncAgent.SessionProgress, AddressOf Synchronization_SyncProgress
                     UpdateProgress(0, "Uploading attachments")
                     nFailed = -1
-                    WellaBexApp.MainForm.ShowUploadAttachments(True)
+                    Dim mf = WellaBexApp.MainForm
+                    If mf IsNot Nothing AndAlso Not mf.IsDisposed AndAlso mf.IsHandleCreated Then mf.ShowUploadAttachments(True)
                     ' Each parameter is added only when absent, so values already in the agent's
                     ' configuration are kept.
                     If Not syncAgent.Configuration.SyncParameters.Contains("FirstSync") Then
