@@ -631,7 +631,7 @@ Partial Public Class TaskAppointmentsForm
                 Dim htmlBodyStr As String
                 htmlBodyStr = My.Settings.SendAssigneeEmailHtmlTemplate
                 If String.IsNullOrEmpty(htmlBodyStr) Then
-                    htmlBodyStr = My.Settings.SendAssigneeEmailSubjectTemplateDefault
+                    htmlBodyStr = My.Settings.SendAssigneeEmailHtmlTemplateDefault
                 End If
                 ' p and br tags become line breaks, every other tag is stripped, and entities are
                 ' decoded. For example, "<p>Hi&amp;bye</p>" becomes a newline, "Hi&bye", and a
@@ -667,7 +667,11 @@ Partial Public Class TaskAppointmentsForm
                 notifyAss.MeetingRequest.Attachments = notifyAss.emailContact.Attachments
             End If
 
-            notifyAss.TextCore = String.Format("Sending notification email to {0} ({1})", Task.AssignedToUser.FullName, Task.AssignedToUser.Email)
+            If task.AssignedToUser IsNot Nothing Then
+                notifyAss.TextCore = String.Format("Sending notification email to {0} ({1})", Task.AssignedToUser.FullName, Task.AssignedToUser.Email)
+            Else
+                notifyAss.TextCore = String.Format("Sending notification email to {0}", notifyAss.emailContact.Email)
+            End If
             WellaBexApp.MainForm.StartBackgroundTask(notifyAss)
         End If
 
@@ -699,12 +703,12 @@ Partial Public Class TaskAppointmentsForm
             mTask.DeleteObject()
 
             WellaBexApp.RootFolder.UpdateViewsCascade(mTask, ObjectUpdateMode.Delete)
-        End If
 
-        ' No makes AppointmentForm_Closing skip the save prompt, and
-        ' TaskAppointmentsForm_FormClosed treats the activity as deleted.
-        DialogResult = System.Windows.Forms.DialogResult.No
-        Me.Close()
+            ' No makes AppointmentForm_Closing skip the save prompt, and
+            ' TaskAppointmentsForm_FormClosed treats the activity as deleted.
+            DialogResult = System.Windows.Forms.DialogResult.No
+            Me.Close()
+        End If
 
     End Sub
 
@@ -752,6 +756,8 @@ Partial Public Class TaskAppointmentsForm
         If cmbActivityType.SelectedActivityTypeIndex = Guid.Empty AndAlso cmbActivityType.Enabled AndAlso cmbActivityType.Visible AndAlso (cmbActivityType.Items.Count > 0) Then
             errorProvider1.SetError(cmbActivityType, "Activity type is required")
             retValue = False
+        Else
+            errorProvider1.SetError(cmbActivityType, "")
         End If
 
         ' An end equal to the start passes.
