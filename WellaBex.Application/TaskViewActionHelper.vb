@@ -133,16 +133,16 @@ Partial Friend Class TaskViewActionHelper
 	End Function
 
 	''' <summary>
-	''' Makes four passes, part -2 to 1. Passes below zero take every row with a contact. From
-	''' zero on, only rows whose GetCustomFieldId() is 0 are taken: part 0 those with a contact,
-	''' part 1 those without. Repeats are not removed.
+	''' Makes four passes, part -2 to 1. Passes below zero take nothing. Part 0 takes every row
+	''' with a contact, and part 1 the rows without a contact whose GetCustomFieldId() is 0.
+	''' Repeats are not removed.
 	''' </summary>
 	Private Iterator Function GetContactsObjects() As IEnumerable(Of Contact)
 		'Sequence along different columns should go a) Primary contact b) Other Contacts
 		Dim part As Integer = -2
 		While part <= 1
 			For Each row As IContactRefObject In SelectedItems.OfType(Of IContactRefObject)().Where(
-				Function(c) part < 0 AndAlso c.ContactId <> Guid.Empty OrElse part >= 0 AndAlso c.GetCustomFieldId() = 0 _
+				Function(c) part = 0 AndAlso c.ContactId <> Guid.Empty OrElse part >= 0 AndAlso c.GetCustomFieldId() = 0 _
 							  AndAlso If(part = 0 Xor c.ContactId <> Guid.Empty, False, True))
 				Yield ContactDataHelper.GetObject(Of Contact)(row.ContactId)
 			Next
