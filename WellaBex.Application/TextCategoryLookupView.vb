@@ -199,7 +199,7 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
         ' A queued search is retried on every tick until DoSearch actually starts it and clears
         ' nextSearch.
         If nextSearch IsNot Nothing Then
-            DoSearch(nextSearch, False)
+            DoSearch(nextSearch, nextUseCombos)
             Return
         End If
         Dim s As String = SkinObject.Text
@@ -219,6 +219,7 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
                 lastToSearch = SkinObject.Text
                 If bgFetch.IsBusy Then
                     nextSearch = New SearchData() With {.Text = lastToSearch}
+                    nextUseCombos = False
                     bgFetch.CancelAsync()
                 Else
                     DoSearch(New SearchData() With {.Text = lastToSearch}, False)
@@ -265,12 +266,13 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
         End Try
     End Sub
     Protected nextSearch As SearchData
+    Protected nextUseCombos As Boolean
     Private Sub bgFetch_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgFetch.RunWorkerCompleted
         ' A cancelled run with a queued search starts that search instead of reporting completion.
         ' OnSearchCompleted is not called here, so the category combos stay disabled until the
         ' queued run finishes.
         If e.Cancelled AndAlso Me.nextSearch IsNot Nothing Then
-            Me.DoSearch(nextSearch, False)
+            Me.DoSearch(nextSearch, nextUseCombos)
             Return
         End If
         ' DoWork catches its own exceptions into e.Result, so e.Error is usually Nothing. An
@@ -502,6 +504,7 @@ Friend Class ContactLookupView
         ' current run, and RunWorkerCompleted then starts the queued request.
         If bgFetch.IsBusy Then
             nextSearch = data
+            nextUseCombos = useCombos
             bgFetch.CancelAsync()
         Else
             Dim fldr As ApplicationFolder = GetFolder()
@@ -530,7 +533,7 @@ Friend Class ContactLookupView
                 crit.Products = data.Obj.Products
                 crit.Coords = data.Obj.Coords
             End If
-            lastToSearch = SkinObject.Text
+            lastToSearch = If(data.IsObjectSet, SkinObject.Text, data.Text)
             ' Carries over the current view's grid conditions.
             crit.Cond = WellaBexApp.RootFolder.ContactsFolder.CurrentContentView.GetExtendedConditions
             If crit.Cond Is Nothing Then
