@@ -32,7 +32,7 @@ Class TextLookupView
         Timer1.Start()
 
         Dim cv As ContentViewControl = WellaBexApp.MainForm.CurrentContentView
-        If Not cv.FilterObject Is Nothing Then
+        If Not cv Is Nothing AndAlso Not cv.FilterObject Is Nothing Then
             cv.FilterObject = Nothing
             cv.ApplyCustomFilter()
         End If
