@@ -252,6 +252,7 @@ exit_if:
 
         Private Sub Dispose() Implements IDisposable.Dispose
             Cursor.Current = Cursors.Default
+            If Instance Is Me Then Instance = Nothing
         End Sub
     End Class
     Public Function ShowHourglass(ByVal parentControl As Control) As IDisposable
