@@ -140,9 +140,9 @@ Public Class UiValidationService(Of T As Class)
         Get
             If _errorProvider Is Nothing Then
                 Dim p As New System.Windows.Forms.ErrorProvider
-                ' Registering with this component's container ties the provider's disposal to that
-                ' container.
-                Me.Container.Add(p)
+                ' Registering with this component's container, when it has one, ties the provider's
+                ' disposal to that container.
+                If Me.Container IsNot Nothing Then Me.Container.Add(p)
                 _errorProvider = New UiErrorProviderInBox(p)
             End If
             Return _errorProvider
@@ -306,7 +306,7 @@ Public Class UiValidationService(Of T As Class)
                         parentForm = WellaBexApp.MainForm
                     End If
                 End If
-                Dim result = ActionHelper.ShowWaitAndRun("Validating input...", Form.ActiveForm, AddressOf DoValidateOnBackgroundThread, data)
+                Dim result = ActionHelper.ShowWaitAndRun("Validating input...", parentForm, AddressOf DoValidateOnBackgroundThread, data)
                 ' Anything other than a results object, such as an aborted run, counts as failure.
                 If TypeOf result Is ValidateOnBackgroundThreadResults Then
                     Dim onBackgroundValidation As ValidateOnBackgroundThreadResults = CType(result, ValidateOnBackgroundThreadResults)
@@ -319,6 +319,7 @@ Public Class UiValidationService(Of T As Class)
                 Return ValidationResultReason.BackgroundOperationRequired
             End If
         Else
+            ShowValidationErrors(errors)
             resultValidate = (errors.Count = 0)
         End If
         Return If(resultValidate, ValidationResultReason.ValidationSucceeded, ValidationResultReason.ValidationFailed)
