@@ -199,7 +199,7 @@ Public Class WaitLoadForm
 	End Sub
 
 	Private Sub bgWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgWorker.RunWorkerCompleted
-		If e.Result IsNot Nothing AndAlso TypeOf (e.Result) Is IHasId() Then
+		If e.Error Is Nothing AndAlso e.Result IsNot Nothing AndAlso TypeOf (e.Result) Is IHasId() Then
 			_loadedItems = DirectCast(e.Result, IHasId())
 		End If
 		' Stopping also ends here with OK, so DoLoad uses the partial rows.
