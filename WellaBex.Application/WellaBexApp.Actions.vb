@@ -319,8 +319,9 @@ Public Class ActionHelper
         Dim dlg As New WaitStatusForm
         dlg.SetCaption(text)
 
-        ' Any later CloseWait closes this dialog.
+        ' Any later CloseWait closes this dialog while it is open.
         AddHandler TaskCompleted, AddressOf dlg.Close
+        AddHandler dlg.FormClosed, Sub(s As Object, e As FormClosedEventArgs) RemoveHandler TaskCompleted, AddressOf dlg.Close
         WellaBexApp.CenterFormTo(dlg, parentForm)
         dlg.StartPosition = FormStartPosition.Manual
         dlg.Show(parentForm)
