@@ -47,8 +47,9 @@ Partial Public Class frmCheckForClickOnceUpdate
     End Function
 
     ''' <summary>
-    ''' Relaunches the tracked form if it is still alive. A disposed form, or one whose relaunch
-    ''' fails, is dropped and replaced by a new form.
+    ''' Brings the tracked form to the front while it checks or downloads, else relaunches it if it
+    ''' is still alive. A disposed form, or one whose relaunch fails, is dropped and replaced by a
+    ''' new form.
     ''' </summary>
     Public Shared Sub Run()
         Try
@@ -61,7 +62,9 @@ Partial Public Class frmCheckForClickOnceUpdate
             End If
 
             If form IsNot Nothing Then
-                If Not form.IsDisposed Then
+                If form.checkingUpdates OrElse form.downloading Then
+                    form.Activate()
+                ElseIf Not form.IsDisposed Then
                     If Not form.Launch() Then
                         form.Close()
                         form = Nothing
@@ -128,6 +131,7 @@ Partial Public Class frmCheckForClickOnceUpdate
                         d.UpdateAsync()
                     Catch ex As Exception
                         GCF.LogService.LogWarningOnce(ex.ToString())
+                        WellaBexApp.ShowEx(ex)
                         Me.Close()
                     End Try
                 Else
