@@ -105,6 +105,9 @@ Public Class frmConfigureWcfLogging
     Private Sub btnUndo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUndo.Click
         ' This removes every listener on the shared source, not only the ones added by this
         ' dialog.
+        For Each l As System.Diagnostics.TraceListener In _source.Listeners
+            l.Close()
+        Next
         _source.Listeners.Clear()
         btnUndo.Enabled = False
         pnlConfigure.Enabled = True
