@@ -29,13 +29,18 @@ Public Class frmDownload
     End Sub
 
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
+        If downloadClient.IsBusy Then
+            downloadClient.CancelAsync()
+        End If
         MyBase.OnClosed(e)
     End Sub
 
     Private Sub downloadClient_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles downloadClient.DownloadFileCompleted
         Try
             If e.Cancelled Then
-                Me.Close()
+                If Not Me.IsDisposed AndAlso Me.Visible Then
+                    Me.Close()
+                End If
                 Exit Sub
             End If
             If e.Error IsNot Nothing Then
