@@ -152,6 +152,7 @@ Class frmEmailConfig
         currentData.UseTls = chkUseTLS.Checked
         currentData.MailChimpApiKey = txtMailchimpApiKey.Text
         currentData.EnableSendMeetingRequests = chkEnableMeetingRequests.Checked
+        If chkUseMassEmails.Checked Then currentData.UseMassEmailCount = CInt(numMinMassEmails.Value)
 
         Return returnValue
     End Function
@@ -222,8 +223,7 @@ Class frmEmailConfig
             data.Subject = "Test subject"
             data.BodyTemplate = "This is a test message"
 
-            Dim client As System.Net.Mail.SmtpClient = config.CreateSmtpClient()
-            Using msg = data.CreateSmtpMessage(config.From)
+            Using client As System.Net.Mail.SmtpClient = config.CreateSmtpClient(), msg = data.CreateSmtpMessage(config.From)
                 ' This replaces the sender set by CreateSmtpMessage, using the address as its own
                 ' display name.
                 msg.From = New System.Net.Mail.MailAddress(config.From, config.From, System.Text.Encoding.UTF8)
