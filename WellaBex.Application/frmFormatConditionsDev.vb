@@ -61,7 +61,9 @@ Public Class frmFormatConditionsDev
         ' The list order here is the order the conditions are added back to the view on OK.
         tempConditions = New ArrayList
         For Each formatCondition As StyleFormatCondition In mGridEX.FormatConditions
-            Dim tmp As StyleFormatCondition = formatCondition
+            Dim tmp As New StyleFormatCondition
+            tmp.Assign(formatCondition)
+            tmp.Tag = formatCondition.Tag
             tempConditions.Add(tmp)
         Next
         jsgConditions.RootTable.Columns("clmName").DataMember = "Column"
@@ -108,6 +110,7 @@ Public Class frmFormatConditionsDev
                     mActiveCondition.Value2 = value
                 Catch
                     WellaBexApp.Show("Value 2 is not valid", WellaBexApp.MessageCaption)
+                    txtValue2.Focus()
                     txtValue2.SelectionStart = 0
                     Return False
                 End Try

@@ -124,6 +124,13 @@ namespace DevExpress.XtraGrid
         public object Tag { get; set; }
         public bool Enabled { get; set; } = true;
 
+        // Copies the source's settings into this condition (the suite's copy of a condition for editing).
+        public void Assign(StyleFormatCondition source)
+        {
+            Appearance.Assign(source.Appearance); ApplyToRow = source.ApplyToRow; Column = source.Column;
+            Condition = source.Condition; Value1 = source.Value1; Value2 = source.Value2; Enabled = source.Enabled;
+        }
+
         // Whether the value meets the condition (compared as the suite does: numbers, dates or text).
         internal bool Fits(object value)
         {
