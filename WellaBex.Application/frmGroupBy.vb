@@ -227,15 +227,15 @@ Public Class frmGroupBy
     Private Function CreateGroups() As Boolean
         Try
             If (groupCollection IsNot Nothing) Then
-                ' Rebuilds the table's groups in list order. Groups without a Column are not
-                ' added.
+                ' Rebuilds the table's groups in list order. Groups with neither a Column nor a
+                ' custom group are not added.
                 Me.Table.Groups.Clear()
                 If groupCollection.Count > 0 Then
                     Dim groupList(groupCollection.Count - 1) As GridEXGroup
                     groupCollection.CopyTo(groupList)
                     For Each group As GridEXGroup In groupList
                         ' In some cases the column could be nothing
-                        If group.Column IsNot Nothing Then
+                        If group.Column IsNot Nothing OrElse group.CustomGroup IsNot Nothing Then
                             Me.Table.Groups.Add(group)
                         End If
                     Next
