@@ -137,12 +137,12 @@ Public Class AccountAccountType
         Me.DisableIEditableObject = True
     End Sub
     ''' <summary>
-    ''' After an undo the item is marked old again, so IsNew is false and the collection's
-    ''' Update will not send it to Insert.
+    ''' After an undo an existing item is marked old again. A new item stays new, so the
+    ''' collection's Update still sends it to Insert.
     ''' </summary>
     Protected Overrides Sub UndoChangesComplete()
         MyBase.UndoChangesComplete()
-        MarkOld(True)
+        If Not IsNew Then MarkOld(True)
     End Sub
     ''' <summary>
     ''' Copying the fields and then marking the item old makes it count as an existing
