@@ -499,7 +499,9 @@ Public Class AccountAttachments
         ' with the same parent. Adding or removing items in it does not change this list.
         Dim lst As New Csla.SortedBindingList(Of AccountAttachment)(Me)
         lst.ApplySort(propertyName, direction)
-        Return New AccountAttachments(ParentObj, lst)
+        Dim parent As IAccountRefObject = ParentObj
+        If parent Is Nothing Then parent = New AccountRef With {.ID = _accountId}
+        Return New AccountAttachments(parent, lst)
     End Function
 #End Region
 
