@@ -5,15 +5,16 @@ Public Partial Class AccountDetailDatas
     Implements CommonData.IDescriptors
 
     ''' <summary>
-    ''' MemberwiseClone gives a copy of the list object. Each slot is then replaced with a copy
-    ''' of its item tied to accountID, so the returned items point at the new account.
+    ''' A new list is built holding a copy of each item tied to accountID, so the returned
+    ''' items point at the new account and this list keeps its own items.
     ''' </summary>
     Public Overloads Function Clone(ByVal accountID As Guid) As AccountDetailDatas
-        Dim allClones As AccountDetailDatas = DirectCast(Me.MemberwiseClone, AccountDetailDatas)
-        Dim i As Integer
-        For i = 0 To allClones.Count - 1
-            allClones(i) = allClones(i).Clone(accountID)
+        Dim allClones As New AccountDetailDatas()
+        allClones.StartFetch()
+        For Each detailData As AccountDetailData In Me
+            allClones.Add(detailData.Clone(accountID))
         Next
+        allClones.EndFetch()
         Return allClones
     End Function
 
