@@ -175,9 +175,10 @@ Public Class AccountType
 
     <RunLocal()> _
     Protected Sub DataPortal_Create(ByVal criteria As Object)
-        ' Runs on the client without a server call and assigns a key only when none is set. Unlike
-        ' AccountTab, rules are not checked here.
+        ' Runs on the client without a server call and assigns a key only when none is set. Like
+        ' AccountTab, rules are checked here.
         If _accounttypeId = Guid.Empty Then _accounttypeId = Guid.NewGuid()
+        ValidationRules.CheckRules()
 
     End Sub
 
