@@ -109,7 +109,8 @@ Public NotInheritable Class AccountTypeInfo
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
 
         Using dr As New SafeExclusiveDataReader(WellaBex.DataLayer.TAccountTypes.SelectOne(criteria.AccountTypeId))
-            dr.Read()
+            If Not dr.Read() Then _
+                Throw New System.Collections.Generic.KeyNotFoundException("Account type not found.")
             FetchObject(dr)
         End Using
 
