@@ -410,6 +410,10 @@ Imports Csla.Validation
         Else
             CopyFieldsFrom(obj)
         End If
+        _contact = Nothing
+        _actionPlanType = Nothing
+        _ownerUserInfo = Nothing
+        _actionPlanTasks = Nothing
         MarkOld(True)
     End Sub
     Protected Overrides Sub CopyFieldsFrom(ByVal obj As ActionPlan, ByVal copyInternalID As DuplicateObjectMode)
