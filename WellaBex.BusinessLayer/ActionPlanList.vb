@@ -70,9 +70,13 @@ Public Class ActionPlanList
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As CompletedContactCriteria)
 
         Dim contactIdList = DatabaseHelper.GetUserContactIdList(ConnectionManager.UserId)
+        Dim forContact As New HashSet(Of Guid)
+        If contactIdList Is Nothing OrElse contactIdList.Contains(criteria._contactId) Then
+            forContact.Add(criteria._contactId)
+        End If
 
         Using dr As New SafeExclusiveDataReader(WellaBex.DataLayer.TActionPlans.SelectAll)
-            Fetch(dr, contactIdList)
+            Fetch(dr, forContact)
         End Using
     End Sub
 
