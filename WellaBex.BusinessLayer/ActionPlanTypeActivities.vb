@@ -130,7 +130,7 @@ Public Class ActionPlanTypeActivities
                                          myActivity.Regarding, _
                                          myActivity.AssignedTo, _
                                          myActivity.StartAfterDays, _
-                                         myActivity.StartAfterDays})
+                                         myActivity.DueAfterDays})
         Next
 
         Return table
