@@ -23,8 +23,10 @@ Public Class ActionPlans
         Get
             ' A single shared list holding one "..loading.." placeholder. It is built once and
             ' returned to every caller.
-            If _loading Is Nothing Then _
+            If _loading Is Nothing Then
                 _loading = New ActionPlans(New ActionPlan() {New ActionPlan("..loading..")}, False)
+                _loading._isLoading = True
+            End If
             Return _loading
         End Get
     End Property
@@ -125,9 +127,10 @@ Public Class ActionPlans
     End Sub
 
     ''' <summary>
-    ''' No contact filter is applied. Reading Status loads each plan's tasks one plan at a time.
+    ''' The contact filter comes from the current connection's user. Reading Status loads each plan's tasks one plan at a time.
     ''' </summary>
     Private Sub FetchByStatus(ByVal userId As Guid, ByVal status As String)
+        Dim cntIdList As HashSet(Of Guid) = DatabaseHelper.GetUserContactIdList(ConnectionManager.UserId)
         StartFetch()
         Dim all As New List(Of ActionPlan)()
         Using safeReader = New SafeExclusiveDataReader(TActionPlans.SelectAll(userId))
@@ -136,7 +139,7 @@ Public Class ActionPlans
             End While
         End Using
         For Each plan As ActionPlan In all
-            If plan.Status = status Then
+            If (cntIdList Is Nothing OrElse cntIdList.Contains(plan.ContactId)) AndAlso plan.Status = status Then
                 Add(plan)
             End If
         Next
