@@ -738,6 +738,9 @@ Partial Public NotInheritable Class Activity
             _activityId = dr.GetGuid("ActivityId")
             If fillRecords.Mode <> WellaBex.DataLayer.GetRecordsMode.IdOnly Then
                 _activityTypeId = dr.GetGuid("ActivityTypeId")
+                _activityType = Nothing
+                _ownerInfo = Nothing
+                _contact = Nothing
                 _description = dr.GetString("Description")
                 _notes = dr.GetString("Notes")
                 _startDate = dr.GetDateTime("StartDate")
