@@ -175,6 +175,7 @@ Public Class ActivityType
     Protected Overrides Sub DataPortal_Insert()
         Dim table As New TActivityType
         FillParameters(table)
+        table.Insert(Me)
         _activityTypeId = table.ActivityTypeId
     End Sub
 #End Region
