@@ -87,10 +87,10 @@ Public MustInherit Class AsyncLoader(Of T As Class, X)
             If isClosed = 0 AndAlso innerList.Count < 32 AndAlso TypeOf el Is ThisWorkerElement Then
                 SyncLock objLock
                     If isClosed > 0 Then Return False
+                    Dim element = DirectCast(el, ThisWorkerElement)
+                    If Not innerList.Contains(element) Then innerList.Add(element)
+                    Return True
                 End SyncLock
-                Dim element = DirectCast(el, ThisWorkerElement)
-                If Not innerList.Contains(element) Then innerList.Add(element)
-                Return True
             End If
             Return False
         End Function
@@ -176,9 +176,16 @@ Public MustInherit Class AsyncLoader(Of T As Class, X)
         End If
     End Sub
 
+    Private Sub SetDoneFrom(element As ThisWorkerElement, value As Object)
+        SyncLock lockObj
+            If element Is _workerElement Then SetDone(value)
+        End SyncLock
+    End Sub
+
     Public ReadOnly Property Initialized As Boolean Implements IAsyncLoader.Initialized
         Get
-            If Not _directSet AndAlso (_workerElement Is Nothing OrElse Not _workerElement.Done) Then
+            Dim element = _workerElement
+            If Not _directSet AndAlso (element Is Nothing OrElse Not element.Done) Then
                 Return False
             End If
             Return True
@@ -220,7 +227,9 @@ Public MustInherit Class AsyncLoader(Of T As Class, X)
                 GoTo NoParent
             End If
             ' The parent must also implement IHasId.
-            _workerElement = New ThisWorkerElement(CType(parent, WellaBex.IHasId).Id, InputData(), _initializer, _batchInitializer, AddressOf SetDone, parent.Seed)
+            Dim element As ThisWorkerElement = Nothing
+            element = New ThisWorkerElement(CType(parent, WellaBex.IHasId).Id, InputData(), _initializer, _batchInitializer, Sub(v As Object) SetDoneFrom(element, v), parent.Seed)
+            _workerElement = element
             parent.SetAsyncLoadingState(Me, AsyncLoadingState.Loading)
             DataLayer.DatabaseHelper.Instance.BWorker.Enqueue(_workerElement)
             Return True
@@ -233,7 +242,8 @@ NoParent:
     Public ReadOnly Property DataIfInitialized As T
         Get
             If _directSet Then Return _data
-            If Initialized Then Return _workerElement.Data
+            Dim element = _workerElement
+            If Initialized Then Return If(element IsNot Nothing, element.Data, _data)
             Return Nothing
         End Get
     End Property
@@ -251,7 +261,8 @@ NoParent:
             ' Tried again on every read until it succeeds.
             If Not _directSet Then _directSet = AttemptDirectSet(_data)
             If _directSet Then Return _data
-            If Initialized Then Return _workerElement.Data
+            Dim element = _workerElement
+            If Initialized Then Return If(element IsNot Nothing, element.Data, _data)
             Dim parent As WellaBex.IBusinessObject = Me.Parent
             ' Without a live parent that allows fetching, no load starts and the default is
             ' returned.
@@ -316,7 +327,8 @@ NoParent:
 
     Public ReadOnly Property IsLoading As Boolean Implements IAsyncLoader.IsLoading, IDetailData.IsLoading
         Get
-            Return _workerElement IsNot Nothing AndAlso Not _workerElement.Done
+            Dim element = _workerElement
+            Return element IsNot Nothing AndAlso Not element.Done
         End Get
     End Property
 End Class
