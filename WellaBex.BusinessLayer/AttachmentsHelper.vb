@@ -259,7 +259,7 @@ Public NotInheritable Class AttachmentsHelper
                                     Dim client2 As IClientDataService = SyncHelper.GetServiceObject(comp, lr, ServiceManagerInitParameters.Create(True))
                                     Using comp
                                         Dim fnType As String = GetTempFileName(attachmentId, type)
-                                        Dim data As Byte() = client2.GetAttachmentFile(fn)
+                                        Dim data As Byte() = client2.GetAttachmentFile(fnType)
                                         If data Is Nothing Then
                                             ' The requested type is tried first; then every
                                             ' other known type is tried until one returns data.
