@@ -100,6 +100,7 @@ Public Class CampaignsDataProvider : Inherits DataProvider(Of Campaign)
     End Sub
 
     Protected Overrides Function DeleteCore(ByVal item As Campaign) As Boolean
+        If mInnerDP Is Nothing Then Return False
         Return mInnerDP.Remove(item)
     End Function
 

@@ -100,6 +100,7 @@ Public Class CasesDataProvider : Inherits DataProvider(Of CaseGeneral)
     End Sub
 
     Protected Overrides Function DeleteCore(ByVal item As CaseGeneral) As Boolean
+        If mInnerDP Is Nothing Then Return False
         Return mInnerDP.Remove(item)
     End Function
 

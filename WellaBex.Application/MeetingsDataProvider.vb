@@ -92,6 +92,7 @@ Public Class MeetingsDataProvider
     Protected Overrides Function DeleteCore(ByVal item As Task) As Boolean
         ' Goes through Collection(Of Task).Remove and returns False when the item is not in
         ' the list.
+        If Me.mMeetings Is Nothing Then Return False
         Return DirectCast(mMeetings, Collection(Of Task)).Remove(item)
     End Function
 

@@ -74,6 +74,7 @@ Public Class QuotationsDataProvider
     Protected Overrides Function DeleteCore(ByVal item As Quotation) As Boolean
         ' Uses Collection(Of Quotation).Remove and returns False when the item is not in the
         ' list.
+        If Me.mQuotations Is Nothing Then Return False
         Return DirectCast(mQuotations, Collection(Of Quotation)).Remove(item)
     End Function
 
