@@ -23,6 +23,7 @@ Public Class ProductItemsEditorControl
     End Sub
 
     Public Sub New()
+        InitializeComponent()
         If Not Me.DesignMode Then
             _oldProducts = Products.GetProducts()
             RefreshData()
