@@ -71,9 +71,9 @@ Public Class DecisionRolesComboBox
       Return SelectedId
     End Get
     Set(ByVal Value As Object)
-      ' Setting the same Guid again returns early, leaving the selection unchanged and raising no
-      ' event.
-      If _objId.Equals(Value) Then Return
+      ' Setting the selected Guid again returns early, leaving the selection unchanged and raising
+      ' no event.
+      If SelectedId.Equals(Value) Then Return
       ' Nothing, or any value that is not a Guid, is treated as Guid.Empty.
       If TypeOf (Value) IsNot Guid Then
         _objId = Guid.Empty
