@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Janus.Windows.GridEX
 Imports WellaBex.Application
+Imports WellaBex.BusinessLayer
 Imports Xunit
 
 ''' <summary>
@@ -114,5 +115,24 @@ Public Class GridEditTests
              End Sub)
 
         Assert.Equal("Individual", opened)
+    End Sub
+
+    <Fact>
+    Public Sub AccountTabs_TabEditedThenCancelled_GetsItsNameBack()
+        Dim tab As AccountTab = AccountTab.NewAccountTab()
+        tab.Name = "Tab " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        tab.Save()
+
+        OnUi(Sub()
+                 Using editor As New AccountTabsEditorControl()
+                     ' The rename that the editor's Edit saves on OK, then Tools > Customize's Cancel.
+                     Dim edited As AccountTab = AccountTab.GetAccountTab(tab.TabId)
+                     edited.Name = "Renamed"
+                     edited.Save()
+                     editor.Cancel()
+                 End Using
+             End Sub)
+
+        Assert.Equal(tab.Name, AccountTab.GetAccountTab(tab.TabId).Name)
     End Sub
 End Class
