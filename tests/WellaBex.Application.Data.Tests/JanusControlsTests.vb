@@ -5,7 +5,7 @@ Imports WellaBex.Application
 Imports WellaBex.BusinessLayer
 Imports Xunit
 
-''' <summary>The data forms' tab menu, checked type combo and Reports To combo, used as a user does.</summary>
+''' <summary>The data forms' tab menu, checked type combo, Reports To combo and time box, used as a user does.</summary>
 Partial Public Class DataFormTests
 
     ''' <summary>Sees the check boxes of a drop-down list by the messages its window gets.</summary>
@@ -109,5 +109,22 @@ Partial Public Class DataFormTests
         Assert.True(leftReportsTo)
         Assert.Equal(DialogResult.OK, result)
         Assert.Equal(Guid.Empty, User.GetUser(user.ID).ReportsTo)
+    End Sub
+
+    <Fact>
+    Public Sub TimeBox_TimePickedFromTheList_ThenMidnightSetByCode_ShowsMidnight()
+        Dim shown As String = Nothing
+        EnsureUiThread()
+        uiThread.Invoke(New Action(
+            Sub()
+                Using box As New TimeDropDown()
+                    ' The user picks 09:00; then the form sets the time to midnight, as All day event does.
+                    box.SelectedIndex = 18
+                    box.Value = Date.Today
+                    shown = box.Text
+                End Using
+            End Sub))
+
+        Assert.Equal(Date.Today.ToString(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern), shown)
     End Sub
 End Class
