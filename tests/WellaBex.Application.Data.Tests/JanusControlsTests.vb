@@ -57,6 +57,22 @@ Partial Public Class DataFormTests
     End Sub
 
     <Fact>
+    Public Sub ActivityDateBox_PickingADayInItsCalendar_TellsTheFormOfTheChange()
+        Dim changed As Boolean
+        EnsureUiThread()
+        uiThread.Invoke(New Action(
+            Sub()
+                Using box As New DateTimeControl()
+                    AddHandler box.ValueChanged, Sub() changed = True
+                    Dim calendar As Janus.Windows.CalendarCombo.CalendarCombo = Member(Of Janus.Windows.CalendarCombo.CalendarCombo)(box, "jsccDate")
+                    calendar.Value = calendar.Value.AddDays(1)
+                End Using
+            End Sub))
+
+        Assert.True(changed)
+    End Sub
+
+    <Fact>
     Public Sub NewAccount_TickingTheOneTypeOfItsTypeList_SavesIt()
         Dim software As WellaBex.ICharacteristic = DirectCast(AccountProducts.GetAccountProducts(), ICharacteristicCollection).AddNew("Software")
         Dim account As Account = Account.NewAccount()

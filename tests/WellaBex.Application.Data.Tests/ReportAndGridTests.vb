@@ -101,6 +101,23 @@ Public Class ReportAndGridTests
     End Sub
 
     <Fact>
+    Public Sub AdvancedReport_TemplateWithOpportunityLinesButNotOpportunities_GetsTheLines()
+        Dim file As String = Path.GetTempFileName()
+        Try
+            IO.File.WriteAllText(file, "<Item1 DataMember=""OpportunityLines"" Expression=""[OpportunityLines.DocumentLine_ItemName]"" />")
+            Dim info As New GenericListReporting.ReportInfo(file)
+            ' The opportunities are not in the template, so their table comes back empty, with no columns.
+            Dim opportunityTable As DataTable = info.GetDataTable("Opportunities", AddressOf Opportunities.GetAllOpportunities)
+            Dim lines As DataTable = info.GetDataTable("OpportunityLines", opportunityTable, AddressOf DocumentItems.GetAllDocumentLines)
+
+            Assert.Equal("OpportunityLines", lines.TableName)
+            Assert.True(lines.Columns.Contains("DocumentLine_ItemName"))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AccountsGrid_HeaderMenu_GroupsByTheColumn_AndBestFitWidensIt()
         Dim captions As New List(Of String)
         Dim width As Integer
