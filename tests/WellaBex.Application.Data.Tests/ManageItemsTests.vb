@@ -1,0 +1,48 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Janus.Windows.GridEX
+Imports Janus.Windows.UI.CommandBars
+Imports WellaBex.Application
+Imports WellaBex.BusinessLayer
+Imports Xunit
+
+''' <summary>
+''' Tools > Manage Products &amp; Services: Delete Group on a group that is still the parent of another, while its row
+''' shows no child rows.
+''' </summary>
+Partial Public Class DataFormTests
+
+    <Fact>
+    Public Sub ManageItems_DeleteGroupThatIsStillAParent_KeepsIt()
+        Dim groups As ItemGroups = Nothing
+        Dim parent As ItemGroup = Nothing
+
+        ShowDialogWithSteps(
+            Function() New ManageItemsForm(),
+            Sub(form)
+                groups = DirectCast(GetType(ManageItemsForm).GetField("_groups", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), ItemGroups)
+                parent = groups.AddNew()
+                parent.Group = "Hardware"
+                Dim child As ItemGroup = groups.AddNew()
+                child.Group = "Screws"
+                child.ParentGroupId = parent.ItemGroupId
+                Dim grid = Member(Of GridEX)(form, "gridGroups")
+                grid.Refetch()
+                grid.Row = groups.IndexOf(parent)
+                ' The message the command shows is answered with its OK button.
+                Using answer As New Timer With {.Interval = 300}
+                    AddHandler answer.Tick,
+                        Sub()
+                            For Each box In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal AndAlso f IsNot form).ToList()
+                                box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                            Next
+                        End Sub
+                    answer.Start()
+                    GetType(ManageItemsForm).GetMethod("cmngGroups_CommandClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(
+                        form, {form, New CommandEventArgs(Member(Of UICommand)(form, "cmdGroupsDelete"))})
+                End Using
+            End Sub)
+
+        Assert.Contains(parent, groups)
+    End Sub
+End Class
