@@ -73,14 +73,14 @@ Public Class CampaignsFolder
                ' the dialog has closed.
                If dlgRes Then
                    AppendToDataProvider(obj)
-                   Return False
+                   Return True
 
                End If
            Finally
                If bindHost IsNot Nothing Then DirectCast(bindHost, IDisposable).Dispose()
            End Try
 
-           Return True
+           Return False
 
        End Function
 

@@ -81,13 +81,13 @@ Public Class CasesFolder
                ' block.
                If dlgRes Then
                    AppendToDataProvider(obj)
-                   Return False
+                   Return True
                End If
            Finally
                If bindHost IsNot Nothing Then DirectCast(bindHost, IDisposable).Dispose()
            End Try
 
-           Return True
+           Return False
 
        End Function
 

@@ -59,7 +59,7 @@ Public Class LeadsFolderBase
                    obj.Refresh(Nothing)
 
                    AppendToDataProvider(obj)
-                   Return False
+                   Return True
                End If
            Finally
                ' Runs after Using has disposed the form, so the host is released last.
@@ -67,7 +67,7 @@ Public Class LeadsFolderBase
 
            End Try
 
-           Return True
+           Return False
        End Function
 
        Protected Overrides ReadOnly Property GetDetailsControlType() As Type

@@ -67,10 +67,10 @@ Public Class OpportunitiesFolder
         ' Runs after the form is disposed, using the result captured before disposal.
         If dlgRes Then
             AppendToDataProvider(obj)
-            Return False
+            Return True
         End If
 
-        Return True
+        Return False
 
     End Function
 
