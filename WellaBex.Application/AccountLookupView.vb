@@ -85,14 +85,14 @@ Friend Class AccountLookupView
     End Sub
 
     ''' <summary>
-    ''' Combos still disabled means the search came from the text/combo branch; their checks are
-    ''' cleared once results load. They are re-enabled even when the search failed or returned
-    ''' nothing.
+    ''' Combos still enabled means the search came from an advanced search, which does not use the
+    ''' combos; their checks are then cleared once results load. They are re-enabled even when the
+    ''' search failed or returned nothing.
     ''' </summary>
     Protected Overrides Sub OnSearchCompleted(ByVal result As Object, ByVal success As Boolean)
         If result IsNot Nothing Then
             If success Then
-                If AccountType1CheckedComboBox1.Enabled = False Then
+                If AccountType1CheckedComboBox1.Enabled Then
                     AccountType1CheckedComboBox1.InnerControl.UncheckAll()
                     AccountType2CheckedComboBox1.InnerControl.UncheckAll()
                 End If
