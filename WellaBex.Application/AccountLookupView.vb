@@ -118,6 +118,7 @@ Friend Class AccountLookupView
         ' current one is cancelled.
         If bgFetch.IsBusy Then
             nextSearch = data
+            nextUseCombos = useCombos
             bgFetch.CancelAsync()
             Exit Sub
         End If
@@ -149,7 +150,7 @@ Friend Class AccountLookupView
         End If
 
 
-        lastToSearch = SkinObject.Text
+        lastToSearch = If(data.IsObjectSet, SkinObject.Text, data.Text)
         criteria.Cond = WellaBexApp.RootFolder.AccountsFolder.CurrentContentView.GetExtendedConditions()
         If criteria.Cond Is Nothing Then
             criteria.Cond = New ExtendedConditions()
