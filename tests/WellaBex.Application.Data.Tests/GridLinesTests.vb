@@ -151,4 +151,27 @@ Partial Public Class DataFormTests
         Assert.Equal(listed.Select(Function(u) u.UserName), shown)
         Assert.Equal({listed(0).UserId}, rights.Visible.Values)
     End Sub
+
+    <Fact>
+    Public Sub AccountRightsList_EditTicked_AlsoSavesReadForThatRowsUser()
+        GlobalCache.Instance.ClearUserList()
+        Dim first As UserInfo = GlobalCache.Instance.GetUserListFull().First(Function(u) Not u.IsInactive)
+        Dim rights As SharedPermissionIds
+
+        EnsureUiThread()
+        uiThread.Invoke(New Action(
+            Sub()
+                Using list As New SelectUserPermissions()
+                    list.AccessLevel = AccessPermissionLevels.Read Or AccessPermissionLevels.Edit
+                    list.SelectedIDs = New SharedPermissionIds()
+                    Member(Of CheckBox)(list, "chkAllUsers").Checked = False
+                    ' Edit ticked on the first row: the grid ticks Read with it.
+                    View(Member(Of Control)(list, "GridEX")).Rows(0).Cells("Edit").Value = True
+                    rights = list.SelectedIDs
+                End Using
+            End Sub))
+
+        Assert.Equal({first.UserId}, rights.Edit.Values)
+        Assert.Equal({first.UserId}, rights.Visible.Values)
+    End Sub
 End Class
