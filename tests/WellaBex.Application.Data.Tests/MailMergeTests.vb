@@ -60,4 +60,39 @@ Public Class MailMergeTests
         Assert.Contains(dataFile, settings)
         Assert.Contains("Grace", File.ReadAllText(dataFile))
     End Sub
+
+    ''' <summary>The rows a grid has selected, as a view hands them to its commands.</summary>
+    Private Class SelectedRows
+        Inherits WellaBex.Application.ContentViewControl
+        Public Rows As Object()
+        Public Overrides ReadOnly Property SelectedItems As Object()
+            Get
+                Return Rows
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub ActivitiesGrid_ContactsOfTheSelectedRows_TakeEachContactOnce()
+        Dim contact As Contact = Contact.NewContact()
+        contact.LastName = "Merge " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        contact.SaveObject()
+        Dim task As Task = Task.NewTask()
+        task.ContactId = contact.Id
+        Dim taken As Contact() = Nothing
+
+        ' The contacts that Email Contacts and Mail Merge Contacts of the activities grid act on.
+        DataFormTests.EnsureUiThread()
+        DataFormTests.uiThread.Invoke(New Action(
+            Sub()
+                Using rows As New SelectedRows With {.Rows = {task}}
+                    Dim helperType As Type = GetType(WellaBex.Application.ContentViewControl).Assembly.GetType("WellaBex.Application.TaskViewActionHelper")
+                    Dim helper As Object = Activator.CreateInstance(helperType, rows)
+                    Dim contacts As Object = helperType.GetMethod("GetContactsObjects", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(helper, Nothing)
+                    taken = DirectCast(contacts, IEnumerable(Of Contact)).ToArray()
+                End Using
+            End Sub))
+
+        Assert.Equal(contact.Id, Assert.Single(taken).Id)
+    End Sub
 End Class
