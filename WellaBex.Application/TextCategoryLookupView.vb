@@ -476,9 +476,9 @@ Friend Class ContactLookupView
 
     Protected Overrides Sub OnSearchCompleted(ByVal result As Object, ByVal success As Boolean)
         If success Then
-            ' The combos are disabled only by non-object searches. After such a search succeeds,
-            ' their checks are cleared.
-            If Not ContactType1CheckedComboBox1.Enabled Then
+            ' The combos are disabled only by non-object searches. After an object search, where
+            ' they do not apply, their checks are cleared.
+            If ContactType1CheckedComboBox1.Enabled Then
                 ContactType1CheckedComboBox1.InnerControl.UncheckAll()
                 ContactType2CheckedComboBox1.InnerControl.UncheckAll()
             End If
