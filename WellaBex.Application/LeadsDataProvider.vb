@@ -118,6 +118,7 @@ Public Class LeadsDataProvider
   End Sub
 
   Protected Overrides Function DeleteCore(item As Lead) As Boolean
+    If mInnerDP Is Nothing Then Return False
     Return mInnerDP.Remove(item)
   End Function
 
