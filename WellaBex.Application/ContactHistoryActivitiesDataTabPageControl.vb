@@ -225,7 +225,8 @@ Public Class ContactHistoryActivitiesDataTabPageControl
             ElseIf TypeOf obj Is Activity Then
                 Dim A As Activity = DirectCast(obj, Activity)
                 ConnectionManager.AuthorizeDelete(A.ActivityId, msg)
-                ' Each removal step has its own Try, so one failure does not skip the rest.
+                ' The object delete's failure is ignored; a failed stored delete is shown and keeps
+                ' the activity, as a refused meeting is kept.
                 Try
                     A.Delete()
                 Catch
@@ -233,6 +234,8 @@ Public Class ContactHistoryActivitiesDataTabPageControl
                 Try
                     Activity.DeleteActivity(A.ActivityId)
                 Catch ex As Exception
+                    WellaBexApp.Show(ex.Message, WellaBexApp.MessageCaption)
+                    Exit For
                 End Try
 
                 Try
