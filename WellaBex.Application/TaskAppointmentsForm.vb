@@ -20,6 +20,7 @@ Partial Public Class TaskAppointmentsForm
 
     Public mSchedule As DevExpress.XtraScheduler.SchedulerControl
     Private _editMode As DataFormMode
+    Private _appCreatedFormat As String
 
     Dim showCat1, showCat2 As Boolean
     Dim attachmentChanged As Boolean
@@ -193,6 +194,7 @@ Partial Public Class TaskAppointmentsForm
 
     Public Sub New(ByVal editmode As DataFormMode)
         InitializeComponent()
+        _appCreatedFormat = lblAppCreated.Text
 
         _editMode = editmode
         ' The assignee e-mail option is available only when adding.
@@ -401,9 +403,8 @@ Partial Public Class TaskAppointmentsForm
                 chkTimeZone.Checked = False
             End If
 
-            ' lblAppCreated.Text holds the {0:d} and {1} placeholders until this format fills
-            ' them.
-            lblAppCreated.Text = String.Format(lblAppCreated.Text, Value.CreationLocal, Value.CreatedByUser)
+            ' The designer text, kept at construction, holds the {0:d} and {1} placeholders.
+            lblAppCreated.Text = String.Format(_appCreatedFormat, Value.CreationLocal, Value.CreatedByUser)
             lblAppCreated.Visible = True
 
         End Set
