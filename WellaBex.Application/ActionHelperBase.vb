@@ -86,14 +86,19 @@ Friend MustInherit Class ActionHelperBase(Of T As {IHasDetailDatas, IBusinessObj
                 defaultValueObject.DetailDatas.First(Function(x) x.DetailFieldId = detail.DetailFieldId).FieldValue = targetDetail.FieldValue
             Next
         Next
-        Dim result = CompleteGroupEdit(list, valueObject, defaultValueObject)
-        If result Then
-            ' Saves only when the data source is IClaritySaveable; otherwise only the bindings are
-            ' refreshed.
-            If activeObject IsNot Nothing Then activeObject.SaveObject()
-            WellaBexApp.MainForm.UpdateCurrentBindings()
-        End If
-        ActionHelper.CloseWait()
+        Dim result As Boolean
+        ' The wait dialog that CompleteGroupEdit shows is closed also when a save throws.
+        Try
+            result = CompleteGroupEdit(list, valueObject, defaultValueObject)
+            If result Then
+                ' Saves only when the data source is IClaritySaveable; otherwise only the bindings are
+                ' refreshed.
+                If activeObject IsNot Nothing Then activeObject.SaveObject()
+                WellaBexApp.MainForm.UpdateCurrentBindings()
+            End If
+        Finally
+            ActionHelper.CloseWait()
+        End Try
         Return result
 
     End Function
