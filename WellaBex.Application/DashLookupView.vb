@@ -144,6 +144,7 @@ Friend Class DashLookupView
         ' cancelled. No second run starts here.
         If bgFetch.IsBusy Then
             nextSearch = data
+            nextUseCombos = useCombos
             bgFetch.CancelAsync()
         Else
             Dim criteria As New Sales.FindSalesCriteria() With {.Search = data.Text}
@@ -177,7 +178,7 @@ Friend Class DashLookupView
                 criteria.StatusIDs = data.Obj.Status
                 criteria.SalePersons = GlobalCache.Instance.GetUserIdsByGroups(data.Obj.Region)
             End If
-            lastToSearch = SkinObject.Text
+            lastToSearch = If(data.IsObjectSet, SkinObject.Text, data.Text)
 
             ' Items are matched by name, so period item names must be distinct.
             Select Case periodCombo.Combo.SelectedItem.Value.ToString()

@@ -118,6 +118,7 @@ Friend Class LeadLookupView
         ' fetch is cancelled.
         If bgFetch.IsBusy Then
             nextSearch = data
+            nextUseCombos = useCombos
             bgFetch.CancelAsync()
         Else
             Dim currentSearchInfo As New LeadSearchInfo With {.Search = data.Text _
@@ -140,7 +141,7 @@ Friend Class LeadLookupView
                 End If
             End If
 
-            lastToSearch = SkinObject.Text
+            lastToSearch = If(data.IsObjectSet, SkinObject.Text, data.Text)
             nextSearch = Nothing
 
             Dim folder = GetFolder()

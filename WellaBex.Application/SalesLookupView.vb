@@ -157,6 +157,7 @@ Partial Class SalesLookupView
     Protected Overrides Sub DoSearch(ByVal data As SearchData, ByVal useCombos As Boolean)
         If (bgFetch.IsBusy) Then
             nextSearch = data
+            nextUseCombos = useCombos
 
             bgFetch.CancelAsync()
             Return
@@ -200,7 +201,7 @@ Partial Class SalesLookupView
             criteria.SalePersons = WellaBex.BusinessLayer.GlobalCache.Instance.GetUserIdsByGroups(data.Obj.Region)
         End If
 
-        lastToSearch = SkinObject.Text
+        lastToSearch = If(data.IsObjectSet, SkinObject.Text, data.Text)
         ' Matching is on the item names. itemAll matches no case, so DateSearchMode is left unset.
         ' Renaming an item without updating this mapping does the same.
         Select Case periodCombo.Combo.SelectedItem.Value.ToString()
