@@ -70,18 +70,11 @@ Public Class ContactDetailDatas
     End Function
 
     ''' <summary>
-    ''' Replaces every item with item.Clone(id), so all details in the returned list carry the
-    ''' given contact id.
+    ''' Returns a new list holding item.Clone(id) for every item, so all details in it carry the
+    ''' given contact id and this list keeps its own items.
     ''' </summary>
     Public Function CloneForContactID(ByVal id As Guid) As ContactDetailDatas
-        Dim oClonedList As ContactDetailDatas = DirectCast(Me.MemberwiseClone, ContactDetailDatas)
-
-        For n As Integer = 0 To Me.Count - 1
-            Dim oClonedItem As ContactDetailData = oClonedList(n).Clone(id)
-            oClonedList(n) = oClonedItem
-        Next
-
-        Return oClonedList
+        Return New ContactDetailDatas(Me.Select(Function(item) item.Clone(id)))
     End Function
 
     Friend Shared Function NewContactDetailDatas() As ContactDetailDatas
