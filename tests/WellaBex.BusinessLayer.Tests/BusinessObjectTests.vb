@@ -95,6 +95,23 @@ Public Class AccountAndContactRuleTests
     End Sub
 
     <Fact>
+    Public Sub AccountTypeAssignedBeforeAnUndo_IsStillSaved()
+        Dim type As AccountType = AccountType.NewAccountType(False)
+        type.Name = "Kind " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        type.Save()
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Wingtip"
+        account.SaveObject()
+
+        account.AccountTypes.Assign(type.AccountTypeId)
+        account.BeginEdit()
+        account.CancelEdit()
+        account.SaveObject()
+
+        Assert.True(Account.GetAccount(account.AccountId).AccountTypes.Contains(type.AccountTypeId))
+    End Sub
+
+    <Fact>
     Public Sub LoadedContact_IsClean_UntilAFieldChanges()
         Dim account As Account = Account.NewAccount()
         account.CoreName = "Proseware"
