@@ -55,6 +55,21 @@ Partial Public Class DataFormTests
     End Sub
 
     <Fact>
+    Public Sub EmailSettings_NewMassEmailThreshold_IsSavedOnOk()
+        Dim stored As New SmtpMailInfo With {.Mode = SmtpMode.Outlook, .UseMassEmailCount = 10}
+        stored.Save()
+        Dim result As DialogResult = ShowDialogWithSteps(
+            Function() CType(Activator.CreateInstance(GetType(MainForm).Assembly.GetType("WellaBex.Application.frmEmailConfig", True), True), Form),
+            Sub(form)
+                Member(Of NumericUpDown)(form, "numMinMassEmails").Value = 25
+                Member(Of Button)(form, "btnOk").PerformClick()
+            End Sub)
+
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Equal(25, SmtpMailInfo.Load().UseMassEmailCount)
+    End Sub
+
+    <Fact>
     Public Sub EmailedContact_MessageSavedAsAttachment_IsBufferedBeforeItsFolderGoes()
         Dim account As Account = Account.NewAccount()
         account.CoreName = "Mailed " & Guid.NewGuid().ToString("N").Substring(0, 8)
