@@ -184,7 +184,8 @@ Public Class AccountType
 
     Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
         Using dr As New SafeExclusiveDataReader(TAccountTypes.SelectOne(criteria.AccountTypeId))
-            dr.Read()
+            If Not dr.Read() Then _
+                Throw New System.Collections.Generic.KeyNotFoundException("Account type not found.")
             FetchObject(dr)
             ' Rules run after all fields are loaded, so broken rules reflect the stored values.
             ValidationRules.CheckRules()
