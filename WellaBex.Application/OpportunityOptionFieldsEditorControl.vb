@@ -76,7 +76,7 @@ Public Class OpportunityOptionFieldsEditorControl
     End Sub
 
     ''' <summary>
-    ''' This runs in two passes. Ids in both lists are saved again. Ids that exist only now were
+    ''' This runs in two passes. Ids in both lists get their snapshot values back. Ids that exist only now were
     ''' added on this screen and are deleted. Ids that exist only in the snapshot were deleted on
     ''' this screen and are recreated.
     ''' </summary>
@@ -88,7 +88,7 @@ Public Class OpportunityOptionFieldsEditorControl
 
                 Dim optionField As OpportunityOptionField = OpportunityOptionField.GetOpportunityOptionField(optionFieldInfo.OpportunityOptionFieldId)
 
-                Dim oldOptionField As OpportunityOptionField = OpportunityOptionField.GetOpportunityOptionField(optionFieldInfo.OpportunityOptionFieldId)
+                Dim oldOptionField As OpportunityOptionField = _oldOptionFieldList.First(Function(x) x.OpportunityOptionFieldId = optionFieldInfo.OpportunityOptionFieldId)
 
                 optionField.Name = oldOptionField.Name
                 optionField.DataType = oldOptionField.DataType
