@@ -81,6 +81,7 @@ Public Class SalesDataProvider
 
     Protected Overrides Function DeleteCore(ByVal item As Sale) As Boolean
         ' Uses Collection(Of Sale).Remove and returns False when the sale is not in the list.
+        If Me.mInnerDP Is Nothing Then Return False
         Return DirectCast(mInnerDP, Collection(Of Sale)).Remove(item)
     End Function
 

@@ -101,6 +101,7 @@ Public Class TasksDataProvider
 
     Protected Overrides Function DeleteCore(ByVal item As Task) As Boolean
         ' Uses Collection(Of Task).Remove and returns False when the task is not in the list.
+        If Me.mTasks Is Nothing Then Return False
         Return DirectCast(mTasks, Collection(Of Task)).Remove(item)
     End Function
 
