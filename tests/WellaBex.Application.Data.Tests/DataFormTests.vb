@@ -276,4 +276,19 @@ Partial Public Class DataFormTests
 
         Assert.Equal(opportunity.OpportunityID, Assert.IsType(Of DecisionTeamMember)(newItem).OpportunityId)
     End Sub
+
+    <Fact>
+    Public Sub Relationship_OpportunityPickedAsTargetKind_IsTheTargetKind()
+        Dim chosen As Guid = Guid.Empty
+        EnsureUiThread()
+        uiThread.Invoke(New Action(
+            Sub()
+                Using relation As New RelationshipDataControl()
+                    relation.TargetObjectTypeID = WellaBex.CommonData.ObjectTypeID.OpportunityID
+                    chosen = relation.TargetObjectTypeID
+                End Using
+            End Sub))
+
+        Assert.Equal(CType(WellaBex.CommonData.ObjectTypeID.OpportunityID, Guid), chosen)
+    End Sub
 End Class

@@ -135,4 +135,25 @@ Public Class GridEditTests
 
         Assert.Equal(tab.Name, AccountTab.GetAccountTab(tab.TabId).Name)
     End Sub
+
+    <Fact>
+    Public Sub OpportunityFields_EditedThenCancelled_GetTheirNameBack()
+        Dim field As OpportunityDetailField = OpportunityDetailField.NewOpportunityDetailField()
+        field.Name = "Cancel " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        field.DataType = "Text"
+        field.Save()
+        Dim saved As String = field.Name
+
+        ' Tools > Customize's opportunity fields page: a field renamed and saved as its Edit does, then Cancel.
+        OnUi(Sub()
+                 Using editor As New OpportunityDetailFieldsEditorControl()
+                     Dim edited As OpportunityDetailField = OpportunityDetailField.GetOpportunityDetailField(field.DetailFieldId)
+                     edited.Name = "Edited"
+                     edited.Save()
+                     editor.Cancel()
+                 End Using
+             End Sub)
+
+        Assert.Equal(saved, OpportunityDetailField.GetOpportunityDetailField(field.DetailFieldId).Name)
+    End Sub
 End Class

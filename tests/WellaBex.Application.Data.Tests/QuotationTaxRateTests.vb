@@ -33,4 +33,27 @@ Partial Public Class DataFormTests
         Assert.Equal(10.0F, rate)
         Assert.Equal(4.5D, tax)
     End Sub
+
+    <Fact>
+    Public Sub QuotationGroupEdit_ShippingThatDiffers_LeftEmpty_ReadsAsNoValue()
+        Dim read As Object = 0D
+
+        ' As the quotations' group edit sets up its form: quotations whose shipping differs give -1, an empty box.
+        EnsureUiThread()
+        uiThread.Invoke(New Action(
+            Sub()
+                Using bindHost As New UiBindHost(), form As New QuotationsDataForm(DataFormMode.AddNew) With {.UIBindHost = bindHost, .DataSource = Quotation.NewQuotation(), .IsGroupEdit = True}
+                    Dim data As Control = Member(Of Control)(form, "QuotationDataControl1")
+                    Dim shipping = data.GetType().GetProperty("ShippingAndHandlingValue", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                    shipping.SetValue(data, CType(-1D, Decimal?))
+                    Try
+                        read = shipping.GetValue(data)
+                    Catch ex As Reflection.TargetInvocationException
+                        read = ex.InnerException
+                    End Try
+                End Using
+            End Sub))
+
+        Assert.Null(read)
+    End Sub
 End Class
