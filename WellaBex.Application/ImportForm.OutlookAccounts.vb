@@ -11,6 +11,7 @@ Partial Public Class ImportForm
 
     Private Function OutlookAccountsDoWork(ByVal table As DataTable) As Boolean
 
+        Dim o_OutlookApp As Object = Nothing, o_OutlookOns As Object = Nothing, o_Items As Object = Nothing, accountObj As Object = Nothing
         Try
             bgAccountsWorker.ReportProgress(50000)
 
@@ -19,8 +20,8 @@ Partial Public Class ImportForm
             Dim t = Type.GetTypeFromProgID(appTypeName)
             If t Is Nothing Then Throw New Exception("Outlook application not found.")
 
-            Dim o_OutlookApp = Activator.CreateInstance(t)
-            Dim o_OutlookOns = o_OutlookApp.GetNamespace("MAPI")
+            o_OutlookApp = Activator.CreateInstance(t)
+            o_OutlookOns = o_OutlookApp.GetNamespace("MAPI")
             o_OutlookOns.Logon()
             bgAccountsWorker.ReportProgress(100000)
 
@@ -32,7 +33,7 @@ Partial Public Class ImportForm
 
             'http://msdn.microsoft.com/en-us/library/ff861659.aspx
             Dim o_fldContacts = o_OutlookOns.GetDefaultFolder(10)      '10=olFolderContacts
-            Dim o_Items = o_fldContacts.Items
+            o_Items = o_fldContacts.Items
 
             Marshal.ReleaseComObject(o_fldContacts)
 
@@ -83,6 +84,7 @@ Partial Public Class ImportForm
                 End If
 
                 NAR(accountObj)
+                accountObj = Nothing
 
             Next
 
@@ -93,7 +95,13 @@ Partial Public Class ImportForm
             NAR(o_OutlookOns)
             NAR(o_OutlookApp)
             Return False
-        Catch
+        Catch ex As Exception
+            If accountObj IsNot Nothing Then NAR(accountObj)
+            If o_Items IsNot Nothing Then NAR(o_Items)
+            If o_OutlookOns IsNot Nothing Then NAR(o_OutlookOns)
+            If o_OutlookApp IsNot Nothing Then NAR(o_OutlookApp)
+            WellaBexApp.ShowEx(ex)
+            Return True
         End Try
 
     End Function
