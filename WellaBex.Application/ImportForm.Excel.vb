@@ -233,17 +233,22 @@ Partial Public Class ImportForm
     ''' <param name="table">[IN/OUT] table where we will drop activities</param>
     ''' <returns>false on success or true when skipped or on any error. In case of error this function display a userfriendly error message</returns>
     Private Function ExcelActivitiesDoWork(table As DataTable) As Boolean
-        If Not Exists(txtExcelFileName.Text) Then
+        ' Here and in the readers below, control values are read through Invoke because these run
+        ' on the worker thread.
+        Dim fileName = CStr(Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+        Dim sheetIndex = CInt(Invoke(New Func(Of Integer)(Function() cmbActivityMappingTable.SelectedIndex)))
+        Dim sheetName = CStr(Invoke(New Func(Of String)(Function() cmbActivityMappingTable.Text)))
+        If Not Exists(fileName) Then
             Return True
         End If
 
         bgActivitiesWorker.ReportProgress(50000)
         ' Cancellation or "(skip)" leaves the table empty before returning True.
-        If bgActivitiesWorker.CancellationPending OrElse cmbActivityMappingTable.SelectedIndex <= 0 Then
+        If bgActivitiesWorker.CancellationPending OrElse sheetIndex <= 0 Then
             table.Clear()
             Return True
         End If
-        Dim idx = cmbActivityMappingTable.SelectedIndex - 1
+        Dim idx = sheetIndex - 1
         Dim usedRange = _listSheetUsedRanges(idx)
         Dim listHeader As List(Of String) = _listSheetHeader(idx)
 
@@ -261,10 +266,10 @@ Partial Public Class ImportForm
                 hsMappedColumns.Add(i, cellIndex)
             Next
 
-            Using stream = File.Open(txtExcelFileName.Text, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+            Using stream = File.Open(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
                 Dim tableData As New TableData
                 tableData.DataTable = table
-                tableData.Name = cmbActivityMappingTable.Text
+                tableData.Name = sheetName
                 tableData.MappedColumns = hsMappedColumns
 
                 ExcelHelper.ReadDataTables(stream, New TableData() {tableData})
@@ -290,7 +295,10 @@ Partial Public Class ImportForm
     ''' <param name="table">[IN/OUT] table where we will drop the mapped rows</param>
     ''' <returns>false on success or true when skipped or on any error. In case of error this function display a userfriendly error message</returns>
     Private Function ExcelDoWork(table As DataTable, pHandler As ProgressHelper) As Boolean
-        If Not Exists(txtExcelFileName.Text) Then
+        Dim fileName = CStr(Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+        Dim sheetIndex = CInt(Invoke(New Func(Of Integer)(Function() pHandler.cmbTable.SelectedIndex)))
+        Dim sheetName = CStr(Invoke(New Func(Of String)(Function() pHandler.cmbTable.Text)))
+        If Not Exists(fileName) Then
             Return True
         End If
 
@@ -298,12 +306,11 @@ Partial Public Class ImportForm
         ' return contract match ExcelActivitiesDoWork.
         Dim worker = pHandler.bgWorker
         worker.ReportProgress(50000)
-        Dim comboTable = pHandler.cmbTable
-        If worker.CancellationPending OrElse comboTable.SelectedIndex <= 0 Then
+        If worker.CancellationPending OrElse sheetIndex <= 0 Then
             table.Clear()
             Return True
         End If
-        Dim idx = pHandler.cmbTable.SelectedIndex - 1
+        Dim idx = sheetIndex - 1
         Dim usedRange = _listSheetUsedRanges(idx)
         Dim listHeader As List(Of String) = _listSheetHeader(idx)
 
@@ -315,10 +322,10 @@ Partial Public Class ImportForm
                 hsMappedColumns.Add(i, cellIndex)
             Next
 
-            Using stream = File.Open(txtExcelFileName.Text, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using stream = File.Open(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim tableData As New TableData
                 tableData.DataTable = table
-                tableData.Name = comboTable.Text
+                tableData.Name = sheetName
                 tableData.MappedColumns = hsMappedColumns
 
                 ExcelHelper.ReadDataTables(stream, New TableData() {tableData})
@@ -340,17 +347,20 @@ Partial Public Class ImportForm
     ''' cases table is left empty.
     ''' </summary>
     Private Function ExcelQuotationsDoWork(table As DataTable) As Boolean
-        If Not File.Exists(txtExcelFileName.Text) Then
+        Dim fileName = CStr(Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+        Dim sheetIndex = CInt(Invoke(New Func(Of Integer)(Function() cmbQuotationMappingTable.SelectedIndex)))
+        Dim sheetName = CStr(Invoke(New Func(Of String)(Function() cmbQuotationMappingTable.Text)))
+        If Not File.Exists(fileName) Then
             Return True
         End If
 
         bgQuotationsWorker.ReportProgress(50000)
-        If bgQuotationsWorker.CancellationPending OrElse cmbQuotationMappingTable.SelectedIndex <= 0 Then
+        If bgQuotationsWorker.CancellationPending OrElse sheetIndex <= 0 Then
             table.Clear()
             Return True
         End If
 
-        Dim idx = cmbQuotationMappingTable.SelectedIndex - 1
+        Dim idx = sheetIndex - 1
         Dim usedRange = _listSheetUsedRanges(idx)
         Dim listHeader As List(Of String) = _listSheetHeader(idx)
 
@@ -363,10 +373,10 @@ Partial Public Class ImportForm
                 hsMappedColumns.Add(i, cellIndex)
             Next
 
-            Using stream = File.Open(txtExcelFileName.Text, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using stream = File.Open(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim tableData As New TableData
                 tableData.DataTable = table
-                tableData.Name = cmbQuotationMappingTable.Text
+                tableData.Name = sheetName
                 tableData.MappedColumns = hsMappedColumns
 
                 ExcelHelper.ReadDataTables(stream, New TableData() {tableData})
@@ -386,15 +396,18 @@ Partial Public Class ImportForm
     ''' Same contract as ExcelQuotationsDoWork, for opportunities.
     ''' </summary>
     Private Function ExcelOpportunitiesDoWork(table As DataTable) As Boolean
-        If Not File.Exists(txtExcelFileName.Text) Then
+        Dim fileName = CStr(Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+        Dim sheetIndex = CInt(Invoke(New Func(Of Integer)(Function() cmbOpportunityMappingTable.SelectedIndex)))
+        Dim sheetName = CStr(Invoke(New Func(Of String)(Function() cmbOpportunityMappingTable.Text)))
+        If Not File.Exists(fileName) Then
             Return True
         End If
         bgOpportunitiesWorker.ReportProgress(50000)
-        If bgOpportunitiesWorker.CancellationPending OrElse cmbOpportunityMappingTable.SelectedIndex <= 0 Then
+        If bgOpportunitiesWorker.CancellationPending OrElse sheetIndex <= 0 Then
             table.Clear()
             Return True
         End If
-        Dim idx = cmbOpportunityMappingTable.SelectedIndex - 1
+        Dim idx = sheetIndex - 1
         Dim usedRange = _listSheetUsedRanges(idx)
         Dim listHeader As List(Of String) = _listSheetHeader(idx)
 
@@ -406,10 +419,10 @@ Partial Public Class ImportForm
                 hsMappedColumns.Add(i, cellIndex)
             Next
 
-            Using stream = File.Open(txtExcelFileName.Text, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using stream = File.Open(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim tableData As New TableData
                 tableData.DataTable = table
-                tableData.Name = cmbOpportunityMappingTable.Text
+                tableData.Name = sheetName
                 tableData.MappedColumns = hsMappedColumns
 
                 ExcelHelper.ReadDataTables(stream, New TableData() {tableData})
@@ -431,20 +444,23 @@ Partial Public Class ImportForm
     ''' <param name="table">[IN/OUT] table where we will drop accouints</param>
     ''' <returns>false on success or true when skipped or on any error. In case of error this function display a userfriendly error message</returns>
     Private Function ExcelAccountsDoWork(table As DataTable) As Boolean
+        Dim fileName = CStr(Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+        Dim sheetIndex = CInt(Invoke(New Func(Of Integer)(Function() cmbAccountMappingTable.SelectedIndex)))
+        Dim sheetName = CStr(Invoke(New Func(Of String)(Function() cmbAccountMappingTable.Text)))
         ' The existence check and skip test sit inside the Try, so the Finally progress report is
         ' sent even when nothing is read, unlike in ExcelActivitiesDoWork.
         Try
-            If Not File.Exists(txtExcelFileName.Text) Then
+            If Not File.Exists(fileName) Then
                 Return True
             End If
             bgAccountsWorker.ReportProgress(50000)
-            If bgAccountsWorker.CancellationPending OrElse cmbAccountMappingTable.SelectedIndex <= 0 Then
+            If bgAccountsWorker.CancellationPending OrElse sheetIndex <= 0 Then
                 table.Clear()
                 Return True
             End If
 
-            Dim usedRange = _listSheetUsedRanges(cmbAccountMappingTable.SelectedIndex - 1)
-            Dim listHeader As List(Of String) = _listSheetHeader(cmbAccountMappingTable.SelectedIndex - 1)
+            Dim usedRange = _listSheetUsedRanges(sheetIndex - 1)
+            Dim listHeader As List(Of String) = _listSheetHeader(sheetIndex - 1)
 
             bgAccountsWorker.ReportProgress(100000)
             Dim hsMappedColumns = New Dictionary(Of Int32, Int32)
@@ -453,10 +469,10 @@ Partial Public Class ImportForm
                 hsMappedColumns.Add(i, cellIndex)
             Next
 
-            Using stream = File.Open(txtExcelFileName.Text, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using stream = File.Open(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim tableData As New TableData
                 tableData.DataTable = table
-                tableData.Name = cmbAccountMappingTable.Text
+                tableData.Name = sheetName
                 tableData.MappedColumns = hsMappedColumns
 
                 ExcelHelper.ReadDataTables(stream, New TableData() {tableData})
@@ -490,20 +506,23 @@ Partial Public Class ImportForm
     ''' <param name="table">[IN/OUT] table where we will drop contacts</param>
     ''' <returns>false on success or true when skipped or on any error. In case of error this function display a userfriendly error message</returns>
     Private Function ExcelContactsDoWork(table As DataTable) As Boolean
+        Dim fileName = CStr(Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+        Dim sheetIndex = CInt(Invoke(New Func(Of Integer)(Function() cmbContactMappingTable.SelectedIndex)))
+        Dim sheetName = CStr(Invoke(New Func(Of String)(Function() cmbContactMappingTable.Text)))
         ' As in ExcelAccountsDoWork, the early returns still pass through Finally and send the
         ' last progress report.
         Try
-            If Not File.Exists(txtExcelFileName.Text) Then
+            If Not File.Exists(fileName) Then
                 Return True
             End If
             bgContactsWorker.ReportProgress(50000)
-            If bgContactsWorker.CancellationPending OrElse cmbContactMappingTable.SelectedIndex <= 0 Then
+            If bgContactsWorker.CancellationPending OrElse sheetIndex <= 0 Then
                 table.Clear()
                 Return True
             End If
 
-            Dim usedRange = _listSheetUsedRanges(cmbContactMappingTable.SelectedIndex - 1)
-            Dim listHeader As List(Of String) = _listSheetHeader(cmbContactMappingTable.SelectedIndex - 1)
+            Dim usedRange = _listSheetUsedRanges(sheetIndex - 1)
+            Dim listHeader As List(Of String) = _listSheetHeader(sheetIndex - 1)
 
             bgContactsWorker.ReportProgress(100000)
             Dim hsMappedColumns = New Dictionary(Of Int32, Int32)
@@ -512,10 +531,10 @@ Partial Public Class ImportForm
                 hsMappedColumns.Add(i, cellIndex)
             Next
 
-            Using stream = File.Open(txtExcelFileName.Text, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using stream = File.Open(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
                 Dim tableData As New TableData
                 tableData.DataTable = table
-                tableData.Name = cmbContactMappingTable.Text
+                tableData.Name = sheetName
                 tableData.MappedColumns = hsMappedColumns
 
                 ExcelHelper.ReadDataTables(stream, New TableData() {tableData})
