@@ -112,4 +112,16 @@ Partial Public Class DataFormTests
         Assert.False(Directory.Exists(folder))
         Assert.Single(Directory.GetFiles(AttachmentsHelper.GetTempFolder(), attachmentId.ToString() & "_*.csat"))
     End Sub
+
+    <Fact>
+    Public Sub LockedTemplate_ImageLinkingALocalFile_KeepsPointingAtTheFile()
+        Dim picture As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
+        File.WriteAllBytes(picture, New Byte() {137, 80, 78, 71})
+        Dim html As String = "<p><img src=""" & picture & """></p>"
+
+        Dim images As WellaBex.CommonData.ImageData() = HtmlDevXRichEditor.ParseImageData(html)
+
+        Assert.Equal(picture, Assert.Single(images).FilePath)
+        Assert.Contains("src=""" & EmailContactsModule.FormatFileUri(picture) & """", html)
+    End Sub
 End Class

@@ -143,4 +143,22 @@ Partial Public Class DataFormTests
 
         Assert.Equal(Date.Today.ToString(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern), shown)
     End Sub
+
+    <Fact>
+    Public Sub ShownAccountCombo_MadeReadOnlyForAnAccountNotInItsList_ShowsTheNameInItsLabel()
+        Dim combo As AccountsComboBox = Nothing
+        Dim shown As Label = Nothing
+        ShowDialogWithSteps(
+            Function()
+                Dim form As New Form()
+                combo = New AccountsComboBox With {.Dock = DockStyle.Top}
+                form.Controls.Add(combo)
+                Return form
+            End Function,
+            Sub(form) combo.UpdateReadOnly(Guid.NewGuid(), "Contoso Ltd"),
+            Sub(form) shown = combo.Controls.OfType(Of Label)().FirstOrDefault(Function(l) l.Visible))
+
+        Assert.NotNull(shown)
+        Assert.Equal("Contoso Ltd", shown.Text)
+    End Sub
 End Class
