@@ -424,8 +424,10 @@ Partial Public Class ImportForm
 
     Private Sub bgAccountsWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgAccountsWorker.RunWorkerCompleted
         ' When DoWork set e.Cancel, reading e.Result throws InvalidOperationException, so results
-        ' are only shown for runs that were not cancelled.
-        If Not e.Cancelled Then
+        ' are only shown for runs that were not cancelled; a failed run shows its error instead.
+        If e.Error IsNot Nothing Then
+            Me.lblAccountsResult.Text = e.Error.Message
+        ElseIf Not e.Cancelled Then
             Dim res = CType(e.Result, DataTable)
             Me.lblAccountsResult.Text = "Found " & res.Rows.Count.ToString & " accounts."
             ' With zero rows, the result grid keeps whatever state it had before.
@@ -518,7 +520,9 @@ Partial Public Class ImportForm
     End Sub
 
     Private Sub bgContactsWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgContactsWorker.RunWorkerCompleted
-        If Not e.Cancelled Then
+        If e.Error IsNot Nothing Then
+            Me.lblContactsResult.Text = e.Error.Message
+        ElseIf Not e.Cancelled Then
             Dim res = CType(e.Result, DataTable)
             Me.lblContactsResult.Text = "Found " & res.Rows.Count.ToString & " contacts."
             If res.Rows.Count > 0 Then
