@@ -74,6 +74,8 @@ Partial Public Class ImportForm
                 Loop
                 NAR(act)
             Else
+                oACT.Close()
+                NAR(oACT)
                 Return Nothing
             End If
         End With
