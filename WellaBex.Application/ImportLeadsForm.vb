@@ -535,7 +535,8 @@ Partial Public Class ImportLeadsForm
 
     Private Function ExcelItemsDoWork(ByVal table As DataTable) As Boolean
         Try
-            If Not File.Exists(txtExcelFileName.Text) Then
+            Dim fileName As String = CStr(Me.Invoke(New Func(Of String)(Function() txtExcelFileName.Text)))
+            If Not File.Exists(fileName) Then
                 ' A missing file counts as cancelled, so no results are shown.
                 Return True
             End If
@@ -562,7 +563,7 @@ Partial Public Class ImportLeadsForm
                 ' unmapped row holds "" and resolves to startColumn - 1.
                 dic.Add(i, CType(mr.startColumn + sheetReader.IndexOf(Me.Invoke(New GetRowCell1Delegate(AddressOf GetItemsCell1Value), i).ToString()) - 1, Integer))
             Next
-            Dim fileStream As FileStream = File.Open(Me.txtExcelFileName.Text, FileMode.Open, FileAccess.Read, _
+            Dim fileStream As FileStream = File.Open(fileName, FileMode.Open, FileAccess.Read, _
        FileShare.ReadWrite)
             Using fileStream
                 Dim td As New TableData()
