@@ -140,8 +140,7 @@ Partial Class ImportForm
     Private Function GetActNotes() As DataTable
         Dim result As New DataTable("Notes")
         result.Columns.Add("NoteRegarding")
-        ' Typed column: the string passed for it in Rows.Add must convert to DateTime, or Rows.Add
-        ' throws.
+        ' Typed column: the date is passed to Rows.Add as a DateTime.
         result.Columns.Add("NoteDate", GetType(DateTime))
         result.Columns.Add("ContactId")
         result.Columns.Add("Id")
@@ -162,7 +161,7 @@ Partial Class ImportForm
             While Not activityTable.IsEOF()
                 'Access the data values of the fields
                 Dim noteRegarding As String = activityTable.Data(ActNoteHistory.NHF_Text)
-                Dim noteDate As String = GetActDate(activityTable.Data(ActNoteHistory.NHF_UserTime))
+                Dim noteDate As DateTime = GetActDate(activityTable.Data(ActNoteHistory.NHF_UserTime))
                 Dim contactId As String = activityTable.Data(ActNoteHistory.NHF_ContactId)
                 Dim id As String = activityTable.Data(ActNoteHistory.NHF_UniqueID)
                 ' Positional, matching the four columns added above.
