@@ -27,20 +27,22 @@ Public NotInheritable Class BatchAccumulator
         ''' passed a different value.
         ''' </summary>
         Protected Overridable Sub Dispose(ByVal disposing As Boolean)
-            If Not Me.disposedValue Then
-                _parent._batchMarkers.Remove(Me)
-                If _parent._batchMarkers.Count = 0 Then
-                    _parent.DispatchBatch(Me.NoRefreshAction)
+            Try
+                If Not Me.disposedValue Then
+                    _parent._batchMarkers.Remove(Me)
+                    If _parent._batchMarkers.Count = 0 Then
+                        _parent.DispatchBatch(Me.NoRefreshAction)
+                    End If
                 End If
-            End If
-
-            ' The lock is released only after DispatchBatch, so the batch's snapshot work
-            ' still runs under the locked connection.
-            If _lock IsNot Nothing Then
-                _lock.Dispose()
-                _lock = Nothing
-            End If
-            Me.disposedValue = True
+            Finally
+                ' The lock is released only after DispatchBatch, so the batch's snapshot work
+                ' still runs under the locked connection.
+                If _lock IsNot Nothing Then
+                    _lock.Dispose()
+                    _lock = Nothing
+                End If
+                Me.disposedValue = True
+            End Try
         End Sub
 
         ' This code added by Visual Basic to correctly implement the disposable pattern.
