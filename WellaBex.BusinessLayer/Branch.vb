@@ -192,7 +192,7 @@ Public Class Branch
 			' Falls back to the cached account name, then to "(default)", so the result is never
 			' blank.
 			If Not String.IsNullOrWhiteSpace(Name) Then Return Name
-			Dim act As AccountInfo = GlobalCache.Instance.GetAccountInfo(Id)
+			Dim act As AccountInfo = GlobalCache.Instance.GetAccountInfo(_accountId)
 			If act IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(act.Name) Then Return act.Name
 			Return "(default)"
 		End Get
