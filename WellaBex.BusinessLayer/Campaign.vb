@@ -476,7 +476,8 @@ Partial Public NotInheritable Class Campaign
   End Function
 
   Public Shared Function NewCampaign(ByVal source As Campaign) As Campaign
-    Dim cloned As Campaign = DataPortal.Create(Of Campaign)(New Criteria(Guid.Empty))
+    Dim cloned As Campaign = DataPortal.Create(Of Campaign)(New Criteria(Guid.NewGuid))
+    cloned.DuplicateFrom(source, False)
     Return cloned
   End Function
 
@@ -592,7 +593,7 @@ Partial Public NotInheritable Class Campaign
       ' get current Id so we can keep it
       Dim id As Guid = Me.Id
       ' copy cloned object into this instance
-      _innerObj = obj._innerObj
+      _innerObj = obj._innerObj.Clone()
       ' restore Id if we had it before
       If id <> Guid.Empty Then
         _innerObj.CampaignID = id
@@ -608,10 +609,10 @@ Partial Public NotInheritable Class Campaign
 
   Protected Overrides Sub CopyFieldsFrom(ByVal source As Campaign, ByVal mode As DuplicateObjectMode)
     Dim value As Campaign = source
+    Dim id As Guid = Me.Id
     _innerObj = value._innerObj.Clone()
     If mode = DuplicateObjectMode.ExactCopy Then
       ' preserve Id
-      Dim id As Guid = Me.Id
       If id <> Guid.Empty Then _innerObj.CampaignID = id
       _lastEditDate = value._lastEditDate
       _creationDate = value._creationDate
