@@ -398,7 +398,7 @@ Public NotInheritable Class CaseGeneral
         If accountId.Equals(Guid.Empty) Then
             Throw New ArgumentException("accountid")
         End If
-        Return Csla.DataPortal.Create(Of CaseGeneral)(New Criteria(accountId))
+        Return Csla.DataPortal.Create(Of CaseGeneral)(New Criteria(Guid.NewGuid))
     End Function
 
     Friend Shared Function GetCase(ByVal reader As Csla.Data.SafeDataReader, ByVal extFields As DatabaseFieldInfo()) As CaseGeneral
@@ -510,11 +510,11 @@ Public NotInheritable Class CaseGeneral
 
     Protected Overloads Overrides Sub CopyFieldsFrom(ByVal source As CaseGeneral, ByVal mode As DuplicateObjectMode)
         Dim src As CaseGeneral = source
+        Dim currentId As Guid = Id
         _innerObj = src._innerObj.Clone()
         ' ExactCopy keeps this object's own id when it has one. Otherwise the source's id stays
         ' from the clone. The dates are copied as well.
         If mode = DuplicateObjectMode.ExactCopy Then
-            Dim currentId As Guid = Id
             If currentId <> Guid.Empty Then _innerObj.CaseID = currentId
             _lastEditDate = src._lastEditDate
             _creationDate = src._creationDate
