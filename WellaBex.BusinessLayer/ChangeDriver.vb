@@ -352,8 +352,8 @@ Public Class ChangeDriver
     Friend Sub DeleteSelf(ByVal opp As Opportunity)
         ' A dirty object may not be deleted. A new object was never stored, so there is nothing to
         ' delete.
-        If Me.IsDirty Then Throw New DeleteNotAllowedException(ObjectTypeID.ChangeDriverId, String.Format(SavedObjectDeletedExceptionMessage, ObjectTypeID.GetFriendlyName(Me.GetType())))
         If Me.IsNew Then Return
+        If Me.IsDirty Then Throw New DeleteNotAllowedException(ObjectTypeID.ChangeDriverId, String.Format(SavedObjectDeletedExceptionMessage, ObjectTypeID.GetFriendlyName(Me.GetType())))
 
         DataPortal_DeleteSelf()
 
