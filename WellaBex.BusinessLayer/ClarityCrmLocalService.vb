@@ -62,7 +62,7 @@ Public Class ClarityCrmLocalService
             Next address
         Next index
         ' List of returned values for input addresses
-        Dim result(smtpAddresses.Length) As String
+        Dim result(smtpAddresses.Length - 1) As String
         ' With no addresses, no query runs and every entry stays Nothing.
         If items.Any Then
             ' Find valid contacts with input addresses
