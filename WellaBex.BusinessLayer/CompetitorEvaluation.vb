@@ -167,11 +167,11 @@ Public NotInheritable Class CompetitorEvaluation
     End Sub
 
     ''' <summary>
-    ''' Only a clean object that is already stored is deleted. A new or dirty one returns
+    ''' Only a dirty object that is already stored is deleted. A new or clean one returns
     ''' without touching the database.
     ''' </summary>
     Friend Sub DeleteSelf()
-        If Me.IsDirty Then Return
+        If Not Me.IsDirty Then Return
         If Me.IsNew Then Return
         ' tell the database to delete us
         DataPortal_DeleteSelf()
