@@ -233,6 +233,7 @@ Public Class ConnectionManager
                 DatabaseHelper.DbFactory.DetachDb(db)
                 DatabaseHelper.DbFactory.StopEngine()
                 result = factory.RestoreFromBackup(db)
+                DatabaseHelper.DbFactory.StartEngine()
                 DatabaseHelper.DbFactory.AttachDb(db)
             End If
         End If
