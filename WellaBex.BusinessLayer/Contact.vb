@@ -307,7 +307,7 @@ Partial Public NotInheritable Class Contact
             Next
 
 
-            Dim resultingCount As Integer = If(leadPoints Is Nothing, 0, leadPoints.Length)
+            Dim resultingCount As Integer = 0
             If toGeocode IsNot Nothing Then resultingCount += toGeocode.Count
 
             ' The geocoding and upload run asynchronously. The method itself always returns False,
