@@ -44,7 +44,7 @@ Friend Class ContactManagerTaskDataWrapper
     End Function
 
     ''' <summary>
-    ''' Every path returns Guid.Empty. A missing activity type is filled in before
+    ''' Returns Guid.Empty; a failed save throws. A missing activity type is filled in before
     ''' CorrectImportedValues runs.
     ''' </summary>
     Public Function SaveAsRemotelyUpdated(lastUpdated As DateTime) As Guid Implements IContactManagerDataWrapperBase.SaveAsRemotelyUpdated
@@ -64,8 +64,8 @@ Friend Class ContactManagerTaskDataWrapper
                 t.Save()
                 Return Nothing
             Catch ex As Exception
-                ' A failed save falls through to the same Guid.Empty result as success.
-                Exit Try
+                ' A failed save is passed on to the caller.
+                Throw
             End Try
         End If
     End Function
