@@ -195,7 +195,7 @@ Implements ICharacteristic
     Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
         Using reader = New SafeExclusiveDataReader(TContactProducts.SelectOne(criteria.ContactProductId))
             ' Only the first row of the result is read.
-            reader.Read()
+            If Not reader.Read() Then Throw New InvalidOperationException("Contact product not found.")
             FetchObject(reader)
             ' Rules are checked after loading, so stored data that breaks them shows as broken
             ' rules at once.
