@@ -135,6 +135,7 @@ Public Class ContactProductList
 
 #End Region
 
+    <Serializable()> _
     Private Class ContactCriteria
         Public ContactId As Guid
         Public Sub New(ByVal contactId As Guid)
