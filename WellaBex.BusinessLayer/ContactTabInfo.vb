@@ -193,6 +193,7 @@ Public Class ContactTabList
                 Fetch(dr)
             End Using
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
