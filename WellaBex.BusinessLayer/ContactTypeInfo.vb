@@ -260,6 +260,7 @@ Public Class ContactTypeList
 #End Region
 
 #Region " Criteria "
+    <Serializable()> _
     Private Class ContactCriteria
         Public ContactId As Guid
 
