@@ -128,7 +128,7 @@ Public Class ContactTypes
     End Function
 
     Private Sub Remove(ByVal c As ICharacteristic) Implements ICharacteristicCollection.Remove
-        Remove(DirectCast(c, ContactType))
+        MyBase.Remove(DirectCast(c, ContactType))
     End Sub
 
     ''' <summary>
