@@ -130,7 +130,7 @@ Imports WellaBex.CommonData
                     ty = ContactPhoneTypeID
                 Case CoordTypeID_ContactBusinessAddress
                     idx = 1
-                    ty = ContactEmailTypeID
+                    ty = ContactAddressTypeID
                 Case Else
                     idx = 0
                     ty = Nothing
@@ -277,7 +277,7 @@ Imports WellaBex.CommonData
         ' Existing entries are dropped before the reload. Rows go into Items directly, which skips
         ' the collection's own Add.
         Clear()
-        Using dr As New SafeExclusiveDataReader(DataLayer.TObjectAttachments.SelectAllByObject(SourceObjectID, SourceObjectTypeID))
+        Using dr As New SafeExclusiveDataReader(DataLayer.TCoords.FetchByObject(SourceObjectID, SourceObjectTypeID))
             While dr.Read
                 Dim item As Coord = Coord.GetCoord(dr, True)
                 Items.Add(item)
