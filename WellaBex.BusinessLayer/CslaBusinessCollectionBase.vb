@@ -260,10 +260,13 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
         End Try
 
 
-        SaveAllItems()
+        Try
+            SaveAllItems()
 
-        OnSaved()
-        MyBase.RaiseListChangedEvents = True
+            OnSaved()
+        Finally
+            MyBase.RaiseListChangedEvents = True
+        End Try
     End Sub
 
     Public ReadOnly Property PropertyChangedError As Boolean Implements IClaritySaveable.PropertyChangedError
