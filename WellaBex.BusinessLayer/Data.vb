@@ -48,12 +48,19 @@ Public Class Data
     ' Xml Serialization of the property FieldInfo
     ' otherwise, an XmlInclude attribute must be used and
     ' had to fill the classes in the fordward list
-    <XmlAttribute("g")> Public ReadOnly Property XmlFieldID() As String
+    <XmlAttribute("g")> Public Property XmlFieldID() As String
         Get
             ' An empty GUID yields Nothing rather than the all-zero GUID text.
             If Me.FieldID = Guid.Empty Then Return Nothing
             Return Me.FieldID.ToString
         End Get
+        Set(ByVal value As String)
+            If String.IsNullOrEmpty(value) Then
+                Me.FieldID = Guid.Empty
+            Else
+                Me.FieldID = New Guid(value)
+            End If
+        End Set
     End Property
 
 
