@@ -229,10 +229,12 @@ Imports Csla.Validation
     <RunLocal()> _
     Protected Overloads Sub DataPortal_Create(ByVal crit As Criteria)
         MarkAsChild()
+        ValidationRules.CheckRules()
     End Sub
     <RunLocal()> _
     Protected Overloads Sub DataPortal_Create(ByVal crit As RootCriteria)
         _decisionTeamMemberId = crit.DecisionTeamMemberId
+        ValidationRules.CheckRules()
     End Sub
 
     Private Overloads Sub DataPortal_Fetch(ByVal crit As Criteria)

@@ -75,6 +75,7 @@ Public Class RecordLinkTests
         Dim criteria As DecisionCriteria = DecisionCriteria.NewDecisionCriteria(Guid.NewGuid())
         criteria.Description = "Price under budget"
         criteria.Rank = 2
+        criteria.UniqueAdvantage = "Local support"
         criteria.Save()
 
         Dim stored As DecisionCriteria = DecisionCriteria.GetDecisionCriteria(criteria.Id)
