@@ -130,6 +130,7 @@ Imports Csla.Validation
     Protected Overloads Sub DataPortal_Create(ByVal crit As Object)
         ' Keeps an id that is already set and only fills an empty one.
         If _decisionRoleId = Guid.Empty Then _decisionRoleId = Guid.NewGuid()
+        ValidationRules.CheckRules()
     End Sub
 
     Private Overloads Sub DataPortal_Fetch(ByVal crit As Criteria)
