@@ -97,7 +97,7 @@ Partial Public MustInherit Class DescriptorListBase(Of C As CslaBusinessCollecti
                                 ' either with wrong values or wrong format:
                                 ' Named objects in a text file are represented by strings (names) - instead of their representative GUID-s
                                 ' Here we make an attempt to correct this mistake by converting strings to GUID-s
-                                If Not String.IsNullOrEmpty(dataItem.Data) Then
+                                If Not String.IsNullOrEmpty(fileItem.Data) Then
                                     ' build a set of GUID(s) for an imported field:
                                     ' some strings can be valid GUID representations, others can be object names
                                     ' some values can be duplicated
