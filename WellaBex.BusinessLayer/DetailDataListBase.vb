@@ -18,13 +18,13 @@ Public Class DetailDataListBase(Of C As CslaBusinessCollectionBase(Of C, T), _
     End Sub
 
     ''' <summary>
-    ''' The collection is copied with MemberwiseClone, so its other fields are shared references.
-    ''' Each element is then replaced by its own Clone for newParentId.
+    ''' A new, empty collection of the same type gets each element's Clone for newParentId, so
+    ''' the original keeps its own items.
     ''' </summary>
     Public Function Clone(ByVal newParentId As Guid) As C
-        Dim result = DirectCast(Me.MemberwiseClone(), C)
-        For i = 0 To Count - 1
-            result(i) = result(i).Clone(newParentId)
+        Dim result = DirectCast(Activator.CreateInstance(GetType(C), True), C)
+        For Each item As T In Me
+            result.Add(item.Clone(newParentId))
         Next
         Return result
     End Function
