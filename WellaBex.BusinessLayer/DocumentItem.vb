@@ -186,7 +186,7 @@ Public Class DocumentItem
 
                 _innerObj.Description = Value
 
-                PropertyHasChanged("Desctiption")
+                PropertyHasChanged("Description")
 
             End If
 
@@ -382,8 +382,8 @@ Public Class DocumentItem
             If Not _innerObj.ListPrice.Equals(Value) Then
                 _innerObj.ListPrice = Value
 
-                PropertyHasChanged("Price")
-                PropertyHasChanged("DiscountPrice")
+                PropertyHasChanged("ListPrice")
+                PropertyHasChanged("DiscountedPrice")
                 PropertyHasChanged("TotalPrice")
             End If
         End Set
@@ -420,7 +420,7 @@ Public Class DocumentItem
             ' Discount is a percentage and the result is rounded to the currency's decimal places,
             ' or 2 when it has none. For example, ListPrice 80.00 with Discount 25 gives 80 × 0.75
             ' = 60.00.
-            Return Math.Round(ListPrice * CSng((1 - Discount / 100)), defaultDecimalPlaces)
+            Return Math.Round(ListPrice * CDec((1 - Discount / 100)), defaultDecimalPlaces)
         End Get
         Set(ByVal Value As Decimal)
             ' Stores the value as DiscountPrice and works the list price back out: 60.00 at a 25%
