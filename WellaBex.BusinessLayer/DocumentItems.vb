@@ -169,6 +169,7 @@ Partial Public Class DocumentItems
     ''' </summary>
     Friend Sub Update(ByVal Document As IHasId, ByVal modeInsert As Boolean)
         Me.StartFetch()
+        Try
         Using (GlobalCache.InvalidateCacheLock())
             ' process deleted objects first
             For Each item As DocumentItem In Me.DeletedList
@@ -193,7 +194,9 @@ Partial Public Class DocumentItems
                 End If
             Next
         End Using
-        Me.EndFetch()
+        Finally
+            Me.EndFetch()
+        End Try
 
     End Sub
 
