@@ -144,9 +144,9 @@ Partial Public Class EmailContactsModule
                         End If
                     End If
                     If imageContent IsNot Nothing Then
-                        ' GetExtension keeps the leading dot, so "Logo.PNG" gives the media
-                        ' type "image/.png".
-                        Dim resource As New System.Net.Mail.LinkedResource(imageContent, "image/" & System.IO.Path.GetExtension(sourcePath).ToLower())
+                        ' GetExtension keeps the leading dot, which is trimmed, so "Logo.PNG"
+                        ' gives the media type "image/png".
+                        Dim resource As New System.Net.Mail.LinkedResource(imageContent, "image/" & System.IO.Path.GetExtension(sourcePath).TrimStart("."c).ToLower())
 
                         resource.ContentId = imageId
                         resources.Add(resource)
@@ -181,7 +181,7 @@ Partial Public Class EmailContactsModule
         mail.AlternateViews.Add(alt)
         If String.IsNullOrEmpty(plainBody) Then
             Dim altText As AlternateView = System.Net.Mail.AlternateView.CreateAlternateViewFromString(plainBody, New System.Net.Mime.ContentType("text/plain"))
-            mail.AlternateViews.Add(altText)
+            mail.AlternateViews.Insert(0, altText)
         End If
 
         Return mail
@@ -200,7 +200,10 @@ Partial Public Class EmailContactsModule
         If data IsNot Nothing Then
             For Each item In data
                 ' Entries without a path are treated as in-memory and never reported.
-                If Not String.IsNullOrEmpty(item.FilePath) AndAlso Not System.IO.File.Exists(item.FilePath) Then
+                Dim localPath As String = item.FilePath
+                Dim fileUri As Uri = Nothing
+                If Not String.IsNullOrEmpty(localPath) AndAlso Uri.TryCreate(localPath, UriKind.Absolute, fileUri) AndAlso fileUri.IsFile Then localPath = fileUri.LocalPath
+                If Not String.IsNullOrEmpty(item.FilePath) AndAlso Not System.IO.File.Exists(localPath) Then
                     Yield item.FilePath
                 End If
             Next
@@ -335,7 +338,7 @@ Partial Public Class EmailContactsModule
             templateValue = value
         End If
 
-        template = template.Replace(fieldName, templateValue)
+        If template IsNot Nothing Then template = template.Replace(fieldName, templateValue)
 
     End Sub
 
@@ -553,9 +556,13 @@ Public Structure SmtpMailInfo
         End If
     End Sub
     Private Shared Sub Send(smtpInfo As SmtpMailInfo, contacts As IEnumerable(Of EmailContact))
-        For Each item In contacts
-            smtpInfo.SendSmtp(item)
-        Next
+        Try
+            For Each item In contacts
+                smtpInfo.SendSmtp(item)
+            Next
+        Finally
+            If smtpInfo.smtpClient IsNot Nothing Then smtpInfo.smtpClient.Dispose()
+        End Try
     End Sub
 
     <NonSerialized>
