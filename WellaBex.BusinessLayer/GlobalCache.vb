@@ -1548,28 +1548,36 @@ Public Class GlobalCache
     ''' </summary>
     Public Function GetSaleDetailFieldList(ByVal resetCache As Boolean) As ObjectDetailFieldList
         If resetCache Then
-            cacheObjectDetailFieldList.Remove(ObjectTypeID.SaleID)
+            SyncLock cacheObjectDetailFieldListLock
+                cacheObjectDetailFieldList.Remove(ObjectTypeID.SaleID)
+            End SyncLock
         End If
         Return GetObjectDetailFieldList(ObjectTypeID.SaleID)
     End Function
 
     Public Function GetCampaignDetailFieldList(ByVal resetCache As Boolean) As ObjectDetailFieldList
         If resetCache Then
-            cacheObjectDetailFieldList.Remove(ObjectTypeID.CampaignID)
+            SyncLock cacheObjectDetailFieldListLock
+                cacheObjectDetailFieldList.Remove(ObjectTypeID.CampaignID)
+            End SyncLock
         End If
         Return GetObjectDetailFieldList(ObjectTypeID.CampaignID)
     End Function
 
     Public Function GetCaseDetailFieldList(ByVal resetCache As Boolean) As ObjectDetailFieldList
         If resetCache Then
-            cacheObjectDetailFieldList.Remove(ObjectTypeID.CaseID)
+            SyncLock cacheObjectDetailFieldListLock
+                cacheObjectDetailFieldList.Remove(ObjectTypeID.CaseID)
+            End SyncLock
         End If
         Return GetObjectDetailFieldList(ObjectTypeID.CaseID)
     End Function
 
     Public Function GetLeadDetailFieldList(ByVal resetCache As Boolean) As ObjectDetailFieldList
         If resetCache Then
-            cacheObjectDetailFieldList.Remove(ObjectTypeID.LeadID)
+            SyncLock cacheObjectDetailFieldListLock
+                cacheObjectDetailFieldList.Remove(ObjectTypeID.LeadID)
+            End SyncLock
         End If
         Return GetObjectDetailFieldList(ObjectTypeID.LeadID)
     End Function
