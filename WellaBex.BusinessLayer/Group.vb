@@ -164,6 +164,7 @@ Public Class Group
         ' A new group gets a fresh key before its first save. RunLocal keeps this off the data
         ' portal server.
         If _groupId = Guid.Empty Then _groupId = Guid.NewGuid
+        ValidationRules.CheckRules()
     End Sub
 
     Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
