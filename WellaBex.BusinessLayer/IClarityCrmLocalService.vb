@@ -30,7 +30,7 @@ Public Interface IClarityCrmLocalService
     ''' <param name="notes"></param>
     ''' <param name="smtpAddresses"></param>
     ''' <returns>one dimentional array of CRM account and/or contact IDs</returns>
-    <OperationContract(IsOneWay:=True)> _
+    <OperationContract()> _
     Function SaveEmailActivity(smtpMoniker As String, 
                                filePath As String,
                                subject As String,
