@@ -37,9 +37,11 @@ Public Class ItemGroup
         End Get
         Set(ByVal value As System.Guid)
 
-            ' This setter does not call PropertyHasChanged, so changing only the parent does not
-            ' mark the group dirty or rerun rules.
-            _parentGroupId = value
+            ' Changing only the parent marks the group dirty, so the new parent is saved.
+            If _parentGroupId <> value Then
+                _parentGroupId = value
+                PropertyHasChanged("ParentGroupId")
+            End If
 
         End Set
     End Property
@@ -256,7 +258,7 @@ Public Class ItemGroup
     End Sub
 
     Friend Shadows Sub SetParent(ByVal itemGroup As ItemGroup)
-        ' Goes through ParentGroupId, so it does not mark this group dirty.
+        ' Goes through ParentGroupId, so it marks this group dirty when the parent changes.
         ParentGroupId = itemGroup.ItemGroupId
     End Sub
 
