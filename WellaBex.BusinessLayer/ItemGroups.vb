@@ -13,7 +13,13 @@ Partial Public Class ItemGroups
     Protected Overrides Function AddNewCore() As Object
         Dim child As ItemGroup = ItemGroup.NewItemGroup()
         child.MarkChild()
-        Me.Add(child)
+        Dim raiseEvents As Boolean = Me.RaiseListChangedEvents
+        Me.RaiseListChangedEvents = False
+        Try
+            Me.Add(child)
+        Finally
+            Me.RaiseListChangedEvents = raiseEvents
+        End Try
         ' ItemAdded is raised for index Count - 1, the position the new child was appended at,
         ' so bound lists can pick up the new row.
         MyBase.OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Me.Count - 1))
