@@ -848,6 +848,7 @@ Partial Public Class Lead
         Set(ByVal value As Guid)
             If value <> _innerObj.LeadStageID Then
                 _innerObj.LeadStageID = value
+                _leadStage = Nothing
                 PropertyHasChanged("LeadStageID")
                 PropertyHasChanged("LeadStageName")
             End If
