@@ -62,7 +62,7 @@ Imports WellaBex.CommonData.MetaData
     ''' <summary>
     ''' The serialized form is each Guid in "n" format (32 hex digits, no hyphens), joined by
     ''' commas in array order. Two Guids give a 65-character string. Nothing or an empty array
-    ''' gives Nothing, and the hash code and CompareTo work from this string.
+    ''' gives Nothing, and CompareTo works from this string.
     ''' </summary>
     Private Sub New(value() As Guid, format As String, sortIndices() As Integer)
         _value = value
@@ -87,7 +87,7 @@ Imports WellaBex.CommonData.MetaData
         If _valueStr Is Nothing Then
             Return 0
         Else
-            Return _valueStr.GetHashCode
+            Return _value.Aggregate(0, Function(h, g) h Xor g.GetHashCode)
         End If
     End Function
 
@@ -216,7 +216,7 @@ Imports WellaBex.CommonData.MetaData
             If TypeOf arg Is FormattableGuids Then
                 value = CType(arg, FormattableGuids)
             Else
-                value = FormattableGuids.Parse(arg, "")
+                value = FormattableGuids.Parse(Convert.ToString(arg), "")
             End If
             If value.HasValue Then
                 With value.Value
@@ -357,7 +357,7 @@ End Structure
         Private _allValues() As String
 
         Public Sub New(values As IEnumerable)
-            _allValues = values.OfType(Of Object).Select(Function(x) x IsNot Nothing).Select(Function(x) x.ToString).Distinct.ToArray
+            _allValues = values.OfType(Of Object).Where(Function(x) x IsNot Nothing).Select(Function(x) x.ToString).Distinct.ToArray
         End Sub
 
         Public Function GetFormat(formatType As System.Type) As Object Implements System.IFormatProvider.GetFormat
@@ -391,7 +391,7 @@ End Structure
             Dim obj1 = x
             If TypeOf y Is FormattableMultichoice Then
                 Dim obj2 = CType(y, FormattableMultichoice)
-                If obj1.Values.Intersect(obj2.Values).Any Then
+                If obj1.Values.Intersect(obj2.Values, StringComparer.CurrentCultureIgnoreCase).Any Then
                     Return 0
                 Else
                     Return [String].Compare(obj1.fmt, obj2.fmt, StringComparison.CurrentCultureIgnoreCase)
@@ -461,11 +461,11 @@ End Structure
     End Function
 
     Public Overrides Function Equals(obj As Object) As Boolean
-        Return comparableValue.Equals(obj)
+        Return comparableValue.Equals(If(TypeOf obj Is FormattableComparableValue, DirectCast(obj, FormattableComparableValue).comparableValue, obj))
     End Function
 
     Public Function CompareTo(obj As Object) As Integer Implements System.IComparable.CompareTo
-        Return comparableValue.CompareTo(obj)
+        Return comparableValue.CompareTo(If(TypeOf obj Is FormattableComparableValue, DirectCast(obj, FormattableComparableValue).comparableValue, obj))
     End Function
 End Structure
 
@@ -496,7 +496,7 @@ End Structure
     End Function
 
     Public Overrides Function Equals(obj As Object) As Boolean
-        Return Value.Equals(obj)
+        Return Value.Equals(If(TypeOf obj Is FormattableValue, DirectCast(obj, FormattableValue).Value, obj))
     End Function
 
 End Structure
