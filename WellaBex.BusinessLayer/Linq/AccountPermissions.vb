@@ -206,6 +206,9 @@ Public Class AccountPermissions
         End Get
         Set(ByVal value As Guid)
             If ((Me._AccountID = value) = False) Then
+                If Me._AccountsView.HasLoadedOrAssignedValue Then
+                    Throw New ForeignKeyReferenceAlreadyHasValueException()
+                End If
                 Me.SendPropertyChanging()
                 Me._AccountID = value
                 Me.SendPropertyChanged("AccountID")
