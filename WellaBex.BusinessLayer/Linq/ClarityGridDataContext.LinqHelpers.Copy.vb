@@ -5,7 +5,6 @@ Imports WellaBex.BusinessLayer.BusinessObjects
 Imports System.Linq.Expressions
 
 Namespace Linq
-    <Database(Name:="D:\Users\jdoe\AppData\Local\WellaBex\Databases\acmebeta.mdf")>
     Partial Public Class ClarityGridDataContext
         Inherits DataContext
         Implements ILinqCommandHost
