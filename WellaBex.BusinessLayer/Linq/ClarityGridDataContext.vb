@@ -145,7 +145,7 @@ Namespace Linq
                     ' In SQL, NULL <> x and NOT (NULL LIKE x) are unknown, which drops empty
                     ' fields. For example, "[t0].[City] <> @p2" becomes "([t0].[City] <> @p2 OR
                     ' [t0].[City] IS NULL)".
-                    Return match.Result("(${p1}${ffn}${op}${p}${p2} OR ${ffn} IS NULL)")
+                    Return match.Result("(${p1}${ffn}${op}${p}${p2} OR ${ffn} IS NULL)${q}")
                 End If
 
                 Return match.Value
