@@ -21,6 +21,7 @@ Partial Public Class LocalCryptoKeyFactory
                 If Not hasAccess.GetValueOrDefault(False) Then Continue For
                 Dim info = NamedObject.GetNamedObject(ki.Id)
                 If Not info Is Nothing Then ki.Name = info.Name
+                If maxCount = 0 Then Exit For
                 Yield ki
                 'only interrupting cycle before end
                 If maxCount >= 0 Then
