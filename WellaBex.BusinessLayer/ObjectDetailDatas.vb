@@ -165,6 +165,11 @@ Partial Public Class ObjectDetailDatas
         Me.EndFetch()
     End Sub
 
+    Private Sub New(ByVal list As IEnumerable(Of ObjectDetailData), ByVal sourceObjectTypeId As ObjectTypeID)
+        Me.New(list)
+        _sourceObjectTypeId = sourceObjectTypeId
+    End Sub
+
 
 #End Region
 
@@ -176,7 +181,7 @@ Partial Public Class ObjectDetailDatas
     Public Function GetSortedObjectDetailDatas(ByVal propertyName As String, ByVal direction As System.ComponentModel.ListSortDirection) As ObjectDetailDatas
         Dim sortList As New SortedBindingList(Of ObjectDetailData)(Me)
         sortList.ApplySort(propertyName, direction)
-        Return New ObjectDetailDatas(sortList)
+        Return New ObjectDetailDatas(sortList, _sourceObjectTypeId)
     End Function
 #End Region
 
