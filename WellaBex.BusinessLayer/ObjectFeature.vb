@@ -7,7 +7,7 @@ Imports Csla.Data
 ''' update and delete hand to the data layer.
 ''' </summary>
 Public Class ObjectFeature
-    Inherits CslaBusinessBase(Of ObjectAttachment)
+    Inherits CslaBusinessBase(Of ObjectFeature)
     Implements IHasAuditInfo
 
     Private tCore As TObjectFeature
