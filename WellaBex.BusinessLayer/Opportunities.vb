@@ -99,7 +99,13 @@ Partial Public Class Opportunities
         ' the index of the item just appended.
         Dim item As Opportunity = Opportunity.NewOpportunity
         item.MarkChild()
-        Me.Add(item)
+        Dim raiseEvents As Boolean = RaiseListChangedEvents
+        RaiseListChangedEvents = False
+        Try
+            Me.Add(item)
+        Finally
+            RaiseListChangedEvents = raiseEvents
+        End Try
 
         OnListChanged(New ListChangedEventArgs(ListChangedType.ItemAdded, Count - 1))
         Return item
