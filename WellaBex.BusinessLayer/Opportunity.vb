@@ -338,6 +338,7 @@ Partial Public NotInheritable Class Opportunity
             Dim propHasChanged As Boolean = (_amount <> value)
             If CalculatedCost Then
                 value = Me.Items.CalculateTotal()
+                propHasChanged = False
                 If value <> _amount Then
                     propHasChanged = True
                 End If
@@ -1263,6 +1264,7 @@ Partial Public NotInheritable Class Opportunity
             Return Me.DetailDatas.Cast(Of IBusinessDetailData)()
 
         Catch ex As Exception
+            Throw
         End Try
         Return Nothing
     End Function
@@ -1784,6 +1786,7 @@ Partial Public NotInheritable Class Opportunity
 
     Friend Sub AssignAddress(address As ContactAddress) Implements IContactAddressReadOnly.AssignAddress
         EnsureAccount()
+        If _account Is Nothing Then Return
         If Not _account.CountryInfo.IsEmpty Then
             address.CountryInfo = _account.CountryInfo
         End If
