@@ -256,10 +256,9 @@ Public Class OpportunityAttachment
 		_opportunityId = dr.GetGuid("OpportunityId")
 		_title = dr.GetString("Title")
 		_path = dr.GetString("Path")
-		' CreationDate is converted to local time. LastEditDate is kept as GetDateTimeUtc
-		' returns it.
+		' CreationDate and LastEditDate are converted to local time.
 		_creationDate = dr.GetDateTimeUtc("CreationDate").ToLocalTime()
-		_lastEditDate = dr.GetDateTimeUtc("LastEditDate")
+		_lastEditDate = dr.GetDateTimeUtc("LastEditDate").ToLocalTime()
 
 		' Marks the object as existing and unchanged.
 		MarkOld(True)
