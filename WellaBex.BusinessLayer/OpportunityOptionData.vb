@@ -274,8 +274,8 @@ Public Class OpportunityOptionData
 
     Private Sub FetchObject(ByVal dr As SafeDataReader)
 
-        ' If any read in this block throws, the exception is ignored. Values read so far are kept,
-        ' the rest keep their defaults, and loading goes on with the field definition columns.
+        ' If any read in this block throws, the exception is passed on to the caller and loading
+        ' stops, so the object is not marked as existing and clean.
         Try
 
             _optionDataId = dr.GetGuid("OpportunityOptionDataId")
@@ -285,6 +285,7 @@ Public Class OpportunityOptionData
             _creationDate = dr.GetDateTimeUtc("CreationDate")
 
         Catch ex As Exception
+            Throw
         End Try
 
         ' These reads are outside the Try, so a failure here reaches the caller.
