@@ -302,7 +302,9 @@ Public Class OpportunityOptionField
     ''' <param name="criteria">The criteria to fetch by.</param>
     Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
         Using exclusiveReader As New SafeExclusiveDataReader(TOpportunityOptionFields.SelectOne(criteria.OpportunityOptionFieldId))
-            exclusiveReader.Read()
+            If Not exclusiveReader.Read() Then
+                Throw New System.Collections.Generic.KeyNotFoundException("OpportunityOptionField not found: " & criteria.OpportunityOptionFieldId.ToString())
+            End If
             FetchObject(exclusiveReader)
             ValidationRules.CheckRules()
         End Using
