@@ -210,6 +210,7 @@ Public Class AccountProduct
         If _accountProductId = Guid.Empty Then
             _accountProductId = System.Guid.NewGuid
         End If
+        ValidationRules.CheckRules()
     End Sub
 
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
@@ -620,6 +621,7 @@ Public Class AccountProductList
 
 #Region "Criteria"
 
+    <Serializable()> _
     Private Class AccountCriteria
         Public ReadOnly AccountId As Guid
         Public Sub New(ByVal accountId As Guid)
