@@ -121,6 +121,10 @@ Partial Public Class OutlookRemoteManager
                 ' and LF is dropped, so "a,b" CR LF "c" becomes "a\,b\nc".
                 line = (((line.Replace("\", "\\").Replace(",", "\,").Replace(vbCr, "\n").Replace(vbLf, ""))))
                 writer.WriteLine(line)
+
+                If remText.Length > 0 Then
+                    writer.Write(" "c)
+                End If
             End While
         End If
     End Sub
@@ -197,13 +201,14 @@ Partial Public Class OutlookRemoteManager
 
     Public Shared Property CustomEmailClientPath() As String
         Get
-            Dim key = Registry.CurrentUser.OpenSubKey(REG_MAILCLIENT_REGPATH)
+            Using key = Registry.CurrentUser.OpenSubKey(REG_MAILCLIENT_REGPATH)
 
             If key IsNot Nothing Then
                 ' Returns an empty string when the key exists but the value does not, and Nothing
                 ' only when the key is missing.
                 Return Convert.ToString(key.GetValue(REG_MAILCLIENT_PROPNAME))
             End If
+            End Using
 
             Return Nothing
         End Get
@@ -220,7 +225,11 @@ Partial Public Class OutlookRemoteManager
                 key = Registry.CurrentUser.CreateSubKey(REG_MAILCLIENT_REGPATH)
             End If
 
-            key.SetValue(REG_MAILCLIENT_PROPNAME, value, RegistryValueKind.String)
+            Try
+                key.SetValue(REG_MAILCLIENT_PROPNAME, If(value, String.Empty), RegistryValueKind.String)
+            Finally
+                key.Close()
+            End Try
         End Set
     End Property
 
@@ -247,7 +256,7 @@ Partial Public Class OutlookRemoteManager
         Dim retval As New FileInfo
 
         Try
-            Dim key = Registry.CurrentUser.OpenSubKey(REG_MAILCLIENT_REGPATH)
+            Using key = Registry.CurrentUser.OpenSubKey(REG_MAILCLIENT_REGPATH)
 
             If key IsNot Nothing Then
                 Dim val = Convert.ToString(key.GetValue(REG_MAILCLIENT_PROPNAME))
@@ -262,6 +271,7 @@ Partial Public Class OutlookRemoteManager
                     Return retval
                 End If
             End If
+            End Using
         Catch exc As Exception
             LogService.Log(exc, "")
         End Try
@@ -361,7 +371,9 @@ Partial Public Class OutlookRemoteManager
 
         If Not InProcessWcfServerManager.Enable() Then
             ' Each pass starts a fresh helper process. The loop repeats only when that process
-            ' exits before answering. Each pass gets its own 30-second deadline.
+            ' exits before answering. All passes share one 30-second deadline.
+            Dim timeoutPoint = DateTime.Now.AddSeconds(30)
+
             Do
                 Dim info = GetFileInfo()
 
@@ -395,7 +407,6 @@ Partial Public Class OutlookRemoteManager
 
                 Dim startInfo As New ProcessStartInfo With {.FileName = outlookMain,
                                                             .UseShellExecute = False}
-                Dim timeoutPoint = DateTime.Now.AddSeconds(30)
                 Dim nextGUIReadinessPoint = DateTime.Now
 
                 Using prs = System.Diagnostics.Process.Start(startInfo)
@@ -426,6 +437,10 @@ Partial Public Class OutlookRemoteManager
                         End If
                     Loop
                 End Using
+
+                If DateTime.Now > timeoutPoint Then
+                    Throw New InvalidOperationException(String.Format("Unable to start email manager application as timeout of {0} seconds elapsed", 30))
+                End If
             Loop
         End If
     End Sub
