@@ -200,6 +200,7 @@ Public Class Product
     If _productId = Guid.Empty Then
       _productId = Guid.NewGuid
     End If
+    ValidationRules.CheckRules()
 
   End Sub
 
