@@ -221,7 +221,7 @@ Partial Public NotInheritable Class Quotation
   End Property
 
   Public Function AttachmentsHasData() As Boolean
-    Return Me.Attachments.Any
+    Return Me.Attachments IsNot Nothing AndAlso Me.Attachments.Any
   End Function
 
 #End Region
@@ -1123,7 +1123,6 @@ Partial Public NotInheritable Class Quotation
     End Get
   End Property
 
-  <NonSerialized()> _
   Private _ownerID As Guid
   Public Property OwnerId As Guid Implements IHasOwner.OwnerId
     Get
@@ -1429,9 +1428,11 @@ Partial Public NotInheritable Class Quotation
   Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
     Dim fields As DatabaseFieldInfo() = Quotations.GetQuotationsExtFieldNames
     Using dr As New SafeExclusiveDataReader(TQuotations.SelectOne(criteria.QuotationId, FillRecordParameters.Full))
-      dr.Read()
-
-      FetchObject(dr, Nothing, fields, FillRecordParameters.Full)
+      If dr.Read Then
+        FetchObject(dr, Nothing, fields, FillRecordParameters.Full)
+      Else
+        _quotationId = Guid.Empty
+      End If
     End Using
   End Sub
 
