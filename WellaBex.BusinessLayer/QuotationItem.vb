@@ -59,6 +59,7 @@ Public NotInheritable Class QuotationItem
         Set(ByVal value As Guid)
             If _itemId <> value Then
                 _itemId = value
+                _item = Nothing
                 PropertyHasChanged("ItemId")
             End If
         End Set
@@ -330,7 +331,7 @@ Public NotInheritable Class QuotationItem
     ''' checks run here.
     ''' </summary>
     Friend Sub New(ByVal docItem As DocumentItem)
-        _quotationItemId = docItem.ItemID
+        _quotationItemId = Guid.NewGuid
         _quotationId = docItem.ParentID
         _description = docItem.Description
         _discount = docItem.Discount
