@@ -82,10 +82,10 @@ Partial Public Class Sales
         ' A year-end of 12 means the calendar year.
         If (EndOfFinYear = 12 Or EndOfFinYear = 0) Then
             Return New Date(dt.Year, 1, 1)
-        ElseIf (EndOfFinYear > dt.Month) Then
-            Return New Date(dt.Year - 1, EndOfFinYear, 1)
+        ElseIf (EndOfFinYear >= dt.Month) Then
+            Return New Date(dt.Year - 1, EndOfFinYear + 1, 1)
         Else
-            Return New Date(dt.Year, EndOfFinYear, 1)
+            Return New Date(dt.Year, EndOfFinYear + 1, 1)
         End If
     End Function
 
