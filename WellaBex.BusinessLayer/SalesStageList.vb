@@ -190,7 +190,7 @@ Public Class SalesStage
         Set(ByVal value As Boolean)
             If _isNoDecition <> value Then
                 _isNoDecition = value
-                PropertyHasChanged("IsNoDecition")
+                PropertyHasChanged("IsNoDecision")
             End If
         End Set
     End Property
@@ -372,9 +372,9 @@ Public Class SalesStage
     End Sub
 
     Friend Sub DeleteSelf(ByVal salesstages As SalesStages)
-        ' A stage with unsaved edits is left in the database and keeps its state. Only a clean
+        ' A stage that is not dirty is left in the database and keeps its state. Only a marked
         ' stage that has already been saved is deleted here.
-        If Me.IsDirty Then Return
+        If Not Me.IsDirty Then Return
         ' if we're new then we don't need to update the database
         If Me.IsNew Then Return
 
