@@ -225,7 +225,7 @@ Public Class Settings
             Return OkToDelete(CType(obj, ICampaign))
         ElseIf TypeOf (obj) Is IOpportunitySubObject Then
         End If
-        Return DetectIsOwner(obj, OwnershipMode.None)
+        Return DetectIsOwner(obj, OwnershipMode.Write)
     End Function
 
     Public Shared Function HasAccessToModule(ByVal objectType As WellaBex.CommonData.ObjectTypeID, ByVal noAdminAssumption As Boolean, ByVal ParamArray permissions As Guid()) As Boolean
