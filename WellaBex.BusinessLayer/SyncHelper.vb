@@ -192,6 +192,7 @@ Public Class SyncHelper
 		End If
 		NotifyIncompatibilities(loginResult)
 		If Not loginResult.Success Then
+			sm.Dispose()
 			' Authentication codes become "Login failed."; other coded failures with a description
 			' use that text; anything else gets the generic message below.
 			Select Case loginResult.ErrorCode
@@ -211,10 +212,12 @@ Public Class SyncHelper
 		End If
 		Dim uid = loginResult.UID
 		If uid.Equals(Guid.Empty) Then
+			sm.Dispose()
 			Throw New Exception("An old version of server database.")
 		End If
 		' The server has to be the same database recorded in Settings.ServerUid.
 		If Not Settings.ServerUid.Equals(uid) Then
+			sm.Dispose()
 			Throw New Exception("The local database can't be synchronized with current server database." + Environment.NewLine +
 								"Please select a server database, which was the first for the current local database.")
 		End If
@@ -482,6 +485,7 @@ Public Class SyncHelper
 			Return _serviceManagerApply
 		End Function
 		Private Sub EnsureLogin()
+			If _serviceManagerGet IsNot Nothing Then Return
 			Dim p = ServiceManagerInitParameters.Create(False)
 			p.FirstSync = _syncAgentParameters.FirstSync
 			Dim r = EnsureLogin(_serviceManagerGet, p)
