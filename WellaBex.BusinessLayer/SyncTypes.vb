@@ -425,7 +425,7 @@ Public Class ServiceManager(Of T As IClientServiceBase)
     End Sub
     Public ReadOnly Property Manager() As T
         Get
-            If _factory IsNot Nothing AndAlso _factory.State = CommunicationState.Faulted Then 'After abort or close channel starts to use new channel
+            If _factory IsNot Nothing AndAlso (_factory.State = CommunicationState.Faulted OrElse _factory.State = CommunicationState.Closed) Then 'After abort or close channel starts to use new channel
                 DisposeFactory()
             End If
             If _manager Is Nothing Then
