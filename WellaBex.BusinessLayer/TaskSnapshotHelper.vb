@@ -101,7 +101,7 @@ Public Class TaskSnapshotHelper
     End Sub
 
     Friend Shared Function SelectDetailData(ByVal parentIds As IEnumerable(Of Guid)) As DataLayer.ExclusiveDataReader
-        Return (TObjectDetailData.SelectAll(parentIds, "Leads", "LeadID", ObjectTypeID.LeadID))
+        Return (TObjectDetailData.SelectAll(parentIds, "Tasks", "TaskID", ObjectTypeID.TaskID))
     End Function
 
     Protected Overrides Sub DoCoreWork(ByVal objectIds() As System.Guid, ByVal newObjectIds() As System.Guid)
