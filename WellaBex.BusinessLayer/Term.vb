@@ -126,6 +126,7 @@ Public Class Term
     Protected Overloads Sub DataPortal_Create(ByVal criteria As Object)
         ' Runs on the client, and the key is assigned before any insert.
         If (Me._termId.Equals(Guid.Empty)) Then Me._termId = Guid.NewGuid
+        ValidationRules.CheckRules()
     End Sub
 
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
