@@ -267,6 +267,10 @@ Partial Class User
         _allowOpportunities = source._allowOpportunities
         _allowQuotations = source._allowQuotations
         _allowSales = source._allowSales
+        _allowAccounts = source._allowAccounts
+        _allowActivities = source._allowActivities
+        _allowCalendar = source._allowCalendar
+        _allowContacts = source._allowContacts
         _timeZoneID = source._timeZoneID
         _isInactive = source._isInactive
         _allowDashboards = source._allowDashboards
@@ -313,6 +317,8 @@ Partial Class User
                         _allowLeads = False
                     Case ObjectTypeID.CaseID
                         _allowCases = False
+                    Case ObjectTypeID.CampaignID
+                        _allowCampaigns = False
                 End Select
             End If
         Next
@@ -369,6 +375,10 @@ Partial Class User
             UpdatePermissions(list, _allowContacts, ObjectTypeID.ContactID)
             UpdatePermissions(list, _allowActivities, ObjectTypeID.TaskID)
             UpdatePermissions(list, _allowCalendar, ObjectTypeID.CalendarID)
+            UpdatePermissions(list, _allowLeads, ObjectTypeID.LeadID)
+            UpdatePermissions(list, _allowDashboards, ObjectTypeID.DashboardID)
+            UpdatePermissions(list, _allowCases, ObjectTypeID.CaseID)
+            UpdatePermissions(list, _allowCampaigns, ObjectTypeID.CampaignID)
 
             If _isLeadManager IsNot Nothing Then
                 EnsureObjectPermissions()
@@ -434,7 +444,7 @@ Partial Class User
     Private Sub DataPortal_Delete(ByVal crit As DeleteCriteria)
         TUsers.Delete(crit.UserId, Settings.DelArgs(ObjectTypeID.UserID))
 
-        For Each rel As Relationship In Relationships.FetchFromDatabase(UserId, ObjectTypeID.UserID, False)
+        For Each rel As Relationship In Relationships.FetchFromDatabase(crit.UserId, ObjectTypeID.UserID, False)
             rel.DeleteObject()
         Next
 
