@@ -528,10 +528,10 @@ Public Class UserDefinedFieldList
     End Sub
 
     Public Shared Function GetUserDefinedFieldList() As UserDefinedFieldList
-        Dim list As UserDefinedFieldList = DataPortal.Fetch(Of UserDefinedFieldList)(Nothing)
+        Dim list As UserDefinedFieldList = Nothing
         Try
             ' The fetch here runs only when ConnectionManager reports a connection; any exception
-            ' is logged and the earlier result is kept.
+            ' is logged and the list stays Nothing.
             If ConnectionManager.IsConnection() Then
                 list = DataPortal.Fetch(Of UserDefinedFieldList)(Nothing)
             End If
