@@ -14,7 +14,7 @@ Public Class UserFieldsHelper
   ''' change does not update it. Spaces in the separators become \s so that a space used as the
   ''' group separator still matches.
   ''' </summary>
-  Private Shared regParse As New Regex(String.Format("-?[{0}]?\d+({1}\d+)*({2}\d+)?", currencySymbol, groupSeparator.Replace(" ", "\s"), decimalSeparator.Replace(" ", "\s")), Compiled)
+  Private Shared regParse As New Regex(String.Format("-?[{0}]?\d+({1}\d+)*({2}\d+)?", currencySymbol, Regex.Escape(groupSeparator).Replace("\ ", "\s"), Regex.Escape(decimalSeparator).Replace("\ ", "\s")), Compiled)
 
   ''' <summary>
   ''' Reads the cache without forcing a reload; the setters reload it after saving.
@@ -121,7 +121,7 @@ Public Class UserFieldsHelper
   Public Shared Function DatabaseFieldMatchRule([field] As IDescriptorInfo) As UserDefinedFieldMatchRule
     ' This check must come before the type mapping. The mapping turns DropDown into Text, which
     ' would give Contains, but a dropdown needs the whole value to match.
-    If [field].DataType = "DropDown" Then Return UserDefinedFieldMatchRule.Exact
+    If [field].DataType = "DropDown" OrElse [field].DataType = "DropDownDependent" Then Return UserDefinedFieldMatchRule.Exact
     Dim fieldType = GetDatabaseFieldType([field])
     Select Case fieldType
       Case DatabaseFieldTypes.Link, DatabaseFieldTypes.DropDownMultiSelect, DatabaseFieldTypes.Text
