@@ -326,7 +326,7 @@ Public Class UserInfo
 	Public ReadOnly Property UserTeamName() As String
 		Get
 			' With no team id this returns an empty string without fetching anything.
-			If _userTeamId <> Guid.Empty Then Return Me.UserTeam.UserTeam
+			If _userTeamId <> Guid.Empty AndAlso Me.UserTeam IsNot Nothing Then Return Me.UserTeam.UserTeam
 			Return ""
 		End Get
 	End Property
