@@ -112,8 +112,8 @@ Public Class Users
             h.AddParameter("@RelType_UserTeamID", TRelationshipTypes.RelType_UserTeamID)
 
             ' Existing user-team relationships in either direction are copied as group
-            ' memberships, keeping their From and To objects.
-            sql = "Insert into Relationships (ID,FromObjectID,ToObjectID,FromRelTypeID,ToRelTypeID,LastEditDate,CreationDate) select newid(), FromObjectID, ToObjectID, @RelType_UserMemberOfGroup, @RelType_UserGroup, @d,@d from Relationships where (FromRelTypeID=@RelType_UserID And ToRelTypeID=@RelType_UserTeamID) OR (ToRelTypeID=@RelType_UserID And FromRelTypeID=@RelType_UserTeamID)"
+            ' memberships, with the user as the From object and the team as the To object.
+            sql = "Insert into Relationships (ID,FromObjectID,ToObjectID,FromRelTypeID,ToRelTypeID,LastEditDate,CreationDate) select newid(), case when r.FromRelTypeID=@RelType_UserID then r.FromObjectID else r.ToObjectID end, case when r.FromRelTypeID=@RelType_UserID then r.ToObjectID else r.FromObjectID end, @RelType_UserMemberOfGroup, @RelType_UserGroup, @d,@d from Relationships r where ((r.FromRelTypeID=@RelType_UserID And r.ToRelTypeID=@RelType_UserTeamID) OR (r.ToRelTypeID=@RelType_UserID And r.FromRelTypeID=@RelType_UserTeamID)) and not exists(select * from Relationships p where p.FromObjectID=(case when r.FromRelTypeID=@RelType_UserID then r.FromObjectID else r.ToObjectID end) and p.ToObjectID=(case when r.FromRelTypeID=@RelType_UserID then r.ToObjectID else r.FromObjectID end) And p.FromRelTypeID=@RelType_UserMemberOfGroup)"
             h.ExecuteNonQuery(sql)
         End Using
     End Sub
