@@ -91,9 +91,9 @@ Partial Public Class Users
             cmd.ExecuteNonQuery("Insert into Relationships (ID,FromObjectID,ToObjectID,FromRelTypeID,ToRelTypeID,LastEditDate,CreationDate) select newid(), UserID, UserTeamID, @RelType_UserMemberOfGroup, @RelType_UserGroup, @d,@d from users where not UserTeamID is null  and not exists(select * from Relationships p where p.FromObjectID=UserID and p.ToObjectID=UserTeamID And p.FromRelTypeID=@RelType_UserMemberOfGroup)")
             cmd.AddParameter("@RelType_UserID", DataLayer.TRelationshipTypes.RelType_UserID)
             cmd.AddParameter("@RelType_UserTeamID", DataLayer.TRelationshipTypes.RelType_UserTeamID)
-            ' Copies existing user-team links found in either direction, keeping each row's From
-            ' and To as stored.
-            cmd.ExecuteNonQuery("Insert into Relationships (ID,FromObjectID,ToObjectID,FromRelTypeID,ToRelTypeID,LastEditDate,CreationDate) select newid(), FromObjectID, ToObjectID, @RelType_UserMemberOfGroup, @RelType_UserGroup, @d,@d from Relationships where (FromRelTypeID=@RelType_UserID And ToRelTypeID=@RelType_UserTeamID) OR (ToRelTypeID=@RelType_UserID And FromRelTypeID=@RelType_UserTeamID)")
+            ' Copies existing user-team links found in either direction, with the user as From
+            ' and the team as To.
+            cmd.ExecuteNonQuery("Insert into Relationships (ID,FromObjectID,ToObjectID,FromRelTypeID,ToRelTypeID,LastEditDate,CreationDate) select newid(), x.UserObjectID, x.TeamObjectID, @RelType_UserMemberOfGroup, @RelType_UserGroup, @d,@d from (select distinct case when r.FromRelTypeID=@RelType_UserID then r.FromObjectID else r.ToObjectID end as UserObjectID, case when r.FromRelTypeID=@RelType_UserID then r.ToObjectID else r.FromObjectID end as TeamObjectID from Relationships r where (r.FromRelTypeID=@RelType_UserID And r.ToRelTypeID=@RelType_UserTeamID) OR (r.ToRelTypeID=@RelType_UserID And r.FromRelTypeID=@RelType_UserTeamID)) x where not exists(select * from Relationships p where p.FromObjectID=x.UserObjectID and p.ToObjectID=x.TeamObjectID And p.FromRelTypeID=@RelType_UserMemberOfGroup)")
         End Using
     End Sub
 
