@@ -148,9 +148,9 @@ Public NotInheritable Class BWorker
   Public Sub Dispose() Implements IDisposable.Dispose
     _toExit = True
     [lock].Set()
-    rwLock.Dispose()
+    If Not tx.IsAlive Then rwLock.Dispose()
     timer.Dispose()
-    [lock].Dispose()
+    If Not tx.IsAlive Then [lock].Dispose()
   End Sub
 
   Private Sub ThreadStart()
@@ -219,6 +219,7 @@ Public NotInheritable Class BWorker
     queueEls.Clear()
     queueIDs.Clear()
     [lock].Close()
+    rwLock.Dispose()
   End Sub
 
   Public ReadOnly Property CanRun As Boolean
@@ -238,6 +239,7 @@ Public NotInheritable Class BWorker
     ' search 60.
     Dim resort As Integer = Math.Max(ids.Length * 2, 50)
     For Each id In ids
+      If isCancel AndAlso queueEls.ContainsKey(id) Then queueEls(id).ForEach(Sub(e) e.Cancel())
       Dim i As Integer = queueIDs.IndexOf(id)
       If i >= 0 AndAlso i < resort Then
         ' The write lock is taken only once something must change; the last boosted id ends up
@@ -273,6 +275,7 @@ Public NotInheritable Class BWorker
     If Not CanRun Then Throw _
         New InvalidOperationException("BWorker must exists on foreground thread only")
     rwLock.EnterWriteLock()
+    Try
 
     Dim elType As Type = el.WorkerBatchType
     Dim mustAdd As Boolean = True
@@ -325,7 +328,9 @@ Public NotInheritable Class BWorker
         queueIDs.Remove(id2)
       End If
     End If
-    rwLock.ExitWriteLock()
+    Finally
+      rwLock.ExitWriteLock()
+    End Try
     timer.Start()
   End Sub
 
