@@ -863,6 +863,7 @@ Public NotInheritable Class CommandHelper
         ' With CommandBehavior.CloseConnection, closing the returned reader closes the connection,
         ' and _willClose stops Dispose from closing it again.
         If Not _keepOpen OrElse _clonedConnection Then
+          UpdateDbCommand(objCommand)
           reader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
           _willClose = True
         Else
@@ -939,11 +940,19 @@ Public NotInheritable Class CommandHelper
   End Sub
 
   Private Sub IDbCommandWrapper_AddParameter(parameterName As String, parameterValue As Guid?) Implements IDbCommandWrapper.AddParameter
-    AddParameterInternal(Of Guid?)(parameterName, parameterValue)
+    If parameterValue.HasValue Then
+      AddParameterInternal(Of Guid?)(parameterName, parameterValue)
+    Else
+      AddParameterNull(parameterName)
+    End If
   End Sub
 
   Private Sub IDbCommandWrapper_AddParameter(parameterName As String, parameterValue As Integer?) Implements IDbCommandWrapper.AddParameter
-    AddParameterInternal(Of Integer?)(parameterName, parameterValue)
+    If parameterValue.HasValue Then
+      AddParameterInternal(Of Integer?)(parameterName, parameterValue)
+    Else
+      AddParameterNull(parameterName)
+    End If
   End Sub
 #End Region ' IDbCommandWrapper
 
