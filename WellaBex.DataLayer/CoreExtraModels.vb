@@ -160,7 +160,7 @@ Public Structure TNamedObjects
         ' registration comes after that.
         oDeleteHelper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TItems), id)
+        DataSyncHelper.RegisterDelete(GetType(TNamedObjects), id)
 
         Return result
 
