@@ -605,9 +605,10 @@ Public NotInheritable Class TContactDetailFields
             oDatabaseHelper.AddParameter("@i_DataFormat", Me._dataFormat)
             oDatabaseHelper.AddParameter("@i_DropDownValues", Me._dropDownValues)
             oDatabaseHelper.AddParameter("@i_Description", Me._description)
-            ' The computed order is written to the row only. _order keeps its old value, and a
-            ' later Update writes _order as it stands.
-            oDatabaseHelper.AddParameter("@i_Order", order)
+            ' The computed order is kept in _order as well as written to the row, so a later
+            ' Update writes the same value.
+            Me._order = order
+            oDatabaseHelper.AddParameter("@i_Order", Me._order)
             oDatabaseHelper.AddParameter("@i_Enabled", Me._enabled)
             Dim n As DateTime = DateTime.UtcNow
             oDatabaseHelper.AddParameter("@LastEdit", n)
