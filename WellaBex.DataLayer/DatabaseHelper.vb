@@ -282,7 +282,7 @@ Partial Public NotInheritable Class DatabaseHelper
     Public Function UpdateExtensionTable(key As Guid?, parentTable As String, extensionType As String, pkFieldName As String,
                                          fields As IEnumerable(Of DatabaseFieldAndValue), ignoreNullFields As Boolean,
                                          treatAsNew As Boolean) As Boolean
-        extensionTableManager.UpdateExtensionTable(key, parentTable, extensionType, pkFieldName, fields, ignoreNullFields, treatAsNew)
+        Return extensionTableManager.UpdateExtensionTable(key, parentTable, extensionType, pkFieldName, fields, ignoreNullFields, treatAsNew)
     End Function
 
     ''' <summary>
@@ -1099,7 +1099,7 @@ Partial Public NotInheritable Class DatabaseHelper
                     Return EnsureReason(res)
                 Else
                     If lastDeleted.ContainsKey(id) Then
-                        Return lastDeleted(id)
+                        Return EnsureReason(lastDeleted(id))
                     Else
                         Dim methodName As String
                         ' StackTrace(1) skips this method's own frame, so frame 0 is the caller.
@@ -1252,7 +1252,7 @@ Partial Public NotInheritable Class DatabaseHelper
 
                         If TypeOf vr Is Integer Then
                             version = CInt(vr)
-                        ElseIf vr Is Nothing OrElse Not Integer.TryParse(CStr(vr), version) Then
+                        ElseIf vr Is Nothing OrElse Not Integer.TryParse(Convert.ToString(vr), version) Then
                             GCF.LogService.LogInformation("CheckClientDatabaseVersion - version returned is '{0}'", vr)
                             version = -1
                         End If
@@ -1342,10 +1342,10 @@ Partial Public NotInheritable Class DatabaseHelper
                 Using xlock = New ExclusiveSemaphoreLock()
                     Using conn As DbConnection = CreateConnection(
                             GetLocalConnectionString(False))
-                        res.UserIdList = New HashSet(Of Guid)()
-                        FillUserIdList(res.UserIdList, userID, conn)
-
                         Try
+                            res.UserIdList = New HashSet(Of Guid)()
+                            FillUserIdList(res.UserIdList, userID, conn)
+
                             OpenConnection(conn)
                             Dim hasAccToAllContacts As Boolean = True
                             Dim selectFields As String = "Profile"
@@ -1536,6 +1536,7 @@ Partial Public NotInheritable Class DatabaseHelper
                                 End If
                             End Using
                         Catch ex As Exception
+                            _cachedDataDict.Remove(userID)
                             Throw
                         Finally
                             conn.Close()
