@@ -55,9 +55,9 @@ Public NotInheritable Class TDecisionCriteria
             ' inserting it.
             command.ExecuteNonQuery("INSERT INTO [DecisionCriteria] ([DecisionCriteriaId],[Description],[Rank],[UniqueAdvantage],[DecisionTeamMemberId],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Description,@i_Rank,@i_UniqueAdvantage,@i_DecisionTeamMemberId,@LastEdit,@Creation)", Function() Me.Update(parentItem), bReturn)
         End Using
-        ' The insert is registered for sync whatever bReturn holds, unlike the role and team
-        ' member inserts.
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        ' On failure the ID is reset to Guid.Empty and no insert is registered. Only a successful
+        ' insert is registered for sync.
+        If Not bReturn Then _decisionCriteriaId = Guid.Empty Else DataSyncHelper.RegisterInsert(Me, parentItem)
         Return bReturn
     End Function
 
@@ -122,6 +122,7 @@ Public NotInheritable Class TDecisionCriteria
     ''' Updates the current TDecisionCriteria
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
+        Dim bReturn As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             command.AddParameter("@i_DecisionCriteriaId", _decisionCriteriaId)
             command.AddParameter("@i_Description", _description)
@@ -130,11 +131,11 @@ Public NotInheritable Class TDecisionCriteria
             command.AddParameter("@i_DecisionTeamMemberId", _decisionTeamMemberId)
             ' The UPDATE refers to @LastEditDate, which only AddTimestamp supplies in this method.
             command.AddTimestamp()
-            command.ExecuteNonQuery("UPDATE [DecisionCriteria] SET [Description]=@i_Description,[Rank]=@i_Rank,[UniqueAdvantage]=@i_UniqueAdvantage, [DecisionTeamMemberId]=@i_DecisionTeamMemberId,[LastEditDate]=@LastEditDate WHERE [DecisionCriteriaId]=@i_DecisionCriteriaId")
+            command.ExecuteNonQuery("UPDATE [DecisionCriteria] SET [Description]=@i_Description,[Rank]=@i_Rank,[UniqueAdvantage]=@i_UniqueAdvantage, [DecisionTeamMemberId]=@i_DecisionTeamMemberId,[LastEditDate]=@LastEditDate WHERE [DecisionCriteriaId]=@i_DecisionCriteriaId", CommandType.Text, bReturn)
         End Using
         DataSyncHelper.RegisterUpdate(Me, parentItem)
-        ' This always returns True, so the outcome of the UPDATE does not reach the caller.
-        Return True
+        ' The outcome of the UPDATE is returned to the caller.
+        Return bReturn
     End Function
 
 #End Region
