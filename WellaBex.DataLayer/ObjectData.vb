@@ -428,7 +428,7 @@ Public Structure TObjectFeature
     ''' Every column read here must be non-null, because GetGuid throws on DBNull.
     ''' </summary>
     Public Sub Fetch(ByVal dr As System.Data.IDataRecord)
-        ID = dr.GetGuid(dr.GetOrdinal("ID"))
+        ID = dr.GetGuid(dr.GetOrdinal("ObjectFeatureID"))
         ObjectID = dr.GetGuid(dr.GetOrdinal("ObjectID"))
         FeatureID = dr.GetGuid(dr.GetOrdinal("FeatureID"))
         ObjectParamID = dr.GetGuid(dr.GetOrdinal("ObjectParamID"))
