@@ -203,7 +203,7 @@ Public NotInheritable Class TAccountAttachments
             cmd.ExecuteNonQuery("UPDATE [AccountAttachments] SET [Title]=@i_Title,[Path]=@i_Path,[DocumentType]=@i_DocumentType,[Note]=@i_Note,[LastEditDate]=@LastEditDate WHERE [AccountAttachmentId] = @i_AccountAttachmentId", _
                                 CommandType.Text, rowCount)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If rowCount Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return rowCount
     End Function
 
