@@ -158,7 +158,7 @@ Public NotInheritable Class TAccountDetailData
             Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
                 Dim s As String = ""
                 If ids IsNot Nothing Then DatabaseHelper.AppendWhereIDs(s, "AccountDetailData.AccountId", ids)
-                If nonEmptyOnly Then DatabaseHelper.AddWhereAnd(s, "(Not AccountDetailData is null and AccountDetailData<>'') Or not NumericData is null or not DateData is null")
+                If nonEmptyOnly Then DatabaseHelper.AddWhereAnd(s, "(Not Data is null and Data<>'') Or not NumericData is null or not DateData is null")
                 ' If neither filter produced a condition, no WHERE is added and every row is
                 ' returned.
                 If s.Length > 0 Then s = " WHERE " + s
