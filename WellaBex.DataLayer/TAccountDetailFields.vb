@@ -189,7 +189,9 @@ Public NotInheritable Class TAccountDetailFields
             oDatabaseHelper.AddTimestamp()
             oDatabaseHelper.ExecuteNonQuery("UPDATE [AccountDetailFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [AccountDetailFieldId] = @i_Id", CommandType.Text, Res)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If Res Then
+            DataSyncHelper.RegisterUpdate(Me, parentItem)
+        End If
         Return Res
     End Function
 
