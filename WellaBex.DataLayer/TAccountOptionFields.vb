@@ -158,6 +158,7 @@ Public NotInheritable Class TAccountOptionFields
 			cmd.AddParameter("@i_DataFormat", _dataFormat)
 			cmd.AddParameter("@i_DropDownValues", _dropDownValues)
 			cmd.AddParameter("@i_Description", _description)
+			_order = nextOrder
 			cmd.AddParameter("@i_Order", nextOrder)
             cmd.AddParameter("@i_Enabled", _enabled)
 
