@@ -105,6 +105,7 @@ Public NotInheritable Class TAccountProducts
             cmd.AddID("@i_Id", _accountProductId)
             cmd.AddParameter("@i_Name", _name)
             cmd.AddParameter("@i_Description", _description)
+            _order = nextOrder
             cmd.AddParameter("@i_Order", nextOrder)
             cmd.AddParameter("@i_Enabled", _enabled)
 
