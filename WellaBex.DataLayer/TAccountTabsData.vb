@@ -72,8 +72,8 @@ Public NotInheritable Class TAccountTabsData
 
 #Region "CRUD Functions"
 	''' <summary>
-	''' Unlike TAccountTabs.Delete, Commit and the sync delete run whenever the check allows, even
-	''' if the DELETE reports failure; only result is returned.
+	''' Commit and the sync delete run only when the check allows and the DELETE reports success;
+	''' result is returned.
 	''' </summary>
 	Public Shared Function Delete(ByVal dataId As Guid, ByVal args As DeleteArgs) As Boolean
 		Dim dh As DeleteHelper = DatabaseHelper.Instance.CheckAllowDeleteObj(dataId)
@@ -83,9 +83,9 @@ Public NotInheritable Class TAccountTabsData
 				cmd.AddParameter("@i_DataId", dataId)
 				cmd.ExecuteNonQuery("DELETE FROM [AccountTabsData] WHERE [TabDataId]=@i_DataId", CommandType.Text, result)
 				' Commit runs before the CommandHelper is disposed.
-				dh.Commit(args)
+				If result Then dh.Commit(args)
 			End Using
-			DataSyncHelper.RegisterDelete(GetType(TAccountTabsData), dataId)
+			If result Then DataSyncHelper.RegisterDelete(GetType(TAccountTabsData), dataId)
 			Return result
 		End If
 		Return False
