@@ -83,8 +83,8 @@ Public NotInheritable Class TAccountTypes
 		Dim result As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 			' A new type always gets MAX(Order) + 1, e.g. existing orders 1, 2 and 5 give 6; an
-			' empty table yields DBNull and the type gets 1. The Order property is neither read
-			' nor set here.
+			' empty table yields DBNull and the type gets 1. The Order property is not read here,
+			' but is set to that value.
 			Dim highestOrder As Integer = 1 'reserver first order for Unassigned
 			' This scalar query runs before any parameters are added, and its result flag is
 			' overwritten by the INSERT below.
@@ -95,6 +95,7 @@ Public NotInheritable Class TAccountTypes
 			cmd.AddID("@i_Id", _accountTypeId)
 			cmd.AddParameter("@i_Name", _name)
 			cmd.AddParameter("@i_Description", _description)
+			_order = highestOrder
 			cmd.AddParameter("@i_Order", highestOrder)
 			cmd.AddParameter("@i_Enabled", _enabled)
 			Dim t As DateTime = DateTime.UtcNow
@@ -161,13 +162,15 @@ Public NotInheritable Class TAccountTypes
 			cmd.AddParameter("@i_AccountTypeId", _accountTypeId)
 			cmd.AddParameter("@i_Name", _name)
 			cmd.AddParameter("@i_Description", _description)
-			' Writes the in-memory Order, which Insert does not set from the stored value.
+			' Writes the in-memory Order, which Insert sets to the stored value.
 			cmd.AddParameter("@i_Order", _order)
 			cmd.AddParameter("@i_Enabled", _enabled)
 			cmd.AddTimestamp()
 			cmd.ExecuteNonQuery("UPDATE [AccountTypes] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [AccountTypeId] = @i_AccountTypeId", CommandType.Text, result)
 		End Using
-		DataSyncHelper.RegisterUpdate(Me, parentItem)
+		If result Then
+			DataSyncHelper.RegisterUpdate(Me, parentItem)
+		End If
 		Return result
 	End Function
 
