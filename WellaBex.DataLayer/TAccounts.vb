@@ -699,8 +699,8 @@ Public NotInheritable Class TAccounts
                             "WHERE [Name] LIKE @i_Name and ([AccountId] IN (SELECT [AccountId] FROM [Branches] WHERE [City] LIKE @i_City AND [State] LIKE @i_State))"
 
                 objCommand.AddParameter("@i_Name", name.Replace(" ", "%") + "%")
-                objCommand.AddParameter("@i_City", city.Replace(" ", "%") + "%")
-                objCommand.AddParameter("@i_State", state.Replace(" ", "%") + "%")
+                objCommand.AddParameter("@i_City", If(city, "").Replace(" ", "%") + "%")
+                objCommand.AddParameter("@i_State", If(state, "").Replace(" ", "%") + "%")
             End If
 
             Return objCommand.ExecuteReader(sSql, CommandType.Text, result)
