@@ -30,7 +30,7 @@ Public NotInheritable Class TActionPlanTypeActivities
 
     Public Property ActionPlanTypeId() As Guid
         Get
-            Return _actionPlanTypeId
+            Return _actionPlanTypeId.GetValueOrDefault()
         End Get
         Set(ByVal value As Guid)
             _actionPlanTypeId = value
@@ -39,7 +39,7 @@ Public NotInheritable Class TActionPlanTypeActivities
 
     Public Property ActivityTypeId() As Guid
         Get
-            Return _activityTypeId
+            Return _activityTypeId.GetValueOrDefault()
         End Get
         Set(ByVal value As Guid)
             _activityTypeId = value
