@@ -478,7 +478,7 @@ Public NotInheritable Class TActivities
 
             Dim orderBy As String
             If sort Then
-                orderBy = "ORDER BY Activities.CompletedDate"
+                orderBy = " ORDER BY Activities.CompletedDate"
             Else
                 orderBy = ""
             End If
@@ -659,7 +659,7 @@ Public NotInheritable Class TActivities
     Public Shared Function SelectByCase(caseID As Guid) As ExclusiveDataReader
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
             comm.AddParameter("@ID", caseID)
-            Return comm.ExecuteReader(SQL_BASE_SELECT_BASE & " WHERE CaseID=@ID")
+            Return comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & " WHERE Activities.CaseID=@ID")
         End Using
     End Function
 
