@@ -83,8 +83,8 @@ Public NotInheritable Class TActivityType
 
     ''' <summary>
     ''' Returns False without touching the table when CheckAllowDelete refuses. Otherwise the row is
-    ''' deleted, the delete helper is committed, and then the removal is registered for
-    ''' synchronisation.
+    ''' deleted and, only if that succeeds, the delete helper is committed and then the removal is
+    ''' registered for synchronisation.
     ''' </summary>
     Public Shared Function Delete(ByVal ActivityTypeId As Guid, args As DeleteArgs) As Boolean
         Dim helper = DatabaseHelper.Instance.CheckAllowDelete(ActivityTypeId)
@@ -95,8 +95,10 @@ Public NotInheritable Class TActivityType
             oDatabaseHelper.ExecuteNonQuery( _
                 "DELETE FROM [ActivityTypes] WHERE [ActivityTypeId]=@i_ActivityTypeId", CommandType.Text, result)
         End Using
-        helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TActivityType), ActivityTypeId)
+        If result Then
+            helper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TActivityType), ActivityTypeId)
+        End If
         Return result
     End Function
 
@@ -192,12 +194,14 @@ Public NotInheritable Class TActivityType
             oDatabaseHelper.ExecuteNonQuery( _
                 "Insert into ActivityTypes(ActivityTypeId,Name,Enabled,[Order]) Values (@i_ActivityTypeId,@i_name,@i_enabled,@i_order)", result)
         End Using
-        Dim item As New TActivityType
-        item.ActivityTypeId = id
-        item.Order = nextOrder
-        item.Name = name
-        item.Enabled = True
-        DataSyncHelper.RegisterInsert(item, Nothing)
+        If result Then
+            Dim item As New TActivityType
+            item.ActivityTypeId = id
+            item.Order = nextOrder
+            item.Name = name
+            item.Enabled = True
+            DataSyncHelper.RegisterInsert(item, Nothing)
+        End If
         Return result
     End Function
 
