@@ -131,6 +131,7 @@ Public NotInheritable Class TContactOptionFields
             If obj IsNot DBNull.Value Then
                 nextOrder += CType(obj, Integer)
             End If
+            _order = nextOrder
 
             CH.AddID("@i_Id", _optionFieldId)
             CH.AddParameter("@i_Name", _name)
