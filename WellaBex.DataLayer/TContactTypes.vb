@@ -181,7 +181,7 @@ Public NotInheritable Class TContactTypes
             If ids Is Nothing Then 'If all items were requested there is a problem with the code
                 Throw
             Else ' otherwise too many items where request used a list of specific customers.
-                Return SelectAllForContact(Nothing)
+                Return SelectAllWithContacts(Nothing)
             End If
 
         End Try
