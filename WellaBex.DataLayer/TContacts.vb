@@ -395,9 +395,12 @@ Public NotInheritable Class TContacts
             Dim FirstDate As Date = Date.UtcNow
 
             oDatabaseHelper.AddParameter("@LastEdit", FirstDate)
-            If oDatabaseHelper.ExecuteNonQueryAffected("UPDATE [ContactContactTypes] Set LastEditDate=@LastEdit Where ContactID=@i_ContactId And ContactTypeId=@i_ContactTypeId") = 0 Then
+            Dim affected As Integer = oDatabaseHelper.ExecuteNonQueryAffected("UPDATE [ContactContactTypes] Set LastEditDate=@LastEdit Where ContactID=@i_ContactId And ContactTypeId=@i_ContactTypeId")
+            If affected = 0 Then
                 oDatabaseHelper.AddParameter("@Creation", FirstDate)
                 oDatabaseHelper.ExecuteNonQuery("INSERT INTO [ContactContactTypes] ([ContactId], [ContactTypeId],[LastEditDate],[CreationDate]) VALUES (@i_ContactId, @i_ContactTypeId,@LastEdit,@Creation)", CommandType.Text, result)
+            Else
+                result = affected > 0
             End If
             Return result
         End Using
@@ -423,9 +426,12 @@ Public NotInheritable Class TContacts
             Dim FirstDate As Date = Date.UtcNow
 
             oDatabaseHelper.AddParameter("@LastEdit", FirstDate)
-            If oDatabaseHelper.ExecuteNonQueryAffected("UPDATE [ContactContactProducts] Set LastEditDate=@LastEdit Where ContactID=@i_ContactId And ContactProductId=@i_ContactProductId") = 0 Then
+            Dim affected As Integer = oDatabaseHelper.ExecuteNonQueryAffected("UPDATE [ContactContactProducts] Set LastEditDate=@LastEdit Where ContactID=@i_ContactId And ContactProductId=@i_ContactProductId")
+            If affected = 0 Then
                 oDatabaseHelper.AddParameter("@Creation", FirstDate)
                 oDatabaseHelper.ExecuteNonQuery("INSERT INTO [ContactContactProducts] ([ContactId], [ContactProductId],[LastEditDate],[CreationDate]) VALUES (@i_ContactId, @i_ContactProductId,@LastEdit,@Creation)", CommandType.Text, result)
+            Else
+                result = affected > 0
             End If
             Return result
         End Using
@@ -871,6 +877,7 @@ Public NotInheritable Class TContacts
     ''' <returns></returns>
     Public Shared Function FindContacts(ByVal searchTable As TContacts, ByVal queryWhere As String, accountName As String, ByVal sortOrder As ContactSortOrder, ByVal getCount As Boolean, ByRef count As Integer, ByVal ids As HashSet(Of Guid), ByVal requireEmail As Boolean) As ExclusiveDataReader
         If searchTable Is Nothing Then Return FindContactsByAll(accountName, queryWhere, sortOrder, getCount, count, ids, requireEmail)
+        Dim originalQueryWhere As String = queryWhere
         Try
             Dim result As Boolean = False
             Dim oReader As ExclusiveDataReader
@@ -958,7 +965,7 @@ Public NotInheritable Class TContacts
             If ids Is Nothing Then
                 Throw
             Else
-                Return FindContacts(searchTable, queryWhere, accountName, sortOrder, getCount, count, Nothing, requireEmail)
+                Return FindContacts(searchTable, originalQueryWhere, accountName, sortOrder, getCount, count, Nothing, requireEmail)
             End If
         End Try
     End Function
@@ -969,6 +976,7 @@ Public NotInheritable Class TContacts
         Return String.Format("[{0}].FirstName + ' ' + [{0}].LastName", tableAlias)
     End Function
     Public Shared Function FindContactsByAll(ByVal text As String, ByVal queryWhere As String, ByVal sortOrder As ContactSortOrder, ByVal getCount As Boolean, ByRef count As Integer, ByVal ids As HashSet(Of Guid), ByVal requireEmail As Boolean) As ExclusiveDataReader
+        Dim originalQueryWhere As String = queryWhere
         Try
             Dim result As Boolean = False
             Dim oReader As ExclusiveDataReader
@@ -1027,7 +1035,7 @@ Public NotInheritable Class TContacts
             If ids Is Nothing Then
                 Throw
             Else
-                Return FindContactsByAll(text, queryWhere, sortOrder, getCount, count, Nothing, requireEmail)
+                Return FindContactsByAll(text, originalQueryWhere, sortOrder, getCount, count, Nothing, requireEmail)
             End If
         End Try
     End Function
