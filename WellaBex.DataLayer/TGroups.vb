@@ -49,7 +49,7 @@ Public NotInheritable Class TGroups
 
     ''' <summary>
     ''' When CheckAllowDelete refuses, returns False and the table is left alone. Otherwise it
-    ''' deletes the row, then commits the check and registers the delete for sync.
+    ''' deletes the row and, when the delete succeeds, commits the check and registers the delete for sync.
     ''' </summary>
     Public Shared Function Delete(ByVal groupId As Guid, ByVal args As DeleteArgs) As Boolean
         'Check if this record is available for delete
@@ -62,8 +62,10 @@ Public NotInheritable Class TGroups
             cmd.AddParameter("@i_GroupId", groupId)
             cmd.ExecuteNonQuery("DELETE FROM [Groups] WHERE [GroupId]=@i_GroupId", CommandType.Text, returnValue)
         End Using
-        checkInfo.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TGroups), groupId)
+        If returnValue Then
+            checkInfo.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TGroups), groupId)
+        End If
         Return returnValue
     End Function
 
