@@ -416,7 +416,7 @@ Public Class TLeads
             End If
             ' LeadAge counts day boundaries crossed since the last edit, not full 24-hour periods.
             ' An edit at 23:50 followed by a report at 00:10 gives 1.
-            Dim select_commandTextSb As New StringBuilder("Leads.CompanyName, Leads.FirstName, Leads.LastName, Leads.Salutation, Leads.Title, Leads.Phone, Leads.PhoneExt, Leads.Email, Leads.Mobile, Leads.Fax, Leads.Address1, Leads.Address2,  case when Leads.city is null then 'Undefined' else Leads.City end AS City, case when Leads.Country is null then 'Undefined' else Leads.Country end AS Country, case when Leads.CountryName is null then 'Undefined' else Leads.CountryName end AS CountryName, Leads.website, Leads.Notes, Leads.CreationDate,  Leads.LastEditDate, DATEDIFF(DD, Leads.LastEditDate, GETDATE()) AS LeadAge")
+            Dim select_commandTextSb As New StringBuilder("Leads.CompanyName, Leads.FirstName, Leads.LastName, Leads.Salutation, Leads.Title, Leads.Phone, Leads.PhoneExt, Leads.Email, Leads.Mobile, Leads.Fax, Leads.Address1, Leads.Address2,  case when Leads.city is null then 'Undefined' else Leads.City end AS City, case when Leads.Country is null then 'Undefined' else Leads.Country end AS Country, case when Leads.CountryName is null then 'Undefined' else Leads.CountryName end AS CountryName, Leads.website, Leads.Notes, Leads.CreationDate,  Leads.LastEditDate, DATEDIFF(DD, Leads.LastEditDate, GETUTCDATE()) AS LeadAge")
             Dim select_fromTextSb As New StringBuilder(" FROM [Leads] ")
             ' A field counts as requested when HasField gives no answer. Custom columns are
             ' included when there is no query, when it is a sample, when CUSTOM is requested or
