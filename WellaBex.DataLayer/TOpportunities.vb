@@ -379,7 +379,10 @@ Public NotInheritable Class TOpportunities
                 sqlWhere &= "(Opportunities.EnteredDate>=@i_enteredDateMin And Opportunities.EnteredDate<@i_enteredDateMax)"
             End If
 
-            Dim sql As String = GetSqlSelect(fillRecords) & " WHERE " & sqlWhere
+            Dim sql As String = GetSqlSelect(fillRecords)
+            If sqlWhere.Length > 0 Then
+                sql &= " WHERE " & sqlWhere
+            End If
             r = cmd.ExecuteReader(sql)
         End Using
         Return r
@@ -505,7 +508,7 @@ Public NotInheritable Class TOpportunities
                     ' owner either, the account owner must be listed. The contact and account
                     ' tests are built by swapping the "Opportunities." prefix in the text
                     ' AppendWhereIDs produced.
-                    cmd.AppendOr(s2, "Opportunities.OwnerID IS NULL AND ((%CONTACTS%) OR (Contacts.OwnerID IS NULL And (%ACCOUNTS%)))".Replace("%CONTACTS%", s2.Replace("Opportunities.", "Contacts.")).Replace("%ACCOUNTS%", s2.Replace("Opportunities.", "Accounts.")))
+                    cmd.AppendOr(s2, "Opportunities.OwnerID IS NULL AND (EXISTS (SELECT 1 FROM Contacts WHERE Contacts.ContactId=Opportunities.ContactId AND (%CONTACTS%)) OR (NOT EXISTS (SELECT 1 FROM Contacts WHERE Contacts.ContactId=Opportunities.ContactId AND Contacts.OwnerID IS NOT NULL) And EXISTS (SELECT 1 FROM Accounts WHERE Accounts.AccountId=Opportunities.AccountId AND (%ACCOUNTS%))))".Replace("%CONTACTS%", s2.Replace("Opportunities.", "Contacts.")).Replace("%ACCOUNTS%", s2.Replace("Opportunities.", "Accounts.")))
                     cmd.AppendAnd(sqlWhere, s2)
                 End If
             End If
@@ -660,7 +663,7 @@ Public NotInheritable Class TOpportunities
         End Select
         s = ""
         permissionRestrictions = permFactory.GetForAccounts(cacheControl.CurrentUserId)
-        Select Case DatabaseHelper.AppendWhereIDs(s2, "Opportunities.AccountId", permissionRestrictions.GetIds)
+        Select Case DatabaseHelper.AppendWhereIDs(s, "Opportunities.AccountId", permissionRestrictions.GetIds)
             Case AppendIdsResult.NoneAppended
                 Return True
             Case AppendIdsResult.TooManyIds
