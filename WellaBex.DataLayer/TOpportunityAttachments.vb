@@ -80,10 +80,12 @@ Public NotInheritable Class TOpportunityAttachments
             oHelper.ExecuteNonQuery("DELETE FROM [OpportunityAttachments] WHERE [OpportunityAttachmentId]=@Id", _
                         CommandType.Text, bRet)
         End Using
-        ' Commit and the sync record follow the delete and run after the command helper has been
-        ' disposed.
-        oDeleteHelper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityAttachments), attachmentId)
+        ' Commit and the sync record follow a successful delete and run after the command helper
+        ' has been disposed.
+        If bRet Then
+            oDeleteHelper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityAttachments), attachmentId)
+        End If
         Return bRet
     End Function
 
