@@ -604,9 +604,9 @@ Public Structure TOrders
 	Private Shared Function GetSelect(mode As FillRecordParameters) As String
 		Select Case mode.Mode
 			Case GetRecordsMode.ExistsOnly
-				Return mode.GetSelect("q.OrderId", "Orders as q")
+				Return mode.GetSelect("q.OrderId", "Orders as q left join Contacts c on q.ContactId=c.ContactId left join Accounts a on q.AccountId=a.AccountId")
 			Case GetRecordsMode.ExistsWithKeyFields
-				Return mode.GetSelect("q.OrderId, q.SaleRepId, q.AccountId, q.ContactId", "Orders as q")
+				Return mode.GetSelect("q.OrderId, q.SaleRepId, q.AccountId, q.ContactId", "Orders as q left join Contacts c on q.ContactId=c.ContactId left join Accounts a on q.AccountId=a.AccountId")
 			Case Else
 				Return SQL_SELECT
 		End Select
