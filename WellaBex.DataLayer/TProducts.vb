@@ -86,11 +86,12 @@ Public NotInheritable Class TProducts
             Dim _order As Integer = 1
             ' MAX over an empty table is NULL, so the first product gets 1. With a highest
             ' order of 7 the new one gets 8. The local _order hides the field, so only the
-            ' inserted row gets this value and the Order property keeps what it had.
+            ' inserted row sees it directly; it is copied to the field for the Order property.
             Dim maxResult As Object = cmd.ExecuteScalar("Select Max([Order]) FROM [Products]", CommandType.Text, outcome)
             If maxResult IsNot DBNull.Value Then
                 _order += CInt(maxResult)
             End If
+            Me._order = _order
             cmd.AddID("@i_Id", _productId)
             cmd.AddParameter("@i_Name", _name)
             cmd.AddParameter("@i_Description", _description)
