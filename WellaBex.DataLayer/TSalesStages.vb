@@ -147,7 +147,8 @@ Public NotInheritable Class TSalesStages
             cmd.AddParameter("@i_Name", Me._name)
             cmd.AddParameter("@i_Description", Me._description)
             ' The computed order is written instead of _order, and _order on this instance is
-            ' not changed.
+            ' set to it.
+            Me._order = order
             cmd.AddParameter("@i_Order", order)
             cmd.AddParameter("@i_Enabled", Me._enabled)
             cmd.AddParameter("@i_Probability", Me._probability)
