@@ -557,14 +557,14 @@ Public NotInheritable Class TTasks
     Public Shared Function SelectByCase(ByVal caseID As Guid) As ExclusiveDataReader
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@ID", caseID)
-            Return cmd.ExecuteReader(SQL_SELECT_BASE & " WHERE CaseID=@ID")
+            Return cmd.ExecuteReader(SQL_SELECT_BASE & " WHERE Tasks.CaseID=@ID")
         End Using
 
     End Function
     Public Shared Function SelectByLead(ByVal leadID As Guid) As ExclusiveDataReader
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@ID", leadID)
-            Return cmd.ExecuteReader(SQL_SELECT_BASE & " WHERE LeadID=@ID")
+            Return cmd.ExecuteReader(SQL_SELECT_BASE & " WHERE Tasks.LeadID=@ID")
         End Using
 
     End Function
