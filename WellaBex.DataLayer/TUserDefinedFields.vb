@@ -61,7 +61,7 @@ Public NotInheritable Class TUserDefinedFields
 
             command.ExecuteNonQuery("Insert into [UserDefinedFields] (UserDefinedFieldId, [DataType],[DataFormat],[DropDownValues],[Name],[LastEditDate],[CreationDate]) Values (@i_Id,@i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@LastEditDate,@LastEditDate)", Function() Update(parentItem), _result)
         End Using
-        DataSyncHelper.RegisterInsert(GetType(TUserDefinedFields), UserDefinedFieldId, Me)
+        If _result Then DataSyncHelper.RegisterInsert(GetType(TUserDefinedFields), UserDefinedFieldId, Me)
         Return _result
     End Function
 
