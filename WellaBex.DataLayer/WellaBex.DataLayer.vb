@@ -512,8 +512,10 @@ Public NotInheritable Class TOpportunityTabs
             Command.AddTimestamp()
 
             Command.ExecuteNonQuery("UPDATE [OpportunityTabs] SET [Column1]=@i_Column1,[Column2]=@i_Column2,[Column3]=@i_Column3,[Name]=@i_Name,[LastEditDate]=@LastEditDate WHERE [TabId] = @i_Id", CommandType.Text, Result)
-            Return Result
         End Using
+
+        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        Return Result
     End Function
 
     Private ReadOnly Property IHasId_Id() As Guid Implements IHasId.Id
@@ -788,14 +790,15 @@ Public Class TOption
             Command.AddTimestamp()
 
             ' This is an upsert. It tries the update first, and only when no row matched does it
-            ' insert. The sync registration follows whichever branch ran.
-            If Command.ExecuteNonQueryAffected("Update Options set ValueType=@Type, ValueString=@ValueString, ValueDate=@ValueDate,ValueNumber=@ValueNumber,[LastEditDate]=@LastEditDate Where OptionID=@ID") = 0 Then
+            ' insert. The sync registration follows whichever branch succeeded.
+            Dim updated As Boolean = False
+            If Command.ExecuteNonQuery("Update Options set ValueType=@Type, ValueString=@ValueString, ValueDate=@ValueDate,ValueNumber=@ValueNumber,[LastEditDate]=@LastEditDate Where OptionID=@ID", updated) = 0 Then
                 Dim autoSuccess As Boolean = False
                 ' The insert stores @LastEditDate as both LastEditDate and CreationDate, so a new
                 ' option row has equal timestamps.
                 Command.ExecuteNonQuery("Insert into Options (OptionID,ValueType,ValueString,ValueDate,ValueNumber,LastEditDate,CreationDate) Values (@ID,@Type,@ValueString,@ValueDate,@ValueNumber,@LastEditDate,@LastEditDate)", autoSuccess)
-                DataSyncHelper.RegisterInsert(Me, parentItem)
-            Else
+                If autoSuccess Then DataSyncHelper.RegisterInsert(Me, parentItem)
+            ElseIf updated Then
                 DataSyncHelper.RegisterUpdate(Me, parentItem)
             End If
         End Using
