@@ -101,6 +101,7 @@ Public Class frmOutlookFileMessageConfirm
         ' background search, and neither leaves the combo empty.
         If requestedAccount.Id <> Guid.Empty Then
             SetAccountCombo(New NameWithId() {requestedAccount})
+            If Me.cmbNewContactAccount.Items.Count > 0 Then Me.cmbNewContactAccount.SelectedIndex = 0
         ElseIf Not String.IsNullOrEmpty(requestedAccount.Name) Then
             Me.RunPopulateAccounts(requestedAccount.Name)
         End If
