@@ -1809,7 +1809,7 @@ Public Class ClarityDataCacheServerSyncProvider
                                             icm.ExecuteNonQuery()
                                         End If
                                     Next
-                                    Return
+                                    Continue For
                                 End Using
                             End If
                         Catch ex As Exception
