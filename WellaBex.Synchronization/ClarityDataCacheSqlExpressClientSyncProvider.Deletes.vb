@@ -86,12 +86,13 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
                 Dim createTypeName As String
                 sqlTypeName = CStr(values(1))
                 createTypeName = sqlTypeName
-                ' CHARACTER_MAXIMUM_LENGTH is -1 for max types. Such an nvarchar becomes
-                ' "nvarchar(max)", while other types at -1 or over 8000 keep their bare name. A
+                ' CHARACTER_MAXIMUM_LENGTH is -1 for max types. Such an nvarchar, varchar or
+                ' varbinary becomes e.g. "nvarchar(max)", while other types at -1 or over 8000 keep
+                ' their bare name. A
                 ' length of 50 gives e.g. "varchar(50)", and a column with no length read keeps
                 ' the bare name, e.g. "int".
                 If infoSchemaColumn.MaxLength < 0 OrElse infoSchemaColumn.MaxLength > 8000 Then
-                    If sqlTypeName = "nvarchar" Then
+                    If sqlTypeName = "nvarchar" OrElse sqlTypeName = "varchar" OrElse sqlTypeName = "varbinary" Then
                         createTypeName = createTypeName + "(max)"
                     End If
                 ElseIf infoSchemaColumn.MaxLength > 0 Then
@@ -464,13 +465,14 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
                     End If
 OnceMore:
                     ' A resolution with no value is read as the enum's default. RetryApplyingRow
-                    ' repeats the delete. RetryWithForceWrite repeats it too, except for unknown
-                    ' or error conflicts, where the loop ends. Any other action ends the loop and
-                    ' the row counts as failed.
+                    ' repeats the delete. RetryWithForceWrite repeats it too, except for unknown,
+                    ' error or client-update/server-delete conflicts, where the loop ends. Any other
+                    ' action ends the loop and the row counts as failed.
                     Select Case resolution.GetValueOrDefault()
                         Case ApplyAction.RetryApplyingRow
                         Case ApplyAction.RetryWithForceWrite : If (addedOrModifiedConflicts.ConflictType = ConflictType.Unknown OrElse _
-                            ConflictType.ErrorsOccurred = addedOrModifiedConflicts.ConflictType) Then Exit While
+                            ConflictType.ErrorsOccurred = addedOrModifiedConflicts.ConflictType OrElse _
+                            ConflictType.ClientUpdateServerDelete = addedOrModifiedConflicts.ConflictType) Then Exit While
                         Case Else : Exit While
                     End Select
                     retry += 1
