@@ -573,7 +573,6 @@ ExitWhile1:
       Dim connB As New SqlClient.SqlConnectionStringBuilder(ConnectionString)
       Dim catalog = connB.InitialCatalog
       connB.InitialCatalog = ""
-      Connect()
       Using con As New SqlClient.SqlConnection(connB.ToString)
         con.Open()
         Using cmd = con.CreateCommand
