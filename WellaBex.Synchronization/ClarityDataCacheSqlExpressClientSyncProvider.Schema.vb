@@ -47,9 +47,9 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
       dataType = ""
     End If
     Dim precision, scale As Integer
-    ' The parentheses pass copies of dataType and maxLength, so this call cannot change either
-    ' value in this method.
-    PromoteDatatype((dataType), (maxLength))
+    ' dataType and maxLength are passed by reference, so this call can change either value in
+    ' this method.
+    PromoteDatatype(dataType, maxLength)
     sb.Append(dataType)
     If maxLength > 0 Then
       If dataType.EndsWith("char", StringComparison.OrdinalIgnoreCase) OrElse dataType.EndsWith("binary", StringComparison.OrdinalIgnoreCase) Then
