@@ -395,7 +395,7 @@ BelieveWeNeedSyncInfoCreation:
             Dim changesCount As Integer = 0
             Dim tableName As String = syncTableMetadata.TableName
             Try
-                If modeExtra = InsertMode.ExtraNormalSync AndAlso changesCount > 2000 Then
+                If modeExtra = InsertMode.ExtraNormalSync AndAlso totalChangesCount > 2000 Then
                     Exit For
                 End If
                 SetCurrentTableInfo(tableName)
@@ -602,7 +602,7 @@ BelieveWeNeedSyncInfoCreation:
                     syncProgress.Updates = changesCount
                     If AnyEventSubscribers(EventSyncProgress) Then
                         syncProgress.DataTable = dataTable
-                        Dim syncProgressEventArgs As SyncProgressEventArgs = CreateSyncProgressEventArgs(syncTableMetadata, syncProgress, groupMetadata, Microsoft.Synchronization.SyncStage.GettingInserts)
+                        Dim syncProgressEventArgs As SyncProgressEventArgs = CreateSyncProgressEventArgs(syncTableMetadata, syncProgress, groupMetadata, Microsoft.Synchronization.SyncStage.GettingUpdates)
                         OnSyncProgress(syncProgressEventArgs)
                         syncProgress.DataTable = Nothing
                     End If
