@@ -40,7 +40,8 @@ Public Class DataSyncException
 		Dim val As Object
 
 		For Each r In serverChange.Rows
-			For Each val In r.ItemArray
+			For Each cbCol In serverChange.Columns
+				val = r(cbCol, If(r.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Default))
 				sBuilder.Append("|"c)
 				If val Is Nothing OrElse IsDBNull(val) Then
 					sBuilder.Append("(null)")
@@ -48,7 +49,7 @@ Public Class DataSyncException
 					sBuilder.Append(val)
 				End If
 				sBuilder.Append(vbTab)
-			Next val
+			Next cbCol
 			sBuilder.AppendLine()
 		Next r
 
