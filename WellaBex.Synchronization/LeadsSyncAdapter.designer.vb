@@ -173,8 +173,8 @@ Public Class LeadsSyncAdapter
             "Fax], [Address1], [Address2], [City], [State], [Zip], [Country], [CountryName], [" & _
             "Website], [Notes], [PreferredContactMode], [LeadSourceID], [CampaignID], [UniqueE" & _
             "xternalID], [CreationDate], [LastEditDate], [AssignedUtc], [ClosedUtc], [Employee" & _
-            "ID], [LeadStageID], [LeadQualityID], [LeadStatusID], [ContactID] FROM dbo.Leads W" & _
-            "HERE ([LastEditDate] > @sync_last_received_anchor AND [LastEditDate] <= @sync_ne" & _
+            "ID], [LeadStageID], [LeadQualityID], [LeadStatusID], [ContactID], [LeadViewModeID" & _
+            "] FROM dbo.Leads WHERE ([LastEditDate] > @sync_last_received_anchor AND [LastEditDate] <= @sync_ne" & _
             "w_received_anchor AND [CreationDate] <= @sync_last_received_anchor)"
         Me.SelectIncrementalUpdatesCommand.CommandType = System.Data.CommandType.Text
         Me.SelectIncrementalUpdatesCommand.Parameters.Add(New System.Data.SqlClient.SqlParameter("@sync_last_received_anchor", System.Data.SqlDbType.DateTime))
