@@ -127,7 +127,11 @@ Public Class SyncUtility
 				End If
 				If retry Then
 					Dim storedDates As New Dictionary(Of DataRow, Date)
+					Dim storedOriginals As New Dictionary(Of DataRow, Date)
 					For Each r As DataRow In dt.Rows
+						If r.HasVersion(DataRowVersion.Original) AndAlso Not r.IsNull(dtc, DataRowVersion.Original) Then
+							storedOriginals.Add(r, RetagKind(CDate(r.Item(dtc, DataRowVersion.Original)), targetDateTimeMode))
+						End If
 						If r.RowState <> DataRowState.Deleted AndAlso Not r.IsNull(dtc) Then
 							Dim dv As DateTime = CDate(r.Item(dtc))
 							Select Case targetDateTimeMode
@@ -149,9 +153,43 @@ Public Class SyncUtility
 					dtc.ColumnName = dtc.ColumnName & "_delete"
 					newColumn.DateTimeMode = targetDateTimeMode
 					dt.Columns.Add(newColumn)
-					For Each storedDate As KeyValuePair(Of DataRow, Date) In storedDates
-						storedDate.Key.Item(newColumn) = storedDate.Value
+					Dim rows(dt.Rows.Count - 1) As DataRow
+					dt.Rows.CopyTo(rows, 0)
+					For Each r As DataRow In rows
+						Select Case r.RowState
+							Case DataRowState.Unchanged
+								If storedDates.ContainsKey(r) Then r.Item(newColumn) = storedDates(r)
+								r.AcceptChanges()
+							Case DataRowState.Modified
+								Dim current As Object() = r.ItemArray
+								r.RejectChanges()
+								If storedOriginals.ContainsKey(r) Then r.Item(newColumn) = storedOriginals(r)
+								r.AcceptChanges()
+								r.BeginEdit()
+								For Each col As DataColumn In dt.Columns
+									If col IsNot newColumn AndAlso Not col.ReadOnly AndAlso Not Object.Equals(r.Item(col), current(col.Ordinal)) Then
+										r.Item(col) = current(col.Ordinal)
+									End If
+								Next
+								If storedDates.ContainsKey(r) Then r.Item(newColumn) = storedDates(r)
+								r.EndEdit()
+								If r.RowState = DataRowState.Unchanged Then r.SetModified()
+							Case DataRowState.Deleted
+								r.RejectChanges()
+								If storedOriginals.ContainsKey(r) Then r.Item(newColumn) = storedOriginals(r)
+								r.AcceptChanges()
+								r.Delete()
+							Case Else
+								If storedDates.ContainsKey(r) Then r.Item(newColumn) = storedDates(r)
+						End Select
 					Next
+					If dtc.DefaultValue Is DBNull.Value OrElse dtc.DefaultValue Is Nothing Then
+						newColumn.DefaultValue = dtc.DefaultValue
+					Else
+						newColumn.DefaultValue = RetagKind(CDate(dtc.DefaultValue), targetDateTimeMode)
+					End If
+					newColumn.AllowDBNull = dtc.AllowDBNull
+					newColumn.ReadOnly = dtc.ReadOnly
 					dt.Columns.Remove(dtc)
 				End If
 			End If
@@ -222,6 +260,18 @@ Public Class SyncUtility
 			Next
 		End If
 	End Sub
+
+	Private Shared Function RetagKind(ByVal value As Date, ByVal mode As DataSetDateTime) As Date
+		Select Case mode
+			Case DataSetDateTime.Utc
+				Return Date.SpecifyKind(value, DateTimeKind.Utc)
+			Case DataSetDateTime.Local
+				Return Date.SpecifyKind(value, DateTimeKind.Local)
+			Case DataSetDateTime.Unspecified
+				Return Date.SpecifyKind(value, DateTimeKind.Unspecified)
+		End Select
+		Return value
+	End Function
 
 	Public Shared Sub CoerceProperDateTimeMode(ByVal ds As DataSet)
 		For Each dt As DataTable In ds.Tables
