@@ -24,6 +24,7 @@ Public Structure UploadObject
         {GetType(String), AddressOf SerStr}, {GetType(Guid), AddressOf SerGuid}, {GetType(Date), AddressOf SerDate},
         {GetType(Boolean), AddressOf SerBool},
         {GetType(Integer), AddressOf SerNum}, {GetType(Double), AddressOf SerNum},
+        {GetType(Long), AddressOf SerNum}, {GetType(Short), AddressOf SerNum},
         {GetType(Single), AddressOf SerNum},
         {GetType(Decimal), AddressOf SerNum}, {GetType(Byte), AddressOf SerNum}
     }
