@@ -96,6 +96,7 @@ Public Class GZipHelper
                 zgStream.Close()
             End If
         End Try
+        hs.Position = 0
         Return hs
     End Function
 #End Region
