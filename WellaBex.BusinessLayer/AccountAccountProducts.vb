@@ -84,6 +84,7 @@ Public Class AccountAccountProducts
     ''' </summary>
     Friend Overloads Sub Update(ByVal account As Account)
         StartFetch()
+        Try
         For Each child As AccountAccountProduct In DeletedList
             child.DeleteSelf(account)
         Next
@@ -100,7 +101,9 @@ Public Class AccountAccountProducts
         If DataSyncHelper.Enabled Then
             DataSyncHelper.RegisterSubObject("AccountAccountProducts", account.Id, GetIds().ToArray())
         End If
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 #End Region
 

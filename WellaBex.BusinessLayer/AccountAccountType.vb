@@ -399,6 +399,7 @@ Public Class AccountAccountTypes
 #Region " Update and Save to the Database "
     Friend Overloads Sub Update(ByVal account As Account)
         StartFetch()
+        Try
 
         ' Deletions run before inserts. A type that was removed and then re-assigned before
         ' saving therefore ends up assigned: the delete removes the old row and the new item
@@ -435,7 +436,9 @@ Public Class AccountAccountTypes
             DataSyncHelper.RegisterSubObject("AccountAccountTypes", account.Id, updatedIds.ToArray())
         End If
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 

@@ -522,6 +522,7 @@ Public Class AccountAttachments
 #Region " Update and Save to the Database "
     Friend Overloads Sub Update(ByVal account As Account)
         StartFetch()
+        Try
         ' Deletions run first, then inserts and updates, as in AccountAccountTypes.Update. No
         ' synchronisation is registered for attachments here.
         For Each child As AccountAttachment In DeletedList
@@ -538,7 +539,9 @@ Public Class AccountAttachments
                 child.Update(account)
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 #End Region
 

@@ -144,12 +144,15 @@ Public Partial Class AccountDetailDatas
     ''' </summary>
     Friend Sub Update(ByVal account As Account)
         StartFetch()
+        Try
         Dim tables As New List(Of DataLayer.TAccountDetailData)
         For Each detailData As AccountDetailData In Me
             tables.Add(detailData.Update(account))
         Next
         If DataLayer.DataSyncHelper.Enabled Then DataLayer.DataSyncHelper.RegisterArray(account.Id, tables.ToArray)
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 #End Region

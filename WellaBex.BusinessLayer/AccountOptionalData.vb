@@ -376,10 +376,13 @@ Public Class AccountOptionDatas
     ''' </summary>
     Friend Overloads Sub Update(ByVal account As Account)
         StartFetch()
+        Try
         For Each item As AccountOptionData In Me
             item.Update(account)
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 #End Region
 End Class

@@ -365,6 +365,7 @@ Public Class AccountTabDatas
         ' List change events are off while items are saved so bound views do not refresh for each
         ' item. They are turned on again at the end.
         RaiseListChangedEvents = False
+        Try
 
         ' Removed items are deleted first, and the deleted list is cleared so they are not deleted
         ' a second time on the next update.
@@ -383,7 +384,9 @@ Public Class AccountTabDatas
             End If
         Next
 
-        RaiseListChangedEvents = True
+        Finally
+            RaiseListChangedEvents = True
+        End Try
 
     End Sub
 

@@ -235,6 +235,7 @@ Partial Public Class Accounts
   ''' </summary>
   Friend Sub Update(ByVal account As Account)
     StartFetch()
+    Try
     For Each deletedItem In Me.DeletedList
       deletedItem.DeleteSelf(account)
     Next
@@ -246,7 +247,9 @@ Partial Public Class Accounts
         item.Update(account)
       End If
     Next
-    EndFetch()
+    Finally
+      EndFetch()
+    End Try
   End Sub
 
   ''' <summary>

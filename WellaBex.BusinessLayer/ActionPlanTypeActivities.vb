@@ -165,6 +165,7 @@ Public Class ActionPlanTypeActivities
     ''' </summary>
     Friend Sub Update(ByVal actionPlanType As ActionPlanType)
         Me.StartFetch()
+        Try
 
         For Each myDeletedActionPlanActivity In DeletedList
             myDeletedActionPlanActivity.DeleteSelf(actionPlanType)
@@ -181,7 +182,9 @@ Public Class ActionPlanTypeActivities
                 pa.Update(actionPlanType)
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 #End Region

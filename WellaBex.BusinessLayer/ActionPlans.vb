@@ -148,6 +148,7 @@ Public Class ActionPlans
 
     Friend Overloads Sub Update(ByVal contact As Contact)
         StartFetch()
+        Try
         Dim child As ActionPlan
         ' Deletions are applied before inserts and updates, then the deleted list is cleared.
         For Each child In DeletedList
@@ -163,7 +164,9 @@ Public Class ActionPlans
                 End If
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
     Private Sub IUpdateableChild_Update(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update
         Update(contact)

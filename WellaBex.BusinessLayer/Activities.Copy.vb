@@ -232,6 +232,7 @@ Imports Csla
 
 
         StartFetch()
+        Try
 
         ' Deletions run before inserts and updates. Clearing the deleted list afterwards stops a
         ' second Update call from deleting the same rows again.
@@ -250,7 +251,9 @@ Imports Csla
             End If
         Next
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
     Private Sub IUpdateableChild_Update(contact As Contact) Implements IUpdateableChild(Of Contact).Update
@@ -261,6 +264,7 @@ Imports Csla
 
 
         StartFetch()
+        Try
 
         For Each item As Activity In MyBase.DeletedList
             item.DeleteSelf()
@@ -277,7 +281,9 @@ Imports Csla
             End If
         Next
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
     Private Sub IUpdateableChild_Update(lead As Lead) Implements IUpdateableChild(Of Lead).Update

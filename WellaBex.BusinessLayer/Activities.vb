@@ -245,6 +245,7 @@ Imports WellaBex.DataLayer.Db
 	''' </summary>
 	Friend Sub Update(ByVal contact As Contact)
 		StartFetch()
+		Try
 
 		Dim oActivity As Activity
 		For Each oActivity In DeletedList
@@ -260,7 +261,9 @@ Imports WellaBex.DataLayer.Db
 			End If
 
 		Next
-		EndFetch()
+		Finally
+			EndFetch()
+		End Try
 	End Sub
 
 	Private Sub IUpdateableChild_Update(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update
@@ -273,6 +276,7 @@ Imports WellaBex.DataLayer.Db
 	''' </summary>
 	Friend Sub Update(ByVal lead As Lead)
 		StartFetch()
+		Try
 
 		Dim oActivity As Activity
 		For Each oActivity In DeletedList
@@ -287,7 +291,9 @@ Imports WellaBex.DataLayer.Db
 				oActivity.Update()
 			End If
 		Next
-		EndFetch()
+		Finally
+			EndFetch()
+		End Try
 	End Sub
 
 	Private Sub IUpdateableChild_Update(ByVal lead As Lead) Implements IUpdateableChild(Of Lead).Update

@@ -105,6 +105,7 @@ Partial Public Class Attachments
     Friend Sub Update(ByVal contact As Contact) _
                         Implements IUpdateableChild(Of Contact).Update
         StartFetch()
+        Try
         ' Deletions run first and the deleted list is cleared, so they are not repeated on the
         ' next update. Unchanged items are skipped.
         For Each child As Attachment In DeletedList
@@ -118,7 +119,9 @@ Partial Public Class Attachments
                 child.Update(contact)
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
     Public Function CreateNewAttachment() As IAttachmentInfo _

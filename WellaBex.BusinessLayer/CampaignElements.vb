@@ -81,6 +81,7 @@ Public Class CampaignElements
 
     Friend Overloads Sub Update(ByVal parent As ICampaign)
         StartFetch()
+        Try
 
         ' For EditableChildList, immediately run through any
         ' deleted items and delete them
@@ -103,7 +104,9 @@ Public Class CampaignElements
                 child.Update(parent)
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 End Class

@@ -143,6 +143,7 @@ Partial Public Class ContactContactProducts
     Friend Sub Update(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update
 
         StartFetch()
+        Try
 
         ' Deletions run first. DeletedList is then cleared so a later save does not delete the
         ' same rows again.
@@ -180,7 +181,9 @@ Partial Public Class ContactContactProducts
             DataSyncHelper.RegisterSubObject(NameOf(ContactContactProducts), contact.Id, __contactList.ToArray)
         End If
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
 
     End Sub
 

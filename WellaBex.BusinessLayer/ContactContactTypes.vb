@@ -129,6 +129,7 @@ Partial Public Class ContactContactTypes
 
     Friend Sub Update(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update
         StartFetch()
+        Try
 
         ' Deletes happen before inserts and updates. Clearing DeletedList afterwards keeps a
         ' second save from deleting again.
@@ -164,7 +165,9 @@ Partial Public Class ContactContactTypes
         If __contactList IsNot Nothing Then
             DataSyncHelper.RegisterSubObject(NameOf(ContactContactTypes), contact.Id, __contactList.ToArray)
         End If
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 #End Region

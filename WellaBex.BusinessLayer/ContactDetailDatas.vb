@@ -237,6 +237,7 @@ Public Class ContactDetailDatas
     ''' </summary>
     Friend Sub Update(ByVal contact As Contact)
         StartFetch()
+        Try
 
         Dim syncLog As System.Collections.Generic.List(Of TContactDetailData)
         If DataSyncHelper.Enabled Then
@@ -254,7 +255,9 @@ Public Class ContactDetailDatas
             DataSyncHelper.RegisterArray(contact.Id, syncLog.ToArray())
         End If
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
     Private Sub UpdateChild(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update

@@ -60,6 +60,7 @@ Public Class ContactOptionDatas
     Friend Sub Update(ByVal contact As Contact)
 
         StartFetch()
+        Try
 
         ' Each option writes itself against the owning contact, inside the same
         ' StartFetch/EndFetch bracket that Fetch uses.
@@ -67,7 +68,9 @@ Public Class ContactOptionDatas
             optionData.Update(contact)
         Next
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
 
     End Sub
 

@@ -81,6 +81,7 @@ Public Class ContactTabDatas
 
         ' update all our child ContactTabData objects
         Me.StartFetch()
+        Try
         ' Deletions run before inserts and updates. The deleted list is cleared afterwards so the
         ' same rows are not deleted again on the next save.
         For Each Child As ContactTabData In Me.DeletedList
@@ -97,7 +98,9 @@ Public Class ContactTabDatas
                 child.Update(contact)
             End If
         Next
-        Me.EndFetch()
+        Finally
+            Me.EndFetch()
+        End Try
     End Sub
 
     Private Sub IUpdateableChild_Update(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update

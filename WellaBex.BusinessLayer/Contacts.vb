@@ -573,6 +573,7 @@ Imports WellaBex.CommonData.UserFields
    ''' </summary>
    Friend Overloads Sub Update(ByVal account As Account)
       StartFetch()
+      Try
       For Each del As Contact In DeletedList
          del.DeleteSelf(account)
       Next
@@ -585,7 +586,9 @@ Imports WellaBex.CommonData.UserFields
             itm.Update(account)
          End If
       Next
-      EndFetch()
+      Finally
+         EndFetch()
+      End Try
    End Sub
 
 #If Not SILVERLIGHT Then

@@ -187,6 +187,7 @@ Public Class Meetings
     ''' </summary>
     Friend Sub Update(ByVal contact As Contact)
         StartFetch()
+        Try
 
         'delete tasks
         For Each member In DeletedList
@@ -203,7 +204,9 @@ Public Class Meetings
             End If
         Next
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 #End Region
 End Class

@@ -154,6 +154,7 @@ Public Class ObjectDetailDatas
 
     Friend Overloads Sub Update(ParentID As Guid)
         StartFetch()
+        Try
 
         Dim dataArray = New List(Of TObjectDetailData)
 
@@ -168,7 +169,9 @@ Public Class ObjectDetailDatas
             DataSyncHelper.RegisterArray(ParentID, dataArray.ToArray())
         End If
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 

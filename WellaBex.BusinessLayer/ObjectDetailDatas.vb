@@ -233,6 +233,7 @@ Partial Public Class ObjectDetailDatas
         ' Update is called on every value, not only changed ones. Each returned record is
         ' collected for sync registration.
         Me.StartFetch()
+        Try
         Dim list As New List(Of TObjectDetailData)
         For Each detailValue As ObjectDetailData In Me
             list.Add(detailValue.Update(ParentID))
@@ -244,7 +245,9 @@ Partial Public Class ObjectDetailDatas
         End If
 
 
-        Me.EndFetch()
+        Finally
+            Me.EndFetch()
+        End Try
     End Sub
 
 #End Region

@@ -343,6 +343,7 @@ Partial Public Class Opportunities
         ' Each item calls the child object's DeleteSelf 
         ' method.
         Me.StartFetch()
+        Try
 
         For Each deleted As Opportunity In Me.DeletedList
             deleted.DeleteSelf(account)
@@ -358,7 +359,9 @@ Partial Public Class Opportunities
                 current.Update(account)
             End If
         Next
-        Me.EndFetch()
+        Finally
+            Me.EndFetch()
+        End Try
 
     End Sub
 
@@ -378,6 +381,7 @@ Partial Public Class Opportunities
         ' Each item calls the child object's DeleteSelf 
         ' method.
         Me.StartFetch()
+        Try
         For Each deleted As Opportunity In Me.DeletedList
             deleted.DeleteSelf(contact)
         Next
@@ -392,7 +396,9 @@ Partial Public Class Opportunities
                 current.Update(contact)
             End If
         Next
-        Me.EndFetch()
+        Finally
+            Me.EndFetch()
+        End Try
 
     End Sub
 

@@ -127,12 +127,15 @@ Imports WellaBex.BusinessLayer.UserFieldsHelper
   Friend Sub Update(ByVal quotation As Quotation)
     StartFetch()
     Dim preSave As New List(Of TQuotationDetailData)
+    Try
     For Each item As QuotationDetailData In Me
       ' Every item's data object is collected, whether written or not, and registered for sync
       ' under the quotation's id.
       preSave.Add(item.Update(quotation))
     Next
-    EndFetch()
+    Finally
+      EndFetch()
+    End Try
     'handle offline stamp registration for save
     If DataSyncHelper.Enabled Then
       DataSyncHelper.RegisterArray(Of TQuotationDetailData)(quotation.Id, preSave.ToArray())

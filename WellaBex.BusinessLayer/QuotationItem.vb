@@ -712,6 +712,7 @@ End Class
     ''' </summary>
     Friend Sub Update(ByVal quotation As Quotation)
         StartFetch()
+        Try
 
         For Each item As QuotationItem In DeletedList
             item.DeleteSelf(quotation)
@@ -727,7 +728,9 @@ End Class
             End If
         Next
 
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 
 #End Region

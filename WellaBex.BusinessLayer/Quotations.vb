@@ -318,6 +318,7 @@ Partial Public Class Quotations : Inherits CslaBusinessIndexedCollection(Of Quot
 
   Friend Sub Update(ByVal account As Account)
     StartFetch()
+    Try
     ' Deletions run before inserts and updates. The deleted list is cleared afterwards so the
     ' same items are not deleted again on the next save.
     For Each item As Quotation In DeletedList
@@ -333,7 +334,9 @@ Partial Public Class Quotations : Inherits CslaBusinessIndexedCollection(Of Quot
         item.Update(account)
       End If
     Next
-    EndFetch()
+    Finally
+      EndFetch()
+    End Try
   End Sub
   Private Sub UpdateAccountChild(ByVal account As Account) Implements IUpdateableChild(Of Account).Update
     Update(account)
@@ -341,6 +344,7 @@ Partial Public Class Quotations : Inherits CslaBusinessIndexedCollection(Of Quot
 
   Friend Sub Update(ByVal contact As Contact)
     StartFetch()
+    Try
     ' Same order as the account overload: deletions first, then inserts and updates, all against
     ' the contact.
     For Each item As Quotation In DeletedList
@@ -354,7 +358,9 @@ Partial Public Class Quotations : Inherits CslaBusinessIndexedCollection(Of Quot
         item.Update(contact)
       End If
     Next
-    EndFetch()
+    Finally
+      EndFetch()
+    End Try
   End Sub
   Private Sub UpdateContactChild(ByVal contact As Contact) Implements IUpdateableChild(Of Contact).Update
     Update(contact)

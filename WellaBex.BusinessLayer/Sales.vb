@@ -416,6 +416,7 @@ Partial Public Class Sales
 
     Friend Sub Update(account As Account) Implements IUpdateableChild(Of Account).Update
         StartFetch()
+        Try
         ' Deletions run before inserts and updates. The deleted list is then cleared so a later
         ' save does not delete the same items again.
         For Each deleted As Sale In DeletedList
@@ -431,11 +432,14 @@ Partial Public Class Sales
                 _sale.Update(account)
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
     Friend Sub Update(contact As Contact) Implements IUpdateableChild(Of Contact).Update
         ' Same steps as the account overload, saving under the contact.
         StartFetch()
+        Try
         For Each deleted As Sale In DeletedList
             deleted.DeleteSelf(contact)
         Next
@@ -448,7 +452,9 @@ Partial Public Class Sales
                 _sale.Update(contact)
             End If
         Next
-        EndFetch()
+        Finally
+            EndFetch()
+        End Try
     End Sub
 #End Region
 

@@ -550,6 +550,7 @@ Partial Public Class Tasks
 
   Friend Sub Update(contact As Contact)
     StartFetch()
+    Try
 
     ' Delete removed items first, then clear the list so a second Update does not delete them
     ' again.
@@ -567,7 +568,9 @@ Partial Public Class Tasks
         item.Update(contact)
       End If
     Next
-    EndFetch()
+    Finally
+      EndFetch()
+    End Try
   End Sub
 
   Private Sub IUpdateableChild_Update(contact As Contact) Implements IUpdateableChild(Of Contact).Update
@@ -576,6 +579,7 @@ Partial Public Class Tasks
 
   Friend Sub Update(actionPlan As ActionPlan)
     StartFetch()
+    Try
 
     For Each item As Task In DeletedList
       item.DeleteSelf()
@@ -591,7 +595,9 @@ Partial Public Class Tasks
         item.Update(actionPlan)
       End If
     Next
-    EndFetch()
+    Finally
+      EndFetch()
+    End Try
   End Sub
 
 End Class
