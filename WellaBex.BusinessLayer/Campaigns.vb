@@ -77,11 +77,6 @@ Partial Public Class Campaigns
         Dim item As Campaign = Campaign.NewCampaign
         item.MarkChild()
         MyBase.Add(item)
-        ' manually raise the ListChanged event because the
-        ' IBindingList.AddNew method doesn't do this for us in
-        ' all cases
-        OnListChanged(New System.ComponentModel.ListChangedEventArgs( _
-            System.ComponentModel.ListChangedType.ItemAdded, Count - 1))
         Return item
     End Function
 

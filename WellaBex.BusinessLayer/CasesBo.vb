@@ -43,7 +43,6 @@ Partial Public Class Cases
         Dim newObject As CaseGeneral = CaseGeneral.NewCase
         newObject.MarkChild()
         Me.Add(newObject)
-        OnListChanged(New ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Me.Count - 1))
         Return newObject
     End Function
 

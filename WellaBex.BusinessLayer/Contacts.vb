@@ -68,8 +68,6 @@ Imports WellaBex.CommonData.UserFields
       Dim result As Contact = Contact.NewContact
       result.MarkChild()
       Me.Add(result)
-      ' Raises ItemAdded with the new item's index (Count - 1) so bound lists show the new row.
-      OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Me.Count - 1))
       Return result
    End Function
 

@@ -52,7 +52,6 @@ Partial Public Class Leads
             Dim child As Lead = Lead.NewLead(NewObjectMode.Normal)
             child.MarkChild()
             Me.Add(child)
-            MyBase.OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Me.Count - 1))
             Return child
         End Function
 

@@ -640,7 +640,6 @@ End Class
         Dim newOrderDetail As QuotationItem = QuotationItem.NewQuotationItem()
         newOrderDetail.MarkChild()
         Add(newOrderDetail)
-        Me.OnListChanged(New ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Me.Count - 1))
         Return newOrderDetail
 
     End Function

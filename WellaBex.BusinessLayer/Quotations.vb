@@ -72,9 +72,6 @@ Partial Public Class Quotations : Inherits CslaBusinessIndexedCollection(Of Quot
     Dim item As Quotation = Quotation.NewQuotation()
     item.MarkChild()
     Add(item)
-
-    ' Raised after Add, with the new item's index Count - 1.
-    OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Count - 1))
     Return item
   End Function
 

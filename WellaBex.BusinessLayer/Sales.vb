@@ -142,8 +142,6 @@ Partial Public Class Sales
 
         item.MarkChild()
         Add(item)
-        ' Add appends, so the new item sits at Count - 1.
-        MyBase.OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Count - 1))
 
         Return item
     End Function

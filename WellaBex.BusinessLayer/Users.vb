@@ -12,7 +12,6 @@ Partial Public Class Users
         Dim item As User = User.NewUser()
         item.MarkChild()
         Me.Add(item)
-        MyBase.OnListChanged(New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, Me.Count - 1))
         Return item
     End Function
 
@@ -40,7 +39,7 @@ Partial Public Class Users
     End Function
 
     ''' <summary>
-    ''' Marks the user as a child, like AddNewCore, but raises no extra ItemAdded event.
+    ''' Marks the user as a child, like AddNewCore.
     ''' </summary>
     Public Sub AddItem(ByVal item As User)
         item.MarkChild()
