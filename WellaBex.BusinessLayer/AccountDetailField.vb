@@ -227,7 +227,9 @@ Public Class AccountDetailField
 
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
         Using reader As New SafeExclusiveDataReader(TAccountDetailFields.SelectOne(CType(criteria.AccountDetailFieldId, System.Guid)))
-            reader.Read()
+            If Not reader.Read() Then
+                Throw New System.Collections.Generic.KeyNotFoundException("AccountDetailField not found: " & criteria.AccountDetailFieldId.ToString())
+            End If
             FetchObject(reader)
             ValidationRules.CheckRules()
         End Using

@@ -357,7 +357,9 @@ Public Class ContactDetailField
 
         Using dr As New SafeExclusiveDataReader(TContactDetailFields.SelectOne(criteria.ContactDetailFieldId))
 
-            dr.Read()
+            If Not dr.Read() Then
+                Throw New System.Collections.Generic.KeyNotFoundException("ContactDetailField not found: " & criteria.ContactDetailFieldId.ToString())
+            End If
 
             FetchObject(dr)
             ' FetchObject has already marked the object old. Checking rules here makes stored data

@@ -773,7 +773,9 @@ Public Class ContactOptionField
     ''' <remarks></remarks>
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
         Using dr As New SafeExclusiveDataReader(TContactOptionFields.SelectOne(criteria.ContactOptionFieldId))
-            dr.Read()
+            If Not dr.Read() Then
+                Throw New System.Collections.Generic.KeyNotFoundException("ContactOptionField not found: " & criteria.ContactOptionFieldId.ToString())
+            End If
             Me.FetchObject(dr)
             ValidationRules.CheckRules()
         End Using

@@ -244,7 +244,9 @@ Public Class OpportunityDetailField
     ''' </summary>
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
         Using reader As New SafeExclusiveDataReader(TOpportunityDetailFields.SelectOne(criteria.OpportunityDetailFieldId))
-            reader.Read()
+            If Not reader.Read() Then
+                Throw New System.Collections.Generic.KeyNotFoundException("OpportunityDetailField not found: " & criteria.OpportunityDetailFieldId.ToString())
+            End If
             FetchObject(reader)
             ValidationRules.CheckRules()
         End Using

@@ -258,7 +258,9 @@ Public Class QuotationDetailField
     Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
 
         Using reader As New SafeExclusiveDataReader(TQuotationDetailFields.SelectOne(criteria.QuotationDetailFieldId))
-            reader.Read()
+            If Not reader.Read() Then
+                Throw New System.Collections.Generic.KeyNotFoundException("QuotationDetailField not found: " & criteria.QuotationDetailFieldId.ToString())
+            End If
             FetchObject(reader)
 
             ValidationRules.CheckRules()
