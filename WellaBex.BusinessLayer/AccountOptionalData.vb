@@ -199,14 +199,14 @@ Public Class AccountOptionData
         End Using
     End Sub
     Private Sub FetchObject(ByVal dr As SafeDataReader)
-        ' If these columns cannot be read, the rest of this block is skipped. Id, account and data
-        ' then keep their defaults while the field definition is still loaded.
+        ' If these columns cannot be read, the exception is passed on to the caller and loading
+        ' stops, so the object is not marked as existing and clean.
         Try
             _optionDataId = dr.GetGuid("AccountOptionDataId")
             _accountId = dr.GetGuid("AccountId")
             _data = dr.GetString("Data")
         Catch Ex As Exception
-            'need this for backwards compatibility
+            Throw
         End Try
         _optionFieldId = dr.GetGuid("AccountOptionFieldId")
         _fieldName = dr.GetString("Name")

@@ -287,9 +287,8 @@ Public Class ContactOptionData
     ''' <remarks></remarks>
     Private Sub FetchObject(ByVal dr As Csla.Data.SafeDataReader)
 
-        ' If any read in this block throws, the exception is swallowed. The remaining reads in
-        ' the block are skipped and keep their defaults. The field definition columns below
-        ' are read regardless and must be present.
+        ' If any read in this block throws, the exception is passed on to the caller and loading
+        ' stops, so the object is not marked as existing and clean.
         Try
             'ContactOptionData Table Key
             Me._optionDataId = dr.GetGuid("ContactOptionDataId")
@@ -298,6 +297,7 @@ Public Class ContactOptionData
             _lastEditDate = dr.GetDateTimeUtc("LastEditDate")
             _creationDate = dr.GetDateTimeUtc("CreationDate")
         Catch ex As Exception
+            Throw
         End Try
 
         'ContactOptionField Table Key generated from default criteria factories
@@ -315,7 +315,7 @@ Public Class ContactOptionData
         'ContactOptionField DropDownValues generated from default criteria factories
         Me._fieldDropDownValues = dr.GetString("DropDownValues")
 
-        ' The object is marked old even when the data columns were not read. A save then takes
+        ' The object is marked old even when the data columns are null. A save then takes
         ' the insert path below only because of the empty id.
         Me.MarkOld()
     End Sub
