@@ -30,10 +30,10 @@ Partial Public Class LocalCryptoKeyFactory
                         k.Name = info.Name
                     End If
 
+                    If maxCount = 0 Then Exit For
                     Yield k
                     count += 1
-                    ' A negative maxCount means no limit. The check runs after each yield, so a
-                    ' maxCount of 0 still returns one key.
+                    ' A negative maxCount means no limit.
                     If maxCount >= 0 AndAlso count >= maxCount Then
                         Exit For
                     End If
