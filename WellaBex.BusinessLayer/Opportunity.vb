@@ -365,6 +365,7 @@ Partial Public NotInheritable Class Opportunity
             ' replaced by the items' computed cost.
             If CalculatedCost Then
                 value = Me.Items.CalculateCost()
+                propHasChanged = False
                 If _cost <> value Then
                     propHasChanged = True
                 End If
