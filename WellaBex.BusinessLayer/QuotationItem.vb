@@ -120,7 +120,7 @@ Public NotInheritable Class QuotationItem
                 _price = value
                 ' DiscountPrice and TotalPrice are derived from the price, so bound controls
                 ' are told to refresh them too.
-                PropertyHasChanged("Price")
+                PropertyHasChanged("ListPrice")
                 PropertyHasChanged("DiscountPrice")
                 PropertyHasChanged("TotalPrice")
             End If
@@ -144,10 +144,9 @@ Public NotInheritable Class QuotationItem
 
     Public Property DiscountPrice() As Decimal Implements BusinessLayer.IDocLineSource.DiscountPrice
         Get
-            ' The discounted price is computed in Single, not Decimal, then rounded to two
-            ' places and converted back. For example, price 19.99 with discount 10 gives 19.99
-            ' - 1.999 = 17.991, which rounds to 17.99.
-            Dim newVal As New Decimal(Math.Round(Convert.ToSingle(_price) - _discount / 100 * Convert.ToSingle(_price), 2))
+            ' The discounted price is rounded to two places. For example, price 19.99 with
+            ' discount 10 gives 19.99 - 1.999 = 17.991, which rounds to 17.99.
+            Dim newVal As Decimal = Math.Round(_price - CDec(_discount) / 100 * _price, 2)
             Return newVal
         End Get
         Set(ByVal value As Decimal)
