@@ -190,6 +190,7 @@ Implements ICharacteristic
         If _contactProductId = Guid.Empty Then
             _contactProductId = Guid.NewGuid
         End If
+        ValidationRules.CheckRules()
     End Sub
 
     Private Sub DataPortal_Fetch(ByVal criteria As Criteria)
