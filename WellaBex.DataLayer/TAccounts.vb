@@ -484,9 +484,12 @@ Public NotInheritable Class TAccounts
             Dim currentDate = Date.UtcNow
             ObjCommand.AddParameter("@LastEdit", currentDate)
             ObjCommand.AddParameter("@Creation", currentDate)
-            If ObjCommand.ExecuteNonQueryAffected("UPDATE AccountAccountTypes Set LastEditDate=@LastEdit where  [AccountId]=@i_AccountId And  [AccountTypeId]=@i_AccountTypeId") = 0 Then
+            Dim affected As Integer = ObjCommand.ExecuteNonQueryAffected("UPDATE AccountAccountTypes Set LastEditDate=@LastEdit where  [AccountId]=@i_AccountId And  [AccountTypeId]=@i_AccountTypeId")
+            If affected = 0 Then
                 ObjCommand.ExecuteNonQuery("INSERT INTO [AccountAccountTypes] ([AccountId], [AccountTypeId],[LastEditDate],[CreationDate]) VALUES (@i_AccountId, @i_AccountTypeId,@LastEdit,@Creation)", _
                                                     CommandType.Text, result)
+            Else
+                result = affected > 0
             End If
             Return result
         End Using
@@ -522,9 +525,12 @@ Public NotInheritable Class TAccounts
             Dim currentDate = Date.UtcNow
             ObjCommand.AddParameter("@LastEdit", currentDate)
             ObjCommand.AddParameter("@Creation", currentDate)
-            If ObjCommand.ExecuteNonQueryAffected("UPDATE AccountAccountProducts Set LastEditDate=@LastEdit where  [AccountId]=@i_AccountId And [AccountProductId]=@i_AccountProductId") = 0 Then
+            Dim affected As Integer = ObjCommand.ExecuteNonQueryAffected("UPDATE AccountAccountProducts Set LastEditDate=@LastEdit where  [AccountId]=@i_AccountId And [AccountProductId]=@i_AccountProductId")
+            If affected = 0 Then
                 ObjCommand.ExecuteNonQuery("INSERT INTO [AccountAccountProducts] ([AccountId], [AccountProductId],[LastEditDate],[CreationDate]) VALUES (@i_AccountId, @i_AccountProductId,@LastEdit,@Creation)", _
                                                        CommandType.Text, result)
+            Else
+                result = affected > 0
             End If
             Return result
         End Using
