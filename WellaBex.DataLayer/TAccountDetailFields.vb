@@ -138,6 +138,7 @@ Public NotInheritable Class TAccountDetailFields
             oDatabaseHelper.AddParameter("@i_DataFormat", _dataFormat)
             oDatabaseHelper.AddParameter("@i_DropDownValues", _dropDownValues)
             oDatabaseHelper.AddParameter("@i_Description", _description)
+            _order = ord
             oDatabaseHelper.AddParameter("@i_Order", ord)
             oDatabaseHelper.AddParameter("@i_Enabled", _enabled)
             Dim Now1 As Date = Date.UtcNow

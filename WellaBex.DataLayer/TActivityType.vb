@@ -121,6 +121,7 @@ Public NotInheritable Class TActivityType
             oDatabaseHelper.AddID("@i_Id", Me._activityTypeId)
             oDatabaseHelper.AddParameter("@i_Name", Me._name)
             oDatabaseHelper.AddParameter("@i_Description", Me._description)
+            Me._order = nextOrder
             oDatabaseHelper.AddParameter("@i_Order", nextOrder)
             oDatabaseHelper.AddParameter("@i_Enabled", Me._enabled)
 

@@ -101,6 +101,7 @@ Public NotInheritable Class TContactProducts
             If obj IsNot DBNull.Value Then
                 nextOrder += CType(obj, Integer)
             End If
+            _order = nextOrder
 
             CH.AddID("@i_Id", _contactProductId)
             CH.AddParameter("@i_Name", _name)

@@ -94,8 +94,7 @@ Public NotInheritable Class TContactTypes
             If obj IsNot DBNull.Value Then
                 order = order + CInt(obj)
             End If
-            ' The computed order is sent only to the database; _order on this object keeps its
-            ' earlier value until it is reloaded.
+            _order = order
             command.AddID("@i_Id", _contactTypeId)
             command.AddParameter("@i_Name", _name)
             command.AddParameter("@i_Description", _description)
