@@ -173,7 +173,7 @@ Public NotInheritable Class TAccountNotes
             oDatabaseHelper.AddTimestamp()
             oDatabaseHelper.ExecuteNonQuery("UPDATE [AccountNotes] SET [Date]=@i_Date,[Note]=@i_Note,[AccountId]=@i_AccountId,[OwnerId]=@i_OwnerId,[KeyId]=@keyId,[LastEditDate]=@LastEditDate WHERE [AccountNoteId] = @i_AccountNoteId", CommandType.Text, Res)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If Res Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return Res
     End Function
 

@@ -146,7 +146,7 @@ Public NotInheritable Class TAccountOptionData
             oDatabaseHelper.AddTimestamp()
             oDatabaseHelper.ExecuteNonQuery("UPDATE [AccountOptionData] SET [AccountOptionFieldId] = @i_OptionFieldId,[Data] = @i_Data,[AccountId] = @i_AccountId,[LastEditDate]=@LastEditDate WHERE [AccountOptionDataId] = @i_OptionDataId", CommandType.Text, Res)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parent)
+        If Res Then DataSyncHelper.RegisterUpdate(Me, parent)
         Return Res
     End Function
 

@@ -224,8 +224,7 @@ Public NotInheritable Class TAccountOptionFields
             cmd.ExecuteNonQuery("UPDATE [AccountOptionFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [AccountOptionFieldId] = @i_Id", CommandType.Text, success)
 
         End Using
-        ' The sync update is registered whether or not a row was changed.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If success Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return success
     End Function

@@ -82,7 +82,7 @@ Public NotInheritable Class TAccountProducts
 
         End Using
 
-        DataSyncHelper.RegisterDelete(GetType(TAccountProducts), accountProductId)
+        If somethingDeleted Then DataSyncHelper.RegisterDelete(GetType(TAccountProducts), accountProductId)
         Return somethingDeleted
     End Function
 
@@ -183,7 +183,7 @@ Public NotInheritable Class TAccountProducts
             cmd.ExecuteNonQuery("UPDATE [AccountProducts] SET [Name]=@i_Name, [Description]=@i_Description, [Order]=@i_Order, [Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [AccountProductId] = @i_AccountProductId", CommandType.Text, success)
         End Using
         ' The sync update is registered even if no row matched the id.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If success Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return success
     End Function

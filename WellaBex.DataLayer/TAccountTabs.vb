@@ -143,8 +143,7 @@ Public NotInheritable Class TAccountTabs
 			cmd.AddTimestamp()
 			cmd.ExecuteNonQuery("UPDATE [AccountTabs] SET [Column1]=@i_Column1,[Column2]=@i_Column2,[Column3]=@i_Column3,[Name]=@i_Name,[LastEditDate]=@LastEditDate WHERE [TabId] = @i_Id", CommandType.Text, result)
 		End Using
-		' The update is registered for synchronisation whether or not the UPDATE reported success.
-		DataSyncHelper.RegisterUpdate(Me, parentItem)
+		If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 		Return result
 	End Function
 #End Region

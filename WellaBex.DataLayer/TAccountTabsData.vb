@@ -161,7 +161,7 @@ Public NotInheritable Class TAccountTabsData
 			' or object.
 			cmd.ExecuteNonQuery("UPDATE [AccountTabsData] SET [TabId] = @i_TabId,[ObjectId] = @i_ObjectId,[Data1] = @i_Data1,[Data2] = @i_Data2,[Data3] = @i_Data3,[LastEditDate]=@LastEditDate WHERE [TabDataId] = @i_DataId", CommandType.Text, result)
 		End Using
-		DataSyncHelper.RegisterUpdate(Me, parentItem)
+		If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 		Return result
 	End Function
 #End Region

@@ -67,7 +67,7 @@ Public NotInheritable Class TAccountTypes
 
 	''' <summary>
 	''' Has no delete check or DeleteArgs, unlike the other Delete methods; the sync delete is
-	''' registered whatever result is.
+	''' registered only when result is True.
 	''' </summary>
 	Public Shared Function Delete(ByVal accountTypeId As Guid) As Boolean
 		Dim result As Boolean = False
@@ -75,7 +75,7 @@ Public NotInheritable Class TAccountTypes
 			cmd.AddParameter("@i_AccountTypeId", accountTypeId)
 			cmd.ExecuteNonQuery("DELETE FROM [AccountTypes] WHERE [AccountTypeId]=@i_AccountTypeId", CommandType.Text, result)
 		End Using
-		DataSyncHelper.RegisterDelete(GetType(TAccountTypes), accountTypeId)
+		If result Then DataSyncHelper.RegisterDelete(GetType(TAccountTypes), accountTypeId)
 		Return result
 	End Function
 

@@ -258,8 +258,8 @@ Public NotInheritable Class TAccounts
 
         ' Sync registration and DeleteHelper.Commit run only after the command block has
         ' finished.
-        DataSyncHelper.RegisterDelete(GetType(TAccounts), accountId)
-        DeleteHelper.Commit(args)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TAccounts), accountId)
+        If result Then DeleteHelper.Commit(args)
         Return result
 
 
@@ -275,7 +275,7 @@ Public NotInheritable Class TAccounts
             objCommand.ExecuteNonQuery("Insert into [Accounts]  " & objCommand.GetSql, _
             Function() Update(parentItem), result)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return result
     End Function
 
@@ -466,7 +466,7 @@ Public NotInheritable Class TAccounts
         Using objCommand As CommandHelper = GetDbHelper(CommandSqlMode.Update)
             objCommand.ExecuteNonQuery("UPDATE [Accounts]  " & objCommand.GetSql, CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

@@ -108,11 +108,11 @@ Public NotInheritable Class TActionPlanTypeActivities
             uow.ExecuteNonQuery("DELETE FROM [ActionPlanTypeActivities] WHERE [ActionPlanTypeActivityId]=@i_ActionPlanTypeActivityId", CommandType.Text, rowsAffected)
             ' Commit runs inside the Using block, after the DELETE and before the command is
             ' disposed.
-            deleteHelper.Commit(args)
+            If rowsAffected Then deleteHelper.Commit(args)
         End Using
-        ' The delete is registered for synchronisation whatever the DELETE reported, including
+        ' The delete is registered for synchronisation when the DELETE succeeded, including
         ' when no row had this id.
-        DataSyncHelper.RegisterDelete(GetType(TActionPlanTypeActivities), actionPlanTypeActivityId)
+        If rowsAffected Then DataSyncHelper.RegisterDelete(GetType(TActionPlanTypeActivities), actionPlanTypeActivityId)
 
         Return rowsAffected
 
@@ -224,7 +224,7 @@ Public NotInheritable Class TActionPlanTypeActivities
             uow.ExecuteNonQuery("UPDATE [ActionPlanTypeActivities] SET [Regarding]=@i_Regarding,[StartAfterDays]=@i_StartAfterDays,[DueAfterDays]=@i_DueAfterDays,[AssignedToId] = @i_AssignedToId, [ActionPlanTypeId] = @i_ActionPlanTypeId, [ActivityTypeId] = @i_ActivityTypeId,[LastEditDate]=@LastEditDate WHERE [ActionPlanTypeActivityId] = @i_ActionPlanTypeActivityId", CommandType.Text, rowsAffected)
         End Using
         ' The update is registered for synchronisation whether or not a row matched the id.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If rowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return rowsAffected
 

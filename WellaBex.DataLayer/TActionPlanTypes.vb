@@ -76,10 +76,10 @@ Public NotInheritable Class TActionPlanTypes
             uow.ExecuteNonQuery("DELETE FROM [ActionPlanTypes] WHERE [ActionPlanTypeId]=@i_ActionPlanTypeId", CommandType.Text, rowsAffected)
             ' Commit runs inside the Using block, after the DELETE and before the command is
             ' disposed.
-            deleteHelper.Commit(args)
+            If rowsAffected Then deleteHelper.Commit(args)
         End Using
         ' The delete is registered for synchronisation even when the DELETE matched no row.
-        DataSyncHelper.RegisterDelete(GetType(TActionPlanTypes), actionPlanTypeId)
+        If rowsAffected Then DataSyncHelper.RegisterDelete(GetType(TActionPlanTypes), actionPlanTypeId)
         Return rowsAffected
 
     End Function
@@ -169,7 +169,7 @@ Public NotInheritable Class TActionPlanTypes
             uow.ExecuteNonQuery("UPDATE [ActionPlanTypes] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ActionPlanTypeId]=@i_ActionPlanTypeId", CommandType.Text, rowsAffected)
         End Using
         ' The update is registered for synchronisation whether or not a row was changed.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If rowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return rowsAffected
 

@@ -72,8 +72,8 @@ Public NotInheritable Class TActionPlans
 
 #Region "CRUD Methods"
 	''' <summary>
-	''' Uses CheckAllowDelete rather than CheckAllowDeleteObj. Only a refusal returns early, so
-	''' Commit and the sync delete follow even a failed DELETE.
+	''' Uses CheckAllowDelete rather than CheckAllowDeleteObj. Only a refusal returns early;
+	''' Commit and the sync delete follow only a successful DELETE.
 	''' </summary>
 	Public Shared Function Delete(ByVal actionPlanId As Guid, ByVal args As DeleteArgs) As Boolean
 		Dim dh As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(actionPlanId)
@@ -83,8 +83,8 @@ Public NotInheritable Class TActionPlans
 			cmd.AddParameter("@i_ActionPlanId", actionPlanId)
 			cmd.ExecuteNonQuery("DELETE FROM [ActionPlans] WHERE [ActionPlanId]=@i_ActionPlanId", CommandType.Text, result)
 		End Using
-		dh.Commit(args)
-		DataSyncHelper.RegisterDelete(GetType(TActionPlans), actionPlanId)
+		If result Then dh.Commit(args)
+		If result Then DataSyncHelper.RegisterDelete(GetType(TActionPlans), actionPlanId)
 		Return result
 	End Function
 
@@ -172,8 +172,7 @@ Public NotInheritable Class TActionPlans
 			cmd.AddTimestamp()
 			cmd.ExecuteNonQuery("UPDATE [ActionPlans] SET [StartDate]=@i_StartDate,[ContactId] = @i_ContactId,[ActionPlanTypeId] = @i_ActionPlanTypeId,[OwnerId] = @i_OwnerId,[LastEditDate]=@LastEditDate WHERE [ActionPlanId] = @i_ActionPlanId", CommandType.Text, result)
 		End Using
-		' The update is registered for synchronisation whether or not the UPDATE succeeded.
-		DataSyncHelper.RegisterUpdate(Me, parentItem)
+		If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 		Return result
 	End Function
 

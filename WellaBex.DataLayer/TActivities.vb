@@ -185,8 +185,8 @@ Public NotInheritable Class TActivities
             comm.AddParameter("@i_ActivityId", activityId)
             comm.ExecuteNonQuery("DELETE FROM [Activities] WHERE [ActivityId]=@i_ActivityId", System.Data.CommandType.Text, retval)
         End Using
-        deleteHelper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TActivities), activityId)
+        If retval Then deleteHelper.Commit(args)
+        If retval Then DataSyncHelper.RegisterDelete(GetType(TActivities), activityId)
 
         Return retval
     End Function
@@ -693,7 +693,7 @@ Public NotInheritable Class TActivities
         End Using
 
         ' The sync registration runs whether or not any row was updated.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If retVal Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return retVal
     End Function
 

@@ -234,7 +234,7 @@ Public NotInheritable Class TActivityType
                 "UPDATE [ActivityTypes] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ActivityTypeId] = @i_ActivityTypeId", CommandType.Text, result)
 
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

@@ -119,8 +119,8 @@ Public NotInheritable Class TBranches
             oDatabaseHelper.ExecuteNonQuery( _
                 "DELETE FROM [Branches] WHERE [BranchId]=@i_BranchId", CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterDelete(GetType(TBranches), branchId)
-        helper.Commit(args)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TBranches), branchId)
+        If result Then helper.Commit(args)
         Return result
     End Function
 
@@ -251,7 +251,7 @@ Public NotInheritable Class TBranches
                 "UPDATE [Branches] SET [Name]=@i_Name,[Address1]=@i_Address1,[Address2]=@i_Address2,[City]=@i_City, [State]=@i_State,[ZipCode]=@i_ZipCode,[Phone]=@i_Phone,[Primary]=@i_Primary,[Country]=@country,[CountryName]=@countryName,[LastEditDate]=@LastEditDate WHERE [BranchId] = @i_BranchId", CommandType.Text, result)
 
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

@@ -47,8 +47,8 @@ Public NotInheritable Class TCampaignElement
         Using db As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             db.AddParameter("@ID", id)
             db.ExecuteNonQuery("Delete From [CampaignElements] Where CampaignElementID=@ID", result)
-            DataSyncHelper.RegisterDelete(GetType(TCampaignElement), id)
-            d.Commit(args)
+            If result Then DataSyncHelper.RegisterDelete(GetType(TCampaignElement), id)
+            If result Then d.Commit(args)
             Return result
         End Using
     End Function
@@ -78,7 +78,7 @@ Public NotInheritable Class TCampaignElement
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Update)
             dbc.ExecuteNonQuery("UPDATE [CampaignElements] " & dbc.GetSql, CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 
@@ -87,7 +87,7 @@ Public NotInheritable Class TCampaignElement
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Insert)
             dbc.ExecuteNonQuery("Insert Into [CampaignElements] " & dbc.GetSql, Function() Me.Update(parentItem), result)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return result
     End Function
 

@@ -65,7 +65,7 @@ Partial Public NotInheritable Class TCampaigns
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Update)
             dbc.ExecuteNonQuery("UPDATE [Campaigns] " & dbc.GetSql, CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 
@@ -74,7 +74,7 @@ Partial Public NotInheritable Class TCampaigns
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Insert)
             dbc.ExecuteNonQuery("Insert Into [Campaigns] " & dbc.GetSql, Function() Me.Update(parentItem), result)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return result
     End Function
 

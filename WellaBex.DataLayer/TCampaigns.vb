@@ -57,8 +57,8 @@ Partial Public NotInheritable Class TCampaigns
         Using db As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             db.AddParameter("@ID", id)
             db.ExecuteNonQuery("Delete From [Campaigns] Where CampaignID=@ID", result)
-            DataSyncHelper.RegisterDelete(GetType(TCampaigns), id)
-            d.Commit(args)
+            If result Then DataSyncHelper.RegisterDelete(GetType(TCampaigns), id)
+            If result Then d.Commit(args)
             Return result
         End Using
     End Function

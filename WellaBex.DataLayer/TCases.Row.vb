@@ -58,7 +58,7 @@ Partial Public NotInheritable Class TCases
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Update)
             dbc.ExecuteNonQuery("UPDATE [Cases] " & dbc.GetSql, CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 
@@ -67,7 +67,7 @@ Partial Public NotInheritable Class TCases
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Insert)
             dbc.ExecuteNonQuery("Insert Into [Cases] " & dbc.GetSql, Function() Me.Update(parentItem), result)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return result
     End Function
 

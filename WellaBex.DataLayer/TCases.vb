@@ -56,8 +56,8 @@ Partial Public NotInheritable Class TCases
         Using db As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             db.AddParameter("@ID", id)
             db.ExecuteNonQuery("Delete From [Cases] Where CaseID=@ID", result)
-            DataSyncHelper.RegisterDelete(GetType(TCases), id)
-            d.Commit(args)
+            If result Then DataSyncHelper.RegisterDelete(GetType(TCases), id)
+            If result Then d.Commit(args)
             Return result
         End Using
     End Function

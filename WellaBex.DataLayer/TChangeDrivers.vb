@@ -55,8 +55,8 @@ Public NotInheritable Class TChangeDrivers
         Using db As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             db.AddParameter("@ID", id)
             db.ExecuteNonQuery("Delete From [ChangeDrivers] Where ChangeDriverId=@ID", result)
-            DataSyncHelper.RegisterDelete(GetType(TChangeDrivers), id)
-            d.Commit(args)
+            If result Then DataSyncHelper.RegisterDelete(GetType(TChangeDrivers), id)
+            If result Then d.Commit(args)
             Return result
         End Using
     End Function
@@ -85,7 +85,7 @@ Public NotInheritable Class TChangeDrivers
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Update)
             dbc.ExecuteNonQuery("UPDATE [ChangeDrivers] " & dbc.GetSql, CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 
@@ -94,7 +94,7 @@ Public NotInheritable Class TChangeDrivers
         Using dbc As CommandHelper = GetDbHelper(CommandSqlMode.Insert)
             dbc.ExecuteNonQuery("Insert Into [ChangeDrivers] " & dbc.GetSql, Function() Me.Update(parentItem), result)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return result
     End Function
 

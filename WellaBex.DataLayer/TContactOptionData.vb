@@ -70,9 +70,9 @@ Public NotInheritable Class TContactOptionData
             CH.AddParameter("@i_OptionDataId", OptionDataId)
             CH.ExecuteNonQuery("DELETE FROM [ContactOptionData] WHERE [ContactOptionDataId]=@i_OptionDataId", CommandType.Text, RowsAffected)
         End Using
-        Helper.Commit(args)
+        If RowsAffected Then Helper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TContactOptionData), OptionDataId)
+        If RowsAffected Then DataSyncHelper.RegisterDelete(GetType(TContactOptionData), OptionDataId)
 
         Return RowsAffected
     End Function
@@ -143,7 +143,7 @@ Public NotInheritable Class TContactOptionData
             ' another contact or field.
             CH.ExecuteNonQuery("UPDATE [ContactOptionData] SET [ContactOptionFieldId] = @i_OptionFieldId,[Data] = @i_Data,[ContactId] = @i_ContactId,[LastEditDate]=@LastEditDate WHERE [ContactOptionDataId] = @i_OptionDataId", CommandType.Text, RowsAffected)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If RowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return RowsAffected
     End Function

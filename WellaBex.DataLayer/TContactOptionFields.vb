@@ -110,9 +110,9 @@ Public NotInheritable Class TContactOptionFields
             CH.AddParameter("@i_OptionFieldId", optionFieldId)
             CH.ExecuteNonQuery("DELETE FROM [ContactOptionFields] WHERE [ContactOptionFieldId]=@i_OptionFieldId", CommandType.Text, RowsAffected)
         End Using
-        Helper.Commit(args)
+        If RowsAffected Then Helper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TContactOptionFields), optionFieldId)
+        If RowsAffected Then DataSyncHelper.RegisterDelete(GetType(TContactOptionFields), optionFieldId)
 
         Return RowsAffected
     End Function
@@ -204,7 +204,7 @@ Public NotInheritable Class TContactOptionFields
             CH.AddTimestamp()
             CH.ExecuteNonQuery("UPDATE [ContactOptionFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ContactOptionFieldId] = @i_Id", CommandType.Text, RowsAffected)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If RowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return RowsAffected
     End Function

@@ -80,9 +80,9 @@ Public NotInheritable Class TContactProducts
             CH.AddParameter("@i_ContactProductId", contactProductId)
             CH.ExecuteNonQuery("DELETE FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, RowsAffected)
         End Using
-        Helper.Commit(args)
+        If RowsAffected Then Helper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TContactProducts), contactProductId)
+        If RowsAffected Then DataSyncHelper.RegisterDelete(GetType(TContactProducts), contactProductId)
 
         Return RowsAffected
     End Function
@@ -198,7 +198,7 @@ Public NotInheritable Class TContactProducts
             CH.AddTimestamp()
             CH.ExecuteNonQuery("UPDATE [ContactProducts] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ContactProductId] = @i_ContactProductId", CommandType.Text, RowsAffected)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If RowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return RowsAffected
     End Function

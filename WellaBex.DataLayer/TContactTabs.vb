@@ -61,8 +61,8 @@ Public NotInheritable Class TContactTabs
 
     ''' <summary>
     ''' Returns False without touching the database when CheckAllowDelete refuses. Once the
-    ''' delete has run, Commit and the sync registration happen whatever result the delete
-    ''' reported.
+    ''' delete has run, Commit and the sync registration happen only if the delete reported
+    ''' success.
     ''' </summary>
     Public Shared Function Delete(ByVal tabId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim deleteCheck As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(tabId)
@@ -74,8 +74,8 @@ Public NotInheritable Class TContactTabs
             command.AddParameter("@i_TabId", tabId)
             command.ExecuteNonQuery("DELETE FROM [ContactTabs] WHERE [TabId]=@i_TabId", CommandType.Text, result)
         End Using
-        deleteCheck.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TContactTabs), tabId)
+        If result Then deleteCheck.Commit(args)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TContactTabs), tabId)
         Return result
     End Function
 
@@ -166,7 +166,7 @@ Public NotInheritable Class TContactTabs
                 "WHERE [TabId] = @i_Id", _
                 CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

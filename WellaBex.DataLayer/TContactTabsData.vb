@@ -72,7 +72,7 @@ Public NotInheritable Class TContactTabsData
 
     ''' <summary>
     ''' Returns False before any SQL runs when CheckAllowDelete refuses. After the delete,
-    ''' Commit and RegisterDelete run even if result is False.
+    ''' Commit and RegisterDelete run only if result is True.
     ''' </summary>
     Public Shared Function Delete(ByVal dataId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim deleteCheck As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(dataId)
@@ -84,8 +84,8 @@ Public NotInheritable Class TContactTabsData
             command.AddParameter("@i_DataId", dataId)
             command.ExecuteNonQuery("DELETE FROM [ContactTabsData] WHERE [TabDataId]=@i_DataId", CommandType.Text, result)
         End Using
-        deleteCheck.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TContactTabsData), dataId)
+        If result Then deleteCheck.Commit(args)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TContactTabsData), dataId)
         Return result
     End Function
 
@@ -194,8 +194,7 @@ Public NotInheritable Class TContactTabsData
                 "WHERE [TabDataId] = @i_DataId", _
                 CommandType.Text, result)
         End Using
-        ' Registered for sync whatever result the update returned.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

@@ -61,7 +61,7 @@ Public NotInheritable Class TContactTypes
 
     ''' <summary>
     ''' Returns False with no SQL run when CheckAllowDelete refuses. Commit and RegisterDelete
-    ''' follow the delete whatever result it reports. Rows in ContactContactTypes are not
+    ''' follow the delete only when it reports success. Rows in ContactContactTypes are not
     ''' touched here.
     ''' </summary>
     Public Shared Function Delete(ByVal contactTypeId As Guid, ByVal args As DeleteArgs) As Boolean
@@ -74,8 +74,8 @@ Public NotInheritable Class TContactTypes
             command.AddParameter("@i_ContactTypeId", contactTypeId)
             command.ExecuteNonQuery("DELETE FROM [ContactTypes] WHERE [ContactTypeId]=@i_ContactTypeId", CommandType.Text, result)
         End Using
-        deleteCheck.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TContactTypes), contactTypeId)
+        If result Then deleteCheck.Commit(args)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TContactTypes), contactTypeId)
         Return result
     End Function
 
@@ -221,7 +221,7 @@ Public NotInheritable Class TContactTypes
                 CommandType.Text, result)
         End Using
         ' Registered for sync even when the update affected no row.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

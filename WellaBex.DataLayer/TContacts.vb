@@ -380,8 +380,8 @@ Public NotInheritable Class TContacts
             oDatabaseHelper.AddParameter("@i_ContactId", contactId)
             oDatabaseHelper.ExecuteNonQuery("DELETE FROM [Contacts] WHERE [ContactId]=@i_ContactId", CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterDelete(GetType(TContacts), contactId)
-        oDeleteHelper.Commit(args)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TContacts), contactId)
+        If result Then oDeleteHelper.Commit(args)
         Return result
     End Function
 
@@ -843,7 +843,7 @@ Public NotInheritable Class TContacts
             oDatabaseHelper.ExecuteNonQuery(strSql, CommandType.Text, result)
             Me.UpdateExtendedFields(oDatabaseHelper, True)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

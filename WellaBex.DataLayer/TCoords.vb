@@ -205,10 +205,9 @@ Public Structure TCoords
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             command.AddParameter("@ID", ID)
             command.ExecuteNonQuery("Delete From Coords Where ID=@ID", result)
-            deleteCheck.Commit(args)
+            If result Then deleteCheck.Commit(args)
         End Using
-        ' Registered for sync whatever result the delete reported.
-        DataSyncHelper.RegisterDelete(GetType(TCoords), ID)
+        If result Then DataSyncHelper.RegisterDelete(GetType(TCoords), ID)
         Return result
     End Function
 
@@ -256,8 +255,8 @@ Public Structure TCoords
             Dim item As TCoords = Me
             command.ExecuteNonQuery(command.GetSql("Coords"), Function() item.Update(parentItem), result)
         End Using
-        ' Registered for sync even when result is False, and ID is not reset on failure.
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        ' Registered for sync only when result is True; ID is not reset on failure.
+        If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return result
     End Function
 
@@ -268,8 +267,7 @@ Public Structure TCoords
             AddParams(command)
             command.ExecuteNonQuery(command.GetSql("Coords"), result)
         End Using
-        ' Registered for sync whatever the update returned.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

@@ -38,7 +38,7 @@ Public Structure TDocumentCoord
             command.ExecuteNonQuery("UPDATE [DocumentCoords] " & command.GetSql(), CommandType.Text, bReturn)
 
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If bReturn Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return bReturn
     End Function
@@ -53,10 +53,10 @@ Public Structure TDocumentCoord
             command.AddParameter("@id", id)
             command.ExecuteNonQuery("DELETE FROM [DocumentCoords] WHERE [DocumentID]=@id", CommandType.Text, bReturn)
         End Using
-        ' Commit runs whether or not the DELETE reported success. The delete is registered for
-        ' sync after that.
-        delHelper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TDocumentCoord), id)
+        If bReturn Then
+            delHelper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TDocumentCoord), id)
+        End If
 
         Return bReturn
     End Function
@@ -89,8 +89,7 @@ Public Structure TDocumentCoord
             ' DocumentID instead of inserting a new one.
             command.ExecuteNonQuery("INSERT INTO [DocumentCoords] " & command.GetSql(), Function() coord.Update(parentItem), bReturn)
         End Using
-        ' The insert is registered for sync whatever bReturn holds.
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If bReturn Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return bReturn
     End Function
 

@@ -255,7 +255,8 @@ Public Structure TDocumentItems
 #Region "Delete"
     ''' <summary>
     ''' Returns False without touching the table when CheckAllowDelete refuses. Otherwise the row is
-    ''' deleted first, then checkInfo.Commit and the sync registration run, in that order.
+    ''' deleted first, then, when that succeeded, checkInfo.Commit and the sync registration run, in
+    ''' that order.
     ''' </summary>
     Public Shared Function Delete(ByVal docItemID As Guid, ByVal args As DeleteArgs) As Boolean
         'Check if this record is available for delete
@@ -268,9 +269,11 @@ Public Structure TDocumentItems
             cmd.AddParameter("@id", docItemID)
             cmd.ExecuteNonQuery("DELETE FROM [DocumentItems] WHERE [DocItemID]=@id", CommandType.Text, returnValue)
         End Using
-        checkInfo.Commit(args)
+        If returnValue Then
+            checkInfo.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TDocumentItems), docItemID)
+            DataSyncHelper.RegisterDelete(GetType(TDocumentItems), docItemID)
+        End If
 
         Return returnValue
     End Function
@@ -407,7 +410,7 @@ Public Structure TDocumentItems
             Dim self As TDocumentItems = Me
             cmd.ExecuteNonQuery("INSERT INTO [DocumentItems] " & cmd.GetSql, Function() self.Update(parentItem), returnValue)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If returnValue Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return returnValue
     End Function
 
@@ -438,7 +441,7 @@ Public Structure TDocumentItems
 
     ''' <summary>
     ''' Writes every column set up by GetCommandHelper, keyed by DocItemID. The sync registration
-    ''' runs after the statement.
+    ''' runs after the statement, when it succeeded.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim returnValue As Boolean = False
@@ -446,7 +449,7 @@ Public Structure TDocumentItems
             cmd.AddTimestamp()
             cmd.ExecuteNonQuery("UPDATE [DocumentItems] " & cmd.GetSql, CommandType.Text, returnValue)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If returnValue Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return returnValue
     End Function
 

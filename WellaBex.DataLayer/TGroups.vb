@@ -112,7 +112,7 @@ Public NotInheritable Class TGroups
 
     ''' <summary>
     ''' Changes Name, Description and LastEditDate. CreationDate is left as stored. The sync
-    ''' registration runs whatever returnValue holds.
+    ''' registration runs only when returnValue is True.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
         Dim returnValue As Boolean = False
@@ -123,7 +123,7 @@ Public NotInheritable Class TGroups
             cmd.AddTimestamp()
             cmd.ExecuteNonQuery("UPDATE [Groups] SET [Name]=@i_Name,[Description]=@i_Description,[LastEditDate]=@LastEditDate WHERE [GroupId] = @i_GroupId", CommandType.Text, returnValue)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If returnValue Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return returnValue
     End Function
 

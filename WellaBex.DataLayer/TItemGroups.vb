@@ -61,8 +61,10 @@ Public NotInheritable Class TItemGroups
             cmd.AddParameter("@i_ItemGroupId", itemGroupId)
             cmd.ExecuteNonQuery("DELETE FROM [ItemGroups] WHERE [ItemGroupId]=@i_ItemGroupId", CommandType.Text, returnValue)
         End Using
-        checkInfo.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TItemGroups), itemGroupId)
+        If returnValue Then
+            checkInfo.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TItemGroups), itemGroupId)
+        End If
         Return returnValue
     End Function
 
@@ -138,7 +140,7 @@ Public NotInheritable Class TItemGroups
             cmd.AddTimestamp()
             cmd.ExecuteNonQuery("UPDATE [ItemGroups] SET [Group]=@i_Group, [ParentId]=@i_ParentId,[LastEditDate]=@LastEditDate WHERE [ItemGroupId]=@i_Id", CommandType.Text, returnValue)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If returnValue Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return returnValue
     End Function
 

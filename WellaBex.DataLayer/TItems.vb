@@ -147,8 +147,8 @@ Public NotInheritable Class TItems
 
     ''' <summary>
     ''' Returns False without touching the database when CheckAllowDelete refuses. Otherwise it
-    ''' deletes the row, commits the delete helper with args and registers the delete for sync. The
-    ''' return value is the outcome of the DELETE.
+    ''' deletes the row and, when that succeeds, commits the delete helper with args and registers the
+    ''' delete for sync. The return value is the outcome of the DELETE.
     ''' </summary>
     Public Shared Function Delete(ByVal itemId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim result As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(itemId)
@@ -158,8 +158,10 @@ Public NotInheritable Class TItems
             cmd.AddParameter("@i_ItemId", itemId)
             cmd.ExecuteNonQuery("DELETE FROM [Items] WHERE [ItemId]=@i_ItemId", CommandType.Text, r)
         End Using
-        result.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TItems), itemId)
+        If r Then
+            result.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TItems), itemId)
+        End If
         Return r
     End Function
 
@@ -279,7 +281,7 @@ Public NotInheritable Class TItems
             End If
             cmd.ExecuteNonQuery("UPDATE [Items] SET [GroupId]=@i_GroupId,[Name]=@i_Name,[Number]=@i_Number,[Description]=@i_Desc,[UofM]=@i_UofM,[Cost]=@i_Cost,[Price]=@i_Price,[Weight]=@i_Weight,[NotTax]=@i_NotTax" & cExtra & ",[LastEditDate]=@LastEditDate WHERE [ItemId]=@i_Id", CommandType.Text, result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
 	End Function
 

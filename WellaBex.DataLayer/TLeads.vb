@@ -724,8 +724,8 @@ Public Class TLeads
         Dim result As Boolean = False
         Using db As CommandHelper = GetDbHelper(CommandSqlMode.Update)
             db.ExecuteNonQuery("UPDATE [Leads]  " & db.GetSql, CommandType.Text, result)
-            ' The update is registered for sync whatever the result.
-            DataSyncHelper.RegisterUpdate(Me, parentItem)
+            ' The update is registered for sync when it succeeded.
+            If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
             Return result
         End Using
     End Function
@@ -733,22 +733,24 @@ Public Class TLeads
         Dim result As Boolean = False
         Using db As CommandHelper = GetDbHelper(CommandSqlMode.Insert)
             db.ExecuteNonQuery("Insert Into [Leads]  " & db.GetSql, Function() Me.Update(parentItem), result)
-            ' The sync change is registered after the statement runs, whatever the result.
-            DataSyncHelper.RegisterInsert(Me, parentItem)
+            ' The sync change is registered after the statement runs, when it succeeded.
+            If result Then DataSyncHelper.RegisterInsert(Me, parentItem)
             Return result
         End Using
     End Function
     Public Shared Function Delete(ByVal id As Guid, ByVal args As DeleteArgs) As Boolean
         ' If the delete check refuses, the method returns False before any command is created. The
-        ' helper is committed only after the row delete and the sync registration.
+        ' helper is committed only after a successful row delete and the sync registration.
         Dim d As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(id)
         If Not d.Allowed Then Return False
         Dim result As Boolean = False
         Using db As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             db.AddParameter("@ID", id)
             db.ExecuteNonQuery("Delete From [Leads] Where LeadID=@ID", result)
-            DataSyncHelper.RegisterDelete(GetType(TLeads), id)
-            d.Commit(args)
+            If result Then
+                DataSyncHelper.RegisterDelete(GetType(TLeads), id)
+                d.Commit(args)
+            End If
             Return result
         End Using
     End Function

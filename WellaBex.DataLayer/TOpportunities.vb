@@ -210,8 +210,8 @@ Public NotInheritable Class TOpportunities
 #Region "Delete"
     ''' <summary>
     ''' Returns False without touching the database when CheckAllowDelete refuses. Otherwise the
-    ''' row is deleted, the delete is registered for sync, and only then is the helper committed
-    ''' with args.
+    ''' row is deleted and, when that succeeds, the delete is registered for sync, and only then is
+    ''' the helper committed with args.
     ''' </summary>
     Public Shared Function Delete(ByVal opportunityId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(opportunityId)
@@ -224,9 +224,10 @@ Public NotInheritable Class TOpportunities
             cmd.AddParameter("@i_OpportunityId", opportunityId)
             cmd.ExecuteNonQuery("DELETE FROM [Opportunities] WHERE [OpportunityId]=@i_OpportunityId", CommandType.Text, deleted)
         End Using
-        ' Runs whether or not a row was removed.
-        DataSyncHelper.RegisterDelete(GetType(TOpportunities), opportunityId)
-        helper.Commit(args)
+        If deleted Then
+            DataSyncHelper.RegisterDelete(GetType(TOpportunities), opportunityId)
+            helper.Commit(args)
+        End If
         Return deleted
     End Function
 
@@ -569,8 +570,7 @@ Public NotInheritable Class TOpportunities
                 "[ContactId]=@i_ContactId,[LeadSourceId]=@i_LeadSourceId,[AccountId]=@i_AccountId,[ProductId]=@i_ProductId,[SalesStageId]=@i_SalesStageId," & _
                 "[Description]=@i_Description,[NextStep]=@i_NextStep,[LastEditDate]=@LastEditDate" & s & " WHERE [OpportunityId]=@i_OpportunityId", CommandType.Text, o)
         End Using
-        ' Runs whatever the outcome of the UPDATE.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If o Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return o
     End Function
 

@@ -172,7 +172,7 @@ Public NotInheritable Class TOpportunityAttachments
                         "SET [Title]=@Title,[Path]=@Path,[LastEditDate]=@LastEditDate " + _
                         "WHERE [OpportunityAttachmentId] = @Id", CommandType.Text, bRet)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If bRet Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return bRet
     End Function
 #End Region

@@ -104,10 +104,12 @@ Public NotInheritable Class TOpportunityDetailFields
             oHelper.ExecuteNonQuery("DELETE FROM [OpportunityDetailFields] WHERE [OpportunityDetailFieldId]=@i_DetailFieldId", _
                         CommandType.Text, bRet)
         End Using
-        ' Commit and the sync record follow the delete and run after the command helper has been
-        ' disposed.
-        oDeleteHelper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityDetailFields), detailFieldId)
+        ' Commit and the sync record follow a successful delete and run after the command helper
+        ' has been disposed.
+        If bRet Then
+            oDeleteHelper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityDetailFields), detailFieldId)
+        End If
         Return bRet
     End Function
 
@@ -204,7 +206,7 @@ Public NotInheritable Class TOpportunityDetailFields
                         "[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate " & _
                         "WHERE [OpportunityDetailFieldId] = @i_Id", CommandType.Text, bRet)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If bRet Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return bRet
     End Function
 #End Region

@@ -87,8 +87,10 @@ Public NotInheritable Class TOpportunityNotes
             oHelper.ExecuteNonQuery("DELETE FROM [OpportunityNotes] WHERE [OpportunityNoteId]=@i_NoteId", _
                         CommandType.Text, bRet)
         End Using
-        oDeleteHelper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityNotes), noteId)
+        If bRet Then
+            oDeleteHelper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityNotes), noteId)
+        End If
         Return bRet
     End Function
 
@@ -206,7 +208,7 @@ Public NotInheritable Class TOpportunityNotes
                         "SET [Date]=@i_Date,[Note]=@i_Note,[OpportunityId]=@i_OpportunityId,[OwnerId]=@i_OwnerId,[keyId]=@keyId,[LastEditDate]=@LastEditDate " + _
                         "WHERE [OpportunityNoteId] = @i_OpportunityNoteId", CommandType.Text, bRet)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If bRet Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return bRet
     End Function
 #End Region

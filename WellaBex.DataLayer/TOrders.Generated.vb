@@ -723,8 +723,7 @@ Public Structure TOrders
 			' Result is passed in and set by ExecuteNonQuery.
 			dbc.ExecuteNonQuery(sql, CommandType.Text, Result)
 		End Using
-		' Registered after the command, whatever the value of Result.
-		DataSyncHelper.RegisterUpdate(Me, parentItem)
+		If Result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 		Return Result
 	End Function
 
@@ -737,7 +736,7 @@ Public Structure TOrders
 			dbc.ExecuteNonQuery("Insert Into [Orders] " & " " & dbc.GetSql, Function() thisOrder.Update(parentItem), Result)
 		End Using
 
-		DataSyncHelper.RegisterInsert(Me, parentItem)
+		If Result Then DataSyncHelper.RegisterInsert(Me, parentItem)
 		Return Result
 	End Function
 
@@ -752,9 +751,11 @@ Public Structure TOrders
 			dbc.AddParameter("@ID", id)
 			dbc.ExecuteNonQuery("Delete From [Orders] Where OrderID=@ID", Result)
 		End Using
-		' Commit runs only after the delete command, and the sync registration follows it.
-		dh.Commit(args)
-		DataSyncHelper.RegisterDelete(GetType(TOrders), id)
+		' Commit runs only after a successful delete command, and the sync registration follows it.
+		If Result Then
+			dh.Commit(args)
+			DataSyncHelper.RegisterDelete(GetType(TOrders), id)
+		End If
 		Return Result
 	End Function
 

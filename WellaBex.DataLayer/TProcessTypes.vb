@@ -61,8 +61,8 @@ Public NotInheritable Class TProcessTypes
 
 
     ''' <summary>
-    ''' A refused CheckAllowDelete returns False with the table untouched. Otherwise it deletes,
-    ''' commits the helper with args, then registers the delete for sync.
+    ''' A refused CheckAllowDelete returns False with the table untouched. Otherwise it deletes and,
+    ''' when that succeeds, commits the helper with args, then registers the delete for sync.
     ''' </summary>
     Public Shared Function Delete(ByVal processTypeId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(processTypeId)
@@ -74,8 +74,10 @@ Public NotInheritable Class TProcessTypes
             cmd.AddParameter("@i_ProcessTypeId", processTypeId)
             cmd.ExecuteNonQuery("DELETE FROM [ProcessTypes] WHERE [ProcessTypeId]=@i_ProcessTypeId", CommandType.Text, rowsAffected)
         End Using
-        helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TProcessTypes), processTypeId)
+        If rowsAffected Then
+            helper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TProcessTypes), processTypeId)
+        End If
         Return rowsAffected
     End Function
 
@@ -144,8 +146,7 @@ Public NotInheritable Class TProcessTypes
             cmd.ExecuteNonQuery("UPDATE [ProcessTypes] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ProcessTypeId]=@i_ProcessTypeId", CommandType.Text, outcome)
 
         End Using
-        ' Registered for sync whatever the outcome.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If outcome Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return outcome
     End Function
 

@@ -73,7 +73,8 @@ Public NotInheritable Class TProcesses
 
     ''' <summary>
     ''' Same order as the other deletes: a refused check returns False with the table untouched.
-    ''' Otherwise it deletes, commits the helper with args, then registers the delete for sync.
+    ''' Otherwise it deletes and, when that succeeds, commits the helper with args, then registers
+    ''' the delete for sync.
     ''' </summary>
     Public Shared Function Delete(ByVal processId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(processId)
@@ -85,8 +86,10 @@ Public NotInheritable Class TProcesses
             cmd.AddParameter("@i_ProcessId", processId)
             cmd.ExecuteNonQuery("DELETE FROM [Processes] WHERE [ProcessId]=@i_ProcessId", CommandType.Text, rowsAffected)
         End Using
-        helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TProcesses), processId)
+        If rowsAffected Then
+            helper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TProcesses), processId)
+        End If
         Return rowsAffected
     End Function
     ''' <summary>
@@ -194,8 +197,7 @@ Public NotInheritable Class TProcesses
             cmd.ExecuteNonQuery("UPDATE [Processes] SET [StepName]=@i_StepName,[StartDate]=@i_StartDate,[EndDate]=@i_EndDate,[DecisionTeamMemberId]=@i_DecisionTeamMemberId,[ProcessTypeId]=@i_ProcessTypeId,[LastEditDate]=@LastEditDate WHERE [ProcessId] = @i_ProcessId", CommandType.Text, outcome)
 
         End Using
-        ' Registered for sync whatever the outcome.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If outcome Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return outcome
     End Function
 

@@ -60,8 +60,8 @@ Public NotInheritable Class TProducts
 
     ''' <summary>
     ''' Returns False without touching the table when CheckAllowDelete refuses. Otherwise it
-    ''' deletes the row, then commits the helper with args, then registers the delete for sync,
-    ''' in that order.
+    ''' deletes the row and, when that succeeds, commits the helper with args, then registers the
+    ''' delete for sync, in that order.
     ''' </summary>
     Public Shared Function Delete(ByVal productId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(productId)
@@ -73,8 +73,10 @@ Public NotInheritable Class TProducts
             cmd.AddParameter("@i_ProductId", productId)
             cmd.ExecuteNonQuery("DELETE FROM [Products] WHERE [ProductId]=@i_ProductId", CommandType.Text, rowsAffected)
         End Using
-        helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TProducts), productId)
+        If rowsAffected Then
+            helper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TProducts), productId)
+        End If
         Return rowsAffected
     End Function
 
@@ -150,8 +152,7 @@ Public NotInheritable Class TProducts
             cmd.AddTimestamp()
             cmd.ExecuteNonQuery("UPDATE [Products] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ProductId]=@i_ProductId", CommandType.Text, outcome)
         End Using
-        ' Registered for sync even when outcome is False.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If outcome Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return outcome
     End Function
 

@@ -102,7 +102,7 @@ Public NotInheritable Class TQuotationDetailFields
 #Region " Delete "
     ''' <summary>
     ''' A refused delete returns False before any SQL runs. After the delete, Commit and
-    ''' RegisterDelete run once the command is closed, and they run even when bRes is False.
+    ''' RegisterDelete run once the command is closed, and only when bRes is True.
     ''' </summary>
     Public Shared Function Delete(ByVal detailFieldId As Guid, ByVal args As DeleteArgs) As Boolean
 
@@ -123,10 +123,12 @@ Public NotInheritable Class TQuotationDetailFields
 
         End Using
 
-        oHelper.Commit(args)
+        If bRes Then
+            oHelper.Commit(args)
 
-        ' The object is not at hand, so sync is given only the type and the id.
-        DataSyncHelper.RegisterDelete(GetType(TQuotationDetailFields), detailFieldId)
+            ' The object is not at hand, so sync is given only the type and the id.
+            DataSyncHelper.RegisterDelete(GetType(TQuotationDetailFields), detailFieldId)
+        End If
 
         Return bRes
     End Function
@@ -227,7 +229,7 @@ Public NotInheritable Class TQuotationDetailFields
 #Region " Update "
     ''' <summary>
     ''' Writes _order as the object holds it. RegisterUpdate runs after the command is closed,
-    ''' whether or not bRes is True.
+    ''' and only when bRes is True.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
 
@@ -254,7 +256,7 @@ Public NotInheritable Class TQuotationDetailFields
 
         End Using
 
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If bRes Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return bRes
     End Function

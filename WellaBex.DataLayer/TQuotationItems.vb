@@ -101,7 +101,7 @@ Public NotInheritable Class TQuotationItems
 #Region " Delete "
     ''' <summary>
     ''' A refused delete returns False before any SQL runs. Commit and RegisterDelete run after the
-    ''' command is closed, even when bRes is False.
+    ''' command is closed, only when bRes is True.
     ''' </summary>
     Public Shared Function Delete(ByVal quotationItemId As Guid, ByVal args As DeleteArgs) As Boolean
 
@@ -120,9 +120,11 @@ Public NotInheritable Class TQuotationItems
             oDatabaseHelper.ExecuteNonQuery(sSQL, CommandType.Text, bRes)
         End Using
 
-        oHelper.Commit(args)
+        If bRes Then
+            oHelper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TQuotationItems), quotationItemId)
+            DataSyncHelper.RegisterDelete(GetType(TQuotationItems), quotationItemId)
+        End If
 
         Return bRes
 
@@ -266,7 +268,7 @@ Public NotInheritable Class TQuotationItems
     End Property
     ''' <summary>
     ''' Unlike TQuotationDetailData.Update, this never falls back to Insert; an unset id goes into
-    ''' the WHERE as Guid.Empty. RegisterUpdate runs even when bRes is False.
+    ''' the WHERE as Guid.Empty. RegisterUpdate runs only when bRes is True.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
 
@@ -304,7 +306,7 @@ Public NotInheritable Class TQuotationItems
             oDatabaseHelper.ExecuteNonQuery(sSQL, CommandType.Text, bRes)
         End Using
 
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If bRes Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return bRes
     End Function

@@ -313,7 +313,7 @@ Public NotInheritable Class TQuotations
     ''' <summary>
     ''' When CheckAllowDelete refuses, this returns False without touching the database or the sync
     ''' log. Otherwise the sync registration and del.Commit run after the delete command has been
-    ''' disposed.
+    ''' disposed, when it succeeded.
     ''' </summary>
     Public Shared Function Delete(ByVal quotationId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim del = DatabaseHelper.Instance.CheckAllowDelete(quotationId)
@@ -325,8 +325,10 @@ Public NotInheritable Class TQuotations
             command.ExecuteNonQuery("DELETE FROM [Quotations] WHERE [QuotationId]=@i_QuotationId", CommandType.Text, result)
         End Using
 
-        DataSyncHelper.RegisterDelete(GetType(TQuotations), quotationId)
-        del.Commit(args)
+        If result Then
+            DataSyncHelper.RegisterDelete(GetType(TQuotations), quotationId)
+            del.Commit(args)
+        End If
         Return result
     End Function
 
@@ -674,7 +676,7 @@ Public NotInheritable Class TQuotations
             command.ExecuteNonQuery("UPDATE [Quotations] SET [Description]=@i_Desc,[QuoteNumber]=@i_QuoteNumber,[Status]=@i_Status,[QuoteDate]=@i_QuoteDate,[ExpDate]=@i_ExpDate,[SH]=@i_SH,[Rate]=@i_Rate,[TermId]=@i_TermId,[AccountId]=@i_AccountId,[ContactId]=@i_ContactId,[BtAddress1]=@i_BtAddress1,[BtAddress2]=@i_BtAddress2,[BtCity]=@i_BtCity,[BtState]=@i_BtState,[BtZip]=@i_BtZip,[StAddress1]=@i_StAddress1,[StAddress2]=@i_StAddress2,[StCity]=@i_StCity,[StState]=@i_StState,[StZip]=@i_StZip,[LastEditDate]=@LastEditDate,[StCountry]=@i_StCountry,[BtCountry]=@i_BtCountry,[Note]=@i_Note" & customCountry & " WHERE [QuotationId]=@i_Id", CommandType.Text, result)
         End Using
 
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return result
     End Function
 

@@ -110,8 +110,7 @@ Public Structure TRelationshipTypes
 			                    ",[LastEditDate]=@LastEditDate" + _
 			                    " WHERE ID=@ID",CommandType.Text,retCode)
 		End Using
-        ' Registered for sync whatever retCode holds.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If retCode Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return retCode
     End Function
 
@@ -125,9 +124,11 @@ Public Structure TRelationshipTypes
             cmd.AddParameter("@id",ID)
 			cmd.ExecuteNonQuery("Delete from [RelationshipTypes] where ID=@id",retCode)
 		End Using
-        ' Committed only after the row delete has been issued.
-        res.Commit(args)
-        DataSyncHelper.RegisterDelete(Me)
+        ' Committed only after the row delete has succeeded.
+        If retCode Then
+            res.Commit(args)
+            DataSyncHelper.RegisterDelete(Me)
+        End If
         Return retCode
     End Function
 
@@ -164,7 +165,7 @@ Public Structure TRelationshipTypes
             cmd.ExecuteNonQuery("Insert Into [RelationshipTypes] (ID,SourceObjectTypeID,Name,Note,LastEditDate,CreationDate)" + _
 			                    " Values (@ID,@SourceObjectTypeID,@Name,@Note,@Date,@Date)",Function() item.Update(parentItem),retCode)
 		End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If retCode Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return retCode
     End Function
 

@@ -98,7 +98,7 @@ Public Structure TRelationships
 			                    ",[LastEditDate]=@LastEditDate" + _
 			                    " WHERE ID=@ID",CommandType.Text,retCode)
 		End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If retCode Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return retCode
     End Function
 
@@ -118,8 +118,7 @@ Public Structure TRelationships
             cmd.ExecuteNonQuery("Insert Into [Relationships] (ID,FromObjectID,FromRelTypeID,ToObjectID,ToRelTypeID,Note,LastEditDate,CreationDate)" + _
 			                    " Values (@ID,@FromObjectID,@FromRelTypeID,@ToObjectID,@ToRelTypeID,@Note,@Date,@Date)",CommandType.Text,retCode)
 		End Using
-        ' Registered for sync whatever retCode holds.
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If retCode Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return retCode
     End Function
 
@@ -132,8 +131,10 @@ Public Structure TRelationships
             cmd.AddParameter("@id", ID)
 			cmd.ExecuteNonQuery("Delete from [Relationships] where ID=@id",retCode)
 		End Using
-        res.Commit(args)
-        DataSyncHelper.RegisterDelete(Me)
+        If retCode Then
+            res.Commit(args)
+            DataSyncHelper.RegisterDelete(Me)
+        End If
         Return retCode
     End Function
 

@@ -151,7 +151,7 @@ Public Structure TSaleRegion
             cmd.ExecuteNonQuery("UPDATE [SaleRegions] SET [Name]=@Name,[Order]=@Order,[LastEditDate]=@LastEditDate, [Enabled]=@Enabled,Description=@description WHERE [SaleRegionID]=@ID", CommandType.Text, outcome)
 
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If outcome Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return outcome
     End Function
 
@@ -179,15 +179,15 @@ Public Structure TSaleRegion
             ' CreationDate and LastEditDate both take @now.
             cmd.ExecuteNonQuery("Insert Into [SaleRegions] (SaleRegionID,[Name],[Order],[Enabled],Description,CreationDate,LastEditDate) Values (@ID,@Name,@Order,@Enabled,@Description,@now,@now)", outcome)
         End Using
-        ' Registered for sync even when the insert failed, and SaleRegionID is not reset,
+        ' Registered for sync only when the insert succeeded. SaleRegionID is not reset,
         ' unlike the other records.
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If outcome Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return outcome
     End Function
 
     ''' <summary>
-    ''' A refused CheckAllowDelete returns False with the table untouched. Otherwise it deletes,
-    ''' commits the helper with args, then registers the delete for sync.
+    ''' A refused CheckAllowDelete returns False with the table untouched. Otherwise it deletes and,
+    ''' when that succeeds, commits the helper with args, then registers the delete for sync.
     ''' </summary>
     Public Shared Function Delete(ByVal id As Guid, ByVal args As DeleteArgs) As Boolean
 
@@ -200,8 +200,10 @@ Public Structure TSaleRegion
             cmd.AddParameter("@ID", id)
             cmd.ExecuteNonQuery("Delete From [SaleRegions] Where SaleRegionID=@ID", outcome)
         End Using
-        helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TSaleRegion), id)
+        If outcome Then
+            helper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TSaleRegion), id)
+        End If
         Return outcome
     End Function
 

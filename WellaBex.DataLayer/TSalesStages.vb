@@ -125,9 +125,10 @@ Public NotInheritable Class TSalesStages
             cmd.AddParameter("@i_SalesStageId", salesStageId)
             cmd.ExecuteNonQuery("DELETE FROM [SalesStages] WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, retCode)
         End Using
-        res.Commit(args)
-        ' Registered for sync whatever retCode holds.
-        DataSyncHelper.RegisterDelete(GetType(TSalesStages), salesStageId)
+        If retCode Then
+            res.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TSalesStages), salesStageId)
+        End If
         Return retCode
     End Function
 
@@ -224,8 +225,7 @@ Public NotInheritable Class TSalesStages
             cmd.ExecuteNonQuery("UPDATE [SalesStages] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Probability]=@i_Probability,[Enabled]=@i_Enabled,[IsLead]=@i_IsLead,[IsWon]=@i_IsWon,[IsLost]=@i_IsLost,[IsNoDecition]=@i_IsNoDecition,[LastEditDate]=@LastEditDate" & _
                                 " WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, nodeInsertId)
         End Using
-        ' Registered for sync whatever the result of the statement.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If nodeInsertId Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return nodeInsertId
 
     End Function

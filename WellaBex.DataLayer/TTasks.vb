@@ -343,7 +343,7 @@ Public NotInheritable Class TTasks
 
     ''' <summary>
     ''' Returns False without deleting when CheckAllowDelete refuses. Commit and the sync
-    ''' registration still run when no row was deleted.
+    ''' registration run when the DELETE succeeded, also when no row was deleted.
     ''' </summary>
     Public Shared Function Delete(ByVal taskId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim allowDel = DatabaseHelper.Instance.CheckAllowDelete(taskId)
@@ -355,8 +355,10 @@ Public NotInheritable Class TTasks
             cmd.AddParameter("@i_TaskId", taskId)
             cmd.ExecuteNonQuery("DELETE FROM [Tasks] WHERE [TaskId]=@i_TaskId", CommandType.Text, ret)
         End Using
-        allowDel.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TTasks), taskId)
+        If ret Then
+            allowDel.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TTasks), taskId)
+        End If
         Return ret
     End Function
 
@@ -1075,7 +1077,7 @@ Public NotInheritable Class TTasks
     ''' <summary>
     ''' Writes every field back, matched by TaskId. Optional columns follow the same Supported flags
     ''' as Insert. CreationDate and the source object fields are left unchanged. RegisterUpdate runs
-    ''' even when no row was updated.
+    ''' only when the UPDATE succeeded.
     ''' </summary>
     Public Function Update(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
         Dim ret = False
@@ -1141,7 +1143,7 @@ Public NotInheritable Class TTasks
                 " WHERE [TaskId] = @i_TaskId" _
                 , CommandType.Text, ret)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If ret Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return ret
     End Function
 

@@ -40,9 +40,11 @@ Public NotInheritable Class TTerms
             command.AddParameter("@i_TermId", termId)
             command.ExecuteNonQuery("DELETE FROM [Terms] WHERE [TermId]=@i_TermId", CommandType.Text, _result)
         End Using
-        _helper.Commit(args)
+        If _result Then
+            _helper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TTerms), termId)
+            DataSyncHelper.RegisterDelete(GetType(TTerms), termId)
+        End If
         Return _result
 
     End Function
@@ -95,7 +97,7 @@ Public NotInheritable Class TTerms
 
             command.ExecuteNonQuery("UPDATE [Terms] SET [Term]=@i_Term,[LastEditDate]=@LastEditDate WHERE [TermId]=@i_TermId", CommandType.Text, _result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If _result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return _result
 
     End Function

@@ -27,7 +27,7 @@ Public NotInheritable Class TUserDefinedFields
             command.AddParameter("@i_FieldId", fieldId)
             command.ExecuteNonQuery("DELETE FROM [UserDefinedFields] WHERE [UserDefinedFieldId]=@i_FieldId", CommandType.Text, _result)
         End Using
-        DataSyncHelper.RegisterDelete(GetType(TUserDefinedFields), fieldId)
+        If _result Then DataSyncHelper.RegisterDelete(GetType(TUserDefinedFields), fieldId)
         Return _result
     End Function
 
@@ -42,7 +42,7 @@ Public NotInheritable Class TUserDefinedFields
             command.AddTimestamp()
 
             command.ExecuteNonQuery("UPDATE [UserDefinedFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[LastEditDate]=@LastEditDate WHERE [UserDefinedFieldId] = @i_Id", CommandType.Text, _result)
-            DataSyncHelper.RegisterUpdate(GetType(TUserDefinedFields), UserDefinedFieldId, Me)
+            If _result Then DataSyncHelper.RegisterUpdate(GetType(TUserDefinedFields), UserDefinedFieldId, Me)
             Return _result
         End Using
 

@@ -24,7 +24,7 @@ Public NotInheritable Class TUserTeams
     End Property
     ''' <summary>
     ''' Returns False without running the delete when CheckAllowDelete refuses. Commit runs after
-    ''' the delete statement, and RegisterDelete is called whatever success holds.
+    ''' a successful delete statement, and RegisterDelete follows it.
     ''' </summary>
     Public Shared Function Delete(ByVal userTeamId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim result As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(userTeamId)
@@ -35,10 +35,10 @@ Public NotInheritable Class TUserTeams
         Using cmdHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmdHelper.AddParameter("@i_UserTeamId", userTeamId)
             cmdHelper.ExecuteNonQuery("DELETE FROM [UserTeams] WHERE [UserTeamId]=@i_UserTeamId",System.Data.CommandType.Text, success)
-            result.Commit(args)
+            If success Then result.Commit(args)
         End Using
 
-        DataSyncHelper.RegisterDelete(GetType(TUserTeams), userTeamId)
+        If success Then DataSyncHelper.RegisterDelete(GetType(TUserTeams), userTeamId)
         Return success
     End Function
     Public Function Insert(ByVal parentItem As WellaBex.CommonData.IHasAuditInfo) As Boolean
@@ -92,7 +92,7 @@ Public NotInheritable Class TUserTeams
             cmdHelper.AddTimestamp()
             cmdHelper.ExecuteNonQuery("UPDATE [UserTeams] SET [UserTeam]=@i_UserTeam,[LastEditDate]=@LastEditDate WHERE [UserTeamId]=@i_UserTeamId",System.Data.CommandType.Text, success)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If success Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return success
     End Function
     

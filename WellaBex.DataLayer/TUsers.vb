@@ -226,8 +226,10 @@ Public NotInheritable Class TUsers
             command.AddParameter("@d", Date.UtcNow.AddHours(-24))
             command.ExecuteNonQuery("DELETE FROM [Users] WHERE [UserId]=@i_UserId And CreationDate>@d", CommandType.Text, _result)
         End Using
-        _helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TUsers), userId)
+        If _result Then
+            _helper.Commit(args)
+            DataSyncHelper.RegisterDelete(GetType(TUsers), userId)
+        End If
         Return _result
     End Function
 
@@ -276,7 +278,7 @@ Public NotInheritable Class TUsers
 
             command.ExecuteNonQuery("INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastName],[Title],[Profile],[Phone],[Mobile],[Email],[ReportsTo],[IsAdmin],[UserTeamId],[IsAutoSubscribe],[IsSales],[LastEditDate],[CreationDate]" & extraName & ") VALUES (@i_Id,@i_UserName,@i_Password,@i_FirstName,@i_LastName,@i_Title,@i_Profile,@i_Phone,@i_Mobile,@i_Email,@i_ReportsTo,@i_IsAdmin,@i_UserTeamId,@i_IsAutoSubscribe,@i_IsSales,@LastEdit,@Creation" & extraValue & " )", Function() Update(parentItem), _result)
         End Using
-        DataSyncHelper.RegisterInsert(Me, parentItem)
+        If _result Then DataSyncHelper.RegisterInsert(Me, parentItem)
         Return _result
     End Function
 
@@ -374,7 +376,7 @@ Public NotInheritable Class TUsers
 
             command.ExecuteNonQuery("UPDATE [Users] SET [UserName]=@i_UserName,[Password]=@i_Password,[FirstName]=@i_FirstName,[LastName]=@i_LastName,[Title]=@i_Title,[Profile]=@i_Profile,[Phone]=@i_Phone,[Mobile]=@i_Mobile,[Email]=@i_Email,[ReportsTo]=@i_ReportsTo,[IsAdmin]=@i_IsAdmin,[UserTeamId]=@i_UserTeamId,[IsAutoSubscribe]=@i_IsAutoSubscribe,[IsSales]=@i_IsSales,[LastEditDate]=@LastEditDate" & extra & " WHERE [UserId] = @i_Id", CommandType.Text, _result)
         End Using
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If _result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return _result
     End Function
 

@@ -66,10 +66,12 @@ Public NotInheritable Class TOpportunityOptionData
             Command.ExecuteNonQuery("DELETE FROM [OpportunityOptionData] WHERE [OpportunityOptionDataId]=@i_OptionDataId", CommandType.Text, Result)
         End Using
 
-        ' Commit and sync registration run once the delete was allowed, whatever Result reports.
-        deleteHelper.Commit(args)
+        ' Commit and sync registration run once the delete was allowed and Result reports success.
+        If Result Then
+            deleteHelper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityOptionData), OptionDataId)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityOptionData), OptionDataId)
+        End If
         Return Result
     End Function
 
@@ -150,8 +152,7 @@ Public NotInheritable Class TOpportunityOptionData
             Command.ExecuteNonQuery("UPDATE [OpportunityOptionData] SET [OpportunityOptionFieldId] = @i_OptionFieldId,[Data] = @i_Data,[OpportunityId] = @i_OpportunityId,[LastEditDate]=@LastEditDate WHERE [OpportunityOptionDataId] = @i_OptionDataId", CommandType.Text, Result)
         End Using
 
-        ' The update is registered for sync whether or not Result is True.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If Result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return Result
     End Function
@@ -269,10 +270,12 @@ Public NotInheritable Class TOpportunityOptionFields
             Command.ExecuteNonQuery("DELETE FROM [OpportunityOptionFields] WHERE [OpportunityOptionFieldId]=@i_OptionFieldId", CommandType.Text, Result)
         End Using
 
-        ' Commit and sync registration run once the delete was allowed, whatever Result reports.
-        deleteHelper.Commit(args)
+        ' Commit and sync registration run once the delete was allowed and Result reports success.
+        If Result Then
+            deleteHelper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityOptionFields), optionFieldId)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityOptionFields), optionFieldId)
+        End If
         Return Result
     End Function
 
@@ -357,8 +360,7 @@ Public NotInheritable Class TOpportunityOptionFields
             Command.ExecuteNonQuery("UPDATE [OpportunityOptionFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [OpportunityOptionFieldId] = @i_Id", CommandType.Text, Result)
         End Using
 
-        ' The update is registered for sync whether or not Result is True.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If Result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
         Return Result
     End Function
@@ -442,10 +444,12 @@ Public NotInheritable Class TOpportunityTabs
             Command.ExecuteNonQuery("DELETE FROM [OpportunityTabs] WHERE [TabId]=@i_TabId", CommandType.Text, Result)
         End Using
 
-        ' Commit and sync registration run once the delete was allowed, whatever Result reports.
-        deleteHelper.Commit(args)
+        ' Commit and sync registration run once the delete was allowed and Result reports success.
+        If Result Then
+            deleteHelper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityTabs), tabId)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityTabs), tabId)
+        End If
         Return Result
     End Function
 
@@ -514,7 +518,7 @@ Public NotInheritable Class TOpportunityTabs
             Command.ExecuteNonQuery("UPDATE [OpportunityTabs] SET [Column1]=@i_Column1,[Column2]=@i_Column2,[Column3]=@i_Column3,[Name]=@i_Name,[LastEditDate]=@LastEditDate WHERE [TabId] = @i_Id", CommandType.Text, Result)
         End Using
 
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If Result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return Result
     End Function
 
@@ -608,10 +612,12 @@ Public NotInheritable Class TOpportunityTabsData
             Command.ExecuteNonQuery("DELETE FROM [OpportunityTabsData] WHERE [TabDataId]=@i_DataId", CommandType.Text, Result)
         End Using
 
-        ' Commit and sync registration run once the delete was allowed, whatever Result reports.
-        deleteHelper.Commit(args)
+        ' Commit and sync registration run once the delete was allowed and Result reports success.
+        If Result Then
+            deleteHelper.Commit(args)
 
-        DataSyncHelper.RegisterDelete(GetType(TOpportunityTabsData), dataId)
+            DataSyncHelper.RegisterDelete(GetType(TOpportunityTabsData), dataId)
+        End If
         Return Result
     End Function
 
@@ -690,8 +696,7 @@ Public NotInheritable Class TOpportunityTabsData
             Command.ExecuteNonQuery("UPDATE [OpportunityTabsData] SET [TabId] = @i_TabId,[ObjectId] = @i_ObjectId,[Data1] = @i_Data1,[Data2] = @i_Data2,[Data3] = @i_Data3,[LastEditDate]=@LastEditDate WHERE [TabDataId] = @i_DataId", CommandType.Text, Result)
         End Using
 
-        ' The update is registered for sync whether or not Result is True.
-        DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If Result Then DataSyncHelper.RegisterUpdate(Me, parentItem)
         Return Result
     End Function
 
