@@ -45,4 +45,34 @@ Partial Public Class DataFormTests
 
         Assert.Contains(parent, groups)
     End Sub
+
+    ''' <summary>A stored group moved under another parent by setting only ParentGroupId keeps its new parent once saved.</summary>
+    <Fact>
+    Public Sub ManageItems_GroupMovedToAnotherParent_IsStored()
+        Dim groups As ItemGroups = ItemGroups.GetItemGroups()
+        Dim first As ItemGroup = groups.AddNew()
+        first.Group = "Tools"
+        Dim second As ItemGroup = groups.AddNew()
+        second.Group = "Parts"
+        Dim child As ItemGroup = groups.AddNew()
+        child.Group = "Bolts"
+        child.ParentGroupId = first.ItemGroupId
+        groups.SaveObject()
+
+        Dim fetched As ItemGroups = ItemGroups.GetItemGroups()
+        fetched.GetItem(child.ItemGroupId).ParentGroupId = second.ItemGroupId
+        fetched.SaveObject()
+
+        Assert.Equal(second.ItemGroupId, ItemGroups.GetItemGroups().GetItem(child.ItemGroupId).ParentGroupId)
+    End Sub
+
+    ''' <summary>Add Group's AddNew on the groups list that the grid shows tells the list's listeners of one added row.</summary>
+    <Fact>
+    Public Sub ManageItems_AddNewGroup_RaisesOneItemAdded()
+        Dim groups As ItemGroups = ItemGroups.GetItemGroups()
+        Dim added As Integer = 0
+        AddHandler groups.ListChanged, Sub(sender, e) If e.ListChangedType = System.ComponentModel.ListChangedType.ItemAdded Then added += 1
+        groups.AddNew()
+        Assert.Equal(1, added)
+    End Sub
 End Class
