@@ -27,6 +27,15 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub ContactTypes1_RemovesACharacteristicThroughTheCollection()
+        ' Contact Types #1 as the characteristic collection that BusinessCache hands out.
+        Dim list As ICharacteristicCollection = ContactTypes.GetContactTypes()
+        Dim name As String = "Type " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        list.Remove(list.AddNew(name))
+        Assert.DoesNotContain(name, list.Select(Function(c) c.Name).ToList())
+    End Sub
+
+    <Fact>
     Public Sub ContactType2_IsReadBackOne()
         ' Contact Types #2's Edit and Cancel read a saved type by its id.
         Dim product As ContactProduct = ContactProduct.NewContactProduct(False)
@@ -34,6 +43,17 @@ Public Class CustomizeTests
         product.Save()
 
         Assert.Equal("Partner", ContactProduct.GetContactProduct(product.ContactProductId).Name)
+    End Sub
+
+    <Fact>
+    Public Sub NewProduct_IsNotValidUntilItHasAName()
+        ' Products' New: a product is made before its name is typed in.
+        Dim product As Product = Product.NewProduct()
+        Assert.False(product.IsValid)
+        Assert.Equal("Name", Assert.Single(product.BrokenRulesCollection).Property)
+
+        product.Name = "Consulting"
+        Assert.True(product.IsValid)
     End Sub
 
     <Fact>
@@ -46,6 +66,24 @@ Public Class CustomizeTests
 
         Dim stored As User = Users.GetUsers().Single(Function(u) u.UserName = name)
         Assert.Equal("s3cret", stored.Password)
+    End Sub
+
+    <Fact>
+    Public Sub User_ModulesDenied_StayDeniedWhenReadAgain()
+        ' The Users page lists each user's module flags (AllowLeads, AllowCampaigns, ...).
+        Dim user As User = Users.GetUsers().CreateNew()
+        user.UserName = "rep" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        user.Password = "s3cret"
+        user.SaveObject()
+
+        user.AllowLeads = False
+        user.AllowCampaigns = False
+        user.SaveObject()
+
+        Dim stored As User = User.GetUser(user.UserId)
+        Assert.False(stored.AllowLeads)
+        Assert.False(stored.AllowCampaigns)
+        Assert.True(stored.AllowSales)
     End Sub
 
     <Fact>
