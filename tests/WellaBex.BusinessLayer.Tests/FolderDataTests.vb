@@ -44,6 +44,27 @@ Public Class ActivityDataTests
             Assert.Equal(3, mailRow.PriorityId)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TaskCustomValue_IsWrittenToTheTasksCache()
+        Dim task As Task = SaveNewTask("Visit " & Guid.NewGuid().ToString("N").Substring(0, 8), TActivityType.ActivityTypeMeetingID, "")
+        Dim key As New ObjectDetailDataKey(Guid.NewGuid(), CommonData.ObjectTypeID.TaskID, "Room " & Guid.NewGuid().ToString("N").Substring(0, 6))
+        Dim value As ObjectDetailData = GlobalCache.Instance.EnsureObjectDetailData(task.TaskId, key)
+        value.Data = "B12"
+        value.SaveObject()
+        GlobalCache.ClearCache()
+        TaskSnapshotHelper.Recreate(New ObjectTypeMask With {.Tasks = True})
+
+        ' The refresh a task's save starts for that task alone (BatchAccumulator).
+        Using helper As New TaskSnapshotHelper
+            helper.DoWork(New Guid() {task.TaskId})
+        End Using
+
+        Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
+            cmd.AddParameter("@id", task.TaskId)
+            Assert.Equal("B12", Convert.ToString(cmd.ExecuteScalar("SELECT [" & TaskSnapshotHelper.TransformFieldName(key.FieldID, False) & "] FROM [Tasks_Ext] WHERE [Ext_TaskID] = @id")))
+        End Using
+    End Sub
 End Class
 
 ''' <summary>
