@@ -124,6 +124,54 @@ Public Class ActivitiesCommandTests
         Assert.Equal("0a1b2c3d4e5f60718293a4b5c6d7e8f9", sent.Parameters("@OwnerId"))
         Assert.Equal(Date.Today, sent.Parameters("@Start"))
     End Sub
+
+    <Fact>
+    Public Sub SelectAllByContacts_SortedForAnAccount_PutsTheOrderByAfterTheCondition()
+        Dim filtered As Boolean
+
+        TActivities.SelectAllByContacts(Nothing, Nothing, Guid.NewGuid(), True, filtered)
+
+        Dim sent = Assert.Single(TestDatabase.Sent)
+        Assert.EndsWith(" WHERE Contacts.accountID=@i_AccountId ORDER BY Activities.CompletedDate", sent.Sql)
+    End Sub
+
+    <Fact>
+    Public Sub SelectByCase_SendsTheFilledSelectFilteredOnTheActivityCase()
+        Dim caseId As Guid = Guid.NewGuid()
+
+        Using TActivities.SelectByCase(caseId)
+        End Using
+
+        Dim sent = Assert.Single(TestDatabase.Sent)
+        Assert.DoesNotContain("%CONTACTJOIN%", sent.Sql)
+        Assert.DoesNotContain("%OTHER_SELECT%", sent.Sql)
+        Assert.EndsWith(" WHERE Activities.CaseID=@ID", sent.Sql)
+        Assert.Equal(caseId, sent.Parameters("@ID"))
+    End Sub
+End Class
+
+''' <summary>
+''' Account types: the order that Insert stores is the one a later Update of the same object writes.
+''' </summary>
+Public Class AccountTypeCommandTests
+
+    Public Sub New()
+        TestDatabase.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub Update_AfterInsert_KeepsTheOrderTheInsertStored()
+        Dim accountType As New TAccountTypes With {.Name = "Partner"}
+        Assert.True(accountType.Insert(Nothing))
+
+        accountType.Name = "Partners"
+        Assert.True(accountType.Update(Nothing))
+
+        Dim insert = TestDatabase.Sent.Single(Function(c) c.Sql.StartsWith("INSERT"))
+        Dim update = TestDatabase.Sent.Single(Function(c) c.Sql.StartsWith("UPDATE"))
+        Assert.Equal(1, insert.Parameters("@i_Order"))
+        Assert.Equal(1, update.Parameters("@i_Order"))
+    End Sub
 End Class
 
 ''' <summary>
@@ -199,5 +247,170 @@ Public Class ObjectDetailDataNotesTests
         Assert.StartsWith("Select ObjectDetailDataId, Notes From ObjectDetailData Where not Notes is null and ", sent.Sql)
         Assert.Contains(id.ToString(), sent.Sql, StringComparison.OrdinalIgnoreCase)
         Assert.DoesNotContain(" WHERE 1", sent.Sql)
+    End Sub
+End Class
+
+''' <summary>
+''' An opportunity tab changed in Tools > Customize: the update is reported for upload.
+''' </summary>
+Public Class OpportunityTabsCommandTests
+
+    Public Sub New()
+        TestDatabase.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub Update_ReportsTheChangeForUpload()
+        Dim id As Guid = Guid.NewGuid()
+        Dim tab As New TOpportunityTabs With {.TabId = id, .Name = "Deal"}
+
+        Assert.True(tab.Update(Nothing))
+
+        Assert.StartsWith("UPDATE [OpportunityTabs] SET", Assert.Single(TestDatabase.Sent).Sql)
+        Assert.Equal({"Update OpportunityTabs " & id.ToString()}, TestDatabase.Registered)
+    End Sub
+End Class
+
+''' <summary>
+''' The opportunity count of a user who may see some contacts and some accounts.
+''' </summary>
+Public Class OpportunityRestrictionsCommandTests
+
+    Public Sub New()
+        TestDatabase.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub Count_ForAUserWithContactAndAccountLists_MatchesEitherList()
+        Dim contact As Guid = Guid.NewGuid()
+        Dim account As Guid = Guid.NewGuid()
+        GCF.ServiceMap.RegisterService(Of IPermissionRestrictionsFactory)(New ListedRestrictions(contact, account), True)
+        GCF.ServiceMap.RegisterService(Of CommonData.CacheControl.IGlobalCache)(New UserCache(), True)
+
+        TOpportunities.CountAllOpportunities(#1/1/2024#, #1/1/2025#)
+
+        Dim sql As String = Assert.Single(TestDatabase.Sent).Sql
+        Assert.EndsWith("(((Opportunities.AccountId='" & account.ToString() & "'))) OR (((Opportunities.ContactId='" & contact.ToString() & "'))))", sql)
+    End Sub
+
+    Private NotInheritable Class ListedRestrictions
+        Implements IPermissionRestrictionsFactory
+
+        Private ReadOnly contact As Guid
+        Private ReadOnly account As Guid
+
+        Public Sub New(ByVal contact As Guid, ByVal account As Guid)
+            Me.contact = contact
+            Me.account = account
+        End Sub
+
+        Public Function GetForAccounts(userId As Guid) As IPermissionRestrictions Implements IPermissionRestrictionsFactory.GetForAccounts
+            Return New Listed(account)
+        End Function
+
+        Public Function GetForContacts(userId As Guid) As IPermissionRestrictions Implements IPermissionRestrictionsFactory.GetForContacts
+            Return New Listed(contact)
+        End Function
+
+        Public Function GetAccountableUsers(userId As Guid) As IPermissionRestrictions Implements IPermissionRestrictionsFactory.GetAccountableUsers
+            Throw New NotSupportedException()
+        End Function
+    End Class
+
+    Private NotInheritable Class Listed
+        Implements IPermissionRestrictions
+
+        Private ReadOnly ids As HashSet(Of Guid)
+
+        Public Sub New(ByVal id As Guid)
+            ids = New HashSet(Of Guid) From {id}
+        End Sub
+
+        Public ReadOnly Property PermissionRestricted As PermissionRestricted Implements IPermissionRestrictions.PermissionRestricted
+            Get
+                Return PermissionRestricted.Some
+            End Get
+        End Property
+
+        Public Function Contains(id As Guid) As Boolean Implements IPermissionRestrictions.Contains
+            Return ids.Contains(id)
+        End Function
+
+        Public Function GetIds() As HashSet(Of Guid) Implements IPermissionRestrictions.GetIds
+            Return ids
+        End Function
+    End Class
+
+    Private NotInheritable Class UserCache
+        Implements CommonData.CacheControl.IGlobalCache
+
+        Public ReadOnly Property CurrentUserId As Guid Implements CommonData.CacheControl.IGlobalCache.CurrentUserId
+            Get
+                Return New Guid("11111111-2222-3333-4444-555555555555")
+            End Get
+        End Property
+
+        Public ReadOnly Property ConnectionString As String Implements CommonData.CacheControl.IGlobalCache.ConnectionString
+            Get
+                Return "Data Source=test"
+            End Get
+        End Property
+
+        Public ReadOnly Property CurrentApplicationId As Guid? Implements CommonData.CacheControl.IGlobalCache.CurrentApplicationId
+            Get
+                Return Nothing
+            End Get
+        End Property
+
+        Public Function InvalidateCacheLock() As IDisposable Implements CommonData.CacheControl.IGlobalCache.InvalidateCacheLock
+            Throw New NotSupportedException()
+        End Function
+    End Class
+End Class
+
+''' <summary>
+''' Deleting a named object: the deletion reported for upload names the NamedObjects table.
+''' </summary>
+Public Class NamedObjectDeleteTests
+
+    Public Sub New()
+        TestDatabase.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub Delete_ReportsTheDeletionForNamedObjects()
+        Dim id As Guid = Guid.NewGuid()
+        DatabaseHelper.Instance.AuthorizeDelete(id, "test")
+
+        Assert.True(TNamedObjects.Delete(id, New DeleteArgs()))
+
+        Assert.Contains("Delete NamedObjects " & id.ToString(), TestDatabase.Registered)
+        Assert.DoesNotContain("Delete Items " & id.ToString(), TestDatabase.Registered)
+    End Sub
+End Class
+
+''' <summary>
+''' Reading an ObjectFeatures row.
+''' </summary>
+Public Class ObjectFeatureFetchTests
+
+    <Fact>
+    Public Sub Fetch_ReadsTheRowOfTheObjectFeaturesTable()
+        Dim table As New System.Data.DataTable()
+        For Each name In {"ObjectFeatureID", "ObjectID", "ObjectParamID", "FeatureID", "FeatureParamID"}
+            table.Columns.Add(name, GetType(Guid))
+        Next
+        Dim ids As Guid() = {Guid.NewGuid(), Guid.NewGuid(), Guid.NewGuid(), Guid.NewGuid(), Guid.NewGuid()}
+        table.Rows.Add(ids(0), ids(1), ids(2), ids(3), ids(4))
+
+        Dim feature As New TObjectFeature()
+        Using reader = table.CreateDataReader()
+            Assert.True(reader.Read())
+            feature.Fetch(reader)
+        End Using
+
+        Assert.Equal(ids(0), feature.ID)
+        Assert.Equal(ids(1), feature.ObjectID)
+        Assert.Equal(ids(3), feature.FeatureID)
     End Sub
 End Class
