@@ -99,4 +99,14 @@ Public Class SyncAdapterCommandsTests
             End If
         Next
     End Sub
+
+    <Theory>
+    <MemberData(NameOf(Adapters))>
+    Public Sub IncrementalUpdatesSelectTheColumnsThatIncrementalInsertsSelect(adapterName As String)
+        Dim adapter = Create(adapterName)
+        If adapter.SelectIncrementalUpdatesCommand Is Nothing Then Return
+        ' An edited row comes down with every column a new row comes down with.
+        Dim selected = Function(cmd As IDbCommand) Regex.Match(cmd.CommandText, "^\s*SELECT (.*?) FROM ", RegexOptions.Singleline Or RegexOptions.IgnoreCase).Groups(1).Value
+        Assert.Equal(selected(adapter.SelectIncrementalInsertsCommand), selected(adapter.SelectIncrementalUpdatesCommand))
+    End Sub
 End Class
