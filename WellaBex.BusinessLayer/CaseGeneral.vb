@@ -207,6 +207,7 @@ Public NotInheritable Class CaseGeneral
         Set(ByVal Value As Guid)
             If _innerObj.AssignedUserID <> Value Then
                 _innerObj.AssignedUserID = Value
+                _assignedUserInfo = Nothing
                 PropertyHasChanged("AssignedUserID")
                 ' AssignedUserName is derived from this id, so bindings are told that it may have
                 ' changed as well.
