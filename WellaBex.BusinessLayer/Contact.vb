@@ -1733,9 +1733,10 @@ Partial Public NotInheritable Class Contact
 
     Public Overrides Function GetDetails() As IEnumerable(Of WellaBex.IBusinessDetailData)
         Try
-            ' Any failure while reading details is swallowed, and Nothing is returned.
+            ' A failure while reading details is passed on to the caller.
             Return DetailDatas.Cast(Of WellaBex.IBusinessDetailData)()
         Catch ex As Exception
+            Throw
         End Try
         Return Nothing
     End Function
