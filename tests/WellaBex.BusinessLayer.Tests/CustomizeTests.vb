@@ -46,6 +46,18 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub ContactTab_KeepsItsColumnsFieldIdsWhenReadAgain()
+        ' The Contact Tabs page saves a tab with the columns its dialog made (CreateCustomTabForm), each with a field id.
+        Dim fieldId As Guid = Guid.NewGuid()
+        Dim tab As ContactTab = ContactTab.NewContactTab()
+        tab.Name = "Tab " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        tab.Columns = New List(Of Col) From {New Col(fieldId, 1, "Shoe size")}
+        tab.Save()
+
+        Assert.Equal(fieldId, Assert.Single(ContactTab.GetContactTab(tab.TabId).Columns).FieldID)
+    End Sub
+
+    <Fact>
     Public Sub NewProduct_IsNotValidUntilItHasAName()
         ' Products' New: a product is made before its name is typed in.
         Dim product As Product = Product.NewProduct()
