@@ -153,6 +153,26 @@ Public Class CaseDataTests
         DirectCast(folderList, IAppendableCollection).RemoveItem(item)
         Assert.Null(CaseGeneral.GetCase(item.CaseID))
     End Sub
+
+    <Fact>
+    Public Sub ReassignedCase_ShowsTheNewAssignedUser()
+        Dim agents As New List(Of User)
+        For Each firstName As String In {"Ames", "Brook"}
+            Dim user As User = Users.GetUsers().CreateNew()
+            user.UserName = "agent" & Guid.NewGuid().ToString("N").Substring(0, 6)
+            user.Password = "pw"
+            user.FirstName = firstName
+            user.SaveObject()
+            agents.Add(user)
+        Next
+        GlobalCache.ClearCache()
+
+        Dim item As CaseGeneral = CaseGeneral.NewCase()
+        item.AssignedUserID = agents(0).UserId
+        Assert.Equal("Ames", item.AssignedUserName)
+        item.AssignedUserID = agents(1).UserId
+        Assert.Equal("Brook", item.AssignedUserName)
+    End Sub
 End Class
 
 ''' <summary>
