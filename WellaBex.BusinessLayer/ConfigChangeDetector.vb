@@ -195,7 +195,7 @@ Public Class ConfigChangeDetector
                 configChanged = True
             End If
         Else
-            'SYSADMIN-492 if never check we're requesting contacts, let's force contact sp
+            'if never check we're requesting contacts, let's force contact sp
             configChanged = True
         End If
 
@@ -207,7 +207,7 @@ Public Class ConfigChangeDetector
                 configChanged = True
             End If
         Else
-            'SYSADMIN-492 if never check we're requesting contacts, let's force contact sp
+            'if never check we're requesting contacts, let's force contact sp
             configChanged = True
         End If
 
