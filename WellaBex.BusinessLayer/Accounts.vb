@@ -184,9 +184,9 @@ Partial Public Class Accounts
 
   End Function
 
-  Friend Shared Function GetAccounts(ByVal dr As SafeExclusiveDataReader, ByVal userAccountList As HashSet(Of Guid), ByVal exttFields As DatabaseFieldInfo()) As Accounts
+  Friend Shared Function GetAccounts(ByVal dr As SafeExclusiveDataReader, ByVal userAccountList As HashSet(Of Guid), ByVal extFields As DatabaseFieldInfo()) As Accounts
 
-    Return New Accounts(dr, userAccountList, exttFields)
+    Return New Accounts(dr, userAccountList, extFields)
 
   End Function
 

@@ -207,11 +207,11 @@ Public Class AccountsSnapshotHelper
     ''' Both lists are cleared and then filled in step, so sourceFields(i) always matches
     ''' allFields(i). Adding to only one of them breaks that pairing.
     ''' </summary>
-    Private Shared Sub PrepareFieldsLogic(ByVal sourceFields As List(Of IFieldInfo), ByVal allFields As List(Of DatabaseFieldInfo), ByVal useMultiTyps As Boolean)
+    Private Shared Sub PrepareFieldsLogic(ByVal sourceFields As List(Of IFieldInfo), ByVal allFields As List(Of DatabaseFieldInfo), ByVal useMultiTypes As Boolean)
         sourceFields.Clear()
         allFields.Clear()
 
-        If useMultiTyps Then
+        If useMultiTypes Then
             ' The two multivalue fields come first, and their captions use the user-defined
             ' names for account types and products.
             allFields.Add(New DatabaseFieldInfo() With {.Id = PROPID_MULTITYPE_TYPES, .Name = GetFieldName(PROPID_MULTITYPE_TYPES), _

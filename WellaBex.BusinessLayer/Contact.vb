@@ -252,7 +252,7 @@ Partial Public NotInheritable Class Contact
             Dim ld As New Dictionary(Of Guid, MapMarker)()
             Dim ll As New List(Of MapMarker)
             Dim toGeocode As New List(Of GeocodingRequest)
-            Dim starttAddress As String = Nothing
+            Dim startAddress As String = Nothing
             ' Lead points are added to toGeocode first and in their own order.
             ' UpdateGeocodingResults maps a result with an empty ObjectId back to leadPoints(i) by
             ' that index, so nothing may be inserted before them.
@@ -264,7 +264,7 @@ Partial Public NotInheritable Class Contact
                 ' A directions link needs a single start point, so it is only added when exactly
                 ' one lead point is given.
                 If leadPoints.Length = 1 Then
-                    starttAddress = leadPoints(0).address
+                    startAddress = leadPoints(0).address
                 End If
             End If
             For Each contact In source
@@ -277,9 +277,9 @@ Partial Public NotInheritable Class Contact
                     Dim name = HttpUtility.HtmlEncode(contact.ContactName.ToString)
                     marker = New MapMarker() With {.name = name, .address = addressString}
 
-                    If Not String.IsNullOrEmpty(starttAddress) Then
+                    If Not String.IsNullOrEmpty(startAddress) Then
                         marker.name &= String.Format("<br><a target=_blank href=http://maps.google.com/maps?saddr={0}&daddr={1}>Get Directions</a>", _
-                            HttpUtility.UrlEncode(starttAddress), HttpUtility.UrlEncode(addressString))
+                            HttpUtility.UrlEncode(startAddress), HttpUtility.UrlEncode(addressString))
                     End If
                     ll.Add(marker)
                     ' Keyed by ContactId. If the same contact appears twice, both markers go into

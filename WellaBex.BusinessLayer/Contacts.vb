@@ -490,8 +490,8 @@ Imports WellaBex.CommonData.UserFields
 
          If bIsMine Then
             If Not accountID Is Nothing Then
-               Dim skipConact As Boolean = (dr.GetGuid("AccountID") <> accountID)
-               If skipConact Then bIsMine = False
+               Dim skipContact As Boolean = (dr.GetGuid("AccountID") <> accountID)
+               If skipContact Then bIsMine = False
 
             End If
             If bIsMine Then
