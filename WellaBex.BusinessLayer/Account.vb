@@ -1992,11 +1992,11 @@ Partial Public Class Account
         Dim userViewAccounts = DatabaseHelper.GetUserAccountIdList(ConnectionManager.UserId)
         Dim extFields = Accounts.GetAccountExtFieldNames()
         Using dr = New SafeExclusiveDataReader(TAccounts.SelectChildAccounts(accountId))
-            Dim ae = Accounts.GetAccounts(dr, userViewAccounts, extFields)
+            Dim subAccounts = Accounts.GetAccounts(dr, userViewAccounts, extFields)
             ' The shared fetch has no Account instance, so IdWrapper carries the parent id as
             ' an IHasId.
-            ae.ParentObject = New Account.IdWrapper() With {.ParentId = accountId}
-            Return ae
+            subAccounts.ParentObject = New Account.IdWrapper() With {.ParentId = accountId}
+            Return subAccounts
         End Using
     End Function
 

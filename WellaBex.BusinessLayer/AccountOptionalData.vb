@@ -323,30 +323,30 @@ Public Class AccountOptionDatas
             Next
         Else
             ' Field ids that already have a data item.
-            Dim InBoth = New HashSet(Of Guid)(From x In Me Select x.AccountOptionFieldId)
-            Dim NotInList As New List(Of AccountOptionData)
+            Dim existingFieldIds = New HashSet(Of Guid)(From x In Me Select x.AccountOptionFieldId)
+            Dim missingItems As New List(Of AccountOptionData)
             For i As Integer = 0 To l.Count - 1
                 Dim o As AccountOptionField = l.Item(i)
-                If Not InBoth.Contains(o.AccountOptionFieldId) Then
-                    NotInList.Add(New AccountOptionData(o))
+                If Not existingFieldIds.Contains(o.AccountOptionFieldId) Then
+                    missingItems.Add(New AccountOptionData(o))
                 End If
             Next
             ' Inserts the missing items by name, ignoring case. The result stays sorted only when
             ' the existing items and the list are both already sorted by name. For example, with
             ' "Age" and "Zip" present and "City" missing, "City" goes before "Zip".
-            Dim i2 As Integer = 0
-            Dim i3 As Integer = 0
-            While i2 < Count AndAlso i3 < NotInList.Count
-                If String.Compare(Me(i2).FieldName, NotInList(i3).FieldName, True) > 0 Then
-                    Insert(i2, NotInList(i3))
-                    i3 += 1
+            Dim existingIndex As Integer = 0
+            Dim missingIndex As Integer = 0
+            While existingIndex < Count AndAlso missingIndex < missingItems.Count
+                If String.Compare(Me(existingIndex).FieldName, missingItems(missingIndex).FieldName, True) > 0 Then
+                    Insert(existingIndex, missingItems(missingIndex))
+                    missingIndex += 1
                 Else
-                    i2 += 1
+                    existingIndex += 1
                 End If
             End While
-            While i3 < NotInList.Count
-                Add(NotInList(i3))
-                i3 += 1
+            While missingIndex < missingItems.Count
+                Add(missingItems(missingIndex))
+                missingIndex += 1
             End While
 
 

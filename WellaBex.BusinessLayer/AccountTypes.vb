@@ -102,11 +102,11 @@ Public Class AccountTypes
     ''' </summary>
     Public Function GetSortedAccountTypes(ByVal propertyName As String, ByVal direction As System.ComponentModel.ListSortDirection) As AccountTypes
 
-        Dim biding As New SortedBindingList(Of AccountType)(Me)
+        Dim sortedList As New SortedBindingList(Of AccountType)(Me)
 
-        biding.ApplySort(propertyName, direction)
+        sortedList.ApplySort(propertyName, direction)
 
-        Return New AccountTypes(biding)
+        Return New AccountTypes(sortedList)
 
     End Function
 

@@ -98,12 +98,12 @@ Public Class ActionPlanTypeActivities
 
     Public Function GetSortedActionPlanTypeActivities(ByVal propertyName As String, ByVal direction As System.ComponentModel.ListSortDirection) As ActionPlanTypeActivities
 
-        Dim biding As New SortedBindingList(Of ActionPlanTypeActivity)(Me)
+        Dim sortedList As New SortedBindingList(Of ActionPlanTypeActivity)(Me)
 
-        biding.ApplySort(propertyName, direction)
+        sortedList.ApplySort(propertyName, direction)
 
         ' Returns a new child collection in sorted order; this collection keeps its own order.
-        Return New ActionPlanTypeActivities(biding)
+        Return New ActionPlanTypeActivities(sortedList)
 
     End Function
 

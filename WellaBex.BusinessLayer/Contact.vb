@@ -422,11 +422,11 @@ Partial Public NotInheritable Class Contact
             If leadOpMarker IsNot Nothing AndAlso maxDistanceKm > 0 Then
                 'sort by distance and select first maxItems objects 
                 Dim distanceToLeadOpportunity As New Dictionary(Of MapMarker, Double)
-                Dim l1 As Double = leadOpMarker.location(0)
-                Dim l2 As Double = leadOpMarker.location(1)
+                Dim leadLat As Double = leadOpMarker.location(0)
+                Dim leadLong As Double = leadOpMarker.location(1)
                 For Each item In ld.Values
                     If item.location IsNot Nothing Then
-                        distanceToLeadOpportunity.Add(item, GetDistanceBetweenPoints(l1, l2, item.location(0), item.location(1)))
+                        distanceToLeadOpportunity.Add(item, GetDistanceBetweenPoints(leadLat, leadLong, item.location(0), item.location(1)))
                     Else
                         ' While filtering, a contact without a location cannot be measured, so it
                         ' is dropped from the map.

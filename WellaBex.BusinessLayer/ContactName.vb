@@ -62,8 +62,8 @@ Public Structure ContactName
     ''' contact data gives Empty.
     ''' </summary>
     Public Shared Function GetFrom(ByVal businessObject As Object) As ContactName
-        Dim sod As IHasContactName = TryCast(businessObject, IHasContactName)
-        If sod IsNot Nothing Then Return sod.ContactName
+        Dim nameHolder As IHasContactName = TryCast(businessObject, IHasContactName)
+        If nameHolder IsNot Nothing Then Return nameHolder.ContactName
         Dim contactHolder As IHasContactData = TryCast(businessObject, IHasContactData)
         If contactHolder IsNot Nothing Then
             Dim data As IContactData = contactHolder.GetContactData(ContactDataMode.BasicFieldsOnly)

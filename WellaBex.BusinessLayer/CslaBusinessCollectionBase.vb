@@ -36,13 +36,13 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
 
         ' Changing AllowNew raises a list reset on a BindingList; muting events keeps bound
         ' controls from refreshing for a temporary flag change.
-        Dim latente = MyBase.RaiseListChangedEvents
-        If latente Then _
+        Dim raiseEvents = MyBase.RaiseListChangedEvents
+        If raiseEvents Then _
             MyBase.RaiseListChangedEvents = False
 
         MyBase.AllowNew = True
 
-        If latente Then _
+        If raiseEvents Then _
             MyBase.RaiseListChangedEvents = True
 
         Return New CallbackWorker(New Action(AddressOf SetDisallowNew))
@@ -51,13 +51,13 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
     Private Sub SetDisallowNew()
         ' Resets only if still allowed, so a second Dispose changes nothing.
         If MyBase.AllowNew = True Then
-            Dim latente = MyBase.RaiseListChangedEvents
-            If latente Then _
+            Dim raiseEvents = MyBase.RaiseListChangedEvents
+            If raiseEvents Then _
                 MyBase.RaiseListChangedEvents = False
 
             MyBase.AllowNew = False
 
-            If latente Then _
+            If raiseEvents Then _
                 MyBase.RaiseListChangedEvents = True
         End If
     End Sub
@@ -120,14 +120,14 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
 
 
         Dim allowRemove = MyBase.AllowRemove
-        Dim latente = MyBase.RaiseListChangedEvents
+        Dim raiseEvents = MyBase.RaiseListChangedEvents
         If Not allowRemove Then
-            If latente Then _
+            If raiseEvents Then _
                 MyBase.RaiseListChangedEvents = False
 
             MyBase.AllowRemove = True
 
-            If latente Then _
+            If raiseEvents Then _
                 MyBase.RaiseListChangedEvents = True
 
         End If
@@ -151,14 +151,14 @@ Public Class CslaBusinessCollectionBase(Of T As CslaBusinessCollectionBase(Of T,
 
             ' Turned back off only if this call enabled it and it is still on.
             If Not allowRemove AndAlso MyBase.AllowRemove Then
-                If latente Then _
+                If raiseEvents Then _
                     MyBase.RaiseListChangedEvents = False
 
                 MyBase.AllowRemove = False
 
             End If
 
-            If latente AndAlso Not MyBase.RaiseListChangedEvents Then _
+            If raiseEvents AndAlso Not MyBase.RaiseListChangedEvents Then _
                 MyBase.RaiseListChangedEvents = True
 
         End Try
