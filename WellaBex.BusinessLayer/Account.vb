@@ -448,8 +448,7 @@ Partial Public Class Account
 
     Public Property CountryInfo() As CountryInfo
         Get
-            Dim info As New CountryInfo With {.Code = Country, .Name = CountryName}
-            Return info
+            Return New CountryInfo With {.Code = Country, .Name = CountryName}
         End Get
         Set(ByVal value As CountryInfo)
             ' Country is set before CountryName, so the name setter compares against the new

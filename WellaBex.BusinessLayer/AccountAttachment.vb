@@ -406,8 +406,7 @@ Public Class AccountAttachments
             Dim array(0) As AccountAttachment
             array(0) = New AccountAttachment("loading...")
 
-            Dim res As New AccountAttachments(Nothing, array)
-            Return res
+            Return New AccountAttachments(Nothing, array)
         End Get
     End Property 'Loading
 

@@ -47,8 +47,7 @@ Public Class ActivityType
     Private Const name_email As String = "Email"
 
     Public Shared Function CreateMeetingActivityType() As ActivityType
-        Dim item As ActivityType = EnsureActivityType(TActivityType.ActivityTypeMeetingID, "Meeting")
-        Return item
+        Return EnsureActivityType(TActivityType.ActivityTypeMeetingID, "Meeting")
     End Function
 
 

@@ -483,8 +483,7 @@ Partial Public NotInheritable Class Campaign
 
   Public Shared Function NewCampaign(ByVal accountId As Guid) As Campaign
     If accountId.Equals(Guid.Empty) Then Throw New ArgumentException("accountid")
-    Dim cloned As Campaign = DataPortal.Create(Of Campaign)(New Criteria(Guid.NewGuid))
-    Return cloned
+    Return DataPortal.Create(Of Campaign)(New Criteria(Guid.NewGuid))
   End Function
 
   ' called from child editable collection item

@@ -233,8 +233,7 @@ Public NotInheritable Class ContactInfo
     Public Shared Function GetContactInfo(ByVal contactGuid As Guid) As ContactInfo
         If contactGuid.Equals(Guid.Empty) Then Return Nothing
 
-        Dim retVal As ContactInfo = DataPortal.Fetch(Of ContactInfo)(New Criteria(contactGuid))
-        Return retVal
+        Return DataPortal.Fetch(Of ContactInfo)(New Criteria(contactGuid))
     End Function
 
     ''' <summary>

@@ -46,8 +46,7 @@ Public Class ContactList
     Public Function GetSortedContactList(ByVal propertyName As String, ByVal direction As ListSortDirection) As ContactList
         Dim sortedbindinglist As New Csla.SortedBindingList(Of ContactInfo)(Me)
         sortedbindinglist.ApplySort(propertyName, direction)
-        Dim newCl As New ContactList(sortedbindinglist)
-        Return newCl
+        Return New ContactList(sortedbindinglist)
 
     End Function
 

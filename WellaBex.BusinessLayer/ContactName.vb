@@ -80,8 +80,7 @@ Public Structure ContactName
     ''' </summary>
     Public Function Reparse() As ContactName
         Dim parsed As CContactName = ContactName.Parser.Reparse(commonData)
-        Dim res As New ContactName(parsed)
-        Return res
+        Return New ContactName(parsed)
     End Function
 
     ''' <summary>
@@ -211,14 +210,12 @@ Public Structure ContactName
     ''' </summary>
     Public Function ParseShortEditableName(ByVal value As String) As ContactName
         Dim parsed As CContactName = ContactName.Parser.ParseShortEditableName(Me.commonData, value)
-        Dim res As New ContactName(parsed)
-        Return res
+        Return New ContactName(parsed)
     End Function
 
     Public Shared Function ParseFullName(ByVal value As String) As ContactName
         Dim parsed As CContactName = ContactName.Parser.ParseFullName(value)
-        Dim res As New ContactName(parsed)
-        Return res
+        Return New ContactName(parsed)
     End Function
 
     Private Function ContainsText(ByVal text As String) As Boolean Implements ITextFilterable.ContainsText

@@ -22,13 +22,11 @@ Public Class ContactOptionDatas
     End Property
 
     Friend Shared Function NewContactOptionDatas() As ContactOptionDatas
-        Dim newFieldOptions As New ContactOptionDatas()
-        Return newFieldOptions
+        Return New ContactOptionDatas()
     End Function
 
     Friend Shared Function GetContactOptionDatas(ByVal dr As Csla.Data.SafeDataReader) As ContactOptionDatas
-        Dim existingFieldOptions As New ContactOptionDatas(dr)
-        Return existingFieldOptions
+        Return New ContactOptionDatas(dr)
     End Function
 
     Private Sub New(ByVal dr As Csla.Data.SafeDataReader)

@@ -173,8 +173,7 @@ Public Class ContactTab
 
     Public Shared Function NewContactTab() As ContactTab
 
-        Dim tab As ContactTab = DataPortal.Create(Of ContactTab)(Nothing)
-        Return tab
+        Return DataPortal.Create(Of ContactTab)(Nothing)
 
     End Function
 
@@ -185,8 +184,7 @@ Public Class ContactTab
     End Function
 
     Public Shared Function GetContactTab(ByVal contactTabId As Guid) As ContactTab
-        Dim tab As ContactTab = DataPortal.Fetch(Of ContactTab)(New Criteria(contactTabId))
-        Return tab
+        Return DataPortal.Fetch(Of ContactTab)(New Criteria(contactTabId))
     End Function
 
     Public Shared Sub DeleteContactTab(ByVal contactTabId As Guid)

@@ -168,8 +168,7 @@ Public Class ContactType
     End Function
 
     Public Shared Function GetContactType(ByVal contacttypeId As Guid) As ContactType
-        Dim item As ContactType = DataPortal.Fetch(Of ContactType)(New Criteria(contacttypeId))
-        Return item
+        Return DataPortal.Fetch(Of ContactType)(New Criteria(contacttypeId))
     End Function
 
     Public Shared Sub DeleteContactType(ByVal contacttypeId As Guid)

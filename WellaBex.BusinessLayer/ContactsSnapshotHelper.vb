@@ -263,10 +263,9 @@ Partial Public Class ContactsSnapshotHelper
 
         ' The query is deferred, so sourceFields is read when the result is enumerated, not when
         ' this method returns.
-        Dim vle = From f In sourceFields _
+        Return From f In sourceFields _
                   Where Not (f.FieldId = mvTypeID OrElse f.FieldId = mvProdID) _
                   Select f.FieldId
-        Return vle
     End Function
 
     ''' <summary>
