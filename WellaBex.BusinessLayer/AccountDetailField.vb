@@ -226,7 +226,7 @@ Public Class AccountDetailField
     End Sub
 
     Private Overloads Sub DataPortal_Fetch(ByVal criteria As Criteria)
-        Using reader As New SafeExclusiveDataReader(TAccountDetailFields.SelectOne(CType(criteria.AccountDetailFieldId, System.Guid)))
+        Using reader As New SafeExclusiveDataReader(TAccountDetailFields.SelectOne(criteria.AccountDetailFieldId))
             If Not reader.Read() Then
                 Throw New System.Collections.Generic.KeyNotFoundException("AccountDetailField not found: " & criteria.AccountDetailFieldId.ToString())
             End If

@@ -126,8 +126,8 @@ Public Module BizUtils
         End If
 
         Dim numStyles As Globalization.NumberStyles() = {
-            CType(Globalization.NumberStyles.AllowDecimalPoint, Globalization.NumberStyles),
-            CType(Globalization.NumberStyles.Number, Globalization.NumberStyles)
+            Globalization.NumberStyles.AllowDecimalPoint,
+            Globalization.NumberStyles.Number
         }
 
         Dim ci As Globalization.CultureInfo() = {

@@ -2168,7 +2168,7 @@ Partial Public NotInheritable Class Contact
     End Function
 
     Public Shared Function GetContact(ByVal info As EmailRecipientInfo) As Contact
-        Dim result As Contact = CType(DataPortal.Fetch(Of Contact)(info), Contact)
+        Dim result As Contact = DataPortal.Fetch(Of Contact)(info)
         ' A fetch that found nothing leaves ContactId empty, and Nothing is returned.
         If result IsNot Nothing AndAlso result.ContactId <> Guid.Empty Then
             Return result
@@ -2178,7 +2178,7 @@ Partial Public NotInheritable Class Contact
     End Function
 
     Public Shared Function GetContact(ByVal accountID As Guid?, ByVal name As ContactName) As Contact
-        Dim result As Contact = CType(DataPortal.Fetch(Of Contact)(New Criteria(accountID, name)), Contact)
+        Dim result As Contact = DataPortal.Fetch(Of Contact)(New Criteria(accountID, name))
         ' A match is accepted only if it belongs to the requested account (when given) and has a
         ' non-empty name, unless an empty name was asked for.
         If (Not accountID.HasValue OrElse result.AccountId = accountID.Value) AndAlso (Not result.ContactName.IsEmpty OrElse name.IsEmpty) Then Return result Else Return Nothing

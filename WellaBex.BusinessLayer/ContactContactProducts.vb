@@ -52,7 +52,7 @@ Partial Public Class ContactContactProducts
         ' Assign does nothing when the id is already present, so an id never appears twice. A
         ' Nothing result from the factory is skipped.
         If Not Contains(contactProductId) Then
-            Dim cp As ContactContactProduct = CType(ContactContactProduct.NewContactContactProduct(contactProductId, False), ContactContactProduct)
+            Dim cp As ContactContactProduct = ContactContactProduct.NewContactContactProduct(contactProductId, False)
             If cp IsNot Nothing Then
                 Me.Add(cp)
             End If

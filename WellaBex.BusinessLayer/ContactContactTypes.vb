@@ -53,7 +53,7 @@ Partial Public Class ContactContactTypes
     Public Overloads Sub Assign(ByVal contactTypeId As System.Guid) Implements ITypeList.Assign
         ' Duplicate type ids are ignored. A Nothing result from the factory is not added.
         If Not Contains(contactTypeId) Then
-            Dim childct As ContactContactType = CType(ContactContactType.NewContactContactType(contactTypeId, False), ContactContactType)
+            Dim childct As ContactContactType = ContactContactType.NewContactContactType(contactTypeId, False)
             If childct IsNot Nothing Then
                 Me.Add(childct)
             End If

@@ -344,7 +344,7 @@ Public NotInheritable Class ContactNote
         insData.Insert(Me)
         ' The id that the data layer reports after the insert replaces the one generated in
         ' DataPortal_Create.
-        _contactNoteId = DirectCast(insData.ContactNoteId, System.Guid)
+        _contactNoteId = insData.ContactNoteId
 
         UpdateParent()
     End Sub
@@ -510,7 +510,7 @@ Public Class ContactNotes
         Dim cn As ContactNote = ContactNote.GetContactNote(dr, CryptoKeys, getRecords)
         ' A note whose key is reported unavailable is returned as Nothing instead of with
         ' unreadable text.
-        If cn IsNot Nothing AndAlso cn.CryptoKey IsNot Nothing AndAlso CType(cn.CryptoKey, CryptoKeyInfo).IsUnavailable Then
+        If cn IsNot Nothing AndAlso cn.CryptoKey IsNot Nothing AndAlso cn.CryptoKey.IsUnavailable Then
             Return Nothing
         End If
         Return cn

@@ -36,7 +36,7 @@ Imports WellaBex.CommonData
     ''' idx. Without autoCreate it returns Nothing when nothing matches.
     ''' </summary>
     Friend Function GetCoord(ByVal typeId As Guid, ByVal idx As Integer, ByVal defTypeID As Guid, ByVal autoCreate As Boolean) As Coord
-        Dim result As Coord = CType(Nothing, Coord)
+        Dim result As Coord = Nothing
         Dim ntlist As NamedObject() = Nothing
         For Each item As Coord In Me
             If item.Idx = idx Then
