@@ -27,7 +27,7 @@ Partial Public NotInheritable Class Contact
     ''' overwrite check is supplied.
     ''' </summary>
     Public Overloads Function SetAccount(ByVal accountId As Guid, Optional ByVal setNew As Boolean? = Nothing) As ContactUpdatedFlags
-        Return Me.SetAccount(accountId, CType(If(setNew.GetValueOrDefault(IsNew), 7, 0), ContactUpdatedFlags), Nothing)
+        Return Me.SetAccount(accountId, If(setNew.GetValueOrDefault(IsNew), ContactUpdatedFlags.All, ContactUpdatedFlags.None), Nothing)
     End Function
 
     Public Overloads Function SetAccount(ByVal accountId As Guid, ByVal forceUpdateFlags As ContactUpdatedFlags, ByVal verifyOverwrite As Converter(Of ContactUpdatedFlags, ContactUpdatedFlags)) As ContactUpdatedFlags
