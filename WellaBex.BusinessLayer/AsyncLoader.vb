@@ -100,18 +100,18 @@ Public MustInherit Class AsyncLoader(Of T As Class, X)
             SyncLock objLock
                 Threading.Interlocked.Increment(isClosed)
             End SyncLock
-            Dim ar(innerList.Count - 1) As X
-            Dim ar2(innerList.Count - 1) As ThisWorkerElement
+            Dim inputs(innerList.Count - 1) As X
+            Dim elements(innerList.Count - 1) As ThisWorkerElement
             For a = 0 To innerList.Count - 1
                 Dim el = innerList(a)
-                ar(a) = el.Input
-                ar2(a) = el
+                inputs(a) = el.Input
+                elements(a) = el
             Next
             ' The batch initializer must return one result per input, in the same order, since
             ' result(a) is paired with element a.
-            Dim result = _batchInit(ar)
+            Dim result = _batchInit(inputs)
             For a = 0 To innerList.Count - 1
-                Dim el = ar2(a)
+                Dim el = elements(a)
                 el.Data = result(a)
                 el.SetDone(el)
             Next

@@ -136,10 +136,10 @@ Public NotInheritable Class AttachmentsHelper
         ' path loses the last 12 characters of the file name, and the extension is kept.
         If newPath.Length > maxLen + 13 Then
             Dim ext As String = IO.Path.GetExtension(fileName)
-            Dim ext2 As String = ext.TrimStart("."c)
-            Dim fnext As String = IO.Path.GetFileNameWithoutExtension(fileName)
-            fnext = fnext.Remove(fnext.Length - newPath.Length + maxLen + 13)
-            f = IO.Path.Combine(f, fnext + "." + ext2)
+            Dim extWithoutDot As String = ext.TrimStart("."c)
+            Dim baseName As String = IO.Path.GetFileNameWithoutExtension(fileName)
+            baseName = baseName.Remove(baseName.Length - newPath.Length + maxLen + 13)
+            f = IO.Path.Combine(f, baseName + "." + extWithoutDot)
         Else
             f = newPath
         End If

@@ -594,12 +594,12 @@ Public Module BizUtils
             End If
         Next
 
-        Dim v2 = sb.ToString()
+        Dim joined = sb.ToString()
         ' Every space-separated word must appear case-insensitively as a substring of the joined
         ' values: "jo sm" matches "John", "Smith". Empty text is True; Nothing text throws.
         For Each p In text.Split(" "c)
             If Not String.IsNullOrEmpty(p) Then
-                If v2.IndexOf(p.Trim(), StringComparison.CurrentCultureIgnoreCase) < 0 Then
+                If joined.IndexOf(p.Trim(), StringComparison.CurrentCultureIgnoreCase) < 0 Then
                     Return False
                 End If
             End If
