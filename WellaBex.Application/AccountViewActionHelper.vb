@@ -199,24 +199,24 @@ Public Class AccountViewActionHelper
                 ' Types are collected first and removed afterwards because the list is being
                 ' enumerated. Removing them from itemAccount as well keeps it limited to types
                 ' every account has.
-                Dim delatl As New List(Of Guid)
+                Dim idsToRemove As New List(Of Guid)
                 For Each atype As AccountAccountType In masterAccount.AccountTypes
                     If Not acct.AccountTypes.Contains(atype.AccountTypeId) Then
-                        delatl.Add(atype.AccountTypeId)
+                        idsToRemove.Add(atype.AccountTypeId)
                     End If
                 Next
-                For Each atyp As Guid In delatl
+                For Each atyp As Guid In idsToRemove
                     masterAccount.AccountTypes.Remove(atyp)
                     itemAccount.AccountTypes.Remove(atyp)
                 Next
 
-                delatl = New List(Of Guid)
+                idsToRemove = New List(Of Guid)
                 For Each ap As AccountAccountProduct In masterAccount.AccountProducts
                     If Not acct.AccountProducts.Contains(ap.AccountProductId) Then
-                        delatl.Add(ap.AccountProductId)
+                        idsToRemove.Add(ap.AccountProductId)
                     End If
                 Next
-                For Each ap As Guid In delatl
+                For Each ap As Guid In idsToRemove
                     masterAccount.AccountProducts.Remove(ap)
                     itemAccount.AccountProducts.Remove(ap)
                 Next

@@ -128,7 +128,7 @@ Friend Class CampaignViewActionHelper
         Return True
     End Function
 
-    Protected Overrides Function CompleteGroupEdit(ByVal editList() As Campaign, ByVal tempSale As Campaign, ByVal defaultObj As Campaign) As Boolean
+    Protected Overrides Function CompleteGroupEdit(ByVal editList() As Campaign, ByVal tempCampaign As Campaign, ByVal defaultObj As Campaign) As Boolean
 
         Using df As New CampaignsDataForm(DataFormMode.AddNew)
             df.Text = "Campaigns Group Edit"
@@ -136,16 +136,16 @@ Friend Class CampaignViewActionHelper
             df.IsGroupEdit = True
             df.Height = 450
             df.IsGroupEdit = True
-            df.DataSource = tempSale
+            df.DataSource = tempCampaign
 
             ' Captured before the dialog opens. A type, status, description or name that held a
             ' value beforehand is copied even if the user clears it, so the cleared value reaches
             ' every campaign. A field that started empty is copied only when the user fills it in.
             Dim keepTypeId, keepStatusId, keepDescription, keepName As Boolean
-            keepTypeId = tempSale.TypeId <> Guid.Empty
-            keepStatusId = tempSale.StatusId <> Guid.Empty
-            keepDescription = Not String.IsNullOrEmpty(tempSale.Description)
-            keepName = Not String.IsNullOrEmpty(tempSale.Name)
+            keepTypeId = tempCampaign.TypeId <> Guid.Empty
+            keepStatusId = tempCampaign.StatusId <> Guid.Empty
+            keepDescription = Not String.IsNullOrEmpty(tempCampaign.Description)
+            keepName = Not String.IsNullOrEmpty(tempCampaign.Name)
 
             Dim result = df.ShowDialog(ParentForm)
 
@@ -160,57 +160,57 @@ Friend Class CampaignViewActionHelper
             Dim camp As Campaign
             For Each camp In editList
 
-                If tempSale.TypeId <> Guid.Empty OrElse keepTypeId Then
-                    camp.TypeId = tempSale.TypeId
+                If tempCampaign.TypeId <> Guid.Empty OrElse keepTypeId Then
+                    camp.TypeId = tempCampaign.TypeId
                 End If
 
-                If tempSale.StatusId <> Guid.Empty OrElse keepStatusId Then
-                    camp.StatusId = tempSale.StatusId
+                If tempCampaign.StatusId <> Guid.Empty OrElse keepStatusId Then
+                    camp.StatusId = tempCampaign.StatusId
                 End If
 
                 ' A date is copied only when it is later than the default value, so an unset date
                 ' never overwrites one already stored.
-                If tempSale.StartDate > Nothing Then
-                    camp.StartDate = tempSale.StartDate
+                If tempCampaign.StartDate > Nothing Then
+                    camp.StartDate = tempCampaign.StartDate
                 End If
 
-                If tempSale.EndDate > Nothing Then
-                    camp.EndDate = tempSale.EndDate
+                If tempCampaign.EndDate > Nothing Then
+                    camp.EndDate = tempCampaign.EndDate
                 End If
 
-                If Not String.IsNullOrEmpty(tempSale.Description) OrElse keepDescription Then
-                    camp.Description = tempSale.Description
+                If Not String.IsNullOrEmpty(tempCampaign.Description) OrElse keepDescription Then
+                    camp.Description = tempCampaign.Description
                 End If
 
-                If Not String.IsNullOrEmpty(tempSale.Name) OrElse keepName Then
-                    camp.Name = tempSale.Name
+                If Not String.IsNullOrEmpty(tempCampaign.Name) OrElse keepName Then
+                    camp.Name = tempCampaign.Name
                 End If
 
                 ' Owner and the numeric fields have no keep flag, so clearing them never reaches
                 ' the campaigns. Since -1 means "not set", a value of 0 is still copied.
-                If tempSale.OwnerUserID <> Guid.Empty Then
-                    camp.OwnerUserID = tempSale.OwnerUserID
+                If tempCampaign.OwnerUserID <> Guid.Empty Then
+                    camp.OwnerUserID = tempCampaign.OwnerUserID
                 End If
 
-                If tempSale.NumberSent >= 0 Then
-                    camp.NumberSent = tempSale.NumberSent
+                If tempCampaign.NumberSent >= 0 Then
+                    camp.NumberSent = tempCampaign.NumberSent
                 End If
 
-                If tempSale.ActualCost >= 0 Then
-                    camp.ActualCost = tempSale.ActualCost
+                If tempCampaign.ActualCost >= 0 Then
+                    camp.ActualCost = tempCampaign.ActualCost
                 End If
 
-                If tempSale.ExpectedResponse >= 0 Then
-                    camp.ExpectedResponse = tempSale.ExpectedResponse
+                If tempCampaign.ExpectedResponse >= 0 Then
+                    camp.ExpectedResponse = tempCampaign.ExpectedResponse
                 End If
 
-                If tempSale.ExpectedRevenue >= 0 Then
-                    camp.ExpectedRevenue = tempSale.ExpectedRevenue
+                If tempCampaign.ExpectedRevenue >= 0 Then
+                    camp.ExpectedRevenue = tempCampaign.ExpectedRevenue
                 End If
 
                 ' Each campaign is finished and saved on its own, so a failed save leaves earlier
                 ' campaigns already saved.
-                ImportAfterGroupEdit(camp, tempSale, defaultObj)
+                ImportAfterGroupEdit(camp, tempCampaign, defaultObj)
                 camp.SaveObject()
             Next
         End Using

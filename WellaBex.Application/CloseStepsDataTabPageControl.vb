@@ -49,11 +49,11 @@ Public Class CloseStepsDataTabPageControl
     End Property
 
     Friend Overrides Function GetNewItem() As ICslaTransition
-        Dim riskOpportunity As WellaBex.BusinessLayer.Process = WellaBex.BusinessLayer.Process.NewProcess()
+        Dim closeStep As WellaBex.BusinessLayer.Process = WellaBex.BusinessLayer.Process.NewProcess()
         ' Every close step created here gets this fixed ProcessTypeId. The Opportunity is not
         ' assigned to it here.
-        riskOpportunity.ProcessTypeId = New Guid("00000000-0000-0000-0000-000000000003")
-        Return riskOpportunity
+        closeStep.ProcessTypeId = New Guid("00000000-0000-0000-0000-000000000003")
+        Return closeStep
     End Function
 
     Public Property Opportunity() As Opportunity

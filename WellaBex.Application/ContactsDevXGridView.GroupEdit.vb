@@ -303,10 +303,10 @@ Partial Public Class ContactsDevXGridView
 
                                     ' Intersect also drops duplicate items and keeps the order of
                                     ' the first value.
-                                    Dim currendDoValue As String = String.Join(delimiter, currentGridValue.Intersect(memberValue).ToArray())
+                                    Dim commonValue As String = String.Join(delimiter, currentGridValue.Intersect(memberValue).ToArray())
 
-                                    .DetailDatas(detailDataPosition).Data = currendDoValue
-                                    dataBeforeUserChange.DetailDatas(detailDataPosition).Data = currendDoValue
+                                    .DetailDatas(detailDataPosition).Data = commonValue
+                                    dataBeforeUserChange.DetailDatas(detailDataPosition).Data = commonValue
 
                                 Else
 

@@ -170,23 +170,23 @@ Public Class CountryComboBox
             If ProvinceMode AndAlso Not String.Equals(dbItem.SourceID, dbCountryCode, StringComparison.CurrentCultureIgnoreCase) Then
                 Continue For
             End If
-            Dim Text1 As String = dbItem.Code
-            Dim Text2 As String
-            If useCodeInCombo AndAlso Not String.IsNullOrEmpty(Text1) Then
-                Text2 = Text1
+            Dim key As String = dbItem.Code
+            Dim displayText As String
+            If useCodeInCombo AndAlso Not String.IsNullOrEmpty(key) Then
+                displayText = key
             Else
-                Text2 = dbItem.Name
+                displayText = dbItem.Name
             End If
             ' An item without a code is keyed by its display text.
-            If String.IsNullOrEmpty(Text1) Then
-                Text1 = Text2
+            If String.IsNullOrEmpty(key) Then
+                key = displayText
             End If
 
             ' A later item with an existing key, compared ignoring case, is dropped, so the first
             ' in Order/Name order wins.
-            If Not dictItems.ContainsKey(Text1) Then
-                Dim item As New UIComboBoxItem(Text2, Text1)
-                dictItems.Add(Text1, item)
+            If Not dictItems.ContainsKey(key) Then
+                Dim item As New UIComboBoxItem(displayText, key)
+                dictItems.Add(key, item)
                 innerCombo.Items.Add(item)
             End If
         Next

@@ -18,9 +18,9 @@ Public Class CreateItemForm
         widthOrg = Me.Width
         ' Panel1's width (the splitter distance; Mono lays the panels out only later) must be read
         ' before collapsing Panel2, because after that Panel1 fills the whole split.
-        Dim orgSplitWidthOrg As Integer = SplitShowPermissions.SplitterDistance
+        Dim panel1Width As Integer = SplitShowPermissions.SplitterDistance
         ShowPermissions = False
-        Me.Width = orgSplitWidthOrg
+        Me.Width = panel1Width
 
         ' Add any initialization after the InitializeComponent() call.
 

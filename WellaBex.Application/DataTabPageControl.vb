@@ -103,7 +103,7 @@ Public Class DataTabPageControl
   End Sub
 #Region "data source"
   Protected mDataSource As Object
-  Private dsAssignDs As Boolean, dsAssignObj As Object
+  Private dsAssignPending As Boolean, dsAssignObj As Object
   Private Shared ReadOnly AfterDataSourceChangedKey As New Object()
 
   Public Custom Event AfterDataSourceChanged As EventHandler
@@ -141,7 +141,7 @@ Public Class DataTabPageControl
   Private Sub AssignDataSource(ByVal value As Object)
     ' Runs only when a DataSource assignment is pending and the control is visible. Otherwise the
     ' value waits in dsAssignObj until OnVisibleChanged calls this again.
-    If Not (dsAssignDs AndAlso Visible) Then Exit Sub
+    If Not (dsAssignPending AndAlso Visible) Then Exit Sub
     Dim myObj As IBusinessObject = TryCast(value, IBusinessObject)
     If myObj IsNot Nothing Then myObj.OkToDataFetch = True
     TransformDataSource(value)
@@ -172,7 +172,7 @@ Public Class DataTabPageControl
     EnableTabPage()
     ' Clearing the pending flag makes a later visibility change skip reassignment until DataSource
     ' is set again.
-    dsAssignDs = False : dsAssignObj = Nothing
+    dsAssignPending = False : dsAssignObj = Nothing
   End Sub
 
   <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
@@ -183,7 +183,7 @@ Public Class DataTabPageControl
     Set(ByVal value As Object)
       ' AfterDataSourceChanged is raised even when the actual assignment is deferred because the
       ' control is hidden.
-      dsAssignDs = True : dsAssignObj = value
+      dsAssignPending = True : dsAssignObj = value
       AssignDataSource(value)
       RaiseEvent AfterDataSourceChanged(Me, EventArgs.Empty)
     End Set
@@ -573,7 +573,7 @@ Public Class DataTabPageControl
       Return Nothing
     End Get
   End Property
-  Friend Sub GridEX_SelectionChanged(ByVal sender As Object, ByVal exer As System.EventArgs) Handles GridEX.SelectionChanged
+  Friend Sub GridEX_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridEX.SelectionChanged
     Try
       If Me.DesignMode Then Exit Sub
       ' Export stays off while the grid is empty or the data is still loading.

@@ -76,15 +76,15 @@ Public Structure DevXGridAdapter
   Public Function CreateExtraColumn(data As GridColumnData) As IGridColumnAdapter Implements IGridAdapter.CreateExtraColumn
     ' The "EXTRA_FIELD" tag is the marker IsExtraColumn checks, so it must stay identical in
     ' both places.
-    Dim _colEx As New DevXGridColumnAdapter(New GridColumn() With {.FieldName = data.Key, .UnboundType = UnboundColumnType.String, .Tag = "EXTRA_FIELD"})
+    Dim extraColumn As New DevXGridColumnAdapter(New GridColumn() With {.FieldName = data.Key, .UnboundType = UnboundColumnType.String, .Tag = "EXTRA_FIELD"})
 
-    _colEx.Caption = data.Caption.Caption
+    extraColumn.Caption = data.Caption.Caption
 
     If Not String.IsNullOrEmpty(data.Format) Then
-      _colEx.FormatString = data.Format
+      extraColumn.FormatString = data.Format
     End If
 
-    Return _colEx
+    Return extraColumn
   End Function
 
   Public Function GetAllRows() As IEnumerable(Of IGridRowAdapter) Implements IGridAdapter.GetAllRows
