@@ -52,8 +52,7 @@ Public Class ChangeDriversDataTabPageControl
     ''' The new ChangeDriver is not linked to the Opportunity here.
     ''' </summary>
     Friend Overrides Function GetNewItem() As ICslaTransition
-        Dim riskOpportunity As ChangeDriver = ChangeDriver.NewChangeDriver()
-        Return riskOpportunity
+        Return ChangeDriver.NewChangeDriver()
     End Function
 
     Public Property Opportunity() As Opportunity

@@ -418,8 +418,7 @@ Public Class TimeDropDown
             If DesignMode Then Return Date.Now
             Try
                 ' Parsing uses the current culture. A time-only text gets today's date.
-                Dim dateValue As Date = Date.Parse(Me.Text)
-                Return dateValue
+                Return Date.Parse(Me.Text)
 
             Catch ex As Exception
                 Return Date.Now

@@ -58,8 +58,7 @@ Public Class CompetitorEvalutionsDataTabPageControl
 
         ' DataSource must be a CompetitorEvaluations; any other type makes the cast throw, and
         ' Nothing fails on CreateNew.
-        Dim retVal As BusinessLayer.CompetitorEvaluation = CType(DataSource, CompetitorEvaluations).CreateNew
-        Return retVal
+        Return CType(DataSource, CompetitorEvaluations).CreateNew
 
     End Function
 

@@ -1338,8 +1338,7 @@ Partial Public Class ContentViewControl
             Exit Function
         End If
 
-        Dim rst As DataTable = Me.GetXlsExportTable(grid, tableName, frmExportFields.mExportFields, maxRows, False)
-        Return rst
+        Return Me.GetXlsExportTable(grid, tableName, frmExportFields.mExportFields, maxRows, False)
     End Function
 
     Protected Overridable Sub EnsureLoadBatchInSync(ByVal list As IEnumerable(Of Object))

@@ -65,8 +65,7 @@ Public Class CreateDatabaseForm
     ''' <remarks></remarks>
     Public Property DatabaseName() As String
         Get
-            Dim nameStr As String = txtDatabaseName.Text
-            Return nameStr
+            Return txtDatabaseName.Text
         End Get
         Set(ByVal Value As String)
             txtDatabaseName.Text = Value
