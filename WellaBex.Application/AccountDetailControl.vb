@@ -39,13 +39,13 @@ Public Class AccountDetailControl
             'Custom1
             If CStr(row(1)) = "Types1" Then
 
-                row(2) = CStr(BusinessLayer.UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Custom1))
+                row(2) = BusinessLayer.UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Custom1)
             End If
 
             'Custom2
             If CStr(row(1)) = "Types2" Then
 
-                row(2) = CStr(BusinessLayer.UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Custom2))
+                row(2) = BusinessLayer.UserFieldsHelper.GetUserDefinedValue(UserDefinedFieldId.Custom2)
             End If
 
 

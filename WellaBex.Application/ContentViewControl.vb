@@ -327,7 +327,7 @@ Partial Public Class ContentViewControl
         ' even when the merge throws.
         Using WellaBex.BusinessLayer.ConnectionManager.DatabaseHelperInstance.LockOpenConnection()
 			Try
-				filename = DirectCast(fact, IExcelReportingFactory).Merge(dataInfo)
+				filename = fact.Merge(dataInfo)
             Catch ex As Exception
                 ' The log lists every column of the main table and of each additional table,
                 ' separated by "/", such as "Main Fields: Name/City/". This lets a template field
