@@ -1,6 +1,3 @@
-''' <summary>
-''' Task 1322
-''' </summary>
 Public Class AccountActivitiesDataTabPageControl
     Inherits ContactHistoryActivitiesDataTabPageControl
 
@@ -39,7 +36,7 @@ Public Class AccountActivitiesDataTabPageControl
     Protected Overrides Sub AddNew()
         If prvAccount Is Nothing Then Return
 
-        'task 1622 make sure we update the activity
+        'make sure we update the activity
         'to the account
         'dim the contact and task
         Dim cont As BusinessLayer.Contact = Nothing
@@ -47,7 +44,7 @@ Public Class AccountActivitiesDataTabPageControl
         Dim OK As Boolean = False
 
 
-        'task 1808, removed parent and task ids. We are using the new tasklinks table now.
+        'removed parent and task ids. We are using the new tasklinks table now.
         Using dlg As New TaskAppointmentsForm(DataFormMode.AddNew, True)
             dlg.Text = "New Activity"
             dlg.cmbContacts.FilterWithAccountID(prvAccount.AccountId)
@@ -87,7 +84,7 @@ Public Class AccountActivitiesDataTabPageControl
                 Me.GridEX.Refetch()
             Catch e As Exception
                 ' dunno what trips this, but ignore it
-            End Try 'Task 1397
+            End Try
         End If
 
 
@@ -217,13 +214,13 @@ Public Class AccountActivitiesDataTabPageControl
     ''' The Contact column is filled before the base fills the rest of the row.
     ''' </summary>
     Protected Overrides Sub UpdateRowFromSource(ByVal row As Janus.Windows.GridEX.GridEXRow, ByVal obj As BusinessLayer.Activity)
-        'Task 1345 - Added code to populate Contact column
+        'Added code to populate Contact column
         row.Cells("Contact").Value = obj.Contact
         MyBase.UpdateRowFromSource(row, obj)
     End Sub
 
     Protected Overrides Sub UpdateRowFromSource(ByVal row As Janus.Windows.GridEX.GridEXRow, ByVal obj As BusinessLayer.Task)
-        'Task 1345 - Added code to populate Contact column
+        'Added code to populate Contact column
         row.Cells("Contact").Value = obj.Contact
         MyBase.UpdateRowFromSource(row, obj)
     End Sub
