@@ -25,12 +25,12 @@ Public Class AccountsDataForm
         Dim isActivityManager As Boolean = WellaBexApp.IsActivitiesManager
         ' A user without owner-change rights may still use the combo while they are the selected
         ' owner.
-        Dim b As Boolean = EnableChangingOwner
-        If Not b AndAlso _
+        Dim enableShared As Boolean = EnableChangingOwner
+        If Not enableShared AndAlso _
             AccountMainDataControl1.cmbOwner.SelectedUserId = BusinessLayer.ConnectionManager.UserId Then
-            b = True
+            enableShared = True
         End If
-        AccountMainDataControl1.SetEnableChangeOwner(IsAdvancedSearch OrElse EnableChangingOwner, b)
+        AccountMainDataControl1.SetEnableChangeOwner(IsAdvancedSearch OrElse EnableChangingOwner, enableShared)
 
     End Sub
 

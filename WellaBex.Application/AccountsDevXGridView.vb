@@ -167,7 +167,7 @@ Public Class AccountsDevXGridView
         If acp Is Nothing Then
             Return source
         End If
-        Dim flag As Boolean
+        Dim anyValueAdded As Boolean
         Dim p As LinqPredicateBuilder(Of AccountsView) = New LinqPredicateBuilder(Of AccountsView)("Accounts")
         ' Every criterion below is ANDed onto this always-true start, so an empty criteria object
         ' matches every account.
@@ -254,10 +254,10 @@ Public Class AccountsDevXGridView
                             If Not String.IsNullOrEmpty(separator) Then
                                 Dim strArray As String() = detail.LegacyData.Split(separator.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
                                 ' orQuery starts as False, so it must only be ANDed when at least
-                                ' one value was added; flag tracks that, otherwise an empty split
+                                ' one value was added; anyValueAdded tracks that, otherwise an empty split
                                 ' would exclude every account.
                                 Dim orQuery As Expression(Of Func(Of AccountsView, Boolean)) = PredicateBuilder.[False](Of AccountsView)()
-                                flag = False
+                                anyValueAdded = False
                                 For Each s As String In strArray
                                     If Not String.IsNullOrEmpty(s) Then
                                         ' A value matches only as a whole delimited element, never
@@ -265,10 +265,10 @@ Public Class AccountsDevXGridView
                                         ' "Red,Blue,Green" matches "Blue" through ",Blue," but not
                                         ' "Blu". Any one of the values is enough.
                                         orQuery = orQuery.[Or](Of AccountsView)(Function(x) x.DbDetailDatas.Any(Function(c) c.AccountDetailFieldId = detail.DetailFieldId AndAlso (c.Data = s OrElse c.Data.StartsWith(s & separator) OrElse c.Data.EndsWith(separator & s) OrElse c.Data.Contains(separator & s & separator))))
-                                        flag = True
+                                        anyValueAdded = True
                                     End If
                                 Next
-                                If flag Then
+                                If anyValueAdded Then
                                     query = query.[And](Of AccountsView)(orQuery)
                                 End If
                             End If
@@ -346,7 +346,7 @@ Public Class AccountsDevXGridView
     End Function
 
     Private Function ApplySelect(ByVal s As WellaBex.BusinessLayer.SharedPermissionIds, ByVal expr As Expression(Of Func(Of AccountsView, Boolean)), ByVal usePermissionId As Guid) As Expression(Of Func(Of AccountsView, Boolean))
-        Dim flag As Boolean
+        Dim anyArgument As Boolean
         Dim query As Expression(Of Func(Of AccountsView, Boolean))
         query = expr
         For Each arg As CObjectPermissionArgument In s.ResolvePermissions
@@ -354,11 +354,11 @@ Public Class AccountsDevXGridView
             ' enabled permission row for every one of them. A null or empty ArgumentID on the row
             ' matches any argument.
             query = query.[And](Of AccountsView)(Function(x) x.AccountPermissions.Any(Function(p) p.UserID = arg.UserId AndAlso p.PermissionID = usePermissionId AndAlso (Not p.ArgumentID.HasValue OrElse p.ArgumentID.Value = Guid.Empty OrElse p.ArgumentID.Value = arg.ArgumentId) AndAlso p.Enabled = CByte(1)))
-            flag = True
+            anyArgument = True
         Next
         ' With no resolved arguments, the accounts kept are those without an enabled row for the
         ' current user under this permission id.
-        If Not flag Then
+        If Not anyArgument Then
             query = query.[And](Of AccountsView)(Function(x) Not x.AccountPermissions.Any(Function(p) p.UserID = ConnectionManager.UserId AndAlso p.PermissionID = usePermissionId AndAlso p.Enabled = CByte(1)))
         End If
         Return query
