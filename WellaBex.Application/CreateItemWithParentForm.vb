@@ -123,16 +123,16 @@ Public Class CreateItemWithParentForm
     ''' name clears any earlier error.
     ''' </summary>
     Private Function ValidateStage() As Boolean
-        Dim Result As Boolean = False
+        Dim nameMissing As Boolean = False
 
         If (String.IsNullOrEmpty(Me.txtName.Text) AndAlso Me.NameRequred) Then
             Me.ErrorProvider1.SetError(txtName, "Name is required.")
-            Result = True
+            nameMissing = True
         Else
             ErrorProvider1.SetError(txtName, "")
         End If
 
-        If (Result) Then
+        If (nameMissing) Then
             Return False
         End If
 
