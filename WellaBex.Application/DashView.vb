@@ -101,15 +101,15 @@ Partial Public Class DashView
 
             'extract table usages
             Dim tableUsage = New Dictionary(Of String, HashSet(Of String))(StringComparer.InvariantCultureIgnoreCase)
-            Dim elS = chartDocBase.SelectNodes("ChartXmlSerializer/Chart/SeriesSerializable | ChartXmlSerializer/Chart/DataContainer/SeriesSerializable")
+            Dim seriesNodes = chartDocBase.SelectNodes("ChartXmlSerializer/Chart/SeriesSerializable | ChartXmlSerializer/Chart/DataContainer/SeriesSerializable")
 
-            For Each elSeries As System.Xml.XmlElement In elS
+            For Each elSeries As System.Xml.XmlElement In seriesNodes
                 ' Every "word.word" token between non-word characters counts as Table.Field; for
                 ' example ">Opportunities.SalesStageName<" gives table Opportunities and field
                 ' SalesStageName. Tokens whose first part is none of the eight table names have no
                 ' effect, because CreateQueryParameter only compares against its own table name.
-                Dim matchS As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(elSeries.InnerXml, "\W(?<t>\w+)\.(?<f>\w+)\W")
-                For Each metch As System.Text.RegularExpressions.Match In matchS
+                Dim tokenMatches As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(elSeries.InnerXml, "\W(?<t>\w+)\.(?<f>\w+)\W")
+                For Each metch As System.Text.RegularExpressions.Match In tokenMatches
                     Dim tableName = metch.Groups("t").Value
                     Dim fieldSet As HashSet(Of String)
                     If tableUsage.ContainsKey(tableName) Then

@@ -725,17 +725,17 @@ Public Class DataTabPageControl
                     WellaBex.Application.ActionHelper.MailTo(svalue, "contact", contactId, Me.ParentForm)
                     Exit Sub
                   Else
-                    Dim www As String
+                    Dim url As String
                     If svalue.StartsWith("http://", StringComparison.InvariantCultureIgnoreCase) OrElse
                       svalue.StartsWith("https://", StringComparison.CurrentCultureIgnoreCase) Then
-                      www = svalue
+                      url = svalue
                     ElseIf svalue.StartsWith("www.", StringComparison.InvariantCultureIgnoreCase) Then
-                      www = "http://" & svalue
+                      url = "http://" & svalue
                     Else
-                      www = Nothing
+                      url = Nothing
                     End If
-                    If www IsNot Nothing Then
-                      WellaBexApp.MainForm.StartShellEx(www)
+                    If url IsNot Nothing Then
+                      WellaBexApp.MainForm.StartShellEx(url)
                       Exit Sub
                     End If
                   End If
