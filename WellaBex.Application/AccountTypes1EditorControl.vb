@@ -22,7 +22,7 @@ Public Class AccountTypes1EditorControl
         _oldAccountTypes = AccountTypes.GetAccountTypes()
         Rebind()
 
-        Dim uf As UserDefinedField = UserDefinedField.GetUserDefinedField(21)
+        Dim uf As UserDefinedField = UserDefinedField.GetUserDefinedField(UserDefinedFieldId.AccountType1)
         TypeText = uf.Name
     End Sub
 
@@ -150,7 +150,7 @@ Public Class AccountTypes1EditorControl
     Public Overrides Function Save() As Boolean
         If Not nameValidator.Validate() Then Return False
 
-        Dim fld As UserDefinedField = UserDefinedField.GetUserDefinedField(21)
+        Dim fld As UserDefinedField = UserDefinedField.GetUserDefinedField(UserDefinedFieldId.AccountType1)
         fld.Name = TypeText
         fld.Save()
 

@@ -24,7 +24,7 @@ Public Class AccountTypes2EditorControl
 
         _oldAccountTypes = AccountProducts.GetAccountProducts()
         Rebind()
-        Dim uf As UserDefinedField = UserDefinedField.GetUserDefinedField(22)
+        Dim uf As UserDefinedField = UserDefinedField.GetUserDefinedField(UserDefinedFieldId.AccountType2)
         TypeText = uf.Name
     End Sub
 
@@ -151,7 +151,7 @@ Public Class AccountTypes2EditorControl
         ' one read in the constructor.
         If Not nameValidator.Validate() Then Return False
 
-        Dim fld As UserDefinedField = UserDefinedField.GetUserDefinedField(22)
+        Dim fld As UserDefinedField = UserDefinedField.GetUserDefinedField(UserDefinedFieldId.AccountType2)
         fld.Name = TypeText
         fld.Save()
 

@@ -18,7 +18,7 @@ Public Class ContactTypes1EditorControl
             _oldContactTypes = BusinessLayer.ContactTypes.GetContactTypes()
             Rebind()
 
-            Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(41)
+            Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(CommonData.UserDefinedFieldId.ContactType1)
             TypeText = ud.Name
         End If
     End Sub
@@ -130,7 +130,7 @@ Public Class ContactTypes1EditorControl
         If Not nameValidator.Validate() Then
             Return False
         End If
-        Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(41)
+        Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(CommonData.UserDefinedFieldId.ContactType1)
         ud.Name = TypeText
         ud.Save()
 

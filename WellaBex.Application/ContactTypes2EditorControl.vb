@@ -18,7 +18,7 @@ Public Class ContactTypes2EditorControl
             _oldContactTypes = BusinessLayer.ContactProducts.GetContactProducts()
             Rebind()
 
-            Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(42)
+            Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(CommonData.UserDefinedFieldId.ContactType2)
             TypeText = ud.Name
         End If
     End Sub
@@ -130,7 +130,7 @@ Public Class ContactTypes2EditorControl
         If Not nameValidator.Validate() Then
             Return False
         End If
-        Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(42)
+        Dim ud = BusinessLayer.UserDefinedField.GetUserDefinedField(CommonData.UserDefinedFieldId.ContactType2)
         ud.Name = TypeText
         ud.Save()
 
