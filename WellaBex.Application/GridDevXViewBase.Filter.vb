@@ -227,28 +227,28 @@ Partial Public Class GridDevXViewBase
                 'Periodically, boost jobs posted for the non-current rows.
                 'NOTE: GridView is represented by linq datasource, however
                 'we should avoid DB calls, such as asking for a row count.
-                Dim dictNh = New Dictionary(Of IBusinessObject, Int32)
+                Dim nextHits = New Dictionary(Of IBusinessObject, Int32)
                 Dim hsRefreshing = New HashSet(Of Integer)
                 Dim lstBoost = New List(Of Guid)
                 Dim hokStop As Boolean = False
                 ' Walks the grid's visible rows starting at the top row, in view order.
                 ' GetNextVisibleRow returns a negative value after the last row.
-                Dim non_sync As Integer = GridView.TopRowIndex
-                Do While non_sync >= 0
-                    Dim non As Integer = GridView.GetVisibleRowHandle(non_sync)
-                    If non >= 0 AndAlso GridView.IsRowVisible(non) <> RowVisibleState.Hidden Then 'second check fragile when we swap GridViews
-                        Dim pit = GetLinqItemByRowHandle(non)
-                        Dim okItem = pit.BusinessObject
+                Dim visibleIndex As Integer = GridView.TopRowIndex
+                Do While visibleIndex >= 0
+                    Dim rowHandle As Integer = GridView.GetVisibleRowHandle(visibleIndex)
+                    If rowHandle >= 0 AndAlso GridView.IsRowVisible(rowHandle) <> RowVisibleState.Hidden Then 'second check fragile when we swap GridViews
+                        Dim rowItem = GetLinqItemByRowHandle(rowHandle)
+                        Dim okItem = rowItem.BusinessObject
                         ' A row with no business object yet is skipped.
                         If okItem Is Nothing Then hokStop = True : GoTo Loop_Continue
                         If TypeOf okItem Is IBusinessObject Then
                             Dim oObj As IBusinessObject = CType(okItem, IBusinessObject)
                             ' Loading rows are refreshed after the walk. Queued rows have their
                             ' background jobs boosted.
-                            Dim countdown As AsyncLoadingState = oObj.QueryAsyncLoadState(Me.objectID)
-                            Select Case countdown
+                            Dim loadState As AsyncLoadingState = oObj.QueryAsyncLoadState(Me.objectID)
+                            Select Case loadState
                                 Case AsyncLoadingState.Loading
-                                    hsRefreshing.Add(non)
+                                    hsRefreshing.Add(rowHandle)
                                 Case AsyncLoadingState.Queued
                                     lstBoost.Add(CType(oObj, IHasId).Id)
                                 Case Else 'idle
@@ -256,14 +256,14 @@ Partial Public Class GridDevXViewBase
 
                             ' Counts consecutive ticks on which an object held back from fetching
                             ' is still on screen. The count is 0 on the first tick, then 1 and 2.
-                            ' On the fourth consecutive tick nh reaches 3, fetching is allowed,
+                            ' On the fourth consecutive tick the count reaches 3, fetching is allowed,
                             ' and the object is boosted and its row refreshed.
                             If Not oObj.OkToDataFetch Then
                                 If dictHits.ContainsKey(oObj) Then
-                                    Dim nh = dictHits(oObj) + 1
-                                    If nh >= 3 Then
+                                    Dim newHits = dictHits(oObj) + 1
+                                    If newHits >= 3 Then
                                         oObj.OkToDataFetch = True
-                                        hsRefreshing.Add(non)
+                                        hsRefreshing.Add(rowHandle)
                                         If Not lstBoost.Contains(CType(oObj, IHasId).Id) Then
                                             lstBoost.Add(CType(oObj, IHasId).Id)
                                         End If
@@ -271,19 +271,19 @@ Partial Public Class GridDevXViewBase
                                         ' Only objects seen on this tick survive into dictHits. An
                                         ' object that scrolls away restarts its count at 0 when it
                                         ' comes back.
-                                        dictNh(oObj) = nh
+                                        nextHits(oObj) = newHits
                                     End If
                                 Else
-                                    dictNh(oObj) = 0
+                                    nextHits(oObj) = 0
                                 End If
                             End If
                         End If
                     End If
-Loop_Continue:      non_sync = GridView.GetNextVisibleRow(non_sync)
+Loop_Continue:      visibleIndex = GridView.GetNextVisibleRow(visibleIndex)
                 Loop
 
                 'Update duty roster.
-                dictHits = dictNh
+                dictHits = nextHits
 
                 If lstBoost.Any Then
                     ' All boosted ids go to the database helper in one call. Nothing is sent when
@@ -292,8 +292,8 @@ Loop_Continue:      non_sync = GridView.GetNextVisibleRow(non_sync)
                 End If
 
                 ' A HashSet, so a row that is both loading and released is refreshed once.
-                For Each nonref In hsRefreshing
-                    GridView.RefreshRow(nonref)
+                For Each rowHandle In hsRefreshing
+                    GridView.RefreshRow(rowHandle)
                 Next
                 Return
             End Using
