@@ -434,7 +434,7 @@ Partial Public Class GridEXView
   Private fieldsByColumns As New Dictionary(Of GridEXColumn, IFieldInfo)
   Private objectID As Integer = ObjectTracker.NewObjectID()
   Private dictHits As New Dictionary(Of IBusinessObject, Integer)
-  Private ln As Font
+  Private italicFont As Font
 
 
   ''' <summary>
@@ -615,14 +615,14 @@ Partial Public Class GridEXView
 
                 ' The italic font is created once and reused for every cell whose detail is still
                 ' loading.
-                If Me.ln Is Nothing Then
-                  Me.ln = New Font(Font, FontStyle.Italic)
+                If Me.italicFont Is Nothing Then
+                  Me.italicFont = New Font(Font, FontStyle.Italic)
                 End If
 
                 If DirectCast(detail, IDetailData).IsLoading Then
                   Dim fs As New GridEXFormatStyle()
                   fs.ForeColor = Color.Blue
-                  fs.Font = ln
+                  fs.Font = italicFont
                   cell.FormatStyle = fs
                 Else
                   cell.FormatStyle = Nothing

@@ -9,16 +9,16 @@ Public Class NamedObjectDataControl_Grace
     End If
     ' The handlers must exist before any region is selected, because selection calls Assign on
     ' them.
-    o1 = New ComboHandler()
-    o1.UiCombo = cmbSelectObstacle
-    o1.ratingBox = txtRating
-    o1.textBox = txtSolutionPlan
-    o2 = New ComboHandler()
-    o2.UiCombo = cmbPersonalTopic
-    o2.textBox = txtPersonalTopic
-    o3 = New ComboHandler()
-    o3.UiCombo = cmbTerritoryTopic
-    o3.textBox = txtTerritoryTopic
+    obstaclesHandler = New ComboHandler()
+    obstaclesHandler.UiCombo = cmbSelectObstacle
+    obstaclesHandler.ratingBox = txtRating
+    obstaclesHandler.textBox = txtSolutionPlan
+    personalTopicHandler = New ComboHandler()
+    personalTopicHandler.UiCombo = cmbPersonalTopic
+    personalTopicHandler.textBox = txtPersonalTopic
+    territoryTopicHandler = New ComboHandler()
+    territoryTopicHandler.UiCombo = cmbTerritoryTopic
+    territoryTopicHandler.textBox = txtTerritoryTopic
 
   End Sub
 
@@ -88,9 +88,9 @@ Public Class NamedObjectDataControl_Grace
       LoadCompetitorPlan(xmlData.CompetitorPlans(4), Competitor5, TheirValue5, OurValue5, ActionPlan5)
       ' Assign may return a new array when stored keys differ from the combo items. Writing it
       ' back keeps the saved factors matching the combo.
-      xmlData.BusinessObstacles = o1.Assign(xmlData.BusinessObstacles)
-      xmlData.PersonalFactors = o2.Assign(xmlData.PersonalFactors)
-      xmlData.ShortTermDevelopment = o3.Assign(xmlData.ShortTermDevelopment)
+      xmlData.BusinessObstacles = obstaclesHandler.Assign(xmlData.BusinessObstacles)
+      xmlData.PersonalFactors = personalTopicHandler.Assign(xmlData.PersonalFactors)
+      xmlData.ShortTermDevelopment = territoryTopicHandler.Assign(xmlData.ShortTermDevelopment)
 
     End If
     btnBrowse.Enabled = UiTab1.Visible
@@ -176,14 +176,14 @@ Public Class NamedObjectDataControl_Grace
       End If
     Next
     ' Rows are collected first and removed afterwards, so removal never disturbs the index loop.
-    Dim lista As New List(Of DataRow)
+    Dim rowsToRemove As New List(Of DataRow)
     For i = 0 To dt.Rows.Count - 1
       Dim owner = CStr(dt.Rows(i)("Owner"))
       If Not dictUsers.Contains(owner) Then
-        lista.Add(dt.Rows(i))
+        rowsToRemove.Add(dt.Rows(i))
       End If
     Next
-    For Each row In lista
+    For Each row In rowsToRemove
       dt.Rows.Remove(row)
     Next
     Dim newds As New DataSet
@@ -199,7 +199,7 @@ Public Class NamedObjectDataControl_Grace
       dict.Add("OURVALUE" & i.ToString(), comp.OurValue)
       dict.Add("ACTIONPLAN" & i.ToString(), comp.ActionPlan)
     Next
-    For Each handler In New ComboHandler() {o1, o2, o3}
+    For Each handler In New ComboHandler() {obstaclesHandler, personalTopicHandler, territoryTopicHandler}
       For Each fact In handler.AllFactors
         If Not String.IsNullOrEmpty(fact.Key) Then
           dict.Add(fact.Key, fact.SolutionPlan)
@@ -328,11 +328,11 @@ Public Class NamedObjectDataControl_Grace
 
   End Class
 
-  Private o1 As ComboHandler
+  Private obstaclesHandler As ComboHandler
 
-  Private o2 As ComboHandler
+  Private personalTopicHandler As ComboHandler
 
-  Private o3 As ComboHandler
+  Private territoryTopicHandler As ComboHandler
 
   Private xmlData As GraceXmlData
 
