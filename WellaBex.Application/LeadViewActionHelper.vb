@@ -131,8 +131,8 @@ Public Class LeadViewActionHelper
             Exit Sub
         End If
         ' Every selected lead is passed as a reference for the one new meeting.
-        Dim ccc = New CreateMeetingContext With {.Reference = leads.ToArray}
-        If WellaBexApp.RootFolder.MeetingsFolder.AddNew(Me.ParentForm, ccc) IsNot Nothing Then
+        Dim ctx = New CreateMeetingContext With {.Reference = leads.ToArray}
+        If WellaBexApp.RootFolder.MeetingsFolder.AddNew(Me.ParentForm, ctx) IsNot Nothing Then
             WellaBexApp.MainForm.UpdateCurrentFolder(True)
             WellaBexApp.MainForm.UpdateActivitiesTab()
         End If

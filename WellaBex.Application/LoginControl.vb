@@ -322,15 +322,15 @@ Partial Public Class LoginControl
                     ' A target that does not exist is always created. An existing one is
                     ' overwritten only if the factory allows creation and the user agrees; with
                     ' _askOverwrite False it is kept.
-                    Dim createDumb = Not dbFactory.Exists(targetDb)
-                    If Not createDumb Then
+                    Dim createNewDb = Not dbFactory.Exists(targetDb)
+                    If Not createNewDb Then
                         If Not dbFactory.CanCreateNewDatabase Then
                             WellaBexApp.Show("Current settings prevent creating new database", MessageBoxIcon.Error)
                             Return False
                         End If
                         If _askOverwrite Then
-                            createDumb = (WellaBexApp.Show("Database with same name already exists." & Environment.NewLine & "Do you want overwrite existing database?", WellaBexApp.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes)
-                            If Not createDumb Then
+                            createNewDb = (WellaBexApp.Show("Database with same name already exists." & Environment.NewLine & "Do you want overwrite existing database?", WellaBexApp.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes)
+                            If Not createNewDb Then
                                 ' A declined overwrite is remembered and changes how the existing
                                 ' database is opened below.
                                 canceled = True
@@ -339,7 +339,7 @@ Partial Public Class LoginControl
                     End If
 
                     'create new database or overwrite existing one
-                    If createDumb Then
+                    If createNewDb Then
                         If Not dbFactory.CanCreateNewDatabase Then
                             WellaBexApp.Show("Current settings prevent creating new database", MessageBoxIcon.Error)
                             Return False

@@ -714,7 +714,7 @@ Partial Public Class ManageItemsForm
 
         ' Exports the items grid, named after the selected group. A blank group name falls back to
         ' "products".
-        Dim module1 = New DataExportModule With {.MaxRows = -1, .ExportAllRows = True}
+        Dim exportModule = New DataExportModule With {.MaxRows = -1, .ExportAllRows = True}
         Dim txt = ""
         Dim row = gridGroups.SelectedItems(0).GetRow
         Dim group = TryCast(row.DataRow, ItemGroup)
@@ -722,11 +722,11 @@ Partial Public Class ManageItemsForm
             txt = group.Group
         End If
         If Not String.IsNullOrWhiteSpace(txt) Then
-            module1.TableName = txt
+            exportModule.TableName = txt
         Else
-            module1.TableName = "products"
+            exportModule.TableName = "products"
         End If
-        Using exportTable = module1.GetXlsExportTable(New JanusGridAdapter(Me.gridItems))
+        Using exportTable = exportModule.GetXlsExportTable(New JanusGridAdapter(Me.gridItems))
             ' An empty export is skipped, and no file is produced.
             If Not IsNothing(exportTable) AndAlso exportTable.Rows.Count > 0 Then
 

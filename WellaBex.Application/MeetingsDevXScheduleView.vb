@@ -472,9 +472,9 @@ UpdateCalendarsList:
                 newTask.LeadID = ileadref.LeadID
             End If
 
-            Dim crefo As WellaBex.CommonData.IContactRefObject = TryCast(sourceObject, WellaBex.CommonData.IContactRefObject)
-            If Not crefo Is Nothing Then
-                newTask.ContactId = crefo.ContactId
+            Dim contactRef As WellaBex.CommonData.IContactRefObject = TryCast(sourceObject, WellaBex.CommonData.IContactRefObject)
+            If Not contactRef Is Nothing Then
+                newTask.ContactId = contactRef.ContactId
             End If
         End If
 

@@ -143,12 +143,12 @@ Public Class OutlookSyncUploadActivityFactory
                         ' none matches. If the name is empty too, accountId stays Guid.Empty and
                         ' the contact's AccountId is set to Guid.Empty.
                         If accountId = Guid.Empty Then
-                            Dim touseName = setAccount.Value.Name
-                            If Not String.IsNullOrEmpty(touseName) Then
-                                Dim targetAccount = BusinessLayer.Account.GetAccount(touseName, Guid.Empty)
+                            Dim accountName = setAccount.Value.Name
+                            If Not String.IsNullOrEmpty(accountName) Then
+                                Dim targetAccount = BusinessLayer.Account.GetAccount(accountName, Guid.Empty)
                                 If targetAccount Is Nothing Then
                                     targetAccount = BusinessLayer.Account.NewAccount
-                                    targetAccount.CoreName = touseName
+                                    targetAccount.CoreName = accountName
                                     targetAccount.GetPrimaryBranch()
                                     targetAccount.AcceptAndSave()
                                 End If
@@ -203,9 +203,9 @@ Public Class OutlookSyncUploadActivityFactory
     End Function
 
     Public Function CheckActivityExists(ByVal id As Guid) As Boolean Implements IOutlookSyncUploadActivityFactory.CheckActivityExists
-        Dim checkActi = BusinessLayer.Activity.GetActivity(id)
+        Dim existingActivity = BusinessLayer.Activity.GetActivity(id)
         ' A missing activity and one with an empty ID both count as not found.
-        If checkActi Is Nothing OrElse checkActi.ID = Guid.Empty Then
+        If existingActivity Is Nothing OrElse existingActivity.ID = Guid.Empty Then
             Return False
         End If
         Return True

@@ -113,19 +113,19 @@ Public Class SalesDataTabPageControl
     Private Sub GridEX_LinkClicked(ByVal sender As Object, ByVal e As Janus.Windows.GridEX.ColumnActionEventArgs) Handles GridEX.LinkClicked
         Dim value = Me.GridEX.CurrentRow.Cells(e.Column.Key).Value
         If value IsNot Nothing Then
-            Dim myString = value.ToString.Trim()
-            If myString.Length.Equals(0) Then
+            Dim linkText = value.ToString.Trim()
+            If linkText.Length.Equals(0) Then
                 Return
             End If
-            If myString.Contains("@") Then
-                ActionHelper.MailTo(myString, "sale", DirectCast(CurrentObject, IHasId).Id, DirectCast(Me.ParentForm, Control))
+            If linkText.Contains("@") Then
+                ActionHelper.MailTo(linkText, "sale", DirectCast(CurrentObject, IHasId).Id, DirectCast(Me.ParentForm, Control))
             Else
                 Dim url As String
-                If myString.StartsWith("http://", StringComparison.InvariantCultureIgnoreCase) OrElse _
-                 myString.StartsWith("https://", StringComparison.CurrentCultureIgnoreCase) Then
-                    url = myString
-                ElseIf myString.StartsWith("www.", StringComparison.InvariantCultureIgnoreCase) Then
-                    url = String.Concat("http://", myString)
+                If linkText.StartsWith("http://", StringComparison.InvariantCultureIgnoreCase) OrElse _
+                 linkText.StartsWith("https://", StringComparison.CurrentCultureIgnoreCase) Then
+                    url = linkText
+                ElseIf linkText.StartsWith("www.", StringComparison.InvariantCultureIgnoreCase) Then
+                    url = String.Concat("http://", linkText)
                 Else
                     url = Nothing
                 End If

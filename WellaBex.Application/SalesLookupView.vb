@@ -71,8 +71,8 @@ Partial Class SalesLookupView
             End If
         Next
 
-        Dim sales_unknown As UserInfo() = WellaBex.BusinessLayer.GlobalCache.Instance.GetSalesUsers(Guid.Empty).ToArray()
-        If sales_unknown.Any Then
+        Dim unassignedUsers As UserInfo() = WellaBex.BusinessLayer.GlobalCache.Instance.GetSalesUsers(Guid.Empty).ToArray()
+        If unassignedUsers.Any Then
             ' The "unassigned" header is added only when region groups are listed above it. Its ID
             ' joins the regions so that checking it selects the group rather than a person.
             If tempusers.Count > 0 Then
@@ -80,7 +80,7 @@ Partial Class SalesLookupView
                 tempusers.Add(n)
                 regions.Add(n)
             End If
-            For Each person As NameWithId In sales_unknown.Select(Function(x) New NameWithId(x)).OrderBy(Function(x) x.Name)
+            For Each person As NameWithId In unassignedUsers.Select(Function(x) New NameWithId(x)).OrderBy(Function(x) x.Name)
                 tempusers.Add(person)
             Next
         End If

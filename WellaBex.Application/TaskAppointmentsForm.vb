@@ -597,33 +597,33 @@ Partial Public Class TaskAppointmentsForm
     Private Shared Sub SendAssigneeEmailInternal(ByVal task As Task)
 
         Dim strCcEmail As String
-        Dim set1 As New HashSet(Of String)
+        Dim recipients As New HashSet(Of String)
 
         Dim assigneeEmail As String = ""
         If Task.AssignedToUser IsNot Nothing Then
             If Not String.IsNullOrEmpty(Task.AssignedToUser.Email) Then
                 assigneeEmail = Task.AssignedToUser.Email
-                set1.Add(assigneeEmail)
+                recipients.Add(assigneeEmail)
             End If
         End If
 
         If Task.AssociatedEmails IsNot Nothing Then
             For Each strCcEmail In task.AssociatedEmails
                 If Not String.IsNullOrWhiteSpace(strCcEmail) Then
-                    set1.Add(strCcEmail.Trim)
+                    recipients.Add(strCcEmail.Trim)
                 End If
             Next
         End If
 
         ' Nothing is sent when there is no recipient.
-        If set1.Count > 0 Then
+        If recipients.Count > 0 Then
 
             Dim notifyAss As New NotifyAssigneeTask
             notifyAss.emailContact = New DataContracts.EmailContact
 
             ' Recipients are de-duplicated by the HashSet's default, case-sensitive comparer, then
             ' sorted case-insensitively. For example, "b@x" and " a@x " give "a@x,b@x".
-            notifyAss.emailContact.Email = String.Join(",", set1.OrderBy(Function(x) x.ToUpperInvariant))
+            notifyAss.emailContact.Email = String.Join(",", recipients.OrderBy(Function(x) x.ToUpperInvariant))
             notifyAss.emailContact.Subject = ProcessEmailField(task, My.Settings.SendAssigneeEmailSubjectTemplate, My.Settings.SendAssigneeEmailSubjectTemplateDefault, False)
             notifyAss.emailContact.HtmlBody = ProcessEmailField(task, My.Settings.SendAssigneeEmailHtmlTemplate, My.Settings.SendAssigneeEmailHtmlTemplateDefault, True)
             Dim plainBodyStr As String
@@ -660,7 +660,7 @@ Partial Public Class TaskAppointmentsForm
                 notifyAss.MeetingRequest.HtmlBody = notifyAss.emailContact.HtmlBody
                 notifyAss.MeetingRequest.PlainBody = notifyAss.emailContact.PlainBody
                 notifyAss.MeetingRequest.RequiredAttendees = New DataContracts.EmailRecipientInfo() {New DataContracts.EmailRecipientInfo With {.Email = assigneeEmail, .Name = task.AssignedToUser.FullName}}
-                Dim l = New List(Of String)(set1)
+                Dim l = New List(Of String)(recipients)
                 l.Remove(assigneeEmail)
                 If l.Count > 0 Then
                     notifyAss.MeetingRequest.OptionalAttendees = (From it In l Select New DataContracts.EmailRecipientInfo With {.Email = it}).ToArray

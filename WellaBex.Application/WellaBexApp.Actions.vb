@@ -447,10 +447,10 @@ Public Class ActionHelper
         ''' Inside this method you should not do catch error: exceptions are catched securely outside.
         ''' </remarks>
         Protected Overrides Function RunInner(obj As Object) As Object
-            Dim aobj As Object()
-            aobj = DirectCast(obj, Object())
+            Dim args As Object()
+            args = DirectCast(obj, Object())
             Dim path As String
-            path = AttachmentsHelper.GetPath(CType(aobj(0), Guid), CType(aobj(1), AttachmentType), CType(aobj(2), Boolean), CType(aobj(3), String))
+            path = AttachmentsHelper.GetPath(CType(args(0), Guid), CType(args(1), AttachmentType), CType(args(2), Boolean), CType(args(3), String))
             Dim ffi = New System.IO.FileInfo(path)
             ' A missing file and an empty file are both reported as zero length.
             If Not ffi.Exists OrElse ffi.Length = 0 Then
