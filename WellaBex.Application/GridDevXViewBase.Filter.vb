@@ -230,7 +230,6 @@ Partial Public Class GridDevXViewBase
                 Dim nextHits = New Dictionary(Of IBusinessObject, Int32)
                 Dim hsRefreshing = New HashSet(Of Integer)
                 Dim lstBoost = New List(Of Guid)
-                Dim hokStop As Boolean = False
                 ' Walks the grid's visible rows starting at the top row, in view order.
                 ' GetNextVisibleRow returns a negative value after the last row.
                 Dim visibleIndex As Integer = GridView.TopRowIndex
@@ -240,7 +239,7 @@ Partial Public Class GridDevXViewBase
                         Dim rowItem = GetLinqItemByRowHandle(rowHandle)
                         Dim okItem = rowItem.BusinessObject
                         ' A row with no business object yet is skipped.
-                        If okItem Is Nothing Then hokStop = True : GoTo Loop_Continue
+                        If okItem Is Nothing Then GoTo Loop_Continue
                         If TypeOf okItem Is IBusinessObject Then
                             Dim oObj As IBusinessObject = CType(okItem, IBusinessObject)
                             ' Loading rows are refreshed after the walk. Queued rows have their

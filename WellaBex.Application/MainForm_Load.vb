@@ -668,7 +668,6 @@ Partial Public Class MainForm
                         If detailCtl IsNot Nothing Then
                             Dim detailControl_inhosted As Boolean = UIUtils.ReplaceControl(uipContentDetailsContainer.Controls,
                                                                                            detailCtl)
-                            Dim detail_objview As Boolean = detailControl_inhosted
                             Dim objView As Object = mCurrentContentView.DataSource
                             ' An empty data source forces a reload that clears the criteria and
                             ' then restores the saved ones before binding.

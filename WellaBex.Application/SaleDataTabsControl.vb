@@ -73,9 +73,8 @@ Partial Public Class SaleDataTabsControl
                         ' and the later ones are removed.
                         If (visitedGuids.Add(New Guid(tabp.Key))) Then
                             For Each info As ICustomTabInfo In customTabInfo.GetInfo()
-                                Dim myInfo = info
-                                If myInfo.Id.ToString = tabp.Key Then
-                                    tabp.Text = myInfo.Name
+                                If info.Id.ToString = tabp.Key Then
+                                    tabp.Text = info.Name
                                 End If
                             Next
                             Exit Select

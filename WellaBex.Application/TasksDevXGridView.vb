@@ -355,8 +355,7 @@ Public Class TasksDevXGridView
     End Sub
 
     Protected Overrides Function ExportReportAddColumns() As System.Collections.Generic.IEnumerable(Of System.Collections.Generic.KeyValuePair(Of String, String))
-        Dim aa As KeyValuePair(Of String, String) = New KeyValuePair(Of String, String)("TaskContact", "Contact")
-        Return New KeyValuePair(Of String, String)() {aa}
+        Return New KeyValuePair(Of String, String)() {New KeyValuePair(Of String, String)("TaskContact", "Contact")}
     End Function
 
 
