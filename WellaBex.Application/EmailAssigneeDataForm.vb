@@ -46,8 +46,7 @@ Public Class EmailAssigneeDataForm
 
     Public Property Subject() As String
         Get
-            Dim subjectV As String = txtSubject.Text
-            Return subjectV
+            Return txtSubject.Text
         End Get
         Set(ByVal value As String)
             txtSubject.Text = value
@@ -75,8 +74,7 @@ Public Class EmailAssigneeDataForm
 
     Public ReadOnly Property MessageBodyText() As String
         Get
-            Dim htmlText As String = HtmlEditor1.BodyText
-            Return htmlText
+            Return HtmlEditor1.BodyText
         End Get
     End Property
     Public ReadOnly Property Images As IEnumerable(Of ImageData)

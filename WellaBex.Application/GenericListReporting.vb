@@ -167,8 +167,7 @@ Public Class GenericListReporting
         Return GetReportsFolder(folderName)
     End Function
     Public Shared Function GetReportsFolder(folderName As String) As String
-        Dim folder As String = WellaBexApp.GetTemplatesFolder(folderName, True)
-        Return folder
+        Return WellaBexApp.GetTemplatesFolder(folderName, True)
     End Function
 
     ''' <summary>

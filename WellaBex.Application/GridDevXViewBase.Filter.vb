@@ -337,8 +337,7 @@ Loop_Continue:      visibleIndex = GridView.GetNextVisibleRow(visibleIndex)
     End Function
 
     Protected Shared Function GetFieldInfo(ByVal col As GridColumn) As DatabaseFieldInfo
-        Dim info As DatabaseFieldInfo = CType(col.Tag, DatabaseFieldInfo)
-        Return info
+        Return CType(col.Tag, DatabaseFieldInfo)
     End Function
 
     Private Sub GridView_ShowFilterPopupCheckedListBox(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FilterPopupCheckedListBoxEventArgs) Handles GridView.ShowFilterPopupCheckedListBox

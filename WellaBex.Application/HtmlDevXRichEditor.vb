@@ -183,8 +183,7 @@ Partial Public Class HtmlDevXRichEditor : Inherits SafeUserControl
             exporterOptions.CssPropertiesExportType = CssPropertiesExportType.Inline
             ' Images are embedded inline here, so this text needs no files beside it.
             exporterOptions.EmbedImages = True
-            Dim html As String = RichEditControl1.Document.GetHtmlText(RichEditControl1.Document.Range, Nothing, exporterOptions)
-            Return html
+            Return RichEditControl1.Document.GetHtmlText(RichEditControl1.Document.Range, Nothing, exporterOptions)
         End Get
         Set(value As String)
             RichEditControl1.Document.HtmlText = value

@@ -149,8 +149,7 @@ Partial Public Class ImportForm
         Public ReadOnly Property SelectedUniqueField() As ICustomFieldDescriptor
             Get
                 If idCombo IsNot Nothing AndAlso idCombo.Enabled AndAlso idCombo.SelectedValue IsNot Nothing AndAlso TypeOf idCombo.SelectedValue Is ICustomFieldDescriptor Then
-                    Dim cfd As ICustomFieldDescriptor = CType(idCombo.SelectedValue, ICustomFieldDescriptor)
-                    Return cfd
+                    Return CType(idCombo.SelectedValue, ICustomFieldDescriptor)
                 End If
                 Return Nothing
             End Get

@@ -243,8 +243,7 @@ Public Class UiValidationService(Of T As Class)
     End Property
 
     Private Function GetMetaData() As CommonData.MetaDataTableInfo
-        Dim m = _metaDataProvider.GetMetaDataInfo(ValidationParameters.ObjectType)
-        Return m
+        Return _metaDataProvider.GetMetaDataInfo(ValidationParameters.ObjectType)
     End Function
     Private controlKeys As New Dictionary(Of Control, List(Of String))()
 

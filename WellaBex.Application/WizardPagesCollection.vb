@@ -18,8 +18,7 @@ Public Class WizardPagesCollection
         End Set
     End Property
     Public Function Add(ByVal value As WizardPage) As Integer
-        Dim index As Integer = Me.List.Add(value)
-        Return index
+        Return Me.List.Add(value)
     End Function
 
     ''' <summary>
