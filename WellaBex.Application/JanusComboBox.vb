@@ -522,7 +522,7 @@ FillObjectsExit:
         End If
 
         ' Caching the item stops UpdateLastSelectedId from resolving this selection again by text.
-        lastSelectedItem = CType(innerCombo.SelectedItem, Object)
+        lastSelectedItem = innerCombo.SelectedItem
         lastSelectedID = newId
         If doFire Then FireSelectedIdChanged()
     End Sub

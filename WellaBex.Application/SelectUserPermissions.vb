@@ -128,7 +128,7 @@ Public Class SelectUserPermissions
                             values(1) = usr.UserName
                             For Each lvl As BusinessLayer.AccessPermissionLevels In _supportedFlags
                                 ' A level with no entry for the user shows as not granted.
-                                Dim hasOne As Boolean = SelectedIDs.GetFlagNullable(usr.UserId, CType(lvl, BusinessLayer.AccessPermissionLevels)).GetValueOrDefault()
+                                Dim hasOne As Boolean = SelectedIDs.GetFlagNullable(usr.UserId, lvl).GetValueOrDefault()
                                 Dim col As Janus.Windows.GridEX.GridEXColumn = GetColumn(lvl)
 
                                 values(col.Index) = hasOne

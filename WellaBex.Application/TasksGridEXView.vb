@@ -87,7 +87,7 @@ Public Class TasksGridEXView
             ' Looks up the selected item that matches the current row and takes its cached copy,
             ' so the dialog values can be applied to the object the grid shows.
             For Each item As GridEXSelectedItem In GridEX.SelectedItems
-                Dim row As Task = DirectCast(DirectCast(item.GetRow.DataRow, Task), Task)
+                Dim row As Task = DirectCast(item.GetRow.DataRow, Task)
 
                 If row.TaskId = selectedID Then
                     activityCounterpart = GlobalCache.Instance.Refetch(CType(item.GetRow.DataRow, Task), False)

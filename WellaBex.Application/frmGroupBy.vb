@@ -341,7 +341,7 @@ Public Class frmGroupBy
     Private Sub cboTables_SelectedItemChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTables.SelectedItemChanged
         Dim combo As UIComboBox = CType(sender, UIComboBox)
         ' Changing tables commits the groups of the previous table through the Table setter.
-        Me.Table = CType(CType(combo.SelectedItem.Value, GridEXTable), GridEXTable)
+        Me.Table = CType(combo.SelectedItem.Value, GridEXTable)
     End Sub
     Private Sub cboHierarchicalGroupMode_SelectedItemChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboHierarchicalGroupMode.SelectedItemChanged
         If (Me.Table IsNot Nothing) Then
