@@ -565,7 +565,7 @@ Partial Public Class MainForm
         ''' </summary>
         Public Function GetLeadSourceID() As Guid?
             Dim strLeadSource As String = "Lead Source"
-            Dim leadSourceName As String = UIUtils.GetStr(DataRow, strLeadSource, ActionPlanImageIndex)
+            Dim leadSourceName As String = UIUtils.GetStr(DataRow, strLeadSource, 32)
             If String.IsNullOrEmpty(leadSourceName) Then Return Nothing
 
             Return GetLeadSourceID(leadSourceName)

@@ -105,7 +105,7 @@ Partial Public Class MainForm
     Dim d As Integer = c - 48
     If d >= 0 AndAlso d <= 9 Then Return d
     d = c - 65
-    If d >= 0 AndAlso d <= 5 Then Return d + ContactsItemImageIndex
+    If d >= 0 AndAlso d <= 5 Then Return d + 10
     Throw New ArgumentException(hex)
   End Function
 

@@ -348,7 +348,7 @@ FoundExistingContact:
         Public Sub New(ByVal refObject As Object)
             Dim method As System.Reflection.MethodBase = Nothing
             Dim depth As Integer = 2
-            While method Is Nothing AndAlso depth < ContactsItemImageIndex
+            While method Is Nothing AndAlso depth < 10
                 Try
                     method = New StackTrace(depth, False).GetFrame(0).GetMethod()
                     If method.Name = "CreateStatusNotification" Then
