@@ -16,9 +16,9 @@ Public Class LeadsFolderBase
 
            mLoadMode = FolderLoadMode.Always
 
-           ImageIndex = 56
-           ItemImageIndex = 56
-           LargeImageIndex = 7
+           ImageIndex = MainForm.LeadsImageIndex
+           ItemImageIndex = MainForm.LeadsImageIndex
+           LargeImageIndex = MainForm.LeadsLargeImageIndex
            mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.DetailsPanel
 
            InitializeControls()

@@ -29,9 +29,9 @@ Public Class MeetingsFolder(Of T)
 		mItemName = cItemName
 		mLoadMode = FolderLoadMode.Always
 
-		ImageIndex = 31
-		ItemImageIndex = 31
-		LargeImageIndex = 1
+		ImageIndex = MainForm.MeetingsImageIndex
+		ItemImageIndex = MainForm.MeetingsImageIndex
+		LargeImageIndex = MainForm.MeetingsLargeImageIndex
 
            ' Offers only NewItem: no tabs, details or multiple views.
            mSupportedFeatures = FolderFeatures.NewItem

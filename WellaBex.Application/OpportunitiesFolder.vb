@@ -16,9 +16,9 @@ Public Class OpportunitiesFolder
         mItemName = cItemName
         mLoadMode = FolderLoadMode.Always
 
-        ImageIndex = 33
-        ItemImageIndex = 33
-        LargeImageIndex = 2
+        ImageIndex = MainForm.OpportunitiesImageIndex
+        ItemImageIndex = MainForm.OpportunitiesImageIndex
+        LargeImageIndex = MainForm.OpportunitiesLargeImageIndex
         ' Unlike most folders here, opportunities also support multiple views.
         mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.MultipleViews Or FolderFeatures.DetailsPanel
 

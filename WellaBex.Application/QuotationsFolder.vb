@@ -15,9 +15,9 @@ Public Class QuotationsFolder
 
            mLoadMode = FolderLoadMode.Always
 
-           ImageIndex = 51
-           ItemImageIndex = 51
-           LargeImageIndex = 6
+           ImageIndex = MainForm.QuotationsImageIndex
+           ItemImageIndex = MainForm.QuotationsImageIndex
+           LargeImageIndex = MainForm.QuoatationsLargeImageIndex
            ' Quotations support multiple views in addition to tabs and details.
            mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.MultipleViews Or FolderFeatures.DetailsPanel
 

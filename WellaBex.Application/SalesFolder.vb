@@ -13,9 +13,9 @@ Public Class SalesFolder
     Me.mFolderName = cFolderName
     Me.mItemName = cItemName
     Me.mLoadMode = FolderLoadMode.Always
-    Me.ImageIndex = 54
-    Me.ItemImageIndex = 54
-    Me.LargeImageIndex = 7
+    Me.ImageIndex = MainForm.SalesImageIndex
+    Me.ItemImageIndex = MainForm.SalesImageIndex
+    Me.LargeImageIndex = MainForm.SalesLargeImageIndex
     Me.mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.DetailsPanel
     Me.InitializeControls()
   End Sub

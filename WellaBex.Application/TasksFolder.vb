@@ -43,8 +43,8 @@ Public MustInherit Class TasksFolderBase
     Me.mFolderName = cFolderName
     Me.mItemName = cItemName
     Me.mLoadMode = FolderLoadMode.Always
-    Me.ImageIndex = 36
-    Me.ItemImageIndex = 36
+    Me.ImageIndex = MainForm.TaskImageIndex
+    Me.ItemImageIndex = MainForm.TaskImageIndex
     Me.LargeImageIndex = 5
     Me.mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.MultipleViews Or FolderFeatures.DetailsPanel
     Me.InitializeControls()
