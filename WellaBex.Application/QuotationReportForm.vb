@@ -232,7 +232,7 @@ Public Class QuotationReportForm
             i += 1
             Dim UnitQtyModeDescription As String
             ' Mode 0 prints nothing. A mode with no known description prints its numeric value.
-            If ri.UnitQtyModeId = 0 Then
+            If ri.UnitQtyModeId = UnitQtyMode.NoUnitQty Then
                 UnitQtyModeDescription = String.Empty
             ElseIf Not dictionaryUnitQtyModeIdWithDescription.ContainsKey(ri.UnitQtyModeId) Then
                 UnitQtyModeDescription = ri.UnitQtyModeId.ToString()

@@ -83,7 +83,7 @@ Public Class SelectUserPermissions
     Public Property AccessLevel() As BusinessLayer.AccessPermissionLevels
         Get
             ' An unset level of 0 reads as Read, so the getter never returns 0.
-            If _accessLevel = 0 Then
+            If _accessLevel = BusinessLayer.AccessPermissionLevels.None Then
                 _accessLevel = BusinessLayer.AccessPermissionLevels.Read
             End If
 
