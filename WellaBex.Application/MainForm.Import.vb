@@ -374,19 +374,19 @@ Partial Public Class MainForm
 
             Dim namedObjects As NamedObjects = CType(GlobalCache.Instance.GetNamedObjects(objectType), NamedObjects)
 
-            Dim brd As NamedObject = namedObjects.Find(n)
-            If brd IsNot Nothing Then
-                Return brd.ID
+            Dim existing As NamedObject = namedObjects.Find(n)
+            If existing IsNot Nothing Then
+                Return existing.ID
             End If
 
             ' A name not found becomes a new lookup value saved at once. If the new object is not
             ' valid, Nothing is returned.
-            Dim brdType As NamedObject = CType(namedObjects.AddNew(), NamedObject)
-            brdType.ObjectTypeID = CType(objectType, Guid)
-            brdType.Name = n
-            If brdType.IsValid Then
-                brdType.SaveObject()
-                Return brdType.ID
+            Dim newObject As NamedObject = CType(namedObjects.AddNew(), NamedObject)
+            newObject.ObjectTypeID = CType(objectType, Guid)
+            newObject.Name = n
+            If newObject.IsValid Then
+                newObject.SaveObject()
+                Return newObject.ID
             End If
 
         End If

@@ -52,14 +52,14 @@ Partial Class MyApplication
                 Me.MainForm = frm
             End If
         Catch ex As Exception
-            Dim sb As String = ex.Message
+            Dim message As String = ex.Message
             Dim innerEx As Exception = ex.InnerException
 
             While innerEx IsNot Nothing
-                sb &= Environment.NewLine & String.Format("{0}: {1}", innerEx.[GetType]().FullName, innerEx.Message)
+                message &= Environment.NewLine & String.Format("{0}: {1}", innerEx.[GetType]().FullName, innerEx.Message)
                 innerEx = innerEx.InnerException
             End While
-            MessageBox.Show(sb, "WellaBex", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(message, "WellaBex", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         If MainForm Is Nothing Then
