@@ -366,9 +366,9 @@ Partial Public Class MainForm
                             frm.Size = New Size(800, 600)
                             frm.Text = "Territory Plans"
                             frm.StartPosition = FormStartPosition.CenterParent
-                            Dim fe As New NamedObjectDataControl_Grace
-                            fe.Dock = DockStyle.Fill
-                            frm.Controls.Add(fe)
+                            Dim planControl As New NamedObjectDataControl_Grace
+                            planControl.Dock = DockStyle.Fill
+                            frm.Controls.Add(planControl)
                             frm.ShowDialog()
                         End Using
 

@@ -115,7 +115,7 @@ Public Class SelectUserPermissions
                     GridEX.BoundMode = Janus.Windows.GridEX.BoundMode.Bound
 
                     GridEX.ClearItems()
-                    Dim hasAl As Boolean = False
+                    Dim anyVisibleRight As Boolean = False
                     ' One array is reused for every row. Column 0 must hold the user id and column
                     ' 1 the name, because GridEX_CellUpdated reads the id from cell 0.
                     Dim values(GridEX.RootTable.Columns.Count - 1) As Object
@@ -136,7 +136,7 @@ Public Class SelectUserPermissions
                                 ' All Users.
                                 If hasOne AndAlso col.Visible Then
 
-                                    hasAl = True
+                                    anyVisibleRight = True
 
                                 End If
                             Next
@@ -149,7 +149,7 @@ Public Class SelectUserPermissions
 
 
 
-                    If hasAl Then
+                    If anyVisibleRight Then
 
                         ' This raises chkAllUsers_CheckedChanged, which rebinds once more and
                         ' unlocks the grid.

@@ -144,7 +144,7 @@ Friend MustInherit Class SendMailProcessData
     Private reportedStatuses As New Dictionary(Of Integer, Object)
 
     Protected Sub ReportProgress(ByVal progressMeter As Integer, ByVal response As SendEmailResponse)
-        Dim pp = progressMeter
+        Dim percent = progressMeter
         Dim resultObject As Object = Nothing
 
         If reportedStatuses.ContainsKey(progressMeter) Then
@@ -161,7 +161,7 @@ Friend MustInherit Class SendMailProcessData
                         ' Converts the recipient index to a percentage, capped at 99. For example,
                         ' index 4 of 10 gives 5*100/10 = 50, and index 2 of 3 gives 100, which is
                         ' capped to 99.
-                        pp = Math.Min(99, CInt(((progressMeter + 1) * 100) / mailData.AllToFile.Count))
+                        percent = Math.Min(99, CInt(((progressMeter + 1) * 100) / mailData.AllToFile.Count))
                         If response.Ok Then
                             resultObject = "done"
 
@@ -285,7 +285,7 @@ Friend MustInherit Class SendMailProcessData
             reportedStatuses(progressMeter) = resultObject
         End If
 
-        Worker.ReportProgress(pp, resultObject)
+        Worker.ReportProgress(percent, resultObject)
     End Sub
 
     Private Class SendOutlookMailProcessData

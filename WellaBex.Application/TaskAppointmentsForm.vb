@@ -679,7 +679,7 @@ Partial Public Class TaskAppointmentsForm
     End Sub
 
     Private Sub DeleteAppointment()
-        Dim Q As String
+        Dim question As String
 
         ' An unsaved new item has nothing stored, so the form just closes.
         If _isNew Then
@@ -694,12 +694,12 @@ Partial Public Class TaskAppointmentsForm
             Exit Sub
         End If
 
-        Q = WellaBexApp.DeleteQuestion
+        question = WellaBexApp.DeleteQuestion
 
-        If WellaBexApp.Show(Me.ParentForm, Q, WellaBexApp.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
+        If WellaBexApp.Show(Me.ParentForm, question, WellaBexApp.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
 
             ' Deletion is authorized before the object is deleted.
-            ConnectionManager.AuthorizeDelete(mTask.TaskId, Q)
+            ConnectionManager.AuthorizeDelete(mTask.TaskId, question)
 
             mTask.DeleteObject()
 
@@ -971,7 +971,7 @@ Partial Public Class TaskAppointmentsForm
     ''' closes without saving.
     ''' </summary>
     Private Sub AppointmentForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim Q As DialogResult
+        Dim answer As DialogResult
 
         If Not _allowEdit Then Exit Sub                'ignore any key if not editing
         If DialogResult = System.Windows.Forms.DialogResult.No Then Exit Sub
@@ -980,11 +980,11 @@ Partial Public Class TaskAppointmentsForm
 
         If _isNew And DialogResult = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
 
-        Q = WellaBexApp.Show(Me, "Do you want to save changes", WellaBexApp.MessageCaption, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation)
+        answer = WellaBexApp.Show(Me, "Do you want to save changes", WellaBexApp.MessageCaption, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation)
 
-        If Q = System.Windows.Forms.DialogResult.Yes Then
+        If answer = System.Windows.Forms.DialogResult.Yes Then
             If Not SaveAppointment(False) Then e.Cancel = True
-        ElseIf Q = System.Windows.Forms.DialogResult.Cancel Then
+        ElseIf answer = System.Windows.Forms.DialogResult.Cancel Then
             e.Cancel = True
         End If
     End Sub

@@ -245,13 +245,13 @@ Public MustInherit Class TextCategoryLookupView(Of T As {Class, ISerializedTo(Of
 
     Protected lastToSearch As String
     Protected Sub LoadFolder(ByVal obj As Object, ByVal full As Boolean)
-        Dim fldr1 As ApplicationFolder = GetFolder()
-        fldr1.ListCritCreateAndApply(obj, False)
-        fldr1.CurrentContentView.FastMode = True
-        fldr1.Load(True)
+        Dim folder As ApplicationFolder = GetFolder()
+        folder.ListCritCreateAndApply(obj, False)
+        folder.CurrentContentView.FastMode = True
+        folder.Load(True)
         ' Only a full load finishes the main form's load, and only when the contacts folder is the
         ' one on screen. Partial progress loads pass full = False.
-        If full AndAlso WellaBexApp.MainForm.CurrentFolder Is fldr1 Then
+        If full AndAlso WellaBexApp.MainForm.CurrentFolder Is folder Then
             WellaBexApp.MainForm.CompleteLoad()
         End If
     End Sub
