@@ -126,22 +126,22 @@ Partial Public Class GridEXView
             Dim keys = GridEX.RootTable.SortKeys
             ' The flag ends up True when the grid's keys differ from the saved ones in count,
             ' column key or order. Only then are the keys rebuilt.
-            Dim same = False
+            Dim keysDiffer = False
             Dim newList = lastSortKeys.ToList
             ' Keys without a column or caption are dropped before comparing and rebuilding.
             newList.RemoveAll(Function(k) k Is Nothing OrElse k.Column Is Nothing OrElse k.Column.Caption Is Nothing)
             If keys.Count <> newList.Count Then
-                same = True
+                keysDiffer = True
             Else
                 For i = 0 To newList.Count - 1
                     If Not String.Equals(keys(i).Column.Key, newList(i).Column.Key, StringComparison.CurrentCultureIgnoreCase) OrElse _
                         keys(i).SortOrder <> newList(i).SortOrder Then
-                        same = True
+                        keysDiffer = True
                         Exit For
                     End If
                 Next
             End If
-            If same Then
+            If keysDiffer Then
                 keys.Clear()
                 Try
                     For Each key In newList.Select(Function(c) New GridEXSortKey(c.Column.Key, c.SortOrder)).ToArray
