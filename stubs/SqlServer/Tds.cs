@@ -321,7 +321,7 @@ namespace WellaBex.SqlServerStandIn
         }
 
         void RetStatus() { w.Write((byte)0x79); w.Write(0); }
-        void DoneProc() { w.Write((byte)0xFE); lastDone = buf.Position; w.Write((ushort)DoneMore); w.Write((ushort)0xE0); w.Write(0L); }
+        void DoneProc() { w.Write((byte)0xFE); lastDone = buf.Position; w.Write(DoneMore); w.Write((ushort)0xE0); w.Write(0L); }
 
         static readonly TypeDesc IntType = new TypeDesc { T = 0x26, Max = 4 };
 

@@ -16,7 +16,7 @@ namespace WellaBex.CommonData.Tests
         {
             Guid accountGuid = ObjectTypeID.AccountID;
 
-            Assert.True(ObjectTypeID.AccountID.Equals((object)accountGuid));
+            Assert.True(ObjectTypeID.AccountID.Equals(accountGuid));
             Assert.True(accountGuid == ObjectTypeID.AccountID);
             Assert.False(accountGuid != ObjectTypeID.AccountID);
             Assert.Equal(accountGuid.GetHashCode(), ObjectTypeID.AccountID.GetHashCode());
