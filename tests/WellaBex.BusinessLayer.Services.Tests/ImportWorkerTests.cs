@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using WellaBex.BusinessLayer.Services.Importing;
@@ -58,7 +57,6 @@ namespace WellaBex.BusinessLayer.Services.Tests
             table.Rows.Add("Globex", null, null, null, null, "Reseller", null, null, null);
             table.Rows.Add(null, null, "555-2000", null, null, null, null, null, null);
             table.Rows.Add("initech", null, null, null, null, null, null, null, null);
-            var progress = new List<int>();
 
             ImportWorker worker = Import();
 

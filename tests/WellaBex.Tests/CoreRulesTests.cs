@@ -66,8 +66,7 @@ namespace WellaBex.Tests
         public void ReplaceFileUrlsPointsOnlyTheNamedFileAtTheNewTarget()
         {
             string html = "<img src=\"file:///C:/temp/logo%20a.png\"><img src='other.png'>";
-            string result = FileServices.ReplaceFileUrls(html, "logo a.png", "cid:1");
-            Assert.Equal("<img src=\"cid:1\"><img src='other.png'>", result);
+            Assert.Equal("<img src=\"cid:1\"><img src='other.png'>", FileServices.ReplaceFileUrls(html, "logo a.png", "cid:1"));
         }
 
         [Fact]

@@ -31,8 +31,7 @@ Public Class GZipHelperTests
         End Using
 
         Using input As New HybridStream(received.ToArray())
-            Dim result = CType(GZipHelper.Decompress(input, serializer, ArchiveCompressionMode.DotNetGZip), GeocodingRequest())
-            Assert.Equal(source, result)
+            Assert.Equal(source, CType(GZipHelper.Decompress(input, serializer, ArchiveCompressionMode.DotNetGZip), GeocodingRequest()))
         End Using
     End Sub
 
