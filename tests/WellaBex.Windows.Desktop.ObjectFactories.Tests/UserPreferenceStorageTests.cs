@@ -24,7 +24,7 @@ namespace WellaBex.Windows.Desktop.ObjectFactories.Tests
         {
             GCF.Initialize(typeof(AccountFactory).Assembly, typeof(WellaBex.Windows.UserFolderLocator).Assembly);
             TestDatabase.Reset();
-            // Nothing in the business layer creates ConnectionManager's instance yet (reported);
+            // Nothing in the business layer creates ConnectionManager's instance yet;
             // until something does, the test makes it.
             if (ConnectionManager.Instance == null)
                 typeof(ConnectionManager).GetField("_instance", BindingFlags.NonPublic | BindingFlags.Static)
