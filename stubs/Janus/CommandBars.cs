@@ -447,9 +447,9 @@ namespace Janus.Windows.UI.CommandBars
             if (MergedFrom != null)
                 foreach (var link in MergedFrom.Commands.Where(c => !Commands.Contains(c.Key)))
                 {
-                    var tmp = new ToolStrip();
-                    CommandItems.Fill(tmp.Items, new[] { link }, source, MergedFrom, CommandBarType == CommandBarType.Menu);
-                    foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); Items.Add(item); }
+                    var staging = new ToolStrip();
+                    CommandItems.Fill(staging.Items, new[] { link }, source, MergedFrom, CommandBarType == CommandBarType.Menu);
+                    foreach (var item in staging.Items.Cast<ToolStripItem>().ToList()) { staging.Items.Remove(item); Items.Add(item); }
                 }
             // MergeItems: a child menu of the same key shows its items at the end of this bar's menu.
             var from = MergedFrom;
@@ -460,9 +460,9 @@ namespace Janus.Windows.UI.CommandBars
                     if (dd == null) continue;
                     dd.DropDownOpening += (s, e) =>
                     {
-                        var tmp = new ToolStrip();
-                        CommandItems.Fill(tmp.Items, link.Master.Commands, source, from, true);
-                        foreach (var item in tmp.Items.Cast<ToolStripItem>().ToList()) { tmp.Items.Remove(item); dd.DropDownItems.Add(item); }
+                        var staging = new ToolStrip();
+                        CommandItems.Fill(staging.Items, link.Master.Commands, source, from, true);
+                        foreach (var item in staging.Items.Cast<ToolStripItem>().ToList()) { staging.Items.Remove(item); dd.DropDownItems.Add(item); }
                     };
                 }
         }

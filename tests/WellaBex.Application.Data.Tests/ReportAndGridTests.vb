@@ -127,7 +127,7 @@ Public Class ReportAndGridTests
                  Using host As New Form With {.Size = New Drawing.Size(800, 400)}, view As New AccountsDevXGridView With {.Dock = DockStyle.Fill}
                      Dim grid = DataFormTests.Member(Of DevExpress.XtraGrid.GridControl)(view, "GridEX")
                      Dim gridView = DataFormTests.Member(Of DevExpress.XtraGrid.Views.Grid.GridView)(view, "GridView")
-                     Dim name = gridView.Columns.AddVisible("Name")
+                     Dim nameColumn = gridView.Columns.AddVisible("Name")
                      gridView.Columns.AddVisible("Website")
                      Dim rows As New DataTable()
                      rows.Columns.Add("Name")
@@ -149,7 +149,7 @@ Public Class ReportAndGridTests
                      captions.AddRange(table.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(If(r.Cells(0).Value, "group"))))
                      width = table.Columns(0).Width
                      menuItem(0, "Best Fit").PerformClick()
-                     bestWidth = name.Width
+                     bestWidth = nameColumn.Width
                  End Using
              End Sub)
 
