@@ -56,9 +56,9 @@ Public MustInherit Class AccountsFolderBase
         mLoadMode = FolderLoadMode.Always
         ' These are indexes into the application's image lists. Changing them changes the
         ' icons shown.
-        ImageIndex = 35
-        ItemImageIndex = 35
-        LargeImageIndex = 4
+        ImageIndex = MainForm.AccountsImageIndex
+        ItemImageIndex = MainForm.AccountsImageIndex
+        LargeImageIndex = MainForm.AccountsLargeImageIndex
         mSupportedFeatures = FolderFeatures.DetailsPanel Or FolderFeatures.NewItem Or FolderFeatures.TabsPanel
         InitializeControls()
     End Sub

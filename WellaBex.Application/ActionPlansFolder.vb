@@ -10,8 +10,8 @@ Public Class ActionPlansFolder
         mFolderName = cFolderName
         mItemName = cItemName
         mLoadMode = FolderLoadMode.Always
-        ImageIndex = 32
-        ItemImageIndex = 32
+        ImageIndex = MainForm.ActionPlanImageIndex
+        ItemImageIndex = MainForm.ActionPlanImageIndex
         LargeImageIndex = 5
         mSupportedFeatures = FolderFeatures.MultipleViews Or FolderFeatures.DetailsPanel Or FolderFeatures.NewItem
         InitializeControls()

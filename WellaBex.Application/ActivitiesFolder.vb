@@ -11,8 +11,8 @@ Public Class ActivitiesFolder
         mFolderName = cFolderName
         mItemName = cItemName
         mLoadMode = FolderLoadMode.Always
-        ImageIndex = 36
-        LargeImageIndex = 5
+        ImageIndex = MainForm.ActivitiesImageIndex
+        LargeImageIndex = MainForm.ActivitiesLargeImageIndex
         ' OpenSubKey returns Nothing when the key is missing, and that Nothing is passed to
         ' AddChildFolder.
         Using oRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\WellaBex\Folders", False)

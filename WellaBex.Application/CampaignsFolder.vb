@@ -17,9 +17,9 @@ Public Class CampaignsFolder
            ' offered.
            mLoadMode = FolderLoadMode.Always
 
-           ImageIndex = 58
-           ItemImageIndex = 58
-           LargeImageIndex = 7
+           ImageIndex = MainForm.CampaignsImageIndex
+           ItemImageIndex = MainForm.CampaignsImageIndex
+           LargeImageIndex = MainForm.CampaignsLargeImageIndex
            mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.DetailsPanel
 
            InitializeControls()

@@ -18,9 +18,9 @@ Public Class CasesFolder
            ' Cases always load with the NewItem, TabsPanel and DetailsPanel features.
            mLoadMode = FolderLoadMode.Always
 
-           ImageIndex = 57
-           ItemImageIndex = 57
-           LargeImageIndex = 7
+           ImageIndex = MainForm.CasesImageIndex
+           ItemImageIndex = MainForm.CasesImageIndex
+           LargeImageIndex = MainForm.CasesLargeImageIndex
            mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.DetailsPanel
 
            InitializeControls()

@@ -17,9 +17,9 @@ Public MustInherit Class ContactsFolderBase
 
            mLoadMode = FolderLoadMode.Always
 
-           ImageIndex = 27
-           ItemImageIndex = 10
-           LargeImageIndex = 0
+           ImageIndex = MainForm.ContactsImageIndex
+           ItemImageIndex = MainForm.ContactsItemImageIndex
+           LargeImageIndex = MainForm.ContactsLargeImageIndex
            mSupportedFeatures = FolderFeatures.NewItem Or FolderFeatures.TabsPanel Or FolderFeatures.DetailsPanel
 
            InitializeControls()

@@ -17,9 +17,9 @@ Public Class DashboardsFolder
 
 		mLoadMode = FolderLoadMode.Always
 
-		ImageIndex = 55
-           ItemImageIndex = 55
-		LargeImageIndex = 8
+		ImageIndex = MainForm.DashboardsImageIndex
+           ItemImageIndex = MainForm.DashboardsImageIndex
+		LargeImageIndex = MainForm.DashboardsLargeImageIndex
 		' Dashboards cannot be added from this folder, and no feature flags are set here.
 		AddNewSupported = False
 		InitializeControls()
