@@ -23,7 +23,7 @@ Partial Public NotInheritable Class Contact
 #Region " Business Methods "
 
     ''' <summary>
-    ''' With setNew Nothing, IsNew decides. True passes 7 as the force flags, false passes none. No
+    ''' With setNew Nothing, IsNew decides. True passes ContactUpdatedFlags.All as the force flags, False passes None. No
     ''' overwrite check is supplied.
     ''' </summary>
     Public Overloads Function SetAccount(ByVal accountId As Guid, Optional ByVal setNew As Boolean? = Nothing) As ContactUpdatedFlags
