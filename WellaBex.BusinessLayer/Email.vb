@@ -302,7 +302,7 @@ Partial Public Class EmailContactsModule
         If obj Is Nothing Then Return templateValue
         Dim template As String = templateValue
 
-        ' Jira #LETS-86 Add FullName Filed for Bulk Email 
+        ' Add FullName Field for Bulk Email
         Dim obj_contactname As ContactName = DirectCast(obj, IHasContactName).ContactName
 
         ' Placeholders are bare words replaced by case-sensitive String.Replace, so the same
