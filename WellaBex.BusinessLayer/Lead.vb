@@ -44,8 +44,7 @@ Public NotInheritable Class Lead
         Dim Info As New Integration.Outlook.OutlookSync.DataContracts.EmailRecipientInfo()
         Info.Email = email
         Info.Name = contact.GetShortEditableName()
-        Dim item As Lead = GetLead(Info, companyName, phone, leadSourceID)
-        Return item
+        Return GetLead(Info, companyName, phone, leadSourceID)
     End Function
 
     ''' <summary>
@@ -84,8 +83,7 @@ Public NotInheritable Class Lead
         ''' on the clone leaves the caller's keys unchanged.
         ''' </summary>
         Private Function Clone() As SearchLeadUniqueCriteria
-            Dim rv As SearchLeadUniqueCriteria = DirectCast(Me.MemberwiseClone(), SearchLeadUniqueCriteria)
-            Return rv
+            Return DirectCast(Me.MemberwiseClone(), SearchLeadUniqueCriteria)
         End Function
 
 
@@ -399,8 +397,7 @@ Public NotInheritable Class Lead
 
     Public Overrides ReadOnly Property FieldDescriptors() As IEnumerable(Of CommonData.IDescriptorInfo)
         Get
-            Dim fields As ObjectDetailFieldList = GlobalCache.Instance.GetLeadDetailFieldList(False)
-            Return fields.Cast(Of CommonData.IDescriptorInfo)()
+            Return GlobalCache.Instance.GetLeadDetailFieldList(False).Cast(Of CommonData.IDescriptorInfo)()
         End Get
     End Property
 
@@ -760,8 +757,7 @@ Public NotInheritable Class Lead
                         Exit For
                     End If
                     If TypeOf value Is Csla.Core.BusinessBase Then
-                        Dim bb As Csla.Core.BusinessBase = DirectCast(value, Csla.Core.BusinessBase)
-                        If bb.IsDirty Then
+                        If DirectCast(value, Csla.Core.BusinessBase).IsDirty Then
                             needRefetch = True
                             Exit For
                         End If

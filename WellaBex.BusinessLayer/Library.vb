@@ -115,8 +115,7 @@ Imports WellaBex.CommonData.MetaData
         ElseIf TypeOf obj Is Guid() Then
             x = DirectCast(obj, Guid())
         ElseIf TypeOf obj Is FormattableGuids Then
-            Dim comp = DirectCast(obj, FormattableGuids)
-            x = comp.GetValue()
+            x = DirectCast(obj, FormattableGuids).GetValue()
         Else
             x = Nothing
         End If
@@ -334,8 +333,7 @@ End Structure
         ElseIf TypeOf obj Is String() Then
             x = DirectCast(obj, String())
         ElseIf TypeOf obj Is FormattableMultichoice Then
-            Dim comp = DirectCast(obj, FormattableMultichoice)
-            x = comp.Values
+            x = DirectCast(obj, FormattableMultichoice).Values
         Else
             x = Nothing
         End If

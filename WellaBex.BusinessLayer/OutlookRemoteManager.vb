@@ -142,8 +142,7 @@ Partial Public Class OutlookRemoteManager
         Using mng = New OutlookRemoteManager
             ' Constructing the manager starts or connects to the helper. Using disposes it even
             ' though the result is returned from inside.
-            Dim sendItemWorker = mng.SendItemWorker()
-            Return sendItemWorker.GetEmptyEmailHtml()
+            Return mng.SendItemWorker().GetEmptyEmailHtml()
         End Using
     End Function
 
@@ -446,8 +445,7 @@ Partial Public Class OutlookRemoteManager
     End Sub
 
     Public Sub ShowConfigurationScreen()
-        Dim cli = SendItemWorker()
-        cli.ShowConfigure()
+        SendItemWorker().ShowConfigure()
         ' The send client is dropped after configuration, so the next call connects anew.
         Release(_sendWorker)
     End Sub

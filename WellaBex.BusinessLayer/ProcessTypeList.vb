@@ -55,8 +55,7 @@ Public Class ProcessTypeList
   Private Sub Fetch(ByVal reader As SafeDataReader)
     StartFetch()
     While reader.Read()
-      Dim processtypeTI As ProcessTypeInfo = New ProcessTypeInfo(reader)
-      Me.Add(processtypeTI)
+      Me.Add(New ProcessTypeInfo(reader))
     End While
     EndFetch()
   End Sub

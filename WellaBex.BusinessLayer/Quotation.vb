@@ -1580,8 +1580,7 @@ Partial Public NotInheritable Class Quotation
   ''' </summary>
   Protected Overrides Function IsNewUniqueName(ByVal name As String) As Boolean
     'uses Autocommit Connection and richData for row visibility security based on [qt] AccountId
-    Dim result As Quotation = GetQuotation(name, QuoteDate, ContactId)
-    Return result Is Nothing
+    Return GetQuotation(name, QuoteDate, ContactId) Is Nothing
   End Function
 
   ''' <summary>
@@ -1724,8 +1723,7 @@ Partial Public NotInheritable Class Quotation
   Protected Overrides Sub DataPortal_Update()
     SolidifyUpdate(False)
     If MyBase.IsDirty Then
-      Dim dt As TQuotations = GetData()
-      dt.Update(Me)
+      GetData().Update(Me)
     End If
     UpdateChildren(True)
   End Sub

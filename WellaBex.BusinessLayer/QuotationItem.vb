@@ -146,8 +146,7 @@ Public NotInheritable Class QuotationItem
         Get
             ' The discounted price is rounded to two places. For example, price 19.99 with
             ' discount 10 gives 19.99 - 1.999 = 17.991, which rounds to 17.99.
-            Dim newVal As Decimal = Math.Round(_price - CDec(_discount) / 100 * _price, 2)
-            Return newVal
+            Return Math.Round(_price - CDec(_discount) / 100 * _price, 2)
         End Get
         Set(ByVal value As Decimal)
             ' Setting the discounted price works back to the list price: value / (1 -

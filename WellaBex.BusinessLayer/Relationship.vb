@@ -19,8 +19,7 @@ Partial Public NotInheritable Class Relationship
 	''' This loads every link of the contact on each call. A match on either side counts.
 	''' </summary>
 	Public Shared Function IsRelated(ByVal contactInfo As WellaBex.BusinessLayer.IContactObject, ByVal objectID As Guid) As Boolean
-		Dim list As Relationships = Relationships.FetchFromDatabase(contactInfo.ContactId, ObjectTypeID.ContactID, False)
-		Return (From x As Relationship In list Where x.EntityObjectID = objectID).Any
+		Return (From x As Relationship In Relationships.FetchFromDatabase(contactInfo.ContactId, ObjectTypeID.ContactID, False) Where x.EntityObjectID = objectID).Any
 	End Function
 #End Region
 

@@ -298,8 +298,7 @@ Public Class Settings
     Public Shared Function IsOwner(ByVal contactObj As Contact, Optional ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode = WellaBex.CommonData.DataManagement.OwnershipMode.Edit) As Boolean
         ' Contacts and accounts use dedicated ownership calls, and the result must equal
         ' Success exactly.
-        Dim ownershipResult As CheckCanPerformAttemptResult = SessionOwnershipManager().IsOwnerOfContact(contactObj, mode)
-        Return ownershipResult = CheckCanPerformAttemptResult.Success
+        Return SessionOwnershipManager().IsOwnerOfContact(contactObj, mode) = CheckCanPerformAttemptResult.Success
     End Function
 
     Public Shared Function IsOwner(ByVal obj As Activity, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
@@ -349,8 +348,7 @@ Public Class Settings
 
     End Function
     Public Shared Function IsOwner(ByVal accountObj As Account, ByVal mode As WellaBex.CommonData.DataManagement.OwnershipMode) As Boolean
-        Dim ownershipResult As CheckCanPerformAttemptResult = SessionOwnershipManager().IsOwnerOfAccount(accountObj, mode)
-        Return ownershipResult = CheckCanPerformAttemptResult.Success
+        Return SessionOwnershipManager().IsOwnerOfAccount(accountObj, mode) = CheckCanPerformAttemptResult.Success
     End Function
 #End Region
 

@@ -110,8 +110,7 @@ Friend Class SyncAgentProxy
             End If
         Next
 
-        Dim p = LocalProviderObj
-        LocalProvider = p
+        LocalProvider = LocalProviderObj
 
         Dim cp = TryCast(LocalProvider, IClaritySyncProvider)
         If cp IsNot Nothing Then

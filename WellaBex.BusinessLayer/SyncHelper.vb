@@ -140,8 +140,7 @@ Public Class SyncHelper
 	End Function
 
 	Public Shared Function GetServiceManager(ByRef loginResult As Wcf.ServiceContracts.LoginResult, parameters As ServiceManagerInitParameters) As ServiceManager(Of Wcf.ServiceContracts.IClientDataService)
-		Dim sm = GetServiceManager(Of Wcf.ServiceContracts.IClientDataService)(loginResult, parameters)
-		Return sm
+		Return GetServiceManager(Of Wcf.ServiceContracts.IClientDataService)(loginResult, parameters)
 	End Function
 
 #Region "ServiceManager creation"
@@ -265,8 +264,7 @@ Public Class SyncHelper
 
 		Dim wrapper As New WcfSyncWrapper(mode, TryCast(sa, IInitializer(Of Wcf.ServiceContracts.LoginResult)), TryCast(sa, ISyncAgentProxy), syncAgentParameters)
 		syncBackstage = wrapper.SyncBackstage
-		Dim sp = New ServerSyncProviderProxy(wrapper)
-		sa.RemoteProvider = sp
+		sa.RemoteProvider = New ServerSyncProviderProxy(wrapper)
 		Return sa
 	End Function
 

@@ -614,8 +614,7 @@ Partial Public NotInheritable Class Task
                     Return t
                 End If
             End If
-            Dim t2 = New TimeFmt
-            Return t2
+            Return New TimeFmt
         End Get
     End Property
 
@@ -630,8 +629,7 @@ Partial Public NotInheritable Class Task
                     Return t
                 End If
             End If
-            Dim t2 = New TimeFmt
-            Return t2
+            Return New TimeFmt
         End Get
     End Property
 
@@ -1392,8 +1390,7 @@ Partial Public NotInheritable Class Task
         Dim l As New HashSet(Of Guid)
         l.Add(id)
         ' Delegates to the set-based overload and checks that the id came back.
-        Dim result As Guid() = Exists(l)
-        Return result.Contains(id)
+        Return Exists(l).Contains(id)
     End Function
 
     Public Shared Function Exists(ByVal a As Task) As Boolean

@@ -203,8 +203,7 @@ Partial Public Class Tasks
       End If
       Using dr As New SafeExclusiveDataReader(TActivities.SelectAllByContact(contactID, sourceObjectID, sourceObjectTypeID, fillRecord))
         While dr.Read
-          Dim taskObj As Task = Task.GetTaskFromActivity(dr, userContactList, fillRecord)
-          result.Add(taskObj)
+          result.Add(Task.GetTaskFromActivity(dr, userContactList, fillRecord))
 
           If fillRecord.TopOneOnly Then
             'This obtains just one record
