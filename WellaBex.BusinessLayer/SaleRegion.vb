@@ -324,7 +324,7 @@ Public Class SaleRegion
   ''' options is ignored. The call behaves like the single-argument Refresh.
   ''' </summary>
   Public Function Refresh(ByVal sourceCopy As Object, ByVal options As RefreshObjectOptions) As Boolean Implements IRefreshableObject.Refresh
-    Return Refresh(CType(sourceCopy, Object))
+    Return Refresh(sourceCopy)
   End Function
 
   Private Function Refresh(ByVal sourceCopy As Object) As Boolean Implements IRefreshableObject.Refresh

@@ -1803,7 +1803,7 @@ Partial Public NotInheritable Class Task
             _category1ID = ._category1ID
             _category2ID = ._category2ID
             _LeadID = ._LeadID
-            _campaignId = CType(source, Task)._campaignId
+            _campaignId = source._campaignId
 
             Select Case mode
                 ' Only an exact copy keeps the source's TaskID and edit permission. The other
@@ -1820,8 +1820,8 @@ Partial Public NotInheritable Class Task
 
         ' This runs after the mode switch, so every copy mode ends up with the source's creation
         ' and last-edit dates.
-        _creationDate = CType(source, Task)._creationDate
-        _lastEditDate = CType(source, Task)._lastEditDate
+        _creationDate = source._creationDate
+        _lastEditDate = source._lastEditDate
     End Sub
 
 
