@@ -151,9 +151,9 @@ Public Class GlobalCache
         If value IsNot Nothing AndAlso Not value.SourceObjectID = Guid.Empty Then
             If value.SourceObjectTypeID = ObjectTypeID.LeadID Then
                 typeName = "Lead"
-                Dim ludata As Lead = FetchActiveLead(value.SourceObjectID)
-                If ludata IsNot Nothing Then
-                    obj = BizUtils.ToString(ludata)
+                Dim leadData As Lead = FetchActiveLead(value.SourceObjectID)
+                If leadData IsNot Nothing Then
+                    obj = BizUtils.ToString(leadData)
                 End If
             ElseIf value.SourceObjectTypeID = ObjectTypeID.OpportunityID Then
                 typeName = "Opportunity"
@@ -163,9 +163,9 @@ Public Class GlobalCache
                 End If
             ElseIf value.SourceObjectTypeID = ObjectTypeID.SaleID Then
                 typeName = "Order"
-                Dim OppData As Sale = FetchActiveSale(value.SourceObjectID, False)
-                If OppData IsNot Nothing Then
-                    obj = OppData.OrderNumber
+                Dim saleData As Sale = FetchActiveSale(value.SourceObjectID, False)
+                If saleData IsNot Nothing Then
+                    obj = saleData.OrderNumber
                 End If
             End If
         End If
@@ -1136,31 +1136,31 @@ Public Class GlobalCache
     ''' load. With False, it tries the provider, then the database, and returns Nothing when
     ''' neither has the record.
     ''' </summary>
-    Public Function Refetch(ByVal contact As ICampaign, ByVal actualizeCacheOnly As Boolean) As Campaign
-        If contact Is Nothing Then Return Nothing
-        Dim con As Campaign = FetchActiveCampaign(contact.CampaignID, actualizeCacheOnly)
-        If con Is Nothing AndAlso actualizeCacheOnly Then
-            If TypeOf contact Is Campaign Then
-                Return DirectCast(contact, Campaign)
+    Public Function Refetch(ByVal obj As ICampaign, ByVal actualizeCacheOnly As Boolean) As Campaign
+        If obj Is Nothing Then Return Nothing
+        Dim camp As Campaign = FetchActiveCampaign(obj.CampaignID, actualizeCacheOnly)
+        If camp Is Nothing AndAlso actualizeCacheOnly Then
+            If TypeOf obj Is Campaign Then
+                Return DirectCast(obj, Campaign)
             End If
-            Return Campaign.GetCampaign(contact.CampaignID)
+            Return Campaign.GetCampaign(obj.CampaignID)
         End If
-        Return con
+        Return camp
     End Function
 
     ''' <summary>
     ''' Same rules as the Campaign overload.
     ''' </summary>
-    Public Function Refetch(ByVal contact As ILeadObject, ByVal actualizeCacheOnly As Boolean) As Lead
-        If contact Is Nothing Then Return Nothing
-        Dim con As Lead = FetchActiveLead(contact.LeadID, actualizeCacheOnly)
-        If con Is Nothing AndAlso actualizeCacheOnly Then
-            If TypeOf contact Is Lead Then
-                Return DirectCast(contact, Lead)
+    Public Function Refetch(ByVal obj As ILeadObject, ByVal actualizeCacheOnly As Boolean) As Lead
+        If obj Is Nothing Then Return Nothing
+        Dim ld As Lead = FetchActiveLead(obj.LeadID, actualizeCacheOnly)
+        If ld Is Nothing AndAlso actualizeCacheOnly Then
+            If TypeOf obj Is Lead Then
+                Return DirectCast(obj, Lead)
             End If
-            Return Lead.GetLead(contact.LeadID)
+            Return Lead.GetLead(obj.LeadID)
         End If
-        Return con
+        Return ld
     End Function
 
     Public Function Refetch(ByVal contact As IContactObject, ByVal actualizeCacheOnly As Boolean) As Contact
@@ -1391,9 +1391,9 @@ Public Class GlobalCache
         If actualizeCacheOnly Then
             Return Nothing
         Else
-            Dim opp As CaseGeneral = CaseGeneral.GetCase(id)
-            If opp.CaseID = id Then
-                Return opp
+            Dim caseObj As CaseGeneral = CaseGeneral.GetCase(id)
+            If caseObj.CaseID = id Then
+                Return caseObj
             End If
             Return Nothing
         End If

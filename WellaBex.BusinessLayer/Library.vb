@@ -223,19 +223,19 @@ Imports WellaBex.CommonData.MetaData
                         Return .fmt
                     End If
 
-                    Dim gg = .GetValue
-                    If gg IsNot Nothing AndAlso gg.Length > 0 Then
-                        Dim sb As New List(Of String)
-                        For Each g In gg
+                    Dim guids = .GetValue
+                    If guids IsNot Nothing AndAlso guids.Length > 0 Then
+                        Dim texts As New List(Of String)
+                        For Each g In guids
                             If _allValues.ContainsKey(g) Then
-                                sb.Add(_allValues(g).ToString(format1, formatProvider))
+                                texts.Add(_allValues(g).ToString(format1, formatProvider))
                             Else
-                                sb.Add(g.ToString(format1, formatProvider))
+                                texts.Add(g.ToString(format1, formatProvider))
                             End If
                         Next
                         ' Sorting makes the output independent of the stored Guid order.
-                        sb.Sort(StringComparer.OrdinalIgnoreCase)
-                        Return String.Join(",", sb)
+                        texts.Sort(StringComparer.OrdinalIgnoreCase)
+                        Return String.Join(",", texts)
                     End If
                 End With
             End If

@@ -1820,7 +1820,7 @@ Partial Public NotInheritable Class Quotation
   End Sub
 
   '  DeleteSelf from Quotations Collection
-  Friend Sub DeleteSelf(ByVal oppList As Quotations)
+  Friend Sub DeleteSelf(ByVal quotationList As Quotations)
     If Me.IsNew Then Exit Sub
     DataPortal_DeleteSelf()
     MarkNew()

@@ -1084,10 +1084,10 @@ Partial Public NotInheritable Class Sale
         ' Given another Sale, fields are copied from it. Detail fields are copied too unless
         ' ResetDetails is set, which rebuilds them as blank fields without reading stored values.
         If obj IsNot Nothing AndAlso TypeOf obj Is Sale Then
-            Dim leadFrom As Sale = CType(obj, Sale)
-            FetchObject(Nothing, leadFrom, Sales.GetSalesExtFieldNames, FillRecordParameters.Full)
+            Dim saleFrom As Sale = CType(obj, Sale)
+            FetchObject(Nothing, saleFrom, Sales.GetSalesExtFieldNames, FillRecordParameters.Full)
             If options Is Nothing OrElse Not options.ResetDetails Then
-                FetchDetailDatas(leadFrom)
+                FetchDetailDatas(saleFrom)
             Else
                 FetchDetailDatasFromDb(True)
             End If
@@ -1498,7 +1498,7 @@ Partial Public NotInheritable Class Sale
         MarkNew()
     End Sub
 
-    Friend Overloads Sub DeleteSelf(ByVal oppList As Sales)
+    Friend Overloads Sub DeleteSelf(ByVal saleList As Sales)
         If Me.IsNew Then
             Return
         End If
