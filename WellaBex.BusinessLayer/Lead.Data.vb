@@ -569,7 +569,7 @@ Partial Public Class Lead
         End Get
         Set(ByVal value As Guid)
             ' An id whose last hex digit is not a decimal digit maps to 255.
-            Me.PreferredContactMode = ToPreferredContactMode(value).GetValueOrDefault(CType(CByte(255), PreferredContactMode))
+            Me.PreferredContactMode = ToPreferredContactMode(value).GetValueOrDefault(PreferredContactMode.Any)
         End Set
     End Property
 

@@ -293,7 +293,7 @@ Partial Class User
             ' Enabled: 1 = allowed, 2 = denied
             If item.ObjectID = _userId AndAlso _
                 item.PermissionID = ObjectPermissions.PERMISSION_ACCESS_MODULE_LEGACY AndAlso _
-                item.Enabled = 2 Then
+                item.Enabled = ObjectPermissionMode.Disallowed Then
                 Select Case item.ArgumentID
                     Case ObjectTypeID.SaleID
                         _allowSales = False
@@ -398,9 +398,9 @@ Partial Class User
         If allow Then
             For i As Integer = 0 To l.Count() - 1
                 Dim p As TObjectPermissions = l(i)
-                If p.ArgumentID = typeID AndAlso p.Enabled <> 1 Then
+                If p.ArgumentID = typeID AndAlso p.Enabled <> ObjectPermissionMode.Allowed Then
                     ' We updates only security.enable
-                    p.Enabled = 1
+                    p.Enabled = ObjectPermissionMode.Allowed
                     p.UserID = ConnectionManager.UserId
                     p.Update(Nothing)
                     l(i) = p
@@ -411,8 +411,8 @@ Partial Class User
             For i As Integer = 0 To l.Count() - 1
                 Dim p As TObjectPermissions = l(i)
                 If p.ArgumentID = typeID Then
-                    If p.Enabled <> 2 Then
-                        p.Enabled = 2
+                    If p.Enabled <> ObjectPermissionMode.Disallowed Then
+                        p.Enabled = ObjectPermissionMode.Disallowed
                         p.UserID = ConnectionManager.UserId
                         p.Update(Nothing)
                         l(i) = p
@@ -425,7 +425,7 @@ Partial Class User
                 Dim p As TObjectPermissions = TObjectPermissions.CreateNew()
                 p.ID = Guid.NewGuid()
                 p.ArgumentID = CType(typeID, Guid)
-                p.Enabled = 2
+                p.Enabled = ObjectPermissionMode.Disallowed
                 p.ObjectID = _userId
                 p.PermissionID = ObjectPermissions.PERMISSION_ACCESS_MODULE_LEGACY
                 p.Insert(Me)
