@@ -607,7 +607,7 @@ Public Class GlobalCache
     Private _unlinkedLeadSources() As NameWithId
     Public Function GetUnlinkedLeadSources() As NameWithId()
         If _unlinkedLeadSources Is Nothing Then
-            _unlinkedLeadSources = Leads.GetLeads(New Leads.FindLeadsCriteria With {.LeadViewModeID = 1}). _
+            _unlinkedLeadSources = Leads.GetLeads(New Leads.FindLeadsCriteria With {.LeadViewModeID = Leads.ViewModeID.Unlinked}). _
                                     Select(Of NameWithId)(Function(x) New NameWithId(x)).ToArray
         End If
         Return _unlinkedLeadSources
