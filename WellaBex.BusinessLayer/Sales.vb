@@ -380,23 +380,23 @@ Partial Public Class Sales
 
         StartFetch()
         Dim userId As Guid = ConnectionManager.UserId
-        Dim accountAdded As Boolean
+        Dim keepItem As Boolean
         While (dr.Read())
             Dim item As Sale = Sale.GetSale(dr, extFields, recordMode)
             ' A null account list keeps every row. Otherwise a row is kept if the user owns it;
             ' failing that, it is checked by its contact when it has one, and by its account when
             ' it does not.
-            accountAdded = accIdList Is Nothing
-            If Not accountAdded Then
+            keepItem = accIdList Is Nothing
+            If Not keepItem Then
                 If (item.OwnerId = userId) Then
-                    accountAdded = True
+                    keepItem = True
                 ElseIf (item.ContactId <> Guid.Empty) Then
-                    accountAdded = cntIdList.Contains(item.ContactId)
+                    keepItem = cntIdList.Contains(item.ContactId)
                 Else
-                    accountAdded = accIdList.Contains(item.AccountId)
+                    keepItem = accIdList.Contains(item.AccountId)
                 End If
             End If
-            If accountAdded Then
+            If keepItem Then
                 Me.Add(item)
                 ' Stops after the first visible row, not the first row read; rows that are
                 ' filtered out do not count.

@@ -132,15 +132,15 @@ Namespace Linq
 
                 ' "[t0].[City] <> @p2" is extended only when not inside NOT (...). LIKE is
                 ' extended only when fully wrapped as "NOT ([t0].[Name] LIKE @p1)".
-                Dim first As Boolean = False
+                Dim addIsNull As Boolean = False
                 Select Case match.Groups("op").Value.Trim.ToUpperInvariant
                     Case "<>"
-                        If Not match.Groups("p1").Success Then first = True
+                        If Not match.Groups("p1").Success Then addIsNull = True
                     Case "LIKE"
-                        If match.Groups("p1").Success AndAlso match.Groups("p2").Success Then first = True
+                        If match.Groups("p1").Success AndAlso match.Groups("p2").Success Then addIsNull = True
                 End Select
 
-                If first Then
+                If addIsNull Then
                     _changed = True
                     ' In SQL, NULL <> x and NOT (NULL LIKE x) are unknown, which drops empty
                     ' fields. For example, "[t0].[City] <> @p2" becomes "([t0].[City] <> @p2 OR
