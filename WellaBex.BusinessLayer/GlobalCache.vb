@@ -760,15 +760,15 @@ Public Class GlobalCache
         Dim hs As HashSet(Of Guid) = New HashSet(Of Guid)(groupIds)
         'read all groups deep including groups and its parents 
         While True
-            Dim _hs As New HashSet(Of Guid)
+            Dim nextIds As New HashSet(Of Guid)
             For Each id As Guid In hs
                 Dim grIds() As Guid = GetGroupIdsByGroupInner(id)
-                For Each _id As Guid In grIds
-                    _hs.Add(_id)
+                For Each grId As Guid In grIds
+                    nextIds.Add(grId)
                 Next
             Next
             Dim anyNewAdded As Boolean = False
-            For Each id As Guid In _hs
+            For Each id As Guid In nextIds
                 If hs.Add(id) Then
                     anyNewAdded = True
                 End If
@@ -779,8 +779,8 @@ Public Class GlobalCache
         Dim res As New HashSet(Of Guid)
         For Each id As Guid In hs
             Dim usIds() As Guid = GetUserIdsByGroupInner(id)
-            For Each _id As Guid In usIds
-                res.Add(_id)
+            For Each userId As Guid In usIds
+                res.Add(userId)
             Next
         Next
         Return res.ToArray
