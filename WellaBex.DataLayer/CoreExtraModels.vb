@@ -227,18 +227,18 @@ Public Structure TNamedObjects
 
     Public Shared Function SelectOne(ByVal id As System.Guid) As ExclusiveDataReader
 
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@id", id)
             Return oDatabaseHelper.ExecuteReader("SELECT * FROM [NamedObjects] WHERE [id]=@id", _
-                                                 CommandType.Text, oResult_A)
+                                                 CommandType.Text, executionSucceeded)
         End Using
 
     End Function
 
     Public Shared Function SelectAll(ByVal typeIDs() As System.Guid, ByVal sourceID As String, ByVal enabledOnly As Boolean) As ExclusiveDataReader
 
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim where As String = ""
             ' A Nothing typeIDs array skips the type filter, so objects of all types are
@@ -262,7 +262,7 @@ Public Structure TNamedObjects
             ' name acts as ordinary SQL whitespace.
             If where.Length > 0 Then where = " WHERE " & where
             Return oDatabaseHelper.ExecuteReader("SELECT * FROM" + vbTab + "[NamedObjects]" + where, _
-                                                 CommandType.Text, oResult_A)
+                                                 CommandType.Text, executionSucceeded)
         End Using
 
     End Function
@@ -553,17 +553,17 @@ Public NotInheritable Class TObjectAttachments
 
     Public Shared Function SelectOne(ByVal accountAttachmentId As System.Guid) As ExclusiveDataReader
 
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_AccountAttachmentId", accountAttachmentId)
             Return oDatabaseHelper.ExecuteReader("SELECT * FROM [ObjectAttachments] WHERE [AttachmentId]=@i_AccountAttachmentId", _
-                                                 CommandType.Text, oResult_A)
+                                                 CommandType.Text, executionSucceeded)
         End Using
 
     End Function
 
     Public Shared Function SelectAllByObject(ByVal objectID As System.Guid, ByVal objectTypeID As System.Guid) As ExclusiveDataReader
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using helper = DatabaseHelper.Instance.CreateCommand(False)
             Dim where = "SourceObjectID=@sourceID"
             helper.AddParameter("@sourceID", objectID)
@@ -572,13 +572,13 @@ Public NotInheritable Class TObjectAttachments
                 helper.AddParameter("@sourceTypeID", objectTypeID)
                 where &= " And SourceObjectTypeID=@sourceTypeID"
             End If
-            Return helper.ExecuteReader("SELECT * FROM [ObjectAttachments] WHERE " & where, CommandType.Text, oResult_A)
+            Return helper.ExecuteReader("SELECT * FROM [ObjectAttachments] WHERE " & where, CommandType.Text, executionSucceeded)
         End Using
     End Function
 
     Public Function Update(ByVal parentItem As WellaBex.CommonData.IHasAuditInfo) As Boolean
 
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@id", AttachmentID)
             oDatabaseHelper.AddParameter("@Title", Me.Title)
@@ -589,10 +589,10 @@ Public NotInheritable Class TObjectAttachments
             ' columns keep their inserted values. No other line here adds @LastEditDate, so
             ' the AddTimestamp call above has to stay.
             oDatabaseHelper.ExecuteNonQuery("UPDATE [ObjectAttachments] SET [Title]=@Title,[Note]=@Note,[LastEditDate]=@LastEditDate WHERE [AttachmentID] = @id", _
-                                            CommandType.Text, oResult_A)
+                                            CommandType.Text, executionSucceeded)
         End Using
         DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return oResult_A
+        Return executionSucceeded
 
     End Function
 
@@ -779,11 +779,11 @@ Public Structure TObjectDetailData
 
     Public Shared Function SelectOne(ByVal DetailDataId As System.Guid) As ExclusiveDataReader
 
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_DetailDataId", DetailDataId)
             Return oDatabaseHelper.ExecuteReader(SQL_SELECT_BASE & " WHERE (d.[ObjectDetailDataId]=@i_DetailDataId)", _
-                                                 CommandType.Text, oResult_A)
+                                                 CommandType.Text, executionSucceeded)
         End Using
 
     End Function
@@ -821,7 +821,7 @@ Public Structure TObjectDetailData
     Public Shared Function SelectAll(ByVal ids As IEnumerable(Of Guid), _
        ByVal parentTable As String, ByVal parentIdField As String, ByVal fieldIds() As Guid, ByVal ObjectTypeId As Guid) As ExclusiveDataReader
 
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' The parameters fieldIds, sourceObjectType are optional on purpose. Beware.
             ' This is used by CSV Custom Field export in the UI.
@@ -845,7 +845,7 @@ Public Structure TObjectDetailData
                     DatabaseHelper.AddWhereAnd(where, String.Format("f.SourceObjectTypeID='{0}'", ObjectTypeId.ToString("D")))
             If where.Length > 0 Then where = " WHERE " & where
             Return oDatabaseHelper.ExecuteReader(sqlSelect & where, _
-                                                 CommandType.Text, oResult_A)
+                                                 CommandType.Text, executionSucceeded)
         End Using
 
     End Function
@@ -882,7 +882,7 @@ Public Structure TObjectDetailData
     ''' disposal is left to the caller.
     ''' </summary>
     Private Function UpdateInner(ByVal oDatabaseHelper As CommandHelper) As Boolean
-        Dim oResult_A As Boolean = False
+        Dim executionSucceeded As Boolean = False
         oDatabaseHelper.AddParameter("@i_DetailDataId", Me._DetailDataID)
         oDatabaseHelper.AddParameter("@i_DetailFieldId", Me.FieldID)
         oDatabaseHelper.AddParameter("@i_ParentID", Me.ParentID)
@@ -895,8 +895,8 @@ Public Structure TObjectDetailData
         ' Only the data columns and LastEditDate change. The field and parent of an existing
         ' row stay as they were inserted.
         oDatabaseHelper.ExecuteNonQuery("UPDATE [ObjectDetailData] SET [Data] = @i_Data,[NumericData]=@i_NumericData,[DateData]=@i_DateData,[LastEditDate]=@LastEditDate WHERE [ObjectDetailDataId] = @i_DetailDataId", _
-                                        CommandType.Text, oResult_A)
-        Return oResult_A
+                                        CommandType.Text, executionSucceeded)
+        Return executionSucceeded
     End Function
 #End Region
 End Structure
