@@ -162,11 +162,11 @@ Partial Public NotInheritable Class DatabaseHelper
                     End If
 
                     Dim columnName As String = prefix + caption
-                    Dim testColumnName As String = columnName
+                    Dim baseColumnName As String = columnName
                     Dim uniqueCount As Integer = 1
                     While Not usedNames.Add(columnName)
                         uniqueCount += 1
-                        columnName = testColumnName + (uniqueCount.ToString())
+                        columnName = baseColumnName + (uniqueCount.ToString())
                     End While
                     If useValueStubs Then
                         Dim valueStub As String = Regex.Replace(cf.Caption, "\W+", "")
@@ -704,10 +704,10 @@ Partial Public NotInheritable Class DatabaseHelper
     End Function
 
     Public Shared Function CollectWhereIds(fieldName As String, ids As IEnumerable(Of Guid)) As String
-        Dim woPrivate As String = ""
+        Dim where As String = ""
         ' Returns "" when ids is empty or holds 1000 or more ids.
-        AppendWhereIDs(woPrivate, fieldName, ids)
-        Return woPrivate
+        AppendWhereIDs(where, fieldName, ids)
+        Return where
     End Function
 
     Private Shared Sub AppendWhere(sb As System.Text.StringBuilder, where As String)
@@ -1362,24 +1362,24 @@ Partial Public NotInheritable Class DatabaseHelper
                             Dim strTeam As String
 
                             Using comm = New DatabaseHelper()
-                                Dim uIdsToSkip As New HashSet(Of Guid)
-                                uIdsToSkip.Add(userID)
+                                Dim visibleOwnerIds As New HashSet(Of Guid)
+                                visibleOwnerIds.Add(userID)
 
                                 Using command As CommandHelper = comm.CreateCommand(False)
                                     command.AddParameter("@UserId", userID)
                                     strTeam = Nothing
 
                                     Using dr As ExclusiveDataReader = command.ExecuteReader("SELECT " & selectFields & " FROM Users WHERE UserId = @UserId")
-                                        Dim comm2 As IDataReader = dr.Reader
-                                        If comm2.Read() Then
-                                            If Not comm2.IsDBNull(0) Then
-                                                strTeam = Convert.ToString(comm2.GetValue(0))
+                                        Dim userReader As IDataReader = dr.Reader
+                                        If userReader.Read() Then
+                                            If Not userReader.IsDBNull(0) Then
+                                                strTeam = Convert.ToString(userReader.GetValue(0))
                                             End If
                                             ' A sales region is used only when IsExecutive is
                                             ' true. Users in that region are then counted as
                                             ' owners whose accounts and contacts are visible.
-                                            If readSalesRegionInfo AndAlso Not comm2.IsDBNull(1) AndAlso comm2.GetBoolean(1) AndAlso Not comm2.IsDBNull(2) Then
-                                                salesRegion = comm2.GetGuid(2)
+                                            If readSalesRegionInfo AndAlso Not userReader.IsDBNull(1) AndAlso userReader.GetBoolean(1) AndAlso Not userReader.IsDBNull(2) Then
+                                                salesRegion = userReader.GetGuid(2)
                                             End If
                                         End If
                                     End Using
@@ -1401,7 +1401,7 @@ Partial Public NotInheritable Class DatabaseHelper
                                             hasAccToAllContacts = False
                                         Case Else
                                             For Each fk In res.UserIdList
-                                                uIdsToSkip.Add(fk)
+                                                visibleOwnerIds.Add(fk)
                                             Next
 
                                             If salesRegion <> Guid.Empty Then
@@ -1411,28 +1411,28 @@ Partial Public NotInheritable Class DatabaseHelper
                                                 command.Command.Parameters.Clear()
                                                 command.AddParameter("@SalesRegionID", salesRegion)
                                                 Using dr3 As ExclusiveDataReader = command.ExecuteReader("SELECT UserId From Users Where SalesRegionID=@SalesRegionID")
-                                                    Dim comm3 As IDataReader = dr3.Reader
-                                                    While comm3.Read()
-                                                        If Not comm3.IsDBNull(0) Then
-                                                            uIdsToSkip.Add(comm3.GetGuid(0))
+                                                    Dim regionUserReader As IDataReader = dr3.Reader
+                                                    While regionUserReader.Read()
+                                                        If Not regionUserReader.IsDBNull(0) Then
+                                                            visibleOwnerIds.Add(regionUserReader.GetGuid(0))
                                                         End If
                                                     End While
-                                                    comm3.Close()
+                                                    regionUserReader.Close()
                                                 End Using
                                             End If
 
                                             command.Command.Parameters.Clear()
-                                            Dim tmpAppl As String = "(Accounts.IsPrivate=1 And (Not exists(select * from ObjectPermissions Where PermissionID=@PermissionID And ObjectID=Accounts.AccountID And Enabled=1) OR Exists(Select * from ObjectPermissions Where PermissionID=@PermissionID And ObjectID=Accounts.AccountID And UserID=@UserId And Enabled=1)))"
+                                            Dim accountsWhere As String = "(Accounts.IsPrivate=1 And (Not exists(select * from ObjectPermissions Where PermissionID=@PermissionID And ObjectID=Accounts.AccountID And Enabled=1) OR Exists(Select * from ObjectPermissions Where PermissionID=@PermissionID And ObjectID=Accounts.AccountID And UserID=@UserId And Enabled=1)))"
                                             Dim userIdsWhere As String = ""
                                             ' With 1000 or more owner ids nothing is appended, and
                                             ' only the private-account condition remains.
-                                            AppendWhereIDs(userIdsWhere, "Accounts.OwnerId", uIdsToSkip)
+                                            AppendWhereIDs(userIdsWhere, "Accounts.OwnerId", visibleOwnerIds)
 
-                                            CombineWhereOr(tmpAppl, userIdsWhere)
+                                            CombineWhereOr(accountsWhere, userIdsWhere)
                                             command.AddParameter("@PermissionID", TRelationshipTypes.ObjectType_AccountID)
                                             command.AddParameter("@UserId", userID)
 
-                                            strWhereAcc = "SELECT AccountId FROM Accounts WHERE " & tmpAppl
+                                            strWhereAcc = "SELECT AccountId FROM Accounts WHERE " & accountsWhere
                                     End Select
 
                                     If Not res.AccessToAll Then
@@ -1440,12 +1440,12 @@ Partial Public NotInheritable Class DatabaseHelper
 
                                         If Not String.IsNullOrEmpty(strWhereAcc) Then
                                             Using dr2 As ExclusiveDataReader = command.ExecuteReader(strWhereAcc)
-                                                Dim comm2 As IDataReader = dr2.Reader
-                                                While comm2.Read()
-                                                    Dim uid As Guid = comm2.GetGuid(0)
-                                                    res.AccountIdList.Add(uid)
+                                                Dim accountReader As IDataReader = dr2.Reader
+                                                While accountReader.Read()
+                                                    Dim accountId As Guid = accountReader.GetGuid(0)
+                                                    res.AccountIdList.Add(accountId)
                                                 End While
-                                                comm2.Close()
+                                                accountReader.Close()
                                             End Using
                                         End If
                                     End If
@@ -1472,10 +1472,10 @@ Partial Public NotInheritable Class DatabaseHelper
                                                 userIdsWhere &= String.Format(" OR (OwnerId in (Select UserID From Users where SalesRegionID='{0}'))", salesRegion)
                                             End If
 
-                                            If uIdsToSkip.Any() Then
-                                                Dim skippedOwnersWhere As String = ""
-                                                AppendWhereIDs(skippedOwnersWhere, "OwnerId", uIdsToSkip)
-                                                CombineWhereOr(userIdsWhere, skippedOwnersWhere)
+                                            If visibleOwnerIds.Any() Then
+                                                Dim visibleOwnersWhere As String = ""
+                                                AppendWhereIDs(visibleOwnersWhere, "OwnerId", visibleOwnerIds)
+                                                CombineWhereOr(userIdsWhere, visibleOwnersWhere)
                                             End If
                                         End If
                                     End If
@@ -1506,7 +1506,7 @@ Partial Public NotInheritable Class DatabaseHelper
                                                         ' A contact owned by a visible user is kept even if
                                                         ' its account is not visible. That account is
                                                         ' collected so it can be added as read-only.
-                                                        If Not .IsDBNull(2) AndAlso uIdsToSkip.Contains(.GetGuid(2)) Then
+                                                        If Not .IsDBNull(2) AndAlso visibleOwnerIds.Contains(.GetGuid(2)) Then
                                                             hs.Add(oid)
 
                                                             If accId <> Guid.Empty Then
@@ -1663,9 +1663,9 @@ Partial Public NotInheritable Class DatabaseHelper
                                 needToClose = True
                             End If
 
-                            Dim testGuid As String = TryCast(comm.ExecuteScalar(), String)
+                            Dim xmlData As String = TryCast(comm.ExecuteScalar(), String)
 
-                            Return DatabaseHelper.GetProfileMode(DeserializeCustomProfileAccessLevel(testGuid), Nothing)
+                            Return DatabaseHelper.GetProfileMode(DeserializeCustomProfileAccessLevel(xmlData), Nothing)
                         End If
 
                     Catch ex As Exception
@@ -1773,7 +1773,7 @@ Partial Public NotInheritable Class DatabaseHelper
                 ' ReportsTo, and the loop ends when a round finds no new id.
                 If execute Then
                     Do
-                        Dim isf As New HashSet(Of Guid)
+                        Dim newSubordinateIds As New HashSet(Of Guid)
 
                         Using reader As DbDataReader = comm.ExecuteReader()
                             While reader.Read()
@@ -1784,7 +1784,7 @@ Partial Public NotInheritable Class DatabaseHelper
 
                                     If iterative Then
                                         If reportsToSet.Add(id) Then
-                                            isf.Add(id)
+                                            newSubordinateIds.Add(id)
                                         End If
                                     End If
                                 End If
@@ -1792,14 +1792,14 @@ Partial Public NotInheritable Class DatabaseHelper
                             reader.Close()
                         End Using
 
-                        If Not iterative OrElse isf.Count = 0 Then
+                        If Not iterative OrElse newSubordinateIds.Count = 0 Then
                             Exit Do
                         End If
 
                         Dim reportsToWhere As String = ""
                         ' A round with 1000 or more new subordinates cannot be written as an id
                         ' filter, so it throws instead of querying every user.
-                        If AppendWhereIDs(reportsToWhere, "ReportsTo", isf) = AppendIdsResult.TooManyIds Then
+                        If AppendWhereIDs(reportsToWhere, "ReportsTo", newSubordinateIds) = AppendIdsResult.TooManyIds Then
                             Throw New NotSupportedException()
                         End If
                         comm.CommandText = "SELECT UserId FROM Users WHERE " + reportsToWhere
