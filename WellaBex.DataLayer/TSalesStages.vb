@@ -175,29 +175,26 @@ Public NotInheritable Class TSalesStages
 
     End Function
 
-    ''' <summary>
-    ''' industryId is matched against SalesStageId.
-    ''' </summary>
-    Public Shared Function SelectOne(ByVal industryId As Guid) As ExclusiveDataReader
-        Dim nodeInsertId As Boolean
+    Public Shared Function SelectOne(ByVal salesStageId As Guid) As ExclusiveDataReader
+        Dim executionSucceeded As Boolean
 
-        nodeInsertId = False
+        executionSucceeded = False
         ' The reader is returned from inside the Using, so the command is disposed before the
         ' caller reads. The caller must dispose the reader.
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            cmd.AddParameter("@i_SalesStageId", industryId)
-            Dim res As ExclusiveDataReader = cmd.ExecuteReader("SELECT * FROM [SalesStages] WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, nodeInsertId)
+            cmd.AddParameter("@i_SalesStageId", salesStageId)
+            Dim res As ExclusiveDataReader = cmd.ExecuteReader("SELECT * FROM [SalesStages] WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, executionSucceeded)
             Return res
         End Using
     End Function
 
     Public Shared Function SelectAll() As ExclusiveDataReader
-        Dim nodeInsertId As Boolean
+        Dim executionSucceeded As Boolean
 
-        nodeInsertId = False
+        executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Ascending [Order] is the pipeline sequence that Insert extends.
-            Dim res As ExclusiveDataReader = cmd.ExecuteReader("SELECT * FROM [SalesStages] ORDER BY [Order]", CommandType.Text, nodeInsertId)
+            Dim res As ExclusiveDataReader = cmd.ExecuteReader("SELECT * FROM [SalesStages] ORDER BY [Order]", CommandType.Text, executionSucceeded)
             Return res
         End Using
     End Function
@@ -207,9 +204,9 @@ Public NotInheritable Class TSalesStages
     ''' only used as the key and is never changed.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim nodeInsertId As Boolean
+        Dim executionSucceeded As Boolean
 
-        nodeInsertId = False
+        executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_SalesStageId", Me._salesStageId)
             cmd.AddParameter("@i_Name", Me._name)
@@ -223,10 +220,10 @@ Public NotInheritable Class TSalesStages
             cmd.AddParameter("@i_IsNoDecition", Me._isNoDecition)
             cmd.AddTimestamp()
             cmd.ExecuteNonQuery("UPDATE [SalesStages] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Probability]=@i_Probability,[Enabled]=@i_Enabled,[IsLead]=@i_IsLead,[IsWon]=@i_IsWon,[IsLost]=@i_IsLost,[IsNoDecition]=@i_IsNoDecition,[LastEditDate]=@LastEditDate" & _
-                                " WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, nodeInsertId)
+                                " WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, executionSucceeded)
         End Using
-        If nodeInsertId Then DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return nodeInsertId
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        Return executionSucceeded
 
     End Function
 
