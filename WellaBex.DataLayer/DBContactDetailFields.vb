@@ -78,19 +78,19 @@ Public NotInheritable Class TCompetitorEvaluation
 #Region " Public Methods "
 
     '** Delete
-    Public Shared Function Delete(ByVal competitorEvalutionId As Guid, ByVal args As DeleteArgs) As Boolean
+    Public Shared Function Delete(ByVal competitorEvaluationId As Guid, ByVal args As DeleteArgs) As Boolean
         ' Nothing is deleted when CheckAllowDelete refuses. False is then returned, the same value
         ' as a DELETE that did not set failed, so the result alone does not tell the two apart.
-        Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(competitorEvalutionId)
+        Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(competitorEvaluationId)
         If helper.Allowed = False Then Return False
         Dim failed As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
-            oDatabaseHelper.AddParameter("@i_CompetitorEvaluationId", competitorEvalutionId)
+            oDatabaseHelper.AddParameter("@i_CompetitorEvaluationId", competitorEvaluationId)
             oDatabaseHelper.ExecuteNonQuery("DELETE FROM [CompetitorEvaluation] WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, failed)
         End Using
         ' Commit and RegisterDelete run whether or not the DELETE set failed.
         helper.Commit(args)
-        DataSyncHelper.RegisterDelete(GetType(TCompetitorEvaluation), competitorEvalutionId)
+        DataSyncHelper.RegisterDelete(GetType(TCompetitorEvaluation), competitorEvaluationId)
         Return failed
     End Function
 

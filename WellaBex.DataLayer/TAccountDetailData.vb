@@ -191,11 +191,11 @@ Public NotInheritable Class TAccountDetailData
         End Try
     End Function
 
-    Public Shared Function SelectForAccount(ByVal accoutnId As System.Guid) As ExclusiveDataReader
+    Public Shared Function SelectForAccount(ByVal accountId As System.Guid) As ExclusiveDataReader
 
         Dim res As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            oDatabaseHelper.AddParameter("@i_AccountId", accoutnId)
+            oDatabaseHelper.AddParameter("@i_AccountId", accountId)
             Return oDatabaseHelper.ExecuteReader(SQL_SELECT & " Where AccountId = @i_AccountId", CommandType.Text, res)
         End Using
     End Function

@@ -123,10 +123,10 @@ Public NotInheritable Class TAccountOptionData
         End Using
     End Function
 
-    Public Shared Function SelectForAccount(ByVal accoutnId As System.Guid) As ExclusiveDataReader
+    Public Shared Function SelectForAccount(ByVal accountId As System.Guid) As ExclusiveDataReader
         Dim Res As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            oDatabaseHelper.AddParameter("@i_AccountId", accoutnId)
+            oDatabaseHelper.AddParameter("@i_AccountId", accountId)
             ' The account test sits in the ON clause, so every option field is returned. The data
             ' columns are NULL where this account has no value for that field.
             Return oDatabaseHelper.ExecuteReader("SELECT AccountOptionFields.*, AccountOptionData.AccountOptionDataId, AccountOptionData.AccountId, AccountOptionData.Data FROM AccountOptionFields LEFT OUTER JOIN AccountOptionData ON AccountOptionFields.AccountOptionFieldId = AccountOptionData.AccountOptionFieldId AND AccountOptionData.AccountId = @i_AccountId ORDER BY AccountOptionFields.[Name]", CommandType.Text, Res)

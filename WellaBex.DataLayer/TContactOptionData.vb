@@ -112,11 +112,11 @@ Public NotInheritable Class TContactOptionData
         Return dr
     End Function
 
-    Public Shared Function SelectForContact(ByVal accoutnId As Guid) As ExclusiveDataReader
+    Public Shared Function SelectForContact(ByVal contactId As Guid) As ExclusiveDataReader
         Dim RowsAffected As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            CH.AddParameter("@i_ContactId", accoutnId)
+            CH.AddParameter("@i_ContactId", contactId)
             ' The contact test sits in the ON clause, not in a WHERE, so every option field is
             ' returned, with null value columns where this contact has no value. Moving it to a
             ' WHERE would drop the fields the contact has not filled in.

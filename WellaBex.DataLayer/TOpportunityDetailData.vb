@@ -177,15 +177,12 @@ Public NotInheritable Class TOpportunityDetailData
     End Function
 
 
-    ''' <summary>
-    ''' accoutnId is bound as the opportunity id.
-    ''' </summary>
-    Public Shared Function SelectForOpportunity(ByVal accoutnId As Guid) As ExclusiveDataReader
+    Public Shared Function SelectForOpportunity(ByVal opportunityId As Guid) As ExclusiveDataReader
         Dim oRead As ExclusiveDataReader
         Dim bRet As Boolean = False
 
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            oDatabaseHelper.AddParameter("@i_OpportunityId", accoutnId)
+            oDatabaseHelper.AddParameter("@i_OpportunityId", opportunityId)
             oRead = oDatabaseHelper.ExecuteReader(SQL_SELECT & "Where OpportunityId = @i_OpportunityId", CommandType.Text, bRet)
         End Using
 

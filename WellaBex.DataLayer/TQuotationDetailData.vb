@@ -216,14 +216,11 @@ Public NotInheritable Class TQuotationDetailData
 #End Region
 
 #Region " SelectAll "
-    ''' <summary>
-    ''' accoutnId is matched against QuotationId.
-    ''' </summary>
-    Public Shared Function SelectForQuotation(ByVal accoutnId As Guid) As ExclusiveDataReader
+    Public Shared Function SelectForQuotation(ByVal quotationId As Guid) As ExclusiveDataReader
 
         Dim bRes As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            oDatabaseHelper.AddParameter("@i_QuotationId", accoutnId)
+            oDatabaseHelper.AddParameter("@i_QuotationId", quotationId)
 
             Dim sSQL As String = "SELECT QuotationDetailDataId, QuotationId, Data,QuotationDetailFieldId,Notes,NumericData,DateData,LastEditDate,CreationDate FROM QuotationDetailData  Where QuotationId = @i_QuotationId"
             Return oDatabaseHelper.ExecuteReader(sSQL, CommandType.Text, bRes)

@@ -118,12 +118,12 @@ Public NotInheritable Class TOpportunityOptionData
     End Function
 
 
-    Public Shared Function SelectForOpportunity(ByVal accoutnId As Guid) As ExclusiveDataReader
+    Public Shared Function SelectForOpportunity(ByVal opportunityId As Guid) As ExclusiveDataReader
         Dim Result As Boolean
 
         Result = False
         Using Command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            Command.AddParameter("@i_OpportunityId", accoutnId)
+            Command.AddParameter("@i_OpportunityId", opportunityId)
             ' The opportunity filter sits in the ON clause, not in WHERE, so every option field
             ' comes back even when this opportunity stores no value for it. Those rows carry
             ' Nothing in the data columns. Moving the filter to WHERE would drop such fields from
