@@ -380,13 +380,13 @@ BelieveWeNeedSyncInfoCreation:
             SyncTracer.Info(1, "----- EnumerateInsertsInner run for {0} days-----", tx_fixExtra_maxDays)
         End If
 
-        Dim compat As HandleConflict
+        Dim conflictHandling As HandleConflict
         If modeExtra = InsertMode.Normal Then
             ' Normal inserts overwrite rows already in the result. Extra rows keep what is already
             ' there, so rows enumerated earlier in this session are not replaced.
-            compat = HandleConflict.UseNewRow
+            conflictHandling = HandleConflict.UseNewRow
         Else
-            compat = HandleConflict.KeepExistingRow
+            conflictHandling = HandleConflict.KeepExistingRow
         End If
         Dim syncTableMetadata As SyncTableMetadata
         Dim syncProgress As SyncTableProgress = Nothing
@@ -399,18 +399,18 @@ BelieveWeNeedSyncInfoCreation:
                     Exit For
                 End If
                 SetCurrentTableInfo(tableName)
-                Dim orderClause As String = ""
+                Dim fixSelect As String = ""
                 Dim execFix As String = ""
 
                 If modeExtra <> InsertMode.Normal Then 'modeExtra is not NORMAL
                     Dim pksInner As New StringBuilder
                     Dim pksOuter As New StringBuilder
-                    Dim ex As Integer
-                    For ex = 0 To Me._rowKeyColumnsCache.Length - 1
-                        If ex > 0 Then
+                    Dim keyIndex As Integer
+                    For keyIndex = 0 To Me._rowKeyColumnsCache.Length - 1
+                        If keyIndex > 0 Then
                             pksOuter.Append(" And ")
                         End If
-                        pksOuter.Append(" t.[%f%]=c.[%f%]".Replace("%f%", Me._rowKeyColumnsCache(ex)))
+                        pksOuter.Append(" t.[%f%]=c.[%f%]".Replace("%f%", Me._rowKeyColumnsCache(keyIndex)))
                     Next
                     ' Left-joins the change table from version 0 on every key column. A null first
                     ' key in c means the row has no change record at all. Only rows edited within
@@ -423,7 +423,7 @@ BelieveWeNeedSyncInfoCreation:
                     ' each row. Later syncs then see these rows through CHANGETABLE. It uses the
                     ' same filter as the select, so it should touch the same rows.
                     execFix = "update t set t.LastEditDate=LastEditDate" & fixExtra
-                    orderClause = "select t.*" & fixExtra
+                    fixSelect = "select t.*" & fixExtra
                 End If
                 syncProgress = Nothing
                 SyncTracer.Info("")
@@ -432,18 +432,18 @@ BelieveWeNeedSyncInfoCreation:
                 Using dataTable As New DataTable
                     dataTable.TableName = syncTableMetadata.TableName
                     Using cmd = CreateTransactionCommand()
-                        Dim ___cmdSelInsertsHasInfo As Boolean
+                        Dim cmdSelInsertsHasInfo As Boolean
                         If modeExtra <> InsertMode.Normal Then
-                            cmd.CommandText = orderClause
-                            SyncTracer.Verbose(orderClause)
-                            ___cmdSelInsertsHasInfo = True
+                            cmd.CommandText = fixSelect
+                            SyncTracer.Verbose(fixSelect)
+                            cmdSelInsertsHasInfo = True
                         Else
-                            ___cmdSelInsertsHasInfo = UpdateSelect(cmd, tableName, True,
+                            cmdSelInsertsHasInfo = UpdateSelect(cmd, tableName, True,
                                                  GetAnchorValue(syncTableMetadata.LastSentAnchor),
                                                  Me._rowKeyColumnsCache)
                         End If
 
-                        If ___cmdSelInsertsHasInfo Then
+                        If cmdSelInsertsHasInfo Then
                             TraceCommandAndParameters(cmd)
                             Using adapter As New SqlDataAdapter(cmd)
                                 adapter.MissingSchemaAction = MissingSchemaAction.Add
@@ -475,7 +475,7 @@ BelieveWeNeedSyncInfoCreation:
 
                                     GCF.LogService.Notify(New Exception(String.Format("Uploading {0:#,##0} previously missed records for {1}. Log files contain further details.", changesCount, tableName)), "Catch-up upload")
                                 End If
-                                MergeResult(dataTable, tableName, compat)
+                                MergeResult(dataTable, tableName, conflictHandling)
                             End If
                         End If
 
@@ -576,8 +576,8 @@ BelieveWeNeedSyncInfoCreation:
 
                 Using dataTable As New DataTable
                     Using cmd = CreateTransactionCommand()
-                        Dim ___cmdSelUpdatesHasInfo As Boolean = UpdateSelect(cmd, tableName, False, GetAnchorValue(syncTableMetadata.LastSentAnchor), Me._rowKeyColumnsCache)
-                        If ___cmdSelUpdatesHasInfo Then
+                        Dim cmdSelUpdatesHasInfo As Boolean = UpdateSelect(cmd, tableName, False, GetAnchorValue(syncTableMetadata.LastSentAnchor), Me._rowKeyColumnsCache)
+                        If cmdSelUpdatesHasInfo Then
 
                             TraceCommandAndParameters(cmd)
                             Using adapter As New SqlDataAdapter(cmd)

@@ -24,40 +24,40 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 	''' Performs the db operations required to commit all the upserts for added and changed rows.
 	''' </summary>
 	''' <param name="cmdUtil"></param>
-	''' <param name="metadata2"></param>
+	''' <param name="tableMetadata"></param>
 	''' <param name="groupMetadata"></param>
 	''' <param name="dataSet"></param>
 	''' <param name="syncSession"></param>
 	'''<param name="dataTable"></param>
 	''' <param name="useChangeTracking"></param>
 	''' <remarks></remarks>
-	Private Sub DoApplyUpserts(ByVal cmdUtil As SqlCommand, ByVal metadata2 As SyncTableMetadata, ByVal groupMetadata As SyncGroupMetadata, ByVal dataSet As DataSet, ByVal syncSession As SyncSession,
+	Private Sub DoApplyUpserts(ByVal cmdUtil As SqlCommand, ByVal tableMetadata As SyncTableMetadata, ByVal groupMetadata As SyncGroupMetadata, ByVal dataSet As DataSet, ByVal syncSession As SyncSession,
 			ByRef dataTable As DataTable, ByVal useChangeTracking As Boolean)
 		Dim lastSentAnchorValue As ULong
 		Dim syncTableProgress As SyncTableProgress = Nothing
 		SyncTracer.Info("")
-		SyncTracer.Verbose(1, "----- Applying Upserts for Table {0} -----", metadata2.TableName)
+		SyncTracer.Verbose(1, "----- Applying Upserts for Table {0} -----", tableMetadata.TableName)
 
-		syncTableProgress = _syncContext.GroupProgress.FindTableProgress(metadata2.TableName)
+		syncTableProgress = _syncContext.GroupProgress.FindTableProgress(tableMetadata.TableName)
 		' Progress may be registered under the DataTable's name rather than the metadata name,
 		' so that name is tried before the table is rejected as unknown.
 		If syncTableProgress Is Nothing AndAlso Not dataTable Is Nothing Then syncTableProgress = _syncContext.GroupProgress.FindTableProgress(dataTable.TableName)
-		If syncTableProgress Is Nothing Then Throw New InvalidOperationException("Unknown table:" & metadata2.TableName)
+		If syncTableProgress Is Nothing Then Throw New InvalidOperationException("Unknown table:" & tableMetadata.TableName)
 		lastSentAnchorValue = 0
 		' When initialisation returns False, no rows are applied, but ApplyUpsertsTableExit
 		' below still runs.
-		If ApplyUpsertsTableInit(cmdUtil, metadata2, lastSentAnchorValue, dataSet, dataTable, useChangeTracking) Then
+		If ApplyUpsertsTableInit(cmdUtil, tableMetadata, lastSentAnchorValue, dataSet, dataTable, useChangeTracking) Then
 			SyncTracer.Info("")
-			SyncTracer.Verbose(1, "----- Applying Inserts for Table {0} -----", metadata2.TableName)
-			ApplyUpserts(metadata2, syncTableProgress, groupMetadata, dataTable, DataRowState.Added, lastSentAnchorValue, syncSession)
+			SyncTracer.Verbose(1, "----- Applying Inserts for Table {0} -----", tableMetadata.TableName)
+			ApplyUpserts(tableMetadata, syncTableProgress, groupMetadata, dataTable, DataRowState.Added, lastSentAnchorValue, syncSession)
 			SyncTracer.Info("")
-			SyncTracer.Verbose(1, "----- Applying Updates for Table {0} -----", metadata2.TableName)
+			SyncTracer.Verbose(1, "----- Applying Updates for Table {0} -----", tableMetadata.TableName)
 			' Snapshot tables only get the inserts pass; modified rows in a snapshot are never
 			' applied as updates.
-			If SyncDirection.Snapshot <> metadata2.SyncDirection Then ApplyUpserts(metadata2, syncTableProgress, groupMetadata, dataTable, DataRowState.Modified, lastSentAnchorValue, syncSession)
+			If SyncDirection.Snapshot <> tableMetadata.SyncDirection Then ApplyUpserts(tableMetadata, syncTableProgress, groupMetadata, dataTable, DataRowState.Modified, lastSentAnchorValue, syncSession)
 		End If
-		ApplyUpsertsTableExit(metadata2)
-		SyncTracer.Verbose(1, "--- End Applying Upserts for Table {0} ---", metadata2.TableName)
+		ApplyUpsertsTableExit(tableMetadata)
+		SyncTracer.Verbose(1, "--- End Applying Upserts for Table {0} ---", tableMetadata.TableName)
 	End Sub
 
 	<SuppressMessage("Microsoft.Performance", "CA1800:DoNotCastUnnecessarily")>
@@ -65,7 +65,7 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 		Dim hash As HashSet(Of Guid)
 		Dim num As Integer
 		Dim cmd As SqlCommand
-		Dim cmdParem As SqlParameter
+		Dim cmdParam As SqlParameter
 		Dim val As Object
 		Dim dataCol As String
 		Dim paramName As String
@@ -81,15 +81,15 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 		For Each dataCol In _rowKeyColumnsCache
 			paramName = ParameterNameOf(dataCol)
 			If cmd.Parameters.Contains(paramName) Then
-				cmdParem = cmd.Parameters(paramName)
-				val = GetMappedValue(cmdParem.SqlDbType, dataRow(dataCol))
+				cmdParam = cmd.Parameters(paramName)
+				val = GetMappedValue(cmdParam.SqlDbType, dataRow(dataCol))
 				' A hash is only built when the table has exactly one key column, so the first
 				' key found answers the question without a query. The mapped value must be a
 				' Guid for the cast to succeed.
 				If hash IsNot Nothing Then
 					Return hash.Contains(DirectCast(val, Guid))
 				Else
-					cmdParem.Value = val
+					cmdParam.Value = val
 				End If
 			End If
 		Next
@@ -199,8 +199,8 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 			Dim paramName = ParameterNameOf(dataCol)
 
 			If existsCmd.Parameters.Contains(paramName) Then
-				Dim cmdParem = existsCmd.Parameters(paramName)
-				cmdParem.Value = GetMappedValue(cmdParem.SqlDbType, dataRow(dataCol))
+				Dim cmdParam = existsCmd.Parameters(paramName)
+				cmdParam.Value = GetMappedValue(cmdParam.SqlDbType, dataRow(dataCol))
 				' Once any key column is bound, the exists check matches on keys alone.
 				' Otherwise every matching column is bound below.
 				hasRowKeyColumns = True

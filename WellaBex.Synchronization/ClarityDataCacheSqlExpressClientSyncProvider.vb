@@ -97,15 +97,15 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
         Dim s As New StringBuilder
 
         Dim now As Date = Date.Now
-        Dim _D As TimeSpan = now.Subtract(started)
+        Dim totalDuration As TimeSpan = now.Subtract(started)
 
-        Dim _PhasesOrdered = DirectCast([Enum].GetValues(GetType(StatisticsPhase)), StatisticsPhase())
+        Dim orderedPhases = DirectCast([Enum].GetValues(GetType(StatisticsPhase)), StatisticsPhase())
 
-        Array.Sort(_PhasesOrdered)
+        Array.Sort(orderedPhases)
 
         ' Every enum phase gets an entry starting at zero, so phases that never ran are still
         ' logged.
-        Dim infoPhases = (From phase In _PhasesOrdered Select (New StatisticsPhaseInfo(phase))).ToArray
+        Dim infoPhases = (From phase In orderedPhases Select (New StatisticsPhaseInfo(phase))).ToArray
         Dim infoDict = infoPhases.ToDictionary(Function(info) info.Stage)
 
         '' aggregate totals for super accumulated phases - i.e. ApplyChanges
@@ -119,7 +119,7 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 
         ' Whole minutes plus the seconds component: 125 seconds prints as "2min 5s".
         s.AppendFormat("Synchronization complete, total time {0:0}min {1:0}s",
-                       Math.Floor(_D.TotalMinutes), _D.Seconds)
+                       Math.Floor(totalDuration.TotalMinutes), totalDuration.Seconds)
 
         If infoDict.ContainsKey(StatisticsPhase.ApplyChanges) Then
             ' infoDict holds every phase, so this line is written whenever the enum has

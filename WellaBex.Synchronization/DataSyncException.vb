@@ -28,20 +28,20 @@ Public Class DataSyncException
 		If serverChange Is Nothing Then Throw New ArgumentNullException("serverChange")
 
 		Dim sBuilder As New StringBuilder()
-		Dim cbCol As DataColumn
-		For Each cbCol In serverChange.Columns
+		Dim column As DataColumn
+		For Each column In serverChange.Columns
 			sBuilder.Append("|")
-			sBuilder.Append(cbCol.ColumnName)
+			sBuilder.Append(column.ColumnName)
 			sBuilder.Append(vbTab)
-		Next cbCol
+		Next column
 		sBuilder.AppendLine()
 
 		Dim r As DataRow
 		Dim val As Object
 
 		For Each r In serverChange.Rows
-			For Each cbCol In serverChange.Columns
-				val = r(cbCol, If(r.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Default))
+			For Each column In serverChange.Columns
+				val = r(column, If(r.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Default))
 				sBuilder.Append("|"c)
 				If val Is Nothing OrElse IsDBNull(val) Then
 					sBuilder.Append("(null)")
@@ -49,7 +49,7 @@ Public Class DataSyncException
 					sBuilder.Append(val)
 				End If
 				sBuilder.Append(vbTab)
-			Next cbCol
+			Next column
 			sBuilder.AppendLine()
 		Next r
 

@@ -26,18 +26,18 @@ Public Class SyncUtility
 	''' key or a non-Guid column yields Nothing.
 	''' </summary>
 	Public Shared Function GetRowID(ByVal r As DataRow) As Guid?
-		Dim cb As DataColumn
+		Dim idColumn As DataColumn
 		Dim pk As DataColumn() = r.Table.PrimaryKey
 		Select Case pk.Length
 			Case 0
-				cb = r.Table.Columns(0)
+				idColumn = r.Table.Columns(0)
 			Case 1
-				cb = pk(0)
+				idColumn = pk(0)
 			Case Else
-				cb = Nothing
+				idColumn = Nothing
 		End Select
-		If cb IsNot Nothing AndAlso cb.DataType Is GetType(Guid) Then
-			Return CType(r.Item(cb), Guid)
+		If idColumn IsNot Nothing AndAlso idColumn.DataType Is GetType(Guid) Then
+			Return CType(r.Item(idColumn), Guid)
 		Else
 			Return Nothing
 		End If
