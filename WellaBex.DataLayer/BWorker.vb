@@ -125,7 +125,7 @@ End Class
 Public NotInheritable Class BWorker
   Implements IDisposable
 
-  Private ReadOnly tx As Thread
+  Private ReadOnly workerThread As Thread
   Private ReadOnly queueEls As Dictionary(Of Guid, List(Of BWorkerElement)) = New Dictionary(Of Guid, List(Of BWorkerElement))
   Private ReadOnly queueIDs As List(Of Guid) = New List(Of Guid)
   Private ReadOnly queueBatches As Dictionary(Of Type, List(Of Guid)) = New Dictionary(Of Type, List(Of Guid))
@@ -138,9 +138,9 @@ Public NotInheritable Class BWorker
   Private timer As New System.Windows.Forms.Timer()
 
   Sub New()
-    tx = New Thread(AddressOf ThreadStart)
-    tx.IsBackground = True
-    tx.Start()
+    workerThread = New Thread(AddressOf ThreadStart)
+    workerThread.IsBackground = True
+    workerThread.Start()
     timer.Interval = 500
     AddHandler timer.Tick, AddressOf timer_tick
   End Sub
@@ -148,9 +148,9 @@ Public NotInheritable Class BWorker
   Public Sub Dispose() Implements IDisposable.Dispose
     _toExit = True
     [lock].Set()
-    If Not tx.IsAlive Then rwLock.Dispose()
+    If Not workerThread.IsAlive Then rwLock.Dispose()
     timer.Dispose()
-    If Not tx.IsAlive Then [lock].Dispose()
+    If Not workerThread.IsAlive Then [lock].Dispose()
   End Sub
 
   Private Sub ThreadStart()

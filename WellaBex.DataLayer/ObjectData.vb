@@ -328,14 +328,14 @@ Public Structure TObjectFeature
                 ' Each batch is removed from the set before it is deleted, so the loop ends
                 ' once the set is empty.
                 While existingFeatures.Any
-                    Dim uomToDelete = existingFeatures.Take(999).ToArray
-                    For Each deleteId In uomToDelete
+                    Dim featureIdsToDelete = existingFeatures.Take(999).ToArray
+                    For Each deleteId In featureIdsToDelete
                         existingFeatures.Remove(deleteId)
                     Next
 
                     Dim where As String = ""
 
-                    DatabaseHelper.AppendWhereIDs(where, "FeatureID", uomToDelete)
+                    DatabaseHelper.AppendWhereIDs(where, "FeatureID", featureIdsToDelete)
                     If where.Length > 0 Then
                         cmd.ExecuteNonQuery("Delete from [ObjectFeatures] where ObjectID=@ID And " & where, deleted)
                     Else
