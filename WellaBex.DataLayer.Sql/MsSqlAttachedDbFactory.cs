@@ -555,7 +555,7 @@ namespace WellaBex.DataLayer
         {
             if (parameter == null)
                 throw new ArgumentNullException("parameter");
-            ((SqlParameter) ((object) parameter)).SqlDbType = SqlDbType.NText;
+            ((SqlParameter) parameter).SqlDbType = SqlDbType.NText;
         }
 
         public void SetNText(DbParameter parameter, string value)

@@ -50,7 +50,7 @@ Public Class ExclusiveDataReader
                     dataSet.Tables.Remove(tbl)
                 Finally
                     If Not dataSet Is Nothing Then
-                        DirectCast(dataSet, IDisposable).Dispose()
+                        dataSet.Dispose()
                     End If
                 End Try
                 Return tbl

@@ -246,7 +246,7 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
             cmd.CommandText = ("if exists(select * from %s where id=@id and TableName=@t) Update %s set %f%=@v,%d%=getutcdate() Where TableName=@t and id=@id " & _
         " else Insert into %s(%f%,%d%,TableName,ID) Values (@v,getutcdate(), @t, @id)").Replace("%f%", txSnCol).Replace("%d%", dateCol).Replace("%s", replSqlProvider.DbTableName)
             cmd.Parameters.AddWithValue("@t", tableName)
-            cmd.Parameters.AddWithValue("@id", CType(id, Object))
+            cmd.Parameters.AddWithValue("@id", id)
             ' The type is set explicitly so a DBNull value is still sent as binary; a null or
             ' empty anchor clears the stored value.
             Dim dbparam As SqlParameter = cmd.CreateParameter()
@@ -283,7 +283,7 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
 
             cmd.CommandText = "Select %f from %t Where TableName=@t and id=@id".Replace("%f", txSnCol).Replace("%t", replSqlProvider.DbTableName)
             cmd.Parameters.AddWithValue("@t", tableName)
-            cmd.Parameters.AddWithValue("@id", CType(id, Object))
+            cmd.Parameters.AddWithValue("@id", id)
             ' ExecuteScalar gives DBNull for a NULL column and Nothing when no row matches; only
             ' DBNull goes straight to the empty anchor below.
             Dim txSn As Object = cmd.ExecuteScalar()
@@ -492,7 +492,7 @@ OnceMore:
                 ' tableProgress holds no row reference between rows.
                 If AnyEventSubscribers(EventSyncProgress) Then
                     tableProgress.RowIndex = i
-                    tableProgress.DataTable = CType(row.Table, DataTable)
+                    tableProgress.DataTable = row.Table
                     Dim progressArgs As SyncProgressEventArgs = CreateSyncProgressEventArgs(tableMetadata, tableProgress, groupMetadata, SyncStage.ApplyingDeletes)
                     OnSyncProgress(progressArgs)
                     tableProgress.RowIndex = 0

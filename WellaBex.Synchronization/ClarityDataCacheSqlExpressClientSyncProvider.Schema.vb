@@ -205,7 +205,7 @@ Partial Public Class ClarityDataCacheSqlExpressClientSyncProvider
                   Throw
                 Finally
                   If fkCommand IsNot Nothing Then
-                    CType(fkCommand, IDisposable).Dispose()
+                    fkCommand.Dispose()
                   End If
                 End Try
               End If
