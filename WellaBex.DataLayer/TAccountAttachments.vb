@@ -28,8 +28,6 @@ Public NotInheritable Class TAccountAttachments
     ''' of the account.
     ''' </summary>
     Public Shared Function ExistsByAccount(ByVal accountId As Guid) As Boolean
-        Dim rv As Boolean = False
-
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@id", accountId)
             Using reader = cmd.ExecuteReader("select top (1) AccountAttachmentId From AccountAttachments where AccountId=@id")

@@ -109,8 +109,7 @@ Public NotInheritable Class TAccounts
 
     Public Property Name As String
         Get
-            Dim result As String = CommonObject.Name
-            Return result
+            Return CommonObject.Name
         End Get
         Set(ByVal value As String)
             CommonObject.Name = value
@@ -120,8 +119,7 @@ Public NotInheritable Class TAccounts
 
     Public Property CompanyPhone As String
         Get
-            Dim result As String = CommonObject.CompanyPhone
-            Return result
+            Return CommonObject.CompanyPhone
         End Get
         Set(ByVal value As String)
             CommonObject.CompanyPhone = value
@@ -140,8 +138,7 @@ Public NotInheritable Class TAccounts
 
     Public Property Description As String
         Get
-            Dim result As String = CommonObject.Description
-            Return result
+            Return CommonObject.Description
         End Get
         Set(ByVal value As String)
             CommonObject.Description = value
@@ -166,8 +163,7 @@ Public NotInheritable Class TAccounts
     ''' </summary>
     Public Property OwnershipId() As Guid
         Get
-            Dim result As Guid = _ownershipId.GetValueOrDefault
-            Return result
+            Return _ownershipId.GetValueOrDefault
         End Get
         Set(ByVal value As Guid)
             _ownershipId = value
@@ -178,8 +174,7 @@ Public NotInheritable Class TAccounts
 
     Public Property IndustryId() As Guid
         Get
-            Dim result As Guid = _industryId.GetValueOrDefault
-            Return result
+            Return _industryId.GetValueOrDefault
         End Get
         Set(ByVal value As Guid)
             _industryId = value
@@ -192,8 +187,7 @@ Public NotInheritable Class TAccounts
 
 
         Get
-            Dim result As Guid = _parentId.GetValueOrDefault
-            Return result
+            Return _parentId.GetValueOrDefault
         End Get
         Set(ByVal value As Guid)
             _parentId = value

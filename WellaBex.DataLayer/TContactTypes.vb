@@ -172,8 +172,7 @@ Public NotInheritable Class TContactTypes
                 End If
                 ' This returns link rows (ContactTypeID, ContactID), not type details. The
                 ' reader is returned from inside the Using block, so the caller must close it.
-                Dim reader As ExclusiveDataReader = command.ExecuteReader("Select ContactTypeID,ContactID from ContactContactTypes" & where)
-                Return reader
+                Return command.ExecuteReader("Select ContactTypeID,ContactID from ContactContactTypes" & where)
             End Using
 
         Catch x As AccessViolationException

@@ -76,8 +76,7 @@ Public NotInheritable Class TContacts
     '' Gets or sets the ID
     Public Property ContactId() As Guid
         Get
-            Dim returnValue As Guid = CommonObject.ContactId
-            Return returnValue
+            Return CommonObject.ContactId
         End Get
         Set(ByVal Value As Guid)
             CommonObject.ContactId = Value
@@ -86,8 +85,7 @@ Public NotInheritable Class TContacts
     ''Get or Sets the First Name 
     Public Property FirstName() As String
         Get
-            Dim returnValue As String = CommonObject.FirstName
-            Return returnValue
+            Return CommonObject.FirstName
         End Get
         Set(ByVal Value As String)
             CommonObject.FirstName = Value
@@ -106,8 +104,7 @@ Public NotInheritable Class TContacts
     ''Get or Sets the Last Name 
     Public Property LastName() As String
         Get
-            Dim returnValue As String = CommonObject.LastName
-            Return returnValue
+            Return CommonObject.LastName
         End Get
         Set(ByVal Value As String)
             CommonObject.LastName = Value
@@ -116,8 +113,7 @@ Public NotInheritable Class TContacts
 
     Public Property Title() As String
         Get
-            Dim returnValue As String = CommonObject.Title
-            Return returnValue
+            Return CommonObject.Title
         End Get
         Set(ByVal value As String)
             CommonObject.Title = value
@@ -126,8 +122,7 @@ Public NotInheritable Class TContacts
 
     Public Property Address1() As String
         Get
-            Dim returnValue As String = CommonObject.Address.Address1
-            Return returnValue
+            Return CommonObject.Address.Address1
         End Get
         Set(ByVal Value As String)
             CommonObject.Address.Address1 = Value
@@ -136,8 +131,7 @@ Public NotInheritable Class TContacts
 
     Public Property Address2() As String
         Get
-            Dim returnValue As String = CommonObject.Address.Address2
-            Return returnValue
+            Return CommonObject.Address.Address2
         End Get
         Set(ByVal Value As String)
             CommonObject.Address.Address2 = Value
@@ -146,8 +140,7 @@ Public NotInheritable Class TContacts
 
     Public Property State() As String
         Get
-            Dim returnValue As String = CommonObject.Address.State
-            Return returnValue
+            Return CommonObject.Address.State
         End Get
         Set(ByVal Value As String)
             CommonObject.Address.State = Value
@@ -156,8 +149,7 @@ Public NotInheritable Class TContacts
 
     Public Property City() As String
         Get
-            Dim returnValue As String = CommonObject.Address.City
-            Return returnValue
+            Return CommonObject.Address.City
         End Get
         Set(ByVal Value As String)
             CommonObject.Address.City = Value
@@ -166,8 +158,7 @@ Public NotInheritable Class TContacts
 
     Public Property ZipCode() As String
         Get
-            Dim returnValue As String = CommonObject.Address.ZipCode
-            Return returnValue
+            Return CommonObject.Address.ZipCode
         End Get
         Set(ByVal Value As String)
             CommonObject.Address.ZipCode = Value
@@ -176,8 +167,7 @@ Public NotInheritable Class TContacts
 
     Public Property Phone() As String
         Get
-            Dim returnValue As String = CommonObject.Phone
-            Return returnValue
+            Return CommonObject.Phone
         End Get
         Set(ByVal Value As String)
             CommonObject.Phone = Value
@@ -186,8 +176,7 @@ Public NotInheritable Class TContacts
 
     Public Property PhoneExt() As String
         Get
-            Dim returnValue As String = CommonObject.PhoneExt
-            Return returnValue
+            Return CommonObject.PhoneExt
         End Get
         Set(ByVal Value As String)
             CommonObject.PhoneExt = Value
@@ -196,8 +185,7 @@ Public NotInheritable Class TContacts
 
     Public Property Fax() As String
         Get
-            Dim returnValue As String = CommonObject.Fax
-            Return returnValue
+            Return CommonObject.Fax
         End Get
         Set(ByVal Value As String)
             CommonObject.Fax = Value
@@ -206,8 +194,7 @@ Public NotInheritable Class TContacts
 
     Public Property Mobile() As String
         Get
-            Dim returnValue As String = CommonObject.Mobile
-            Return returnValue
+            Return CommonObject.Mobile
         End Get
         Set(ByVal Value As String)
             CommonObject.Mobile = Value
@@ -236,8 +223,7 @@ Public NotInheritable Class TContacts
     Private _SelectFields As String
     Public Property Email() As String
         Get
-            Dim returnValue As String = CommonObject.Email
-            Return returnValue
+            Return CommonObject.Email
         End Get
         Set(ByVal Value As String)
             CommonObject.Email = Value
@@ -246,8 +232,7 @@ Public NotInheritable Class TContacts
 
     Public Property Salutation() As String
         Get
-            Dim returnValue As String = CommonObject.Salutation
-            Return returnValue
+            Return CommonObject.Salutation
         End Get
         Set(ByVal Value As String)
             CommonObject.Salutation = Value
@@ -256,8 +241,7 @@ Public NotInheritable Class TContacts
 
     Public Property AccountId() As Guid
         Get
-            Dim returnValue As Guid = CommonObject.AccountId.GetValueOrDefault
-            Return returnValue
+            Return CommonObject.AccountId.GetValueOrDefault
         End Get
         Set(ByVal Value As Guid)
             CommonObject.AccountId = Value

@@ -65,8 +65,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property OpportunityId() As Guid
         Get
-            Dim value As Guid = _opportunityId
-            Return value
+            Return _opportunityId
         End Get
         Set(ByVal value As Guid)
             _opportunityId = value
@@ -75,8 +74,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property Title() As String
         Get
-            Dim value As String = _title
-            Return value
+            Return _title
         End Get
         Set(ByVal value As String)
             _title = value
@@ -94,8 +92,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property EnteredDate() As DateTime
         Get
-            Dim value As DateTime = _enteredDate
-            Return value
+            Return _enteredDate
         End Get
         Set(ByVal value As DateTime)
             _enteredDate = value
@@ -104,8 +101,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property CloseDate() As DateTime
         Get
-            Dim value As DateTime = _closeDate
-            Return value
+            Return _closeDate
         End Get
         Set(ByVal value As DateTime)
             _closeDate = value
@@ -123,8 +119,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property Amount() As Decimal
         Get
-            Dim value As Decimal = _amount
-            Return value
+            Return _amount
         End Get
         Set(ByVal value As Decimal)
             _amount = value
@@ -133,8 +128,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property ContactId() As Guid
         Get
-            Dim value As Guid = _contactId
-            Return value
+            Return _contactId
         End Get
         Set(ByVal value As Guid)
             _contactId = value
@@ -143,8 +137,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property Description() As String
         Get
-            Dim value As String = _description
-            Return value
+            Return _description
         End Get
         Set(ByVal value As String)
             _description = value
@@ -153,8 +146,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property NextStep() As String
         Get
-            Dim value As String = _nextStep
-            Return value
+            Return _nextStep
         End Get
         Set(ByVal value As String)
             _nextStep = value
@@ -167,8 +159,7 @@ Public NotInheritable Class TOpportunities
     ''' </summary>
     Public Property LeadSourceId() As Guid
         Get
-            Dim value As Guid = _leadSourceId.GetValueOrDefault()
-            Return value
+            Return _leadSourceId.GetValueOrDefault()
         End Get
         Set(ByVal value As Guid)
             _leadSourceId = value
@@ -177,8 +168,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property AccountId() As Guid
         Get
-            Dim value As Guid = _accountId
-            Return value
+            Return _accountId
         End Get
         Set(ByVal value As Guid)
             _accountId = value
@@ -187,8 +177,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property ProductId() As Guid
         Get
-            Dim value As Guid = _productId.GetValueOrDefault()
-            Return value
+            Return _productId.GetValueOrDefault()
         End Get
         Set(ByVal value As Guid)
             _productId = value
@@ -197,8 +186,7 @@ Public NotInheritable Class TOpportunities
 
     Public Property SalesStageId() As Guid
         Get
-            Dim value As Guid = _salesStageId.GetValueOrDefault()
-            Return value
+            Return _salesStageId.GetValueOrDefault()
         End Get
         Set(ByVal value As Guid)
             _salesStageId = value

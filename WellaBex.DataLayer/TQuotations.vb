@@ -124,8 +124,7 @@ Public NotInheritable Class TQuotations
     ''' </summary>
     Public Property QuotationId() As Guid
         Get
-            Dim ___retValue As Guid = Me.CommonData.Id
-            Return ___retValue
+            Return Me.CommonData.Id
         End Get
         Set(ByVal value As Guid)
             Me.CommonData.Id = value

@@ -183,8 +183,7 @@ Public NotInheritable Class TSalesStages
         ' caller reads. The caller must dispose the reader.
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_SalesStageId", salesStageId)
-            Dim res As ExclusiveDataReader = cmd.ExecuteReader("SELECT * FROM [SalesStages] WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, executionSucceeded)
-            Return res
+            Return cmd.ExecuteReader("SELECT * FROM [SalesStages] WHERE [SalesStageId]=@i_SalesStageId", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -194,8 +193,7 @@ Public NotInheritable Class TSalesStages
         executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Ascending [Order] is the pipeline sequence that Insert extends.
-            Dim res As ExclusiveDataReader = cmd.ExecuteReader("SELECT * FROM [SalesStages] ORDER BY [Order]", CommandType.Text, executionSucceeded)
-            Return res
+            Return cmd.ExecuteReader("SELECT * FROM [SalesStages] ORDER BY [Order]", CommandType.Text, executionSucceeded)
         End Using
     End Function
 

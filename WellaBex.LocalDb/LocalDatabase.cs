@@ -421,8 +421,7 @@ public static LocalDatabase Current { get { return _instance; }
             // A null or empty type name returns the layouts folder itself.
             if (string.IsNullOrEmpty(typeName))
                 return path;
-            string lay = Path.Combine(path, typeName + ".xml");
-            return lay;
+            return Path.Combine(path, typeName + ".xml");
         }
 
         /// <summary>

@@ -247,8 +247,7 @@ Public Class SyncUtility
 						If col.AllowDBNull Then
 							val = DBNull.Value
 						Else
-							Dim date0 As Date = New Date(1900, 1, 1)
-							val = date0
+							val = New Date(1900, 1, 1)
 						End If
 						Using dv As New DataView(dt, String.Format("{0}<{1} or {0}>{2}", col.ColumnName, ToDataViewCriteria(New Date(1850, 1, 1)), ToDataViewCriteria(New Date(Date.Today.Year + 150, 1, 1))), "", DataViewRowState.CurrentRows)
 							For i As Integer = dv.Count - 1 To 0 Step -1
