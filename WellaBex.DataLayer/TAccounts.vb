@@ -721,10 +721,10 @@ Public NotInheritable Class TAccounts
 
             ' User-defined fields 21 and 22 give the display names used in the two account
             ' type column aliases.
-            Dim names = db.ReadUserDefinedFields(New Integer() {21, 22})
+            Dim names = db.ReadUserDefinedFields(New Integer() {FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two})
 
-            accountsType1Name = names(21)
-            accountsType2Name = names(22)
+            accountsType1Name = names(FieldGroups.AccountTypes_One)
+            accountsType2Name = names(FieldGroups.AccountTypes_Two)
 
             ' This keeps the two aliases distinct. For example, "Region" and "region" become
             ' AccountsType1_Region and AccountsType2_region2.

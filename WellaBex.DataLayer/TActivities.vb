@@ -754,11 +754,11 @@ Public NotInheritable Class TActivities
                 End If
                 ' The four user-defined field values become parts of the column aliases below.
                 ' Quotes are doubled because the aliases are written inside double quotes.
-                Dim fieldValues = dbh.ReadUserDefinedFields(New Integer() {41, 42, 21, 22})
-                sAcct1Value = EscapeQuotedName(fieldValues(21))
-                sAcct2Value = EscapeQuotedName(fieldValues(22))
-                sContact1Value = EscapeQuotedName(fieldValues(41))
-                sContact2Value = EscapeQuotedName(fieldValues(42))
+                Dim fieldValues = dbh.ReadUserDefinedFields(New Integer() {FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two})
+                sAcct1Value = EscapeQuotedName(fieldValues(FieldGroups.AccountTypes_One))
+                sAcct2Value = EscapeQuotedName(fieldValues(FieldGroups.AccountTypes_Two))
+                sContact1Value = EscapeQuotedName(fieldValues(FieldGroups.ContactTypes_One))
+                sContact2Value = EscapeQuotedName(fieldValues(FieldGroups.ContactTypes_Two))
 
                 DatabaseHelper.AddWithComma(sb, DatabaseHelper.DoSelect("Account_", accFields, False))
 

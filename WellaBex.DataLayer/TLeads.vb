@@ -408,9 +408,9 @@ Public Class TLeads
         Dim userField1 As String = ""
         Dim userField2 As String = ""
         Using helper As New DatabaseHelper()
-            Dim userFields As Dictionary(Of Integer, String) = helper.ReadUserDefinedFields(New Integer() {21, 22})
-            userField1 = userFields(21)
-            userField2 = userFields(22)
+            Dim userFields As Dictionary(Of Integer, String) = helper.ReadUserDefinedFields(New Integer() {FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two})
+            userField1 = userFields(FieldGroups.AccountTypes_One)
+            userField2 = userFields(FieldGroups.AccountTypes_Two)
             If String.Equals(userField1, userField2, StringComparison.OrdinalIgnoreCase) Then
                 userField2 &= "2"
             End If

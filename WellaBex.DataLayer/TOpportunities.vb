@@ -693,11 +693,11 @@ Public NotInheritable Class TOpportunities
                 Dim contactType1 As String = ""
                 Dim contactType2 As String = ""
 
-                Dim fields As Dictionary(Of Integer, String) = helper.ReadUserDefinedFields(41, 42, 21, 22)
-                accountType1 = fields(21)
-                accountType2 = fields(22)
-                contactType1 = fields(41)
-                contactType2 = fields(42)
+                Dim fields As Dictionary(Of Integer, String) = helper.ReadUserDefinedFields(FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two)
+                accountType1 = fields(FieldGroups.AccountTypes_One)
+                accountType2 = fields(FieldGroups.AccountTypes_Two)
+                contactType1 = fields(FieldGroups.ContactTypes_One)
+                contactType2 = fields(FieldGroups.ContactTypes_Two)
                 ' When the two labels match ignoring case, "2" is appended to the second one,
                 ' e.g. "Type" and "type" become "Type" and "type2".
                 If String.Equals(accountType1, accountType2, StringComparison.OrdinalIgnoreCase) Then

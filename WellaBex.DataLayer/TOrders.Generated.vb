@@ -413,11 +413,11 @@ Public Structure TOrders
 				Dim sOrderFields As String = ""
 				' Dictionary.Item throws KeyNotFoundException if any of these four keys is
 				' missing from the result.
-				Dim ret As Dictionary(Of Integer, String) = db.ReadUserDefinedFields(41, 42, 21, 22)
-				AccountType1Id = ret.Item(21)
-				AccountType2Id = ret.Item(22)
-				AccountType1NewId = ret.Item(41)
-				AccountType2NewId = ret.Item(42)
+				Dim ret As Dictionary(Of Integer, String) = db.ReadUserDefinedFields(FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two)
+				AccountType1Id = ret.Item(FieldGroups.AccountTypes_One)
+				AccountType2Id = ret.Item(FieldGroups.AccountTypes_Two)
+				AccountType1NewId = ret.Item(FieldGroups.ContactTypes_One)
+				AccountType2NewId = ret.Item(FieldGroups.ContactTypes_Two)
 				' The names become column aliases, and equal aliases would clash in the result
 				' table. Matching ignores case, so "Type" and "type" give "AccountsType1_Type"
 				' and "AccountsType2_type2".

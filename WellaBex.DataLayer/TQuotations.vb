@@ -739,11 +739,11 @@ Public NotInheritable Class TQuotations
 
                 ' The indexer throws KeyNotFoundException if ReadUserDefinedFields returns no
                 ' entry for any of these four ids.
-                Dim ids As Dictionary(Of Int32, String) = helper.ReadUserDefinedFields({41, 42, 21, 22})
-                AccountsType1Label = ids(21)
-                AccountsType2Label = ids(22)
-                ContactsType1Label = ids(41)
-                ContactsType2Label = ids(42)
+                Dim ids As Dictionary(Of Int32, String) = helper.ReadUserDefinedFields({FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two})
+                AccountsType1Label = ids(FieldGroups.AccountTypes_One)
+                AccountsType2Label = ids(FieldGroups.AccountTypes_Two)
+                ContactsType1Label = ids(FieldGroups.ContactTypes_One)
+                ContactsType2Label = ids(FieldGroups.ContactTypes_Two)
 
                 ' When both labels match ignoring case, the second gets a "2" appended so the two
                 ' columns can be told apart. For example, "Region" and "region" become "Region"
