@@ -402,30 +402,30 @@ Public Structure TOrders
 		Using db As New DatabaseHelper
 			Using dbc As CommandHelper = db.CreateCommand(False)
 				Dim sql As String
-				Dim AccountType1Id, AccountType2Id As String
-				Dim AccountType1NewId, AccountType2NewId As String
-				AccountType1NewId = ""
-				AccountType2NewId = ""
-				AccountType1Id = ""
-				AccountType2Id = ""
+				Dim accountType1Label, accountType2Label As String
+				Dim contactType1Label, contactType2Label As String
+				contactType1Label = ""
+				contactType2Label = ""
+				accountType1Label = ""
+				accountType2Label = ""
 				Dim sAccountsFields As String = ""
 				Dim sContactsFields As String = ""
 				Dim sOrderFields As String = ""
 				' Dictionary.Item throws KeyNotFoundException if any of these four keys is
 				' missing from the result.
 				Dim ret As Dictionary(Of Integer, String) = db.ReadUserDefinedFields(FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two)
-				AccountType1Id = ret.Item(FieldGroups.AccountTypes_One)
-				AccountType2Id = ret.Item(FieldGroups.AccountTypes_Two)
-				AccountType1NewId = ret.Item(FieldGroups.ContactTypes_One)
-				AccountType2NewId = ret.Item(FieldGroups.ContactTypes_Two)
+				accountType1Label = ret.Item(FieldGroups.AccountTypes_One)
+				accountType2Label = ret.Item(FieldGroups.AccountTypes_Two)
+				contactType1Label = ret.Item(FieldGroups.ContactTypes_One)
+				contactType2Label = ret.Item(FieldGroups.ContactTypes_Two)
 				' The names become column aliases, and equal aliases would clash in the result
 				' table. Matching ignores case, so "Type" and "type" give "AccountsType1_Type"
 				' and "AccountsType2_type2".
-				If String.Equals(AccountType1Id, AccountType2Id, StringComparison.OrdinalIgnoreCase) Then
-					AccountType2Id &= "2"
+				If String.Equals(accountType1Label, accountType2Label, StringComparison.OrdinalIgnoreCase) Then
+					accountType2Label &= "2"
 				End If
-				If String.Equals(AccountType1NewId, AccountType2NewId, StringComparison.OrdinalIgnoreCase) Then
-					AccountType2NewId &= "2"
+				If String.Equals(contactType1Label, contactType2Label, StringComparison.OrdinalIgnoreCase) Then
+					contactType2Label &= "2"
 				End If
 
 				sAccountsFields = DatabaseHelper.DoSelect("Account_", accFields, False)
@@ -465,11 +465,11 @@ Public Structure TOrders
 					"Orders.Description, " &
 					"Orders.Note, " &
 					" Orders.Country, Orders.CountryName, Orders.ShipmentAndHandling, Accounts.Name AS ""Accounts_AccountName"", " &
-					"case when [" & QuoteIdentifier(AccountsType1) & "] is null then 'Undefined' else [" & QuoteIdentifier(AccountsType1) & "] end AS ""AccountsType1_" & QuoteAlias(AccountType1Id) & """, " &
-					"case when [" & QuoteIdentifier(AccountsType2) & "] is null then 'Undefined' else [" & QuoteIdentifier(AccountsType2) & "] end AS ""AccountsType2_" & QuoteAlias(AccountType2Id) & """, " &
+					"case when [" & QuoteIdentifier(AccountsType1) & "] is null then 'Undefined' else [" & QuoteIdentifier(AccountsType1) & "] end AS ""AccountsType1_" & QuoteAlias(accountType1Label) & """, " &
+					"case when [" & QuoteIdentifier(AccountsType2) & "] is null then 'Undefined' else [" & QuoteIdentifier(AccountsType2) & "] end AS ""AccountsType2_" & QuoteAlias(accountType2Label) & """, " &
 					"Contacts.FirstName AS Contacts_FirstName, " &
-					"[" & QuoteIdentifier(ContactsType1) & "] AS ""ContactsType1_" & QuoteAlias(AccountType1NewId) & """, " &
-					"[" & QuoteIdentifier(ContactsType2) & "] AS ""ContactsType2_" & QuoteAlias(AccountType2NewId) & """, " &
+					"[" & QuoteIdentifier(ContactsType1) & "] AS ""ContactsType1_" & QuoteAlias(contactType1Label) & """, " &
+					"[" & QuoteIdentifier(ContactsType2) & "] AS ""ContactsType2_" & QuoteAlias(contactType2Label) & """, " &
 					"Contacts.LastName AS Contacts_LastName, " &
 					"Contacts.Salutation AS Contacts_Salutation, " &
 					"Contacts.Title AS Contacts_Title, " &
