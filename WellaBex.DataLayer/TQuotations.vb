@@ -739,11 +739,11 @@ Public NotInheritable Class TQuotations
 
                 ' The indexer throws KeyNotFoundException if ReadUserDefinedFields returns no
                 ' entry for any of these four ids.
-                Dim ids As Dictionary(Of Int32, String) = helper.ReadUserDefinedFields({FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two})
-                AccountsType1Label = ids(FieldGroups.AccountTypes_One)
-                AccountsType2Label = ids(FieldGroups.AccountTypes_Two)
-                ContactsType1Label = ids(FieldGroups.ContactTypes_One)
-                ContactsType2Label = ids(FieldGroups.ContactTypes_Two)
+                Dim labels As Dictionary(Of Int32, String) = helper.ReadUserDefinedFields({FieldGroups.ContactTypes_One, FieldGroups.ContactTypes_Two, FieldGroups.AccountTypes_One, FieldGroups.AccountTypes_Two})
+                AccountsType1Label = labels(FieldGroups.AccountTypes_One)
+                AccountsType2Label = labels(FieldGroups.AccountTypes_Two)
+                ContactsType1Label = labels(FieldGroups.ContactTypes_One)
+                ContactsType2Label = labels(FieldGroups.ContactTypes_Two)
 
                 ' When both labels match ignoring case, the second gets a "2" appended so the two
                 ' columns can be told apart. For example, "Region" and "region" become "Region"
