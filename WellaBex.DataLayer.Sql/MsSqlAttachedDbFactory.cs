@@ -566,7 +566,7 @@ namespace WellaBex.DataLayer
                 parameter.Value = DBNull.Value;
             else
             {
-                // Strings longer than 4000 characters are sent as NText, per the existing comment.
+                // Strings longer than 4000 characters are sent as NText.
                 // Shorter values keep whatever type the parameter already has.
                 if (value.Length > 4000) // SQL Server bug sometimes when set long string, it is assumed to be TEXT
                     SetNText(parameter);
