@@ -117,16 +117,16 @@ namespace WellaBex.DataLayer
 			{
 				foreach (object connectionString in GCF.Settings.GetSettingCandidates(SettingsChapterSql, "ForceConnectionString"))
 				{
-					var conect = connectionString as string;
-					if (string.IsNullOrEmpty(conect))
+					var candidate = connectionString as string;
+					if (string.IsNullOrEmpty(candidate))
 						continue;
 
 					try
 					{
-						var cs = new SqlConnectionStringBuilder(conect);
+						var cs = new SqlConnectionStringBuilder(candidate);
 						if (string.IsNullOrEmpty(cs.DataSource))
 							continue;
-						return conect;
+						return candidate;
 					}
 					catch (Exception ex)
 					{

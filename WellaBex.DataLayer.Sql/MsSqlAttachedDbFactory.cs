@@ -461,7 +461,7 @@ namespace WellaBex.DataLayer
                     // Failures of ALTER, DROP or CREATE statements are only logged verbosely and
                     // skipped. Any other failing statement asks the user to abort, retry or
                     // continue.
-                    bool fIsInintialStatement = cmd.CommandText.StartsWith("ALTER", StringComparison.OrdinalIgnoreCase) ||
+                    bool isDdlStatement = cmd.CommandText.StartsWith("ALTER", StringComparison.OrdinalIgnoreCase) ||
                                       cmd.CommandText.StartsWith("DROP", StringComparison.OrdinalIgnoreCase) ||
                                       cmd.CommandText.StartsWith("CREATE", StringComparison.OrdinalIgnoreCase);
                     try
@@ -492,7 +492,7 @@ namespace WellaBex.DataLayer
                         }
                         if (!ignoreerror)
                         {
-                            if (!fIsInintialStatement)
+                            if (!isDdlStatement)
                             {
                                 LogService.Log(@"FAILED: " + cmd.CommandText);
                                 switch (LogService.ShowExArc(ex, "", AbortRetryContinue.Continue, true))

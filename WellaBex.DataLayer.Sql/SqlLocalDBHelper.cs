@@ -10,12 +10,12 @@ namespace WellaBex.DataLayer
 		public static bool Exists()
 		{
 			// The presence of this HKLM key alone is taken to mean LocalDB is installed.
-			const string portalLocal2012RegPath = @"SOFTWARE\MICROSOFT\Microsoft SQL Server Local DB";
+			const string localDbRegPath = @"SOFTWARE\MICROSOFT\Microsoft SQL Server Local DB";
 			bool result;
-			using (RegistryKey portalLocal2012Reg = Registry.LocalMachine.OpenSubKey(portalLocal2012RegPath, false))
+			using (RegistryKey localDbKey = Registry.LocalMachine.OpenSubKey(localDbRegPath, false))
 			{
-				result = (portalLocal2012Reg != null);
-				LogService.LogVerbose("SqlLocalDBHelper.Exists: Checking registry key HKLM\\" + portalLocal2012RegPath + ":  {0}", result ? "exists" : "does not exist");
+				result = (localDbKey != null);
+				LogService.LogVerbose("SqlLocalDBHelper.Exists: Checking registry key HKLM\\" + localDbRegPath + ":  {0}", result ? "exists" : "does not exist");
 			}
 
 			return result;
