@@ -80,18 +80,18 @@ Public NotInheritable Class TCompetitorEvaluation
     '** Delete
     Public Shared Function Delete(ByVal competitorEvaluationId As Guid, ByVal args As DeleteArgs) As Boolean
         ' Nothing is deleted when CheckAllowDelete refuses. False is then returned, the same value
-        ' as a DELETE that did not set failed, so the result alone does not tell the two apart.
+        ' as a DELETE that did not succeed, so the result alone does not tell the two apart.
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(competitorEvaluationId)
         If helper.Allowed = False Then Return False
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_CompetitorEvaluationId", competitorEvaluationId)
-            oDatabaseHelper.ExecuteNonQuery("DELETE FROM [CompetitorEvaluation] WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, failed)
+            oDatabaseHelper.ExecuteNonQuery("DELETE FROM [CompetitorEvaluation] WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, succeeded)
         End Using
-        ' Commit and RegisterDelete run whether or not the DELETE set failed.
+        ' Commit and RegisterDelete run whether or not the DELETE succeeded.
         helper.Commit(args)
         DataSyncHelper.RegisterDelete(GetType(TCompetitorEvaluation), competitorEvaluationId)
-        Return failed
+        Return succeeded
     End Function
 
     '** Insert
@@ -129,10 +129,10 @@ Public NotInheritable Class TCompetitorEvaluation
     '** SelectOne
     Public Shared Function SelectOne(ByVal competitorEvaluationId As Guid) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_CompetitorEvaluationId", competitorEvaluationId)
-            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [CompetitorEvaluation] WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, failed)
+            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [CompetitorEvaluation] WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -140,9 +140,9 @@ Public NotInheritable Class TCompetitorEvaluation
     '** SelectAll
     Public Shared Function SelectAll() As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [CompetitorEvaluation]", CommandType.Text, failed)
+            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [CompetitorEvaluation]", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -152,17 +152,17 @@ Public NotInheritable Class TCompetitorEvaluation
         ' opportunityId is bound exactly as given. A null value matches no rows, because "= NULL"
         ' is never true in SQL.
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_OpportunityId", opportunityId)
-            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [CompetitorEvaluation] WHERE [OpportunityId]=@i_OpportunityId", CommandType.Text, failed)
+            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [CompetitorEvaluation] WHERE [OpportunityId]=@i_OpportunityId", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
 
     '** Update
     Public Function Update(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_CompetitorEvaluationId", Me._competitorEvaluationId)
             oDatabaseHelper.AddParameter("@i_Position", Me._position)
@@ -177,10 +177,10 @@ Public NotInheritable Class TCompetitorEvaluation
             "UPDATE [CompetitorEvaluation] SET " & _
             "[Position]=@i_Position,[Rank]=@i_Rank,[OpportunityId]=@i_OpportunityId,[UniqueAdvantage]=@i_UniqueAdvantage,[AccountId]=@i_AccountId," & _
             "[LastEditDate]=@LastEditDate" & _
-            " WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, failed)
+            " WHERE [CompetitorEvaluationId]=@i_CompetitorEvaluationId", CommandType.Text, succeeded)
         End Using
         DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return failed
+        Return succeeded
     End Function
 #End Region
 
@@ -302,7 +302,7 @@ End Class
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function Insert(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim insertCancelled As Boolean = False
+        Dim inserted As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_DetailFieldId", Me._detailFieldId)
             oDatabaseHelper.AddParameter("@i_ContactId", Me._contactId) ' Contact to which this data belongs
@@ -314,7 +314,7 @@ End Class
                 Me._detailDataId = If(exists Is Nothing, Guid.Empty, CType(exists, Guid))
                 If Me._detailDataId <> Guid.Empty Then
                     ' Returning here disposes the command through Using and no INSERT runs. The
-                    ' result is UpdateInner's failed flag, not an insert-cancelled flag.
+                    ' result is UpdateInner's success flag.
                     Return UpdateInner(oDatabaseHelper)
                 End If
             End If
@@ -333,14 +333,14 @@ End Class
             oDatabaseHelper.ExecuteNonQuery("INSERT INTO [ContactDetailData] " & _
                             "([ContactDetailDataId],[ContactDetailFieldId],[ContactId],[Data],[DateData],[NumericData],[LastEditDate],[CreationDate]) " & _
                             "VALUES (@i_Id,@i_DetailFieldId,@i_ContactId,@i_Data,@i_DateData,@i_NumericData,@LastEdit,@Creation)", _
-                            Function() current.Update(parentItem), insertCancelled)
+                            Function() current.Update(parentItem), inserted)
             ' If the flag stays False the id is cleared back to Guid.Empty, so a later Update goes
             ' through Insert again.
-            If insertCancelled = False Then
+            If inserted = False Then
                 Me._detailDataId = Guid.Empty
             End If
         End Using
-        Return insertCancelled
+        Return inserted
     End Function
 
     ''' <summary>
@@ -351,13 +351,13 @@ End Class
     ''' <remarks></remarks>
     Public Shared Function SelectOne(ByVal DetailDataId As Guid) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_DetailDataId", DetailDataId)
             Reader = oDatabaseHelper.ExecuteReader( _
               "SELECT ContactDetailDataId, ContactId, Data," & _
              "ContactDetailFieldId, Notes,NumericData,DateData,CreationDate,LastEditDate from ContactDetailData  " & _
-             "WHERE (ContactDetailData.[ContactDetailDataId]=@i_DetailDataId)", CommandType.Text, failed)
+             "WHERE (ContactDetailData.[ContactDetailDataId]=@i_DetailDataId)", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -372,7 +372,7 @@ End Class
         ' Only AccessViolationException is caught, and only to repeat the query without the
         ' filter.
         Try
-            Dim failed As Boolean = False
+            Dim succeeded As Boolean = False
             Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
 
                 Dim WhereClause As String = ""
@@ -395,7 +395,7 @@ End Class
     End Function
     Public Shared Function SelectForContacts(ByVal contactIds As IEnumerable(Of Guid)) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim sqlBuilder As New Text.StringBuilder()
             Dim iCount As Integer = 0
@@ -414,7 +414,7 @@ End Class
 
             Reader = oDatabaseHelper.ExecuteReader( _
                 "SELECT ContactDetailDataId, ContactId, Data,ContactDetailFieldId, Notes,NumericData,DateData,CreationDate,LastEditDate from ContactDetailData  " & _
-                "WHERE ContactId IN (" & sqlBuilder.ToString() & ")", CommandType.Text, failed)
+                "WHERE ContactId IN (" & sqlBuilder.ToString() & ")", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -427,12 +427,12 @@ End Class
     ''' <remarks></remarks>
     Public Shared Function SelectForContact(ByVal contactId As Guid) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_ContactId", contactId)
             Reader = oDatabaseHelper.ExecuteReader( _
                 "SELECT ContactDetailDataId, ContactId, Data,ContactDetailFieldId, Notes,NumericData,DateData,CreationDate,LastEditDate from ContactDetailData  " & _
-                "Where ContactId = @i_ContactId ", CommandType.Text, failed)
+                "Where ContactId = @i_ContactId ", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -454,7 +454,7 @@ End Class
     End Function
     'A common routine for updating a detailData (maybe this should be shared by all the code).
     Private Function UpdateInner(ByVal oDatabaseHelper As CommandHelper) As Boolean
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         oDatabaseHelper.AddParameter("@i_DetailDataId", Me._detailDataId)
         oDatabaseHelper.AddParameter("@i_DetailFieldId", Me._detailFieldId)
         oDatabaseHelper.AddParameter("@i_ContactId", Me._contactId)
@@ -467,8 +467,8 @@ End Class
             "[ContactDetailFieldId] = @i_DetailFieldId," & _
             "[Data] = @i_Data,[NumericData]=@i_NumericData,[DateData]=@i_DateData,[ContactId] = @i_ContactId," & _
             "[LastEditDate]=@LastEditDate" & _
-            " WHERE [ContactDetailDataId] = @i_DetailDataId", CommandType.Text, failed)
-        Return failed
+            " WHERE [ContactDetailDataId] = @i_DetailDataId", CommandType.Text, succeeded)
+        Return succeeded
     End Function
 #End Region
 
@@ -575,16 +575,16 @@ Public NotInheritable Class TContactDetailFields
         ' DELETE returns.
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(detailFieldId)
         If helper.Allowed = False Then Return False
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_DetailFieldId", detailFieldId)
             oDatabaseHelper.ExecuteNonQuery("DELETE FROM [ContactDetailFields] " & _
-                "WHERE [ContactDetailFieldId]=@i_DetailFieldId", CommandType.Text, failed)
+                "WHERE [ContactDetailFieldId]=@i_DetailFieldId", CommandType.Text, succeeded)
         End Using
-        ' Commit and RegisterDelete run whether or not the DELETE set failed.
+        ' Commit and RegisterDelete run whether or not the DELETE succeeded.
         helper.Commit(args)
         DataSyncHelper.RegisterDelete(GetType(TContactDetailFields), detailFieldId)
-        Return failed
+        Return succeeded
     End Function
 
     ' Insert
@@ -631,11 +631,11 @@ Public NotInheritable Class TContactDetailFields
     '** SelectOne
     Public Shared Function SelectOne(ByVal detailFieldId As Guid) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_DetailFieldId", detailFieldId)
             Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [ContactDetailFields] " & _
-                "WHERE [ContactDetailFieldId]=@i_DetailFieldId", CommandType.Text, failed)
+                "WHERE [ContactDetailFieldId]=@i_DetailFieldId", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -644,10 +644,10 @@ Public NotInheritable Class TContactDetailFields
     '** SelectAll
     Public Shared Function SelectAll() As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Sorted by [Name]; [Order] plays no part in this query.
-            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [ContactDetailFields] ORDER BY [Name]", CommandType.Text, failed)
+            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [ContactDetailFields] ORDER BY [Name]", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -655,7 +655,7 @@ Public NotInheritable Class TContactDetailFields
 
     '** Update
     Public Function Update(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_Id", Me._detailFieldId)
             oDatabaseHelper.AddParameter("@i_Name", Me._name)
@@ -670,10 +670,10 @@ Public NotInheritable Class TContactDetailFields
             oDatabaseHelper.ExecuteNonQuery("UPDATE [ContactDetailFields] SET " & _
                 "[DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled," & _
                 "[LastEditDate]=@LastEditDate" & _
-                " WHERE [ContactDetailFieldId] = @i_Id", CommandType.Text, failed)
+                " WHERE [ContactDetailFieldId] = @i_Id", CommandType.Text, succeeded)
         End Using
         DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return failed
+        Return succeeded
     End Function
 #End Region
 
@@ -771,15 +771,15 @@ Public NotInheritable Class TContactNotes
         ' DELETE returns.
         Dim helper As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(noteId)
         If helper.Allowed = False Then Return False
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_NoteId", noteId)
-            oDatabaseHelper.ExecuteNonQuery("DELETE FROM [ContactNotes] WHERE [ContactNoteId]=@i_NoteId", CommandType.Text, failed)
+            oDatabaseHelper.ExecuteNonQuery("DELETE FROM [ContactNotes] WHERE [ContactNoteId]=@i_NoteId", CommandType.Text, succeeded)
         End Using
-        ' Commit and RegisterDelete run whether or not the DELETE set failed.
+        ' Commit and RegisterDelete run whether or not the DELETE succeeded.
         helper.Commit(args)
         DataSyncHelper.RegisterDelete(GetType(TContactNotes), noteId)
-        Return failed
+        Return succeeded
     End Function
 
     '** Insert
@@ -813,10 +813,10 @@ Public NotInheritable Class TContactNotes
     '** SelectOne
     Public Shared Function SelectOne(ByVal noteId As Guid) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_NoteId", noteId)
-            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [ContactNotes] WHERE [ContactNoteId]=@i_NoteId", CommandType.Text, failed)
+            Reader = oDatabaseHelper.ExecuteReader("SELECT * FROM [ContactNotes] WHERE [ContactNoteId]=@i_NoteId", CommandType.Text, succeeded)
         End Using
         Return Reader
     End Function
@@ -824,7 +824,7 @@ Public NotInheritable Class TContactNotes
     '** SelectAllByContact
     Public Shared Function SelectAllByContact(ByVal contactId As Guid, ByVal fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim Reader As ExclusiveDataReader
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             oDatabaseHelper.AddParameter("@i_ContactId", contactId)
             Dim sqlStatement As String
@@ -848,7 +848,7 @@ Public NotInheritable Class TContactNotes
 
     '** Update
     Public Function Update(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim failed As Boolean = False
+        Dim succeeded As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddParameter("@i_Date", Me._date)
             oDatabaseHelper.AddParNText("@i_Note", Me._note)
@@ -862,10 +862,10 @@ Public NotInheritable Class TContactNotes
             "UPDATE [ContactNotes] SET " & _
             "[Date]=@i_Date,[Note]=@i_Note,[ContactId]=@i_ContactId,[OwnerId]=@i_OwnerId,[KeyId]=@keyId," & _
             "[LastEditDate]=@LastEditDate" & _
-            " WHERE [ContactNoteId] = @i_ContactNoteId", CommandType.Text, failed)
+            " WHERE [ContactNoteId] = @i_ContactNoteId", CommandType.Text, succeeded)
         End Using
         DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return failed
+        Return succeeded
     End Function
 #End Region
 
