@@ -102,19 +102,19 @@ Public NotInheritable Class TActionPlanTypeActivities
         ' without touching the table or the sync log.
         Dim deleteHelper = DatabaseHelper.Instance.CheckAllowDelete(actionPlanTypeActivityId)
         If Not deleteHelper.Allowed Then Return False
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using uow = DatabaseHelper.Instance.CreateCommand(True)
             uow.AddParameter("@i_ActionPlanTypeActivityId", actionPlanTypeActivityId)
-            uow.ExecuteNonQuery("DELETE FROM [ActionPlanTypeActivities] WHERE [ActionPlanTypeActivityId]=@i_ActionPlanTypeActivityId", CommandType.Text, rowsAffected)
+            uow.ExecuteNonQuery("DELETE FROM [ActionPlanTypeActivities] WHERE [ActionPlanTypeActivityId]=@i_ActionPlanTypeActivityId", CommandType.Text, executionSucceeded)
             ' Commit runs inside the Using block, after the DELETE and before the command is
             ' disposed.
-            If rowsAffected Then deleteHelper.Commit(args)
+            If executionSucceeded Then deleteHelper.Commit(args)
         End Using
         ' The delete is registered for synchronisation when the DELETE succeeded, including
         ' when no row had this id.
-        If rowsAffected Then DataSyncHelper.RegisterDelete(GetType(TActionPlanTypeActivities), actionPlanTypeActivityId)
+        If executionSucceeded Then DataSyncHelper.RegisterDelete(GetType(TActionPlanTypeActivities), actionPlanTypeActivityId)
 
-        Return rowsAffected
+        Return executionSucceeded
 
     End Function
 
@@ -124,7 +124,7 @@ Public NotInheritable Class TActionPlanTypeActivities
     ''' <returns>Returns True if successful, else returns False</returns>
     Public Function Insert(parentItem As IHasAuditInfo) As Boolean
 
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using uow = DatabaseHelper.Instance.CreateCommand(True)
             uow.AddID("@i_Id", _actionPlanTypeActivityId)
             uow.AddParameter("@i_StartAfterDays", _startAfterDays)
@@ -140,18 +140,18 @@ Public NotInheritable Class TActionPlanTypeActivities
             uow.AddParameter("@Creation", now)
             ' The callback calls Update on this same object with the same parent item, so if it
             ' runs it writes the current field values to the row with this id.
-            uow.ExecuteNonQuery("INSERT INTO [ActionPlanTypeActivities] ([ActionPlanTypeActivityId],[Regarding],[StartAfterDays],[DueAfterDays],[AssignedToId],[ActionPlanTypeId],[ActivityTypeId],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Regarding,@i_StartAfterDays,@i_DueAfterDays,@i_AssignedToId,@i_ActionPlanTypeId,@i_ActivityTypeId,@LastEdit,@Creation)", Function() Update(parentItem), rowsAffected)
+            uow.ExecuteNonQuery("INSERT INTO [ActionPlanTypeActivities] ([ActionPlanTypeActivityId],[Regarding],[StartAfterDays],[DueAfterDays],[AssignedToId],[ActionPlanTypeId],[ActivityTypeId],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Regarding,@i_StartAfterDays,@i_DueAfterDays,@i_AssignedToId,@i_ActionPlanTypeId,@i_ActivityTypeId,@LastEdit,@Creation)", Function() Update(parentItem), executionSucceeded)
         End Using
 
         ' On failure the id is reset to Guid.Empty, so callers can tell the object was not stored.
         ' Only a successful insert is registered for synchronisation.
-        If Not rowsAffected Then
+        If Not executionSucceeded Then
             _actionPlanTypeActivityId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
 
-        Return rowsAffected
+        Return executionSucceeded
 
     End Function
 
@@ -207,7 +207,7 @@ Public NotInheritable Class TActionPlanTypeActivities
     ''' <returns>Returns true if successful, else false</returns>
     Public Function Update(parentItem As IHasAuditInfo) As Boolean
 
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using uow = DatabaseHelper.Instance.CreateCommand(True)
             uow.AddParameter("@i_StartAfterDays", _startAfterDays)
             uow.AddParameter("@i_DueAfterDays", _dueAfterDays)
@@ -221,12 +221,12 @@ Public NotInheritable Class TActionPlanTypeActivities
             ' supplies; AddTimestamp is the only call left to provide it. CreationDate is not
             ' changed.
             uow.AddTimestamp()
-            uow.ExecuteNonQuery("UPDATE [ActionPlanTypeActivities] SET [Regarding]=@i_Regarding,[StartAfterDays]=@i_StartAfterDays,[DueAfterDays]=@i_DueAfterDays,[AssignedToId] = @i_AssignedToId, [ActionPlanTypeId] = @i_ActionPlanTypeId, [ActivityTypeId] = @i_ActivityTypeId,[LastEditDate]=@LastEditDate WHERE [ActionPlanTypeActivityId] = @i_ActionPlanTypeActivityId", CommandType.Text, rowsAffected)
+            uow.ExecuteNonQuery("UPDATE [ActionPlanTypeActivities] SET [Regarding]=@i_Regarding,[StartAfterDays]=@i_StartAfterDays,[DueAfterDays]=@i_DueAfterDays,[AssignedToId] = @i_AssignedToId, [ActionPlanTypeId] = @i_ActionPlanTypeId, [ActivityTypeId] = @i_ActivityTypeId,[LastEditDate]=@LastEditDate WHERE [ActionPlanTypeActivityId] = @i_ActionPlanTypeActivityId", CommandType.Text, executionSucceeded)
         End Using
         ' The update is registered for synchronisation whether or not a row matched the id.
-        If rowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
-        Return rowsAffected
+        Return executionSucceeded
 
     End Function
 

@@ -70,17 +70,17 @@ Public NotInheritable Class TActionPlanTypes
         ' registered.
         Dim deleteHelper = DatabaseHelper.Instance.CheckAllowDelete(actionPlanTypeId)
         If Not deleteHelper.Allowed Then Return False
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using uow = DatabaseHelper.Instance.CreateCommand(True)
             uow.AddParameter("@i_ActionPlanTypeId", actionPlanTypeId)
-            uow.ExecuteNonQuery("DELETE FROM [ActionPlanTypes] WHERE [ActionPlanTypeId]=@i_ActionPlanTypeId", CommandType.Text, rowsAffected)
+            uow.ExecuteNonQuery("DELETE FROM [ActionPlanTypes] WHERE [ActionPlanTypeId]=@i_ActionPlanTypeId", CommandType.Text, executionSucceeded)
             ' Commit runs inside the Using block, after the DELETE and before the command is
             ' disposed.
-            If rowsAffected Then deleteHelper.Commit(args)
+            If executionSucceeded Then deleteHelper.Commit(args)
         End Using
         ' The delete is registered for synchronisation even when the DELETE matched no row.
-        If rowsAffected Then DataSyncHelper.RegisterDelete(GetType(TActionPlanTypes), actionPlanTypeId)
-        Return rowsAffected
+        If executionSucceeded Then DataSyncHelper.RegisterDelete(GetType(TActionPlanTypes), actionPlanTypeId)
+        Return executionSucceeded
 
     End Function
 
@@ -90,7 +90,7 @@ Public NotInheritable Class TActionPlanTypes
     ''' <returns>Returns True if successful, else returns False</returns>
     Public Function Insert(parentItem As IHasAuditInfo) As Boolean
 
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using uow = DatabaseHelper.Instance.CreateCommand(True)
             uow.AddID("@i_Id", _actionPlanTypeId)
             ' Name and Description are passed without a size limit, unlike Regarding in the
@@ -106,18 +106,18 @@ Public NotInheritable Class TActionPlanTypes
             uow.AddParameter("@Creation", now)
             ' The callback calls Update on this object with the same parent item, so if it runs it
             ' overwrites the row with this id with the current values.
-            uow.ExecuteNonQuery("INSERT INTO [ActionPlanTypes] ([ActionPlanTypeId],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Update(parentItem), rowsAffected)
+            uow.ExecuteNonQuery("INSERT INTO [ActionPlanTypes] ([ActionPlanTypeId],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Update(parentItem), executionSucceeded)
         End Using
 
         ' A failed insert leaves the id as Guid.Empty, and only a successful one is registered for
         ' synchronisation.
-        If Not rowsAffected Then
+        If Not executionSucceeded Then
             _actionPlanTypeId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
 
-        Return rowsAffected
+        Return executionSucceeded
 
     End Function
 
@@ -156,7 +156,7 @@ Public NotInheritable Class TActionPlanTypes
     ''' <returns>Returns true if successful, else false</returns>
     Public Function Update(parentItem As IHasAuditInfo) As Boolean
 
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using uow = DatabaseHelper.Instance.CreateCommand(True)
             uow.AddParameter("@i_ActionPlanTypeId", _actionPlanTypeId)
             uow.AddParameter("@i_Name", _name)
@@ -166,12 +166,12 @@ Public NotInheritable Class TActionPlanTypes
             ' @LastEditDate in the statement is not added by any AddParameter call here, so
             ' AddTimestamp has to supply it. CreationDate stays as it was.
             uow.AddTimestamp()
-            uow.ExecuteNonQuery("UPDATE [ActionPlanTypes] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ActionPlanTypeId]=@i_ActionPlanTypeId", CommandType.Text, rowsAffected)
+            uow.ExecuteNonQuery("UPDATE [ActionPlanTypes] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ActionPlanTypeId]=@i_ActionPlanTypeId", CommandType.Text, executionSucceeded)
         End Using
         ' The update is registered for synchronisation whether or not a row was changed.
-        If rowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
-        Return rowsAffected
+        Return executionSucceeded
 
     End Function
 

@@ -269,7 +269,7 @@ Public NotInheritable Class TActivities
 
 
     Public Function LastActivityDateContactsUpdate() As Boolean
-        Dim affectedRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
             comm.AddParameter("@i_ContactId", Me._contactId)
 
@@ -279,9 +279,9 @@ Public NotInheritable Class TActivities
             Dim fields As String = "UPDATE [Contacts] SET [LastActivityDate]=@LastActivityDate"
 
             fields += " WHERE [ContactId] = @i_ContactId"
-            comm.ExecuteNonQuery(fields, System.Data.CommandType.Text, affectedRows)
+            comm.ExecuteNonQuery(fields, System.Data.CommandType.Text, executionSucceeded)
 
-            Return affectedRows
+            Return executionSucceeded
         End Using
     End Function
 
@@ -417,7 +417,7 @@ Public NotInheritable Class TActivities
     End Function
 
     Public Shared Function AnyForAccount(ByVal accountId As Guid) As Boolean
-        Dim affectedRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
             comm.AddParameter("@id", accountId)
             ' An activity counts for an account only through its contact, so activities
@@ -436,7 +436,7 @@ Public NotInheritable Class TActivities
 
     Public Shared Function SelectAllByContacts(arg As ActivitiesCriteria?, ByVal contactIds As IEnumerable(Of Guid), ByVal accountID As Guid?, ByVal sort As Boolean, ByRef activitiesFiltered As Boolean) As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
-        Dim affectedRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
 
             Dim Where_Criteria As String = ""
@@ -485,14 +485,14 @@ Public NotInheritable Class TActivities
 
             ' When an account id is given, Accounts is inner-joined, so activities whose
             ' contact has no account are left out.
-            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, accountID.HasValue, False, FillRecordParameters.Full) & " WHERE " & Where_Criteria & orderBy, CommandType.Text, affectedRows)
+            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, accountID.HasValue, False, FillRecordParameters.Full) & " WHERE " & Where_Criteria & orderBy, CommandType.Text, executionSucceeded)
         End Using
         Return reader
     End Function
 
     Public Shared Function SelectAllByContact(ByVal contactId As System.Guid, ByVal SourceObjectID As Guid, ByVal SourceObjectTypeID As Guid, ByVal fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
-        Dim affectedRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
             Dim baseCriteria As String = ""
             If contactId <> System.Guid.Empty Then
@@ -534,7 +534,7 @@ Public NotInheritable Class TActivities
                 ' filter, because the WHERE keyword is always appended.
                 baseCriteria = "Activities.ActivityID IS NULL"
             End If
-            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, fillRecords) & " WHERE " & baseCriteria, CommandType.Text, affectedRows)
+            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, fillRecords) & " WHERE " & baseCriteria, CommandType.Text, executionSucceeded)
         End Using
         Return reader
     End Function
@@ -590,7 +590,7 @@ Public NotInheritable Class TActivities
 
     Public Shared Function SelectAllByOwner(ownerId As Guid, selectMode As ActivitiesSelectMode, activityMode As ActivityMode, activityCriteria As ActivitiesCriteria?) As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
-        Dim affectedRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
 
             Dim criteria As String
@@ -628,7 +628,7 @@ Public NotInheritable Class TActivities
                 criteria = " WHERE " & criteria
             End If
 
-            reader = comm.ExecuteReader(GetSqlSelect(selectMode, False, False, False, FillRecordParameters.Full) & criteria, CommandType.Text, affectedRows)
+            reader = comm.ExecuteReader(GetSqlSelect(selectMode, False, False, False, FillRecordParameters.Full) & criteria, CommandType.Text, executionSucceeded)
         End Using
         Return reader
     End Function
@@ -639,7 +639,7 @@ Public NotInheritable Class TActivities
 
     Public Shared Function SelectAll(crit As ActivitiesCriteria?) As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
-        Dim affectedRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
             Dim sCriteria As String = ""
             If crit.HasValue Then
@@ -651,7 +651,7 @@ Public NotInheritable Class TActivities
             ' A longer timeout is set because this query can be unfiltered, returning every
             ' activity sorted by CompletedDate.
             comm.SetTimeout(TimeSpan.FromSeconds(60))
-            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & sCriteria & " ORDER BY Activities.CompletedDate", CommandType.Text, affectedRows)
+            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & sCriteria & " ORDER BY Activities.CompletedDate", CommandType.Text, executionSucceeded)
         End Using
         Return reader
     End Function

@@ -65,20 +65,20 @@ Public NotInheritable Class TContactOptionData
             Return False
         End If
 
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             CH.AddParameter("@i_OptionDataId", OptionDataId)
-            CH.ExecuteNonQuery("DELETE FROM [ContactOptionData] WHERE [ContactOptionDataId]=@i_OptionDataId", CommandType.Text, RowsAffected)
+            CH.ExecuteNonQuery("DELETE FROM [ContactOptionData] WHERE [ContactOptionDataId]=@i_OptionDataId", CommandType.Text, executionSucceeded)
         End Using
-        If RowsAffected Then Helper.Commit(args)
+        If executionSucceeded Then Helper.Commit(args)
 
-        If RowsAffected Then DataSyncHelper.RegisterDelete(GetType(TContactOptionData), OptionDataId)
+        If executionSucceeded Then DataSyncHelper.RegisterDelete(GetType(TContactOptionData), OptionDataId)
 
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 
     Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             ' No Order is computed here, unlike for products and option fields.
             CH.AddID("@i_Id", _optionDataId)
@@ -89,31 +89,31 @@ Public NotInheritable Class TContactOptionData
             Dim ts As DateTime = DateTime.UtcNow
             CH.AddParameter("@LastEdit", ts)
             CH.AddParameter("@Creation", ts)
-            CH.ExecuteNonQuery("INSERT INTO [ContactOptionData] ([ContactOptionDataId],[ContactOptionFieldId],[ContactId],[Data],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_OptionFieldId,@i_ContactId,@i_Data,@LastEdit,@Creation)", Function() Update(parentItem), RowsAffected)
+            CH.ExecuteNonQuery("INSERT INTO [ContactOptionData] ([ContactOptionDataId],[ContactOptionFieldId],[ContactId],[Data],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_OptionFieldId,@i_ContactId,@i_Data,@LastEdit,@Creation)", Function() Update(parentItem), executionSucceeded)
         End Using
         ' A failed insert clears the id so the object keeps no id without a row behind it. Only a
         ' successful insert is registered for sync.
-        If Not RowsAffected Then
+        If Not executionSucceeded Then
             _optionDataId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 
     Public Shared Function SelectOne(ByVal OptionDataId As Guid) As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             CH.AddParameter("@i_OptionDataId", OptionDataId)
             ' The inner join returns nothing for a value whose option field row no longer exists.
-            dr = CH.ExecuteReader("SELECT ContactOptionFields.*, ContactOptionData.ContactOptionDataId, ContactOptionData.ContactId, ContactOptionData.Data FROM ContactOptionFields INNER JOIN ContactOptionData ON ContactOptionFields.ContactOptionFieldId = ContactOptionData.ContactOptionFieldId WHERE (ContactOptionData.[ContactOptionDataId]=@i_OptionDataId)", CommandType.Text, RowsAffected)
+            dr = CH.ExecuteReader("SELECT ContactOptionFields.*, ContactOptionData.ContactOptionDataId, ContactOptionData.ContactId, ContactOptionData.Data FROM ContactOptionFields INNER JOIN ContactOptionData ON ContactOptionFields.ContactOptionFieldId = ContactOptionData.ContactOptionFieldId WHERE (ContactOptionData.[ContactOptionDataId]=@i_OptionDataId)", CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
 
     Public Shared Function SelectForContact(ByVal contactId As Guid) As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             CH.AddParameter("@i_ContactId", contactId)
@@ -123,7 +123,7 @@ Public NotInheritable Class TContactOptionData
             dr = CH.ExecuteReader("SELECT ContactOptionFields.*, ContactOptionData.ContactOptionDataId, ContactOptionData.ContactId, ContactOptionData.Data " & _
                                   "FROM ContactOptionFields LEFT OUTER JOIN " & _
                                   "ContactOptionData ON ContactOptionFields.ContactOptionFieldId = ContactOptionData.ContactOptionFieldId " & _
-                                    "AND ContactOptionData.ContactId = @i_ContactId ORDER BY ContactOptionFields.[Name]", CommandType.Text, RowsAffected)
+                                    "AND ContactOptionData.ContactId = @i_ContactId ORDER BY ContactOptionFields.[Name]", CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
@@ -132,7 +132,7 @@ Public NotInheritable Class TContactOptionData
         ' An object without an id is inserted instead, so callers can save both new and existing
         ' values through Update.
         If _optionDataId = Guid.Empty Then Return Insert(parentItem)
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             CH.AddParameter("@i_OptionDataId", _optionDataId)
             CH.AddParameter("@i_OptionFieldId", _optionFieldId)
@@ -141,11 +141,11 @@ Public NotInheritable Class TContactOptionData
             CH.AddTimestamp()
             ' The field and the contact are rewritten too, so an update can move a value to
             ' another contact or field.
-            CH.ExecuteNonQuery("UPDATE [ContactOptionData] SET [ContactOptionFieldId] = @i_OptionFieldId,[Data] = @i_Data,[ContactId] = @i_ContactId,[LastEditDate]=@LastEditDate WHERE [ContactOptionDataId] = @i_OptionDataId", CommandType.Text, RowsAffected)
+            CH.ExecuteNonQuery("UPDATE [ContactOptionData] SET [ContactOptionFieldId] = @i_OptionFieldId,[Data] = @i_Data,[ContactId] = @i_ContactId,[LastEditDate]=@LastEditDate WHERE [ContactOptionDataId] = @i_OptionDataId", CommandType.Text, executionSucceeded)
         End Using
-        If RowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 #End Region
 

@@ -105,27 +105,27 @@ Public NotInheritable Class TContactOptionFields
             Return False
         End If
 
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             CH.AddParameter("@i_OptionFieldId", optionFieldId)
-            CH.ExecuteNonQuery("DELETE FROM [ContactOptionFields] WHERE [ContactOptionFieldId]=@i_OptionFieldId", CommandType.Text, RowsAffected)
+            CH.ExecuteNonQuery("DELETE FROM [ContactOptionFields] WHERE [ContactOptionFieldId]=@i_OptionFieldId", CommandType.Text, executionSucceeded)
         End Using
-        If RowsAffected Then Helper.Commit(args)
+        If executionSucceeded Then Helper.Commit(args)
 
-        If RowsAffected Then DataSyncHelper.RegisterDelete(GetType(TContactOptionFields), optionFieldId)
+        If executionSucceeded Then DataSyncHelper.RegisterDelete(GetType(TContactOptionFields), optionFieldId)
 
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 
     Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             Dim obj As Object
             Dim nextOrder As Integer = 1
             ' New fields always go last, because Order is the highest existing Order plus one. A
             ' max of 7 gives 8, and an empty table gives 1. The Order property value is not read
             ' here.
-            obj = CH.ExecuteScalar("Select Max([Order]) FROM [ContactOptionFields]", CommandType.Text, RowsAffected)
+            obj = CH.ExecuteScalar("Select Max([Order]) FROM [ContactOptionFields]", CommandType.Text, executionSucceeded)
             ' Max Order will equal null if no rows exist.
             ' So test to see if value is DBNull.
             If obj IsNot DBNull.Value Then
@@ -149,37 +149,37 @@ Public NotInheritable Class TContactOptionFields
             CH.AddParameter("@Creation", ts)
             CH.ExecuteNonQuery("INSERT INTO [ContactOptionFields] " & _
                                "([ContactOptionFieldId],[DataType],[DataFormat],[DropDownValues],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate]) " & _
-                               "VALUES (@i_Id,@i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Update(parentItem), RowsAffected)
+                               "VALUES (@i_Id,@i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Update(parentItem), executionSucceeded)
         End Using
         ' A failed insert clears the id so the object keeps no id without a row behind it. Only a
         ' successful insert is registered for sync.
-        If Not RowsAffected Then
+        If Not executionSucceeded Then
             _optionFieldId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 
     Public Shared Function SelectOne(ByVal optionFieldId As Guid) As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             CH.AddParameter("@i_OptionFieldId", optionFieldId)
             ' SELECT * means the columns follow the table definition, so readers that read by
             ' position shift if columns are added or reordered. TContactOptionData also selects
             ' ContactOptionFields.*.
-            dr = CH.ExecuteReader("SELECT * FROM [ContactOptionFields] WHERE [ContactOptionFieldId]=@i_OptionFieldId", CommandType.Text, RowsAffected)
+            dr = CH.ExecuteReader("SELECT * FROM [ContactOptionFields] WHERE [ContactOptionFieldId]=@i_OptionFieldId", CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
 
     Public Shared Function SelectAll() As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Ordered by Name, not Order.
-            dr = CH.ExecuteReader("SELECT * FROM [ContactOptionFields] ORDER BY [Name]", CommandType.Text, RowsAffected)
+            dr = CH.ExecuteReader("SELECT * FROM [ContactOptionFields] ORDER BY [Name]", CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
@@ -189,7 +189,7 @@ Public NotInheritable Class TContactOptionFields
     ''' LastEditDate comes from the parameter that AddTimestamp adds.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             ' The id parameter is named @i_Id here, while Delete and SelectOne use
             ' @i_OptionFieldId. The name must match the one in this method's SQL.
@@ -202,11 +202,11 @@ Public NotInheritable Class TContactOptionFields
             CH.AddParameter("@i_Order", _order)
             CH.AddParameter("@i_Enabled", _enabled)
             CH.AddTimestamp()
-            CH.ExecuteNonQuery("UPDATE [ContactOptionFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ContactOptionFieldId] = @i_Id", CommandType.Text, RowsAffected)
+            CH.ExecuteNonQuery("UPDATE [ContactOptionFields] SET [DataType]=@i_DataType,[DataFormat]=@i_DataFormat,[DropDownValues]=@i_DropDownValues,[Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ContactOptionFieldId] = @i_Id", CommandType.Text, executionSucceeded)
         End Using
-        If RowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 #End Region
 

@@ -75,27 +75,27 @@ Public NotInheritable Class TContactProducts
         If Not Helper.Allowed Then
             Return False
         End If
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             CH.AddParameter("@i_ContactProductId", contactProductId)
-            CH.ExecuteNonQuery("DELETE FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, RowsAffected)
+            CH.ExecuteNonQuery("DELETE FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, executionSucceeded)
         End Using
-        If RowsAffected Then Helper.Commit(args)
+        If executionSucceeded Then Helper.Commit(args)
 
-        If RowsAffected Then DataSyncHelper.RegisterDelete(GetType(TContactProducts), contactProductId)
+        If executionSucceeded Then DataSyncHelper.RegisterDelete(GetType(TContactProducts), contactProductId)
 
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 
     Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             Dim obj As Object
             Dim nextOrder As Integer = 1
             ' New products always go last, because the stored Order is the highest existing Order
             ' plus one. A max of 4 gives 5, and an empty table gives 1. The Order property value
             ' is not read here; only Update writes it.
-            obj = CH.ExecuteScalar("Select Max([Order]) FROM [ContactProducts]", CommandType.Text, RowsAffected)
+            obj = CH.ExecuteScalar("Select Max([Order]) FROM [ContactProducts]", CommandType.Text, executionSucceeded)
             ' Max Order will equal null if no rows exist.
             ' So test to see if value is DBNull.
             If obj IsNot DBNull.Value Then
@@ -113,31 +113,31 @@ Public NotInheritable Class TContactProducts
             Dim ts As DateTime = DateTime.UtcNow
             CH.AddParameter("@LastEdit", ts)
             CH.AddParameter("@Creation", ts)
-            CH.ExecuteNonQuery("INSERT INTO [ContactProducts] ([ContactProductId],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Update(parentItem), RowsAffected)
+            CH.ExecuteNonQuery("INSERT INTO [ContactProducts] ([ContactProductId],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate]) VALUES (@i_Id,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Update(parentItem), executionSucceeded)
         End Using
         ' A failed insert clears the id so the object keeps no id without a row behind it. Only a
         ' successful insert is registered for sync.
-        If Not RowsAffected Then
+        If Not executionSucceeded Then
             _contactProductId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 
     Public Shared Function SelectAll() As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Ordered by Name, not Order. Unlike SelectForContact, this also returns
             ' LastEditDate and CreationDate.
-            dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled],LastEditdate,CreationDate FROM [ContactProducts] ORDER BY [Name]", CommandType.Text, RowsAffected)
+            dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled],LastEditdate,CreationDate FROM [ContactProducts] ORDER BY [Name]", CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
 
     Public Shared Function SelectForContact(ByVal contactId As Guid) As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             CH.AddParameter("@i_ContactId", contactId)
@@ -146,7 +146,7 @@ Public NotInheritable Class TContactProducts
             dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled]" &
                                   " FROM [ContactProducts]" &
                                   " WHERE [ContactProductId] IN (SELECT ContactContactProducts.ContactProductId FROM ContactContactProducts WHERE [ContactId] = @i_ContactId)",
-                                  CommandType.Text, RowsAffected)
+                                  CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
@@ -174,11 +174,11 @@ Public NotInheritable Class TContactProducts
     End Function
 
     Public Shared Function SelectOne(ByVal contactProductId As Guid) As ExclusiveDataReader
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim dr As ExclusiveDataReader
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             CH.AddParameter("@i_ContactProductId", contactProductId)
-            dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled],LastEditDate,CreationDate FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, RowsAffected)
+            dr = CH.ExecuteReader("SELECT [ContactProductId],[Name],[Description],[Order],[Enabled],LastEditDate,CreationDate FROM [ContactProducts] WHERE [ContactProductId]=@i_ContactProductId", CommandType.Text, executionSucceeded)
         End Using
         Return dr
     End Function
@@ -188,7 +188,7 @@ Public NotInheritable Class TContactProducts
     ''' LastEditDate comes from the parameter that AddTimestamp adds.
     ''' </summary>
     Public Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim RowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using CH As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             CH.AddParameter("@i_ContactProductId", _contactProductId)
             CH.AddParameter("@i_Name", _name)
@@ -196,11 +196,11 @@ Public NotInheritable Class TContactProducts
             CH.AddParameter("@i_Order", _order)
             CH.AddParameter("@i_Enabled", _enabled)
             CH.AddTimestamp()
-            CH.ExecuteNonQuery("UPDATE [ContactProducts] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ContactProductId] = @i_ContactProductId", CommandType.Text, RowsAffected)
+            CH.ExecuteNonQuery("UPDATE [ContactProducts] SET [Name]=@i_Name,[Description]=@i_Description,[Order]=@i_Order,[Enabled]=@i_Enabled,[LastEditDate]=@LastEditDate WHERE [ContactProductId] = @i_ContactProductId", CommandType.Text, executionSucceeded)
         End Using
-        If RowsAffected Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
 
-        Return RowsAffected
+        Return executionSucceeded
     End Function
 #End Region
 

@@ -69,16 +69,16 @@ Public NotInheritable Class TProcessTypes
         If Not helper.Allowed Then
             Return False
         End If
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_ProcessTypeId", processTypeId)
-            cmd.ExecuteNonQuery("DELETE FROM [ProcessTypes] WHERE [ProcessTypeId]=@i_ProcessTypeId", CommandType.Text, rowsAffected)
+            cmd.ExecuteNonQuery("DELETE FROM [ProcessTypes] WHERE [ProcessTypeId]=@i_ProcessTypeId", CommandType.Text, executionSucceeded)
         End Using
-        If rowsAffected Then
+        If executionSucceeded Then
             helper.Commit(args)
             DataSyncHelper.RegisterDelete(GetType(TProcessTypes), processTypeId)
         End If
-        Return rowsAffected
+        Return executionSucceeded
     End Function
 
 

@@ -81,28 +81,28 @@ Public NotInheritable Class TProcesses
         If Not helper.Allowed Then
             Return False
         End If
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_ProcessId", processId)
-            cmd.ExecuteNonQuery("DELETE FROM [Processes] WHERE [ProcessId]=@i_ProcessId", CommandType.Text, rowsAffected)
+            cmd.ExecuteNonQuery("DELETE FROM [Processes] WHERE [ProcessId]=@i_ProcessId", CommandType.Text, executionSucceeded)
         End Using
-        If rowsAffected Then
+        If executionSucceeded Then
             helper.Commit(args)
             DataSyncHelper.RegisterDelete(GetType(TProcesses), processId)
         End If
-        Return rowsAffected
+        Return executionSucceeded
     End Function
     ''' <summary>
     ''' Removes every step of one team member in a single statement. Unlike Delete, it does no
     ''' CheckAllowDelete, no helper commit and no sync registration.
     ''' </summary>
     Public Shared Function DeleteByDecisionTeamMember(ByVal decisionteammemberId As Guid) As Boolean
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_DecisionTeamMemberId", decisionteammemberId)
-            cmd.ExecuteNonQuery("DELETE FROM [Processes] WHERE [DecisionTeamMemberId]=@i_DecisionTeamMemberId", CommandType.Text, rowsAffected)
+            cmd.ExecuteNonQuery("DELETE FROM [Processes] WHERE [DecisionTeamMemberId]=@i_DecisionTeamMemberId", CommandType.Text, executionSucceeded)
         End Using
-        Return rowsAffected
+        Return executionSucceeded
     End Function
 
     ''' <summary>

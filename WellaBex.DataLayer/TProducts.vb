@@ -68,16 +68,16 @@ Public NotInheritable Class TProducts
         If Not helper.Allowed Then
             Return False
         End If
-        Dim rowsAffected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_ProductId", productId)
-            cmd.ExecuteNonQuery("DELETE FROM [Products] WHERE [ProductId]=@i_ProductId", CommandType.Text, rowsAffected)
+            cmd.ExecuteNonQuery("DELETE FROM [Products] WHERE [ProductId]=@i_ProductId", CommandType.Text, executionSucceeded)
         End Using
-        If rowsAffected Then
+        If executionSucceeded Then
             helper.Commit(args)
             DataSyncHelper.RegisterDelete(GetType(TProducts), productId)
         End If
-        Return rowsAffected
+        Return executionSucceeded
     End Function
 
 
