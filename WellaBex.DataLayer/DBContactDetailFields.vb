@@ -96,7 +96,7 @@ Public NotInheritable Class TCompetitorEvaluation
 
     '** Insert
     Public Function Insert(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim canceled As Boolean = False
+        Dim inserted As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddID("@i_Id", Me._competitorEvaluationId)
             oDatabaseHelper.AddParameter("@i_Position", Me._position)
@@ -114,16 +114,16 @@ Public NotInheritable Class TCompetitorEvaluation
             oDatabaseHelper.ExecuteNonQuery( _
               "INSERT INTO [CompetitorEvaluation] " & _
               "([CompetitorEvaluationId],[Position],[Rank],[OpportunityId],[UniqueAdvantage],[AccountId],[LastEditDate],[CreationDate]) " & _
-              "VALUES (@i_Id,@i_Position,@i_Rank,@i_OpportunityId,@i_UniqueAdvantage,@i_AccountId,@LastEdit,@Creation)", Function() Me.Update(parentItem), canceled)
+              "VALUES (@i_Id,@i_Position,@i_Rank,@i_OpportunityId,@i_UniqueAdvantage,@i_AccountId,@LastEdit,@Creation)", Function() Me.Update(parentItem), inserted)
         End Using
-        ' When canceled stays False the id is cleared to Guid.Empty. Only when it is True is the
+        ' When inserted stays False the id is cleared to Guid.Empty. Only when it is True is the
         ' insert registered for synchronisation with parentItem.
-        If canceled = False Then
+        If inserted = False Then
             Me._competitorEvaluationId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return canceled
+        Return inserted
     End Function
 
     '** SelectOne
@@ -589,13 +589,13 @@ Public NotInheritable Class TContactDetailFields
 
     ' Insert
     Public Function Insert(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim canceled As Boolean = False
+        Dim inserted As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             Dim m As Object
             ' A new field goes after the current highest order. With a maximum of 7 the new row
             ' gets 8. On an empty table MAX returns NULL and the order stays 1.
             Dim order As Int32 = 1
-            m = oDatabaseHelper.ExecuteScalar("Select Max([Order]) FROM [ContactDetailFields]", CommandType.Text, canceled)
+            m = oDatabaseHelper.ExecuteScalar("Select Max([Order]) FROM [ContactDetailFields]", CommandType.Text, inserted)
             If Not m Is DBNull.Value Then
                 order += CInt(m)
             End If
@@ -615,16 +615,16 @@ Public NotInheritable Class TContactDetailFields
             oDatabaseHelper.AddParameter("@Creation", n)
             oDatabaseHelper.ExecuteNonQuery("INSERT INTO [ContactDetailFields] " & _
             "([ContactDetailFieldId],[DataType],[DataFormat],[DropDownValues],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate]) " & _
-            "VALUES (@i_Id,@i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Me.Update(parentItem), canceled)
+            "VALUES (@i_Id,@i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", Function() Me.Update(parentItem), inserted)
         End Using
-        ' When canceled stays False the id is cleared to Guid.Empty. Only when it is True is the
+        ' When inserted stays False the id is cleared to Guid.Empty. Only when it is True is the
         ' insert registered for synchronisation with parentItem.
-        If canceled = False Then
+        If inserted = False Then
             Me._detailFieldId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return canceled
+        Return inserted
     End Function
 
 
@@ -784,7 +784,7 @@ Public NotInheritable Class TContactNotes
 
     '** Insert
     Public Function Insert(ByVal parentItem As CommonData.IHasAuditInfo) As Boolean
-        Dim canceled As Boolean = False
+        Dim inserted As Boolean = False
         Using oDatabaseHelper As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             oDatabaseHelper.AddID("@i_Id", Me._contactNoteId)
             oDatabaseHelper.AddParameter("@i_Date", Me._date)
@@ -798,16 +798,16 @@ Public NotInheritable Class TContactNotes
             oDatabaseHelper.ExecuteNonQuery( _
               "INSERT INTO [ContactNotes] " & _
               "([ContactNoteId],[ContactId],[OwnerId],[Note],[Date],[KeyId],[LastEditDate],[CreationDate]) " & _
-              "VALUES (@i_Id,@i_ContactId,@i_OwnerId,@i_Note,@i_Date,@keyId,@LastEdit,@Creation)", Function() Me.Update(parentItem), canceled)
+              "VALUES (@i_Id,@i_ContactId,@i_OwnerId,@i_Note,@i_Date,@keyId,@LastEdit,@Creation)", Function() Me.Update(parentItem), inserted)
         End Using
-        ' When canceled stays False the id is cleared to Guid.Empty. Only when it is True is the
+        ' When inserted stays False the id is cleared to Guid.Empty. Only when it is True is the
         ' insert registered for synchronisation with parentItem.
-        If canceled = False Then
+        If inserted = False Then
             Me._contactNoteId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return canceled
+        Return inserted
     End Function
 
     '** SelectOne
