@@ -118,7 +118,7 @@ Public Structure TObjectDetailFields
     End Function
 
     Public Function Insert(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim selected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         ' Insert the detail field into the ObjectDetailFields table
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             Dim NextOrder As Integer = 1
@@ -129,7 +129,7 @@ Public Structure TObjectDetailFields
             ' SourceObjectTypeID plus one. If the highest is 4, the new field gets 5. If the
             ' type has no fields yet, MAX returns NULL and the field gets 1. The Order
             ' property of this structure is ignored on insert.
-            Dim currentOrder = cmd.ExecuteScalar("Select Max([Order]) FROM [ObjectDetailFields] Where SourceObjectTypeID=@SourceObjectTypeID", CommandType.Text, selected)
+            Dim currentOrder = cmd.ExecuteScalar("Select Max([Order]) FROM [ObjectDetailFields] Where SourceObjectTypeID=@SourceObjectTypeID", CommandType.Text, executionSucceeded)
             ' if current max order is not Database null 
             If currentOrder IsNot System.DBNull.Value Then
                 NextOrder += CInt(currentOrder)
@@ -149,28 +149,28 @@ Public Structure TObjectDetailFields
             ' this copy. The copy is taken after all fields are set.
             Dim item As TObjectDetailFields = Me
             cmd.ExecuteNonQuery("INSERT INTO [ObjectDetailFields] ([ObjectDetailFieldId],[SourceObjectTypeID],[DataType],[DataFormat],[DropDownValues],[Name],[Description],[Order],[Enabled],[LastEditDate],[CreationDate])" & _
-                " VALUES (@i_Id,@SourceObjectTypeID, @i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", (Function() item.Update(parentItem)), selected)
+                " VALUES (@i_Id,@SourceObjectTypeID, @i_DataType,@i_DataFormat,@i_DropDownValues,@i_Name,@i_Description,@i_Order,@i_Enabled,@LastEdit,@Creation)", (Function() item.Update(parentItem)), executionSucceeded)
             ' When the insert fails, the ID is reset to Guid.Empty so callers can see that no
             ' row exists. The insert is registered for sync only when it succeeds.
-            If Not selected Then
+            If Not executionSucceeded Then
                 _DetailFieldID = Guid.Empty
             Else
                 DataSyncHelper.RegisterInsert(Me, parentItem)
             End If
-            Return selected
+            Return executionSucceeded
         End Using
     End Function
 
     Public Shared Function SelectOne(ByVal detailFieldId As Guid) As ExclusiveDataReader
-        Dim selected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_DetailFieldId", detailFieldId)
-            Return cmd.ExecuteReader("SELECT * FROM [ObjectDetailFields] WHERE [ObjectDetailFieldId]=@i_DetailFieldId", CommandType.Text, selected)
+            Return cmd.ExecuteReader("SELECT * FROM [ObjectDetailFields] WHERE [ObjectDetailFieldId]=@i_DetailFieldId", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
     Public Shared Function SelectAll(ByVal objectTypeID As Guid) As ExclusiveDataReader
-        Dim selected As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim where As String = ""
             ' Guid.Empty means no filter, so every detail field of every object type is
@@ -179,7 +179,7 @@ Public Structure TObjectDetailFields
                 where = " WHERE SourceObjectTypeID=@SourceObjectTypeID"
                 cmd.AddParameter("@SourceObjectTypeID", objectTypeID)
             End If
-            Return cmd.ExecuteReader("SELECT * FROM [ObjectDetailFields]" & where, CommandType.Text, selected)
+            Return cmd.ExecuteReader("SELECT * FROM [ObjectDetailFields]" & where, CommandType.Text, executionSucceeded)
         End Using
     End Function
 

@@ -164,21 +164,21 @@ Public NotInheritable Class TAccountAttachments
     ''' </summary>
     Public Shared Function SelectOne(ByVal accountAttachmentId As Guid) As ExclusiveDataReader
 
-        Dim rowCount As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_AccountAttachmentId", accountAttachmentId)
             Return cmd.ExecuteReader("SELECT * FROM [AccountAttachments] WHERE [AccountAttachmentId]=@i_AccountAttachmentId", _
-                                   System.Data.CommandType.Text, rowCount)
+                                   System.Data.CommandType.Text, executionSucceeded)
         End Using
     End Function
 
     Public Shared Function SelectAllByAccount(ByVal accountId As Guid) As ExclusiveDataReader
 
-        Dim rowCount As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_AccountId", accountId)
             Return cmd.ExecuteReader("SELECT * FROM [AccountAttachments] WHERE [AccountId] = @i_AccountId", _
-                                   System.Data.CommandType.Text, rowCount)
+                                   System.Data.CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -186,7 +186,7 @@ Public NotInheritable Class TAccountAttachments
     ' update method.
     '
     Function Update(ByVal parentItem As IHasAuditInfo) As Boolean
-        Dim rowCount As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_Path", Me._path)
             cmd.AddParameter("@i_DocumentType", Me._documentType)
@@ -199,10 +199,10 @@ Public NotInheritable Class TAccountAttachments
             ' AccountId is not in the SET list, so an update never moves an attachment to another
             ' account.
             cmd.ExecuteNonQuery("UPDATE [AccountAttachments] SET [Title]=@i_Title,[Path]=@i_Path,[DocumentType]=@i_DocumentType,[Note]=@i_Note,[LastEditDate]=@LastEditDate WHERE [AccountAttachmentId] = @i_AccountAttachmentId", _
-                                CommandType.Text, rowCount)
+                                CommandType.Text, executionSucceeded)
         End Using
-        If rowCount Then DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return rowCount
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        Return executionSucceeded
     End Function
 
     ''' <summary>

@@ -109,17 +109,17 @@ Public NotInheritable Class TAccountOptionFields
         If delHelper.Allowed Then
 
             ' ok.
-            Dim somethingDeleted As Boolean = False
+            Dim executionSucceeded As Boolean = False
             Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 
                 cmd.AddParameter("@i_OptionFieldId", optionFieldId)
 
-                cmd.ExecuteNonQuery("DELETE FROM [AccountOptionFields] WHERE [AccountOptionFieldId]=@i_OptionFieldId", CommandType.Text, somethingDeleted)
+                cmd.ExecuteNonQuery("DELETE FROM [AccountOptionFields] WHERE [AccountOptionFieldId]=@i_OptionFieldId", CommandType.Text, executionSucceeded)
             End Using
 
             ' When no row matched, the delete helper is not committed and no sync delete is
             ' registered, so follow-up work only happens for rows that existed.
-            If somethingDeleted Then
+            If executionSucceeded Then
 
                 ' Perform after deletion objects
                 delHelper.Commit(args)
@@ -182,20 +182,20 @@ Public NotInheritable Class TAccountOptionFields
 
 	
 	Public Shared Function SelectOne(ByVal optionFieldId As Guid) As ExclusiveDataReader
-        Dim hasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
 
             cmd.AddParameter("@i_OptionFieldId", optionFieldId)
 
-            Return cmd.ExecuteReader("SELECT * FROM [AccountOptionFields] WHERE [AccountOptionFieldId]=@i_OptionFieldId", CommandType.Text, hasRows)
+            Return cmd.ExecuteReader("SELECT * FROM [AccountOptionFields] WHERE [AccountOptionFieldId]=@i_OptionFieldId", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
     Public Shared Function SelectAll() As ExclusiveDataReader
-        Dim hasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Sorted by Name, not by the Order column.
-            Return cmd.ExecuteReader("SELECT * FROM [AccountOptionFields] ORDER BY [Name]", CommandType.Text, hasRows)
+            Return cmd.ExecuteReader("SELECT * FROM [AccountOptionFields] ORDER BY [Name]", CommandType.Text, executionSucceeded)
         End Using
     End Function
 	

@@ -74,16 +74,16 @@ Public NotInheritable Class TAccountProducts
     ''' and the return value tells whether a row was removed.
     ''' </summary>
     Public Shared Function Delete(ByVal accountProductId As Guid) As Boolean
-        Dim somethingDeleted As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
 
             cmd.AddParameter("@i_AccountProductId", accountProductId)
-            cmd.ExecuteNonQuery("DELETE FROM [AccountProducts] WHERE [AccountProductId]=@i_AccountProductId", CommandType.Text, somethingDeleted)
+            cmd.ExecuteNonQuery("DELETE FROM [AccountProducts] WHERE [AccountProductId]=@i_AccountProductId", CommandType.Text, executionSucceeded)
 
         End Using
 
-        If somethingDeleted Then DataSyncHelper.RegisterDelete(GetType(TAccountProducts), accountProductId)
-        Return somethingDeleted
+        If executionSucceeded Then DataSyncHelper.RegisterDelete(GetType(TAccountProducts), accountProductId)
+        Return executionSucceeded
     End Function
 
     ''' <summary>
@@ -126,10 +126,10 @@ Public NotInheritable Class TAccountProducts
     End Function
 
     Public Shared Function SelectAll() As ExclusiveDataReader
-        Dim hasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' Sorted by Name, not by the Order column.
-            Return cmd.ExecuteReader("SELECT [AccountProductId], [Name], [Description], [Order], [Enabled], LastEditDate,CreationDate FROM [AccountProducts] ORDER BY [Name]", CommandType.Text, hasRows)
+            Return cmd.ExecuteReader("SELECT [AccountProductId], [Name], [Description], [Order], [Enabled], LastEditDate,CreationDate FROM [AccountProducts] ORDER BY [Name]", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -137,9 +137,9 @@ Public NotInheritable Class TAccountProducts
     ''' Returns every account-product link pair, with no filter.
     ''' </summary>
     Public Shared Function SelectAccountProductIDWithAccountID() As ExclusiveDataReader
-        Dim hasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            Return cmd.ExecuteReader("SELECT [AccountId], [AccountProductId] FROM [AccountAccountProducts]", CommandType.Text, hasRows)
+            Return cmd.ExecuteReader("SELECT [AccountId], [AccountProductId] FROM [AccountAccountProducts]", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -147,20 +147,20 @@ Public NotInheritable Class TAccountProducts
     ''' Returns only products linked to the account. An account with no links gives no rows.
     ''' </summary>
     Public Shared Function SelectForAccount(ByVal accountId As Guid) As ExclusiveDataReader
-        Dim hasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_AccountId", accountId)
 
-            Return cmd.ExecuteReader("SELECT [AccountProductId], [Name], [Description], [Order], [Enabled], LastEditDate,CreationDate FROM [AccountProducts] WHERE [AccountProductId] IN (SELECT AccountAccountProducts.AccountProductId FROM AccountAccountProducts WHERE [AccountId] = @i_AccountId)", CommandType.Text, hasRows)
+            Return cmd.ExecuteReader("SELECT [AccountProductId], [Name], [Description], [Order], [Enabled], LastEditDate,CreationDate FROM [AccountProducts] WHERE [AccountProductId] IN (SELECT AccountAccountProducts.AccountProductId FROM AccountAccountProducts WHERE [AccountId] = @i_AccountId)", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
     Public Shared Function SelectOne(ByVal accountProductId As Guid) As ExclusiveDataReader
-        Dim hasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
 
             cmd.AddParameter("@i_AccountProductId", accountProductId)
-            Return cmd.ExecuteReader("SELECT [AccountProductId], [Name], [Description], [Order], [Enabled], LastEditDate,CreationDate FROM [AccountProducts] WHERE [AccountProductId]=@i_AccountProductId", CommandType.Text, hasRows)
+            Return cmd.ExecuteReader("SELECT [AccountProductId], [Name], [Description], [Order], [Enabled], LastEditDate,CreationDate FROM [AccountProducts] WHERE [AccountProductId]=@i_AccountProductId", CommandType.Text, executionSucceeded)
         End Using
     End Function
 

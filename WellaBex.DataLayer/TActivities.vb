@@ -336,7 +336,7 @@ Public NotInheritable Class TActivities
     Public Function SelectMatch() As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
 
-        Dim hasCounter As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
 
             Dim Where_Criteria As String = ""
@@ -400,18 +400,18 @@ Public NotInheritable Class TActivities
                 Trace.WriteLine(sbTraceInfo.ToString())
             End If
 
-            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & " WHERE " & Where_Criteria, CommandType.Text, hasCounter)
+            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & " WHERE " & Where_Criteria, CommandType.Text, executionSucceeded)
         End Using
         Return reader
     End Function
 
     Public Shared Function SelectOne(ByVal activityId As System.Guid) As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
-        Dim hasCounter As Boolean = False
+        Dim executionSucceeded As Boolean = False
 
         Using comm = DatabaseHelper.Instance.CreateCommand(False)
             comm.AddParameter("@i_ActivityId", activityId)
-            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & " WHERE (Activities.ActivityId = @i_ActivityId)", CommandType.Text, hasCounter)
+            reader = comm.ExecuteReader(GetSqlSelect(ActivitiesSelectMode.None, False, False, False, FillRecordParameters.Full) & " WHERE (Activities.ActivityId = @i_ActivityId)", CommandType.Text, executionSucceeded)
         End Using
         Return reader
     End Function

@@ -127,10 +127,10 @@ Public NotInheritable Class TContactTabs
     ''' </summary>
     Public Shared Function SelectOne(ByVal tabId As Guid) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_TabId", tabId)
-            result = command.ExecuteReader("SELECT * FROM [ContactTabs] WHERE [TabId]=@i_TabId", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT * FROM [ContactTabs] WHERE [TabId]=@i_TabId", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function
@@ -141,9 +141,9 @@ Public NotInheritable Class TContactTabs
 
     Public Shared Function SelectAll() As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            result = command.ExecuteReader("SELECT * FROM [ContactTabs] ORDER BY [Name]", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT * FROM [ContactTabs] ORDER BY [Name]", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function

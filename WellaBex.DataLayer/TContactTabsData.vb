@@ -135,10 +135,10 @@ Public NotInheritable Class TContactTabsData
     ''' </summary>
     Public Shared Function SelectOne(ByVal OptionDataId As Guid) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_DataId", OptionDataId)
-            result = command.ExecuteReader("SELECT * FROM ContactTabsData WHERE [TabDataId]=@i_DataId", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT * FROM ContactTabsData WHERE [TabDataId]=@i_DataId", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function
@@ -152,10 +152,10 @@ Public NotInheritable Class TContactTabsData
     ''' </summary>
     Public Shared Function SelectForObject(ByVal objectId As Guid) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_ObjectId", objectId)
-            result = command.ExecuteReader("SELECT * FROM ContactTabsData WHERE [ObjectId]=@i_ObjectId", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT * FROM ContactTabsData WHERE [ObjectId]=@i_ObjectId", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function

@@ -131,9 +131,9 @@ Public NotInheritable Class TContactTypes
     ''' </summary>
     Public Shared Function SelectAll() As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
-            result = command.ExecuteReader("SELECT [ContactTypeId],[Name],[Description],[Order],[Enabled],LastEditDate,CreationDate FROM [ContactTypes] ORDER BY [Name]", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT [ContactTypeId],[Name],[Description],[Order],[Enabled],LastEditDate,CreationDate FROM [ContactTypes] ORDER BY [Name]", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function
@@ -148,10 +148,10 @@ Public NotInheritable Class TContactTypes
     ''' </summary>
     Public Shared Function SelectAllForContact(ByVal contactId As Guid) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_ContactId", contactId)
-            result = command.ExecuteReader("SELECT [ContactTypeId],[Name],[Description],[Order],[Enabled] FROM [ContactTypes] WHERE [ContactTypeId] IN (SELECT ContactContactTypes.ContactTypeId FROM ContactContactTypes WHERE [ContactId] = @i_ContactId)", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT [ContactTypeId],[Name],[Description],[Order],[Enabled] FROM [ContactTypes] WHERE [ContactTypeId] IN (SELECT ContactContactTypes.ContactTypeId FROM ContactContactTypes WHERE [ContactId] = @i_ContactId)", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function
@@ -192,10 +192,10 @@ Public NotInheritable Class TContactTypes
 
     Public Shared Function SelectOne(ByVal contactTypeId As Guid) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim commandHasRows As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using command As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_ContactTypeId", contactTypeId)
-            result = command.ExecuteReader("SELECT [ContactTypeId],[Name],[Description],[Order],[Enabled] FROM [ContactTypes] WHERE [ContactTypeId]=@i_ContactTypeId", CommandType.Text, commandHasRows)
+            result = command.ExecuteReader("SELECT [ContactTypeId],[Name],[Description],[Order],[Enabled] FROM [ContactTypes] WHERE [ContactTypeId]=@i_ContactTypeId", CommandType.Text, executionSucceeded)
         End Using
         Return result
     End Function

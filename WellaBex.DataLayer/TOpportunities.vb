@@ -588,7 +588,7 @@ Public NotInheritable Class TOpportunities
     ''' sales stage.
     ''' </summary>
     Public Shared Function SelectQuoteOpportunities(ByVal year As Integer) As Double
-        Dim notNull As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Dim result As Double
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_Year", year)
@@ -598,7 +598,7 @@ Public NotInheritable Class TOpportunities
                     " Opportunities ON SalesStages.SalesStageId = Opportunities.SalesStageId" & _
                         " WHERE (SalesStages.Probability >= 100)" & _
                         " AND (DATEPART(year, Opportunities.EnteredDate) = @i_Year)",
-                        CommandType.Text, notNull)
+                        CommandType.Text, executionSucceeded)
             ' SUM over no rows yields NULL, which is returned as 0.0. Otherwise the database
             ' value is converted to Double.
             If TypeOf o Is DBNull Then

@@ -494,7 +494,7 @@ Public NotInheritable Class TQuotations
     ''' </summary>
     Public Shared Function SelectOne(ByVal num As String, ByVal quoteDate As Date?, contactID As Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim fHasRelated = False
+        Dim executionSucceeded = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             Dim where = ""
             If Not String.IsNullOrEmpty(num) Then
@@ -509,7 +509,7 @@ Public NotInheritable Class TQuotations
             If where.Length = 0 Then Throw New InvalidOperationException()
 
             ' The select text ends in a space, so "WHERE " can follow it directly.
-            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE " & where, CommandType.Text, fHasRelated)
+            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE " & where, CommandType.Text, executionSucceeded)
         End Using
 
         Return result
@@ -517,10 +517,10 @@ Public NotInheritable Class TQuotations
 
     Public Shared Function SelectOne(ByVal quotationId As Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim fHasRelated = False
+        Dim executionSucceeded = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_QuotationId", quotationId)
-            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE q.[QuotationId]=@i_QuotationId", CommandType.Text, fHasRelated)
+            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE q.[QuotationId]=@i_QuotationId", CommandType.Text, executionSucceeded)
         End Using
 
         Return result
@@ -528,7 +528,7 @@ Public NotInheritable Class TQuotations
 
     Public Shared Function SelectAllByStatus(ByVal status As String()) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim fHasRelated = False
+        Dim executionSucceeded = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             Dim whereClause As New System.Text.StringBuilder("q.[Status] IN (")
             For i As Integer = 0 To status.Length - 1
@@ -544,7 +544,7 @@ Public NotInheritable Class TQuotations
             End If
             whereClause.Append(")")
 
-            result = command.ExecuteReader(GetSqlSelect(FillRecordParameters.Full) & "WHERE " & whereClause.ToString(), CommandType.Text, fHasRelated)
+            result = command.ExecuteReader(GetSqlSelect(FillRecordParameters.Full) & "WHERE " & whereClause.ToString(), CommandType.Text, executionSucceeded)
         End Using
 
         Return result
@@ -552,10 +552,10 @@ Public NotInheritable Class TQuotations
 
     Public Shared Function SelectAllByAccountId(ByVal accountId As System.Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim fHasRelated = False
+        Dim executionSucceeded = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_AccountId", accountId)
-            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE q.[AccountId]=@i_AccountId", CommandType.Text, fHasRelated)
+            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE q.[AccountId]=@i_AccountId", CommandType.Text, executionSucceeded)
         End Using
 
         Return result
@@ -567,7 +567,7 @@ Public NotInheritable Class TQuotations
     ''' </summary>
     Public Shared Function SelectAllByContactId(ByVal contactId As System.Guid, number As String, fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim fHasRelated = False
+        Dim executionSucceeded = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
             command.AddParameter("@i_ContactId", contactId)
             Dim strNum As String = ""
@@ -575,7 +575,7 @@ Public NotInheritable Class TQuotations
                 command.AddParameter("@i_number", number)
                 strNum = " And q.[QuoteNumber]=@i_number"
             End If
-            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE q.[ContactId]=@i_ContactId" & strNum, CommandType.Text, fHasRelated)
+            result = command.ExecuteReader(GetSqlSelect(fillRecords) & "WHERE q.[ContactId]=@i_ContactId" & strNum, CommandType.Text, executionSucceeded)
         End Using
 
         Return result
@@ -583,9 +583,9 @@ Public NotInheritable Class TQuotations
 
     Public Shared Function SelectAll(fillRecords As FillRecordParameters) As ExclusiveDataReader
         Dim result As ExclusiveDataReader
-        Dim fHasRelated = False
+        Dim executionSucceeded = False
         Using command = DatabaseHelper.Instance.CreateCommand(False)
-            result = command.ExecuteReader(GetSqlSelect(fillRecords), CommandType.Text, fHasRelated)
+            result = command.ExecuteReader(GetSqlSelect(fillRecords), CommandType.Text, executionSucceeded)
         End Using
 
         Return result

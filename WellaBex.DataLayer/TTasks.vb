@@ -493,7 +493,7 @@ Public NotInheritable Class TTasks
     ''' contactDetails adds the contact's phone, email, mobile and name columns.
     ''' </summary>
     Public Shared Function SelectOne(ByVal taskId As Guid, ByVal contactDetails As Boolean) As ExclusiveDataReader
-        Dim isPartial = False
+        Dim executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter("@i_TaskId", taskId)
             Dim sql As String
@@ -503,7 +503,7 @@ Public NotInheritable Class TTasks
                 sql = GetSqlSelect(TaskSelectMode.None, 0)
             End If
 
-            Return cmd.ExecuteReader(sql & " WHERE (Tasks.TaskId = @i_TaskId)", CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(sql & " WHERE (Tasks.TaskId = @i_TaskId)", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -512,11 +512,11 @@ Public NotInheritable Class TTasks
     ''' by due date.
     ''' </summary>
     Public Shared Function SelectInProcessByContact(ByVal contactId As Guid) As ExclusiveDataReader
-        Dim isPartial = False
+        Dim executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter(SQL_CRIT_CONTACTID, contactId)
 
-            Return cmd.ExecuteReader(GetSqlSelect(TaskSelectMode.None, 0) & " WHERE " & SQL_CRIT_BY_CONTACT() & " AND (Tasks.Status = 'In Process') ORDER BY Tasks.DueDate", CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(GetSqlSelect(TaskSelectMode.None, 0) & " WHERE " & SQL_CRIT_BY_CONTACT() & " AND (Tasks.Status = 'In Process') ORDER BY Tasks.DueDate", CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -526,7 +526,7 @@ Public NotInheritable Class TTasks
     ''' and the two are joined with OR.
     ''' </summary>
     Public Shared Function SelectAllByContacts(ByVal contactIds As IEnumerable(Of Guid), ByVal accountID As Guid?, ByVal doSort As Boolean, selectMode As TaskSelectMode) As ExclusiveDataReader
-        Dim isPartial = False
+        Dim executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim sWhere As String = ""
             DatabaseHelper.AppendWhereIDs(sWhere, "Tasks.ContactID", contactIds)
@@ -552,7 +552,7 @@ Public NotInheritable Class TTasks
                 sWhere &= " ORDER BY Tasks.DueDate"
             End If
 
-            Return cmd.ExecuteReader(GetSqlSelect(selectMode, 0) & " WHERE " & sWhere, CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(GetSqlSelect(selectMode, 0) & " WHERE " & sWhere, CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -575,7 +575,7 @@ Public NotInheritable Class TTasks
     ''' and TLeads.Supported. Source object filters are ANDed onto whichever of the two applies.
     ''' </summary>
     Public Shared Function SelectAllByContact(ByVal contactId As Guid, ByVal leadID As Guid, ByVal sourceObjectID As Guid, ByVal sourceObjectTypeID As Guid, fillRecords As FillRecordParameters) As ExclusiveDataReader
-        Dim isPartial = False
+        Dim executionSucceeded = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim sWhere As String
             If contactId <> Guid.Empty Then
@@ -606,7 +606,7 @@ Public NotInheritable Class TTasks
                 sWhere = SQL_CRIT_BY_CONTACT()
             End If
 
-            Return cmd.ExecuteReader(GetSqlSelectBase(fillRecords) & " WHERE " & sWhere, CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(GetSqlSelectBase(fillRecords) & " WHERE " & sWhere, CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -632,7 +632,7 @@ Public NotInheritable Class TTasks
     ''' linked to several plans appears once per link.
     ''' </summary>
     Public Shared Function SelectAllByActionPlan(ByVal actionPlanIds As IEnumerable(Of Guid), ByVal withActionPlanID As Boolean) As ExclusiveDataReader
-        Dim isPartial As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim sWhere As String = ""
             DatabaseHelper.AppendWhereIDs(sWhere, "ActionPlanTasks.ActionPlanId", actionPlanIds)
@@ -647,7 +647,7 @@ Public NotInheritable Class TTasks
                 selectSql = GetSqlSelect(TaskSelectMode.WithContactDetails, "ActionPlanTasks.ActionPlanId", 0)
             End If
             Return cmd.ExecuteReader(selectSql & " INNER JOIN ActionPlanTasks ON Tasks.TaskId = ActionPlanTasks.TaskId " & sWhere, _
-            CommandType.Text, isPartial)
+            CommandType.Text, executionSucceeded)
         End Using
 
     End Function
@@ -661,11 +661,11 @@ Public NotInheritable Class TTasks
 
     Public Shared Function SelectCompletedByContact(ByVal contactId As Guid) As ExclusiveDataReader
         Dim ret As ExclusiveDataReader
-        Dim isPartial As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             cmd.AddParameter(SQL_CRIT_CONTACTID, contactId)
 
-            ret = cmd.ExecuteReader(SQL_SELECT_BASE & " WHERE " & SQL_CRIT_BY_CONTACT() & " AND (Tasks.Status = 'Completed') ORDER BY Tasks.DueDate", CommandType.Text, isPartial)
+            ret = cmd.ExecuteReader(SQL_SELECT_BASE & " WHERE " & SQL_CRIT_BY_CONTACT() & " AND (Tasks.Status = 'Completed') ORDER BY Tasks.DueDate", CommandType.Text, executionSucceeded)
         End Using
 
         Return ret
@@ -702,7 +702,7 @@ Public NotInheritable Class TTasks
     ''' </summary>
     Public Function SelectMatch() As ExclusiveDataReader
 
-        Dim isPartial As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim sWhere As String = ""
             If Not String.IsNullOrEmpty(Name) Then
@@ -748,7 +748,7 @@ Public NotInheritable Class TTasks
                 Trace.WriteLine(traceMessage.ToString)
             End If
 
-            Return cmd.ExecuteReader(GetSqlSelect(TaskSelectMode.None, 1) & " WHERE " & sWhere, CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(GetSqlSelect(TaskSelectMode.None, 1) & " WHERE " & sWhere, CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -757,7 +757,7 @@ Public NotInheritable Class TTasks
     ''' assignedToIds produced a filter, so an empty assignee list makes the contacts ignored.
     ''' </summary>
     Public Shared Function SelectAll(ByVal selectMode As TaskSelectMode, ByVal contactIds As IEnumerable(Of Guid), ByVal inProcessOnly As Boolean?, ByVal meetingsOnly As Boolean, ByVal assignedToIds As IEnumerable(Of Guid), ByVal dateMin As DateTime?, ByVal dateMax As DateTime?, topRecords As Integer) As ExclusiveDataReader
-        Dim isPartial As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             Dim sWhere As String = ""
             DatabaseHelper.AppendWhereIDs(sWhere, "Tasks.AssignedToId", assignedToIds)
@@ -803,7 +803,7 @@ Public NotInheritable Class TTasks
 
             Dim sql = GetSqlSelect(selectMode, topRecords) & sWhere & sOrderBy
 
-            Return cmd.ExecuteReader(sql, CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(sql, CommandType.Text, executionSucceeded)
         End Using
     End Function
 
@@ -881,7 +881,7 @@ Public NotInheritable Class TTasks
     ''' includeMeetings is False.
     ''' </summary>
     Public Shared Function SelectAll(ByVal ownerIds As Guid(), ByVal filterName As String, ByVal includeMeetings As Boolean, ByVal isCalendar As Boolean?, ByVal dateMin As DateTime?, ByVal dateMax As DateTime?, selectmode As TaskSelectMode, ByVal topRecords As Integer) As ExclusiveDataReader
-        Dim isPartial As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
 
             Dim sWhere As String = ""
@@ -1022,7 +1022,7 @@ Public NotInheritable Class TTasks
             If sWhere <> "" Then
                 sWhere = " WHERE " & sWhere
             End If
-            Return cmd.ExecuteReader(GetSqlSelect(selectmode, topRecords) & sWhere & " ORDER BY Tasks.DueDate", CommandType.Text, isPartial)
+            Return cmd.ExecuteReader(GetSqlSelect(selectmode, topRecords) & sWhere & " ORDER BY Tasks.DueDate", CommandType.Text, executionSucceeded)
         End Using
 
     End Function
