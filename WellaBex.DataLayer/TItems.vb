@@ -153,16 +153,16 @@ Public NotInheritable Class TItems
     Public Shared Function Delete(ByVal itemId As Guid, ByVal args As DeleteArgs) As Boolean
         Dim result As DeleteHelper = DatabaseHelper.Instance.CheckAllowDelete(itemId)
         If Not result.Allowed Then Return False
-        Dim r As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_ItemId", itemId)
-            cmd.ExecuteNonQuery("DELETE FROM [Items] WHERE [ItemId]=@i_ItemId", CommandType.Text, r)
+            cmd.ExecuteNonQuery("DELETE FROM [Items] WHERE [ItemId]=@i_ItemId", CommandType.Text, executionSucceeded)
         End Using
-        If r Then
+        If executionSucceeded Then
             result.Commit(args)
             DataSyncHelper.RegisterDelete(GetType(TItems), itemId)
         End If
-        Return r
+        Return executionSucceeded
     End Function
 
 	''' <summary>
@@ -220,10 +220,10 @@ Public NotInheritable Class TItems
     ''' The command is disposed on return. The caller owns the returned reader and must dispose it.
     ''' </summary>
     Public Shared Function SelectOne(ByVal itemId As Guid) As ExclusiveDataReader
-		Dim r As Boolean = False
+		Dim executionSucceeded As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
 			cmd.AddParameter("@i_ItemId", itemId)
-            Return cmd.ExecuteReader("SELECT * FROM [Items] WHERE [ItemId]=@i_ItemId", CommandType.Text, r)
+            Return cmd.ExecuteReader("SELECT * FROM [Items] WHERE [ItemId]=@i_ItemId", CommandType.Text, executionSucceeded)
         End Using
 	End Function
 
@@ -231,10 +231,10 @@ Public NotInheritable Class TItems
     ''' As with SelectOne, the caller must dispose the returned reader.
     ''' </summary>
     Public Shared Function SelectAllByGroup(ByVal groupId As Guid) As ExclusiveDataReader
-		Dim r As Boolean = False
+		Dim executionSucceeded As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
 			cmd.AddParameter("@i_GroupId", groupId)
-            Return cmd.ExecuteReader("SELECT * FROM [Items] WHERE [GroupId]=@i_GroupId", CommandType.Text, r)
+            Return cmd.ExecuteReader("SELECT * FROM [Items] WHERE [GroupId]=@i_GroupId", CommandType.Text, executionSucceeded)
         End Using
 	End Function
 
@@ -242,10 +242,10 @@ Public NotInheritable Class TItems
     ''' As with SelectOne, the caller must dispose the returned reader.
     ''' </summary>
     Public Shared Function SelectAll() As ExclusiveDataReader
-		Dim r As Boolean = False
+		Dim executionSucceeded As Boolean = False
 		Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(False)
             ' The tab is plain whitespace in the SQL.
-            Return cmd.ExecuteReader("SELECT * FROM" & vbTab & "[Items]", CommandType.Text, r)
+            Return cmd.ExecuteReader("SELECT * FROM" & vbTab & "[Items]", CommandType.Text, executionSucceeded)
         End Using
 	End Function
 

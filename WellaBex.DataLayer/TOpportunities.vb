@@ -237,7 +237,7 @@ Public NotInheritable Class TOpportunities
     ''' ExecuteNonQuery as a delegate on this same instance.
     ''' </summary>
     Public Function Insert(ByVal parentItem As CommonData.IContainsFields) As Boolean
-        Dim o As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddID("@i_Id", _opportunityId)
             cmd.AddParameter("@i_Title", _title)
@@ -289,16 +289,16 @@ Public NotInheritable Class TOpportunities
                 "[LeadSourceId],[AccountId],[ProductId],[SalesStageId],[Description],[LastEditDate],[CreationDate],[NextStep]" & _
                 sNames & ") VALUES (@i_Id,@i_Title,@i_EnteredDate,@i_CloseDate,@i_Amount,@i_ContactId," & _
                 "@i_LeadSourceId,@i_AccountId,@i_ProductId,@i_SalesStageId,@i_Description,@LastEdit,@Creation,@i_NextStep" & _
-                sValues & ")", Function() Update(parentItem), o)
+                sValues & ")", Function() Update(parentItem), executionSucceeded)
         End Using
         ' After a failed insert the id is cleared, so the object no longer carries the key it
         ' tried to use. Sync registration happens only on success.
-        If Not o Then
+        If Not executionSucceeded Then
             _opportunityId = Guid.Empty
         Else
             DataSyncHelper.RegisterInsert(Me, parentItem)
         End If
-        Return o
+        Return executionSucceeded
     End Function
 
 #End Region
@@ -518,7 +518,7 @@ Public NotInheritable Class TOpportunities
 #Region "Update"
 
     Public Function Update(ByVal parentItem As CommonData.IContainsFields) As Boolean
-        Dim o As Boolean = False
+        Dim executionSucceeded As Boolean = False
         Using cmd As CommandHelper = DatabaseHelper.Instance.CreateCommand(True)
             cmd.AddParameter("@i_OpportunityId", _opportunityId)
             cmd.AddParameter("@i_Title", _title)
@@ -556,10 +556,10 @@ Public NotInheritable Class TOpportunities
             cmd.AddTimestamp()
             cmd.ExecuteNonQuery("UPDATE [Opportunities] SET [Title]=@i_Title,[EnteredDate]=@i_EnteredDate,[CloseDate]=@i_CloseDate,[Amount]=@i_Amount," & _
                 "[ContactId]=@i_ContactId,[LeadSourceId]=@i_LeadSourceId,[AccountId]=@i_AccountId,[ProductId]=@i_ProductId,[SalesStageId]=@i_SalesStageId," & _
-                "[Description]=@i_Description,[NextStep]=@i_NextStep,[LastEditDate]=@LastEditDate" & s & " WHERE [OpportunityId]=@i_OpportunityId", CommandType.Text, o)
+                "[Description]=@i_Description,[NextStep]=@i_NextStep,[LastEditDate]=@LastEditDate" & s & " WHERE [OpportunityId]=@i_OpportunityId", CommandType.Text, executionSucceeded)
         End Using
-        If o Then DataSyncHelper.RegisterUpdate(Me, parentItem)
-        Return o
+        If executionSucceeded Then DataSyncHelper.RegisterUpdate(Me, parentItem)
+        Return executionSucceeded
     End Function
 
 #End Region
