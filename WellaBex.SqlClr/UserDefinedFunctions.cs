@@ -1,7 +1,6 @@
 using System;
 using System.Data.SqlTypes;
 using Microsoft.SqlServer.Server;
-using System.Data.SqlTypes;
 using System.Globalization;
 
 /// <summary>
