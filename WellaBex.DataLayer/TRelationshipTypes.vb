@@ -69,8 +69,8 @@ Public Structure TRelationshipTypes
         End If
     End Sub
 
-    ' The built-in link types of users, teams and groups: the tree names no ids for them, so each has a
-    ' fixed id of its own here (the same on every client and the server).
+    ' The built-in link types of users, teams and groups, each with a fixed id (the same on every client
+    ' and the server).
     Public Shared ReadOnly RelType_UserID As Guid = New Guid("8E696FFC-BC86-421B-B0BC-424102DBB993")
     Public Shared ReadOnly RelType_UserTeamID As Guid = New Guid("3A3D21C7-4AA9-4F14-937A-5ECE177920A5")
     Public Shared ReadOnly RelType_UserGroup As Guid = New Guid("8F99AC75-A8CB-4237-8F37-03E7116F87A7")
