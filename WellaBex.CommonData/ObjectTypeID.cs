@@ -316,9 +316,9 @@ namespace WellaBex.CommonData
             return new NameWithId[]
             {
                 new NameWithId("New", Guid.Empty),
-                new NameWithId("Working", (Guid)ObjectTypeID.LeadStatusID_Working),
-                new NameWithId("Closed", (Guid)ObjectTypeID.LeadStatusID_Closed),
-                new NameWithId("Converted", (Guid)ObjectTypeID.LeadStatusID_Converted),
+                new NameWithId("Working", ObjectTypeID.LeadStatusID_Working),
+                new NameWithId("Closed", ObjectTypeID.LeadStatusID_Closed),
+                new NameWithId("Converted", ObjectTypeID.LeadStatusID_Converted),
             };
         }
     }

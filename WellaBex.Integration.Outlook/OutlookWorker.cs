@@ -61,10 +61,10 @@ namespace WellaBex.Integration.Outlook
         /// </summary>
         private const string PROP_FILE_TO_CS_AS = "WellaBexFileAs";
         private const uint MSGFLAG_UNSENT = 0x00000008;
-        private const int PR_MESSAGE_FLAGS = unchecked((int)0x0E070003);
+        private const int PR_MESSAGE_FLAGS = 0x0E070003;
         private const int PR_EMS_AB_KM_SERVER = unchecked((int)0x800F101F);
-        private const int PR_SENDER_NAME_A = unchecked((int)0x0C1A001E);
-        private const int PR_SENDER_EMAIL_ADDRESS_A = unchecked((int)0x0C1F001E);
+        private const int PR_SENDER_NAME_A = 0x0C1A001E;
+        private const int PR_SENDER_EMAIL_ADDRESS_A = 0x0C1F001E;
         private const int PR_RECIPIENT_FLAGS = 0x5FFD0003;
         /// <summary>
         /// The same property as PR_RECIPIENT_FLAGS, in the schema-name form used by
@@ -425,7 +425,7 @@ namespace WellaBex.Integration.Outlook
                                                             using (RegistryKey win32 = link.CreateSubKey("win32"))
                                                             {
                                                                 if (win32 != null)
-                                                                    win32.SetValue("", Path.Combine(Path.GetDirectoryName(strPath), (string)xa.Value));
+                                                                    win32.SetValue("", Path.Combine(Path.GetDirectoryName(strPath), xa.Value));
                                                             }
                                                         }
                                                     }
@@ -462,7 +462,7 @@ namespace WellaBex.Integration.Outlook
                                                         {
                                                             if (ip != null)
                                                             {
-                                                                ip.SetValue("", Path.Combine(Path.GetDirectoryName(strPath), (string)xn.Attributes["name"].Value));
+                                                                ip.SetValue("", Path.Combine(Path.GetDirectoryName(strPath), xn.Attributes["name"].Value));
                                                                 xa = xClass2.Attributes["threadingModel"];
                                                                 if (xa != null)
                                                                 {

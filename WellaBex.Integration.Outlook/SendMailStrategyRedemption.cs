@@ -108,7 +108,7 @@ namespace WellaBex
                         String.IsNullOrEmpty(name) ? emailAddress : name,
                         emailAddress,
                         "SMTP",
-                        type == 0 ? Type.Missing : (Object)type);
+                        type == 0 ? Type.Missing : type);
                     // The recipient is released here and the reference cleared, so finally only
                     // releases it when an exception interrupted this block.
                     if (recipient != null)
@@ -428,7 +428,7 @@ namespace WellaBex
                         String.IsNullOrEmpty(name) ? emailAddress : name,
                         emailAddress,
                         "SMTP",
-                        type == 0 ? Type.Missing : (Object)type);
+                        type == 0 ? Type.Missing : type);
                     if (recipient != null)
                     {
                         if (recipient.Resolved)

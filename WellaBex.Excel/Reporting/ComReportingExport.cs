@@ -788,7 +788,7 @@ namespace WellaBex.Excel.Reporting
                 }
                 set
                 {
-                    Column.ColumnWidth = (int)value / TWIPS_PER_SYMBOL;
+                    Column.ColumnWidth = value / TWIPS_PER_SYMBOL;
                 }
             }
 

@@ -402,7 +402,7 @@ namespace WellaBex.Excel.Reporting
                                     // FieldKeys must not be null here, because it is used without
                                     // a check.
                                     var keyValues =
-                                        Array.ConvertAll(currentLevel.FieldKeys, s=> (object) data[s]);
+                                        Array.ConvertAll(currentLevel.FieldKeys, s=> data[s]);
 
 
                                     IHasExtendedFields entity = dataInfo.GetAssociatedObject(keyValues) as IHasExtendedFields;

@@ -146,7 +146,7 @@ namespace WellaBex.OutlookManager
         /// </summary>
         private class StampedListener : TextWriterTraceListener
         {
-            public StampedListener(System.IO.StreamWriter writer, string name) : base((System.IO.TextWriter)writer, name)
+            public StampedListener(System.IO.StreamWriter writer, string name) : base(writer, name)
             {
             }
 
