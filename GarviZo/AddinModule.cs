@@ -749,16 +749,16 @@ namespace GarviZo
 				// The toggle is cleared first, so it stays unpressed if anything below throws.
 				this.ribbonExplorerToggleSave.Pressed = false;
 				item = ((Outlook.Inspector)inspector).CurrentItem;
-				var item2 = item as Outlook._MailItem;
-				if (item2 != null) {
-					string subj = item2.Subject;
+				var mailItem = item as Outlook._MailItem;
+				if (mailItem != null) {
+					string subj = mailItem.Subject;
 					// A subject starting with a carriage return is a marker. The subject is
 					// cleared, filing on send is switched on, and To followed by the original
 					// subject goes into the save-as property.
 					if (subj != null && subj.StartsWith("\r")) {
 						pressed = true;
-						item2.Subject = "";
-						FileOnSend_Set(item2, true, item2.To + subj);
+						mailItem.Subject = "";
+						FileOnSend_Set(mailItem, true, mailItem.To + subj);
 					}
 				}
 				this.ribbonExplorerToggleSave.Pressed = pressed;
@@ -776,9 +776,9 @@ namespace GarviZo
 			object item = null;
 			try {
 				item = ((Outlook.Inspector)inspector).CurrentItem;
-				var item2 = item as Outlook._MailItem;
-				if (item2 != null) {
-					bool v = FileOnSend_Get(item2);
+				var mailItem = item as Outlook._MailItem;
+				if (mailItem != null) {
+					bool v = FileOnSend_Get(mailItem);
 					// The compose toggle is a single ribbon button shared by every inspector. Each
 					// time an inspector is activated, the toggle is set again from that item's own
 					// property.

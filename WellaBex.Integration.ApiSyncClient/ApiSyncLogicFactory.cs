@@ -100,15 +100,15 @@ namespace WellaBex.Integration.ApiSyncClient
             }
 
             ApiSyncLogic syncLogic = ApiSyncLogic.Create(auditListener, _syncContext, new WellaBex.Integration.Outlook.OutlookSync.SyncParametersBySettings(), null);
-            var temp = new WellaBex.Integration.Outlook.OutlookSync.DataContracts.OutlookSyncContextInfo();
+            var contextInfo = new WellaBex.Integration.Outlook.OutlookSync.DataContracts.OutlookSyncContextInfo();
             // Unlike the log folder, this folder has no fallback: a failure to create it
             // propagates out of Create.
-            string path2 = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "WellaBex", "RoamingDatabases", "OutlookSyncWithWeb");
-            if (!System.IO.Directory.Exists(path2))
-                System.IO.Directory.CreateDirectory(path2);
+            string storageFolder = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), "WellaBex", "RoamingDatabases", "OutlookSyncWithWeb");
+            if (!System.IO.Directory.Exists(storageFolder))
+                System.IO.Directory.CreateDirectory(storageFolder);
             // The local storage folder is handed over through the Url field of the context info.
-            temp.Url = path2;
-            syncLogic.OutlookSyncContextInfo = temp;
+            contextInfo.Url = storageFolder;
+            syncLogic.OutlookSyncContextInfo = contextInfo;
 
             // Callers only see the legacy interface; the wrapper forwards every member to this one
             // sync logic.

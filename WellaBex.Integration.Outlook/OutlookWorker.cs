@@ -1451,31 +1451,31 @@ namespace WellaBex.Integration.Outlook
                     {
                         try
                         {
-                            int hv = 0;
+                            int recipientFlags = 0;
 
-                            var tempRes = comRec as Redemption.ISafeRecipient;
-                            if (tempRes != null)
+                            var safeRecipient = comRec as Redemption.ISafeRecipient;
+                            if (safeRecipient != null)
                             {
-                                hv = (int)tempRes[PR_RECIPIENT_FLAGS];
+                                recipientFlags = (int)safeRecipient[PR_RECIPIENT_FLAGS];
                             }
                             else
                             {
-                                var tempRes2 = comRec as Redemption.IRDORecipient;
-                                if (tempRes2 != null)
+                                var rdoRecipient = comRec as Redemption.IRDORecipient;
+                                if (rdoRecipient != null)
                                 {
-                                    hv = (int)tempRes2[PR_RECIPIENT_FLAGS];
+                                    recipientFlags = (int)rdoRecipient[PR_RECIPIENT_FLAGS];
                                 }
                                 else
                                 {
-                                    var mname = GetProperty(comRec, "PropertyAccessor");
-                                    if (mname != null)
+                                    var propertyAccessor = GetProperty(comRec, "PropertyAccessor");
+                                    if (propertyAccessor != null)
                                     {
-                                        hv = (int)ComHelper.RunMethod(mname, "GetProperty", PR_RECIPIENT_FLAGS_TAG);
-                                        Marshal.ReleaseComObject(mname);
+                                        recipientFlags = (int)ComHelper.RunMethod(propertyAccessor, "GetProperty", PR_RECIPIENT_FLAGS_TAG);
+                                        Marshal.ReleaseComObject(propertyAccessor);
                                     }
                                 }
                             }
-                            ignoreCurrent = ((PrRecipientClass)hv).HasFlag(PrRecipientClass.recipOrganize);
+                            ignoreCurrent = ((PrRecipientClass)recipientFlags).HasFlag(PrRecipientClass.recipOrganize);
                             if (ignoreCurrent)
                             {
                                 Trace.WriteLine(string.Format("Skipping Organizer; email address: {0}", rec.Email));
@@ -2550,9 +2550,9 @@ namespace WellaBex.Integration.Outlook
                     }
 
 
-                    object testitem2 = temp.RestoreItem(ns);
+                    object restoredItem = temp.RestoreItem(ns);
 
-                    if (testitem2 != null)
+                    if (restoredItem != null)
                     {
                         bool hasChanged = true;
                         // Export runs at most twice. ChangedAndSaved clears insertInserted and
@@ -2562,7 +2562,7 @@ namespace WellaBex.Integration.Outlook
                         // counted only in pass 0.
                         for (int i = 0; i < 2 && hasChanged != false; i++)
                         {
-                            switch (OutlookItemBaseProcessor.Export<C, T, TX>(matchingObject, syncContext, strategy, testitem2, mgr, settings, insertInserted, ifPrivate))
+                            switch (OutlookItemBaseProcessor.Export<C, T, TX>(matchingObject, syncContext, strategy, restoredItem, mgr, settings, insertInserted, ifPrivate))
                             {
                                 case ExportResult.NoChange:
                                     hasChanged = false;
@@ -2590,12 +2590,12 @@ namespace WellaBex.Integration.Outlook
                         // back below.
                         if (insertInserted)
                         {
-                            strategy.Save(testitem2);
+                            strategy.Save(restoredItem);
                             cntInArray++;
                             totalUpdated++;
                         }
-                        var retEntryID = (string)GetProperty(testitem2, "EntryID");
-                        var retStoreID = (string)ComHelper.GetProperty(testitem2, "StoreID", true);
+                        var retEntryID = (string)GetProperty(restoredItem, "EntryID");
+                        var retStoreID = (string)ComHelper.GetProperty(restoredItem, "StoreID", true);
                         // The EntryID and StoreID are written back to the directory so later runs
                         // find the item through the stored IDs without scanning the folder.
                         // StoreID is only replaced when the item reports one.

@@ -91,14 +91,14 @@ namespace WellaBex.BusinessLayer.Services.Importing
             // An unknown name creates and saves a new enabled lead source and caches it, so
             // repeated names insert only once.
             var stub = namedObjectFactory.CreateStub(Guid.NewGuid());
-            var item2 = stub.CommonObject;
-            item2.ObjectTypeId = id;
-            item2.Name = leadSourceName;
-            item2.Enabled = true;
+            var leadSource = stub.CommonObject;
+            leadSource.ObjectTypeId = id;
+            leadSource.Name = leadSourceName;
+            leadSource.Enabled = true;
             namedObjectFactory.Insert(stub);
-            dictLeadSources[leadSourceName] = item2.Id;
+            dictLeadSources[leadSourceName] = leadSource.Id;
 
-            return item2.Id;
+            return leadSource.Id;
         }
     }
 }

@@ -355,8 +355,8 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 		{
 			// Contacts also match on any of their coordinates, while leads match only on the main
 			// Email field.
-			string filters1 = string.IsNullOrWhiteSpace(mailAddress) ? null : ApiReader.BuildFilter("Email eq {0} or Coords/any(c: c/Coord eq {0})", mailAddress);
-			string filters2 = string.IsNullOrWhiteSpace(mailAddress) ? null : ApiReader.BuildFilter("Email eq {0}", mailAddress);
+			string contactFilters = string.IsNullOrWhiteSpace(mailAddress) ? null : ApiReader.BuildFilter("Email eq {0} or Coords/any(c: c/Coord eq {0})", mailAddress);
+			string leadFilters = string.IsNullOrWhiteSpace(mailAddress) ? null : ApiReader.BuildFilter("Email eq {0}", mailAddress);
 
 			var sb = new StringBuilder();
 			if (!string.IsNullOrWhiteSpace(useName.FirstName))
@@ -376,26 +376,26 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 				sb.Append(ApiReader.BuildFilter(" and (Email eq null or Email eq '')"));
 			}
 
-			var query1 = filters1 ?? "";
-			var query2 = filters2 ?? "";
+			var contactQuery = contactFilters ?? "";
+			var leadQuery = leadFilters ?? "";
 			if (sb.Length > 0)
 			{
-				if (query1.Length > 0)
+				if (contactQuery.Length > 0)
 				{
 					// Yields, for example, "Email eq 'a' or (FirstName eq 'B' and ...)", wrapping
 					// the name clause so it binds as one alternative.
-					query1 += " or (";
-					query2 += " or (";
+					contactQuery += " or (";
+					leadQuery += " or (";
 					sb.Append(')');
 				}
 				var subFiltersString = sb.ToString();
-				query2 += subFiltersString;
-				query1 += subFiltersString;
+				leadQuery += subFiltersString;
+				contactQuery += subFiltersString;
 			}
 
-			if (!string.IsNullOrWhiteSpace(query1))
+			if (!string.IsNullOrWhiteSpace(contactQuery))
 			{
-				var contacts = contactWorker.Query(query1).ToArray();
+				var contacts = contactWorker.Query(contactQuery).ToArray();
 				if (contacts.Any())
 				{
 					return new WrapContact(contacts.FirstOrDefault(c => string.Equals(c.Email, mailAddress, StringComparison.InvariantCultureIgnoreCase))
@@ -403,9 +403,9 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 				}
 			}
 
-			if (!string.IsNullOrWhiteSpace(query2))
+			if (!string.IsNullOrWhiteSpace(leadQuery))
 			{
-				var leads = leadsWorker.Query(query2).ToArray();
+				var leads = leadsWorker.Query(leadQuery).ToArray();
 				if (leads.Any())
 				{
 					return new WrapLead(

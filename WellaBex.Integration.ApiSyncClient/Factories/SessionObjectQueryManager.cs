@@ -33,10 +33,10 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 		/// </summary>
 		public Guid GetOwnerId(IContactRefObject contactObject)
 		{
-			var contactObject2 = contactObject as IHasOwner;
-			if (contactObject2 != null)
+			var ownedObject = contactObject as IHasOwner;
+			if (ownedObject != null)
 			{
-				return contactObject2.OwnerId;
+				return ownedObject.OwnerId;
 			}
 
 			return Guid.Empty;
