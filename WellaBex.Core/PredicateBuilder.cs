@@ -139,8 +139,7 @@ namespace WellaBex
                          PredicateOperator.StartsWith);
             var end = GetExpression(propertyName, partialSeparator + match,
                                PredicateOperator.EndsWith);
-            var join = Expression.OrElse(Expression.OrElse(expression, contain), Expression.OrElse(start, end));
-            return join;
+            return Expression.OrElse(Expression.OrElse(expression, contain), Expression.OrElse(start, end));
         }
 
         public void FieldContains(string propertyName, string match, bool characterSeparators, params string[] partialSeparators)

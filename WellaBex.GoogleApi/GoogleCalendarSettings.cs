@@ -89,15 +89,13 @@ namespace WellaBex.GoogleApi {
                 return CreateNullableAllDate(evt);
             }
             DateTime d = DateTime.Parse(evt.DateTime, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AssumeLocal);
-            EventCalendarDate result = new EventCalendarDate() { LocalTime = d.ToLocalTime(), IsSet = true, UtcTime = d.ToUniversalTime() };
-            return result;
+            return new EventCalendarDate() { LocalTime = d.ToLocalTime(), IsSet = true, UtcTime = d.ToUniversalTime() };
         }
         private static EventCalendarDate CreateNullableAllDate(Google.Apis.Calendar.v3.Data.EventDateTime evt) {
             if (string.IsNullOrEmpty(evt.Date))
                 return GoogleCalendarWorker.EmptyEventCalendarDate;
             DateTime d = DateTime.Parse(evt.Date, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.AssumeLocal);
-            EventCalendarDate result = new EventCalendarDate() { LocalTime = d.ToLocalTime().Date, IsSet = true, UtcTime = null };
-            return result;
+            return new EventCalendarDate() { LocalTime = d.ToLocalTime().Date, IsSet = true, UtcTime = null };
         }
     }
 

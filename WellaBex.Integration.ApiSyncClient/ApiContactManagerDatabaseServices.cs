@@ -11,8 +11,7 @@ namespace WellaBex.Integration.ApiSyncClient
     {
         private AccountWorker CreateWorker()
         {
-            var worker = new AccountWorker();
-            return worker;
+            return new AccountWorker();
         }
 
         public IAccountRefObject GetAccountRefByName(string name)
@@ -20,8 +19,7 @@ namespace WellaBex.Integration.ApiSyncClient
             var worker = CreateWorker();
             // Takes the first match the name filter returns, or null when none matches, so
             // duplicate names resolve to whichever record the API lists first.
-            var foundAccount = worker.GetByName(name).FirstOrDefault();
-            return foundAccount;
+            return worker.GetByName(name).FirstOrDefault();
         }
 
         public Guid CreateAccountByName(string name)

@@ -445,17 +445,16 @@ namespace WellaBex.Integration.Outlook
                                             var xClass = xn.ChildNodes[j];
                                             if (xClass.Name == "comClass")
                                             {
-                                                var xClass2 = xClass;
                                                 //HKCR/CLSID/{clsid}/InProcServer32 
-                                                value = xClass2.Attributes["clsid"].Value;
+                                                value = xClass.Attributes["clsid"].Value;
                                                 using (reg = Registry.CurrentUser.CreateSubKey("Software\\Classes\\CLSID\\" + value.ToUpper()))
                                                 {
                                                     if (reg != null)
                                                     {
-                                                        xa = xClass2.Attributes["description"];
+                                                        xa = xClass.Attributes["description"];
                                                         if (xa != null)
                                                         {
-                                                            value = xClass2.Attributes["description"].Value;
+                                                            value = xClass.Attributes["description"].Value;
                                                             reg.SetValue("", value);
                                                         }
                                                         using (RegistryKey ip = reg.CreateSubKey("InprocServer32"))
@@ -463,10 +462,10 @@ namespace WellaBex.Integration.Outlook
                                                             if (ip != null)
                                                             {
                                                                 ip.SetValue("", Path.Combine(Path.GetDirectoryName(strPath), xn.Attributes["name"].Value));
-                                                                xa = xClass2.Attributes["threadingModel"];
+                                                                xa = xClass.Attributes["threadingModel"];
                                                                 if (xa != null)
                                                                 {
-                                                                    value = xClass2.Attributes["threadingModel"].Value;
+                                                                    value = xClass.Attributes["threadingModel"].Value;
                                                                     ip.SetValue("ThreadingModel", value);
                                                                 }
                                                             }
@@ -475,7 +474,7 @@ namespace WellaBex.Integration.Outlook
                                                         {
                                                             if (pr != null)
                                                             {
-                                                                value = xClass2.Attributes["progid"].Value;
+                                                                value = xClass.Attributes["progid"].Value;
                                                                 pr.SetValue("", value);
                                                             }
                                                         }
@@ -486,7 +485,7 @@ namespace WellaBex.Integration.Outlook
                                                         {
                                                             if (bd != null)
                                                             {
-                                                                value = xClass2.Attributes["tlbid"].Value;
+                                                                value = xClass.Attributes["tlbid"].Value;
                                                                 bd.SetValue("", value.ToUpper());
                                                             }
                                                         }
@@ -706,8 +705,7 @@ namespace WellaBex.Integration.Outlook
                 var strType = Marshal.GetTypeFromProgID("Outlook.Application");
                 if (strType == null) throw new InvalidOperationException("Outlook application not found");
             }
-            var result = AvailableFunctionality.Outlook | AvailableFunctionality.PartialGetItems;
-            return result;
+            return AvailableFunctionality.Outlook | AvailableFunctionality.PartialGetItems;
         }
 
         /// <summary>

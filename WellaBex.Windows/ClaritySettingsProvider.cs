@@ -282,8 +282,7 @@ namespace WellaBex.Windows
         private XmlElement GetRootNode()
         {
 			var doc = this.cachedFile.Xml;
-			var root = GetRootNode(doc);
-			return root;
+			return GetRootNode(doc);
         }
 
         private static bool SetValueOnNode(XmlElement rootNode, string propName, string propSerValue)

@@ -377,8 +377,7 @@ namespace WellaBex.BusinessLayer.Services
                 default: throw new NotSupportedException();
             }
             // Along with delete or edit, one should have access to the module too:
-            bool result = HasAccessToModule(moduleId, false, ObjectPermissions.ResolvePermissionLevels(checkLevel));
-            return result;
+            return HasAccessToModule(moduleId, false, ObjectPermissions.ResolvePermissionLevels(checkLevel));
         }
 
         public bool IsOwnerByOwner(Guid ownerId, bool checkOthers)

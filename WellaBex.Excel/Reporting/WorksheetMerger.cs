@@ -548,8 +548,7 @@ namespace WellaBex.Excel.Reporting
                                         if (getFieldValues == null)
                                             getFieldValues = new Func<string, object>(s =>
                                             {
-                                                object tmp = FunctionParser.EvaluateChain(item, s);
-                                                return tmp;
+                                                return FunctionParser.EvaluateChain(item, s);
                                             });
 
                                         Func<string, object> getFieldValue = getFieldValues;

@@ -170,8 +170,7 @@ namespace WellaBex.Integration.Outlook
             var pp = EnsureProperties();
             // A folder with no recorded flag is assumed to allow custom fields until an add says
             // otherwise.
-            var res = pp.CanHaveUserDefinedFields.GetValueOrDefault(true);
-            return res;
+            return pp.CanHaveUserDefinedFields.GetValueOrDefault(true);
         }
         void AfterOperation(bool bb)
         {
