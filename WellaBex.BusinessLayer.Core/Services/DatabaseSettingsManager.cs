@@ -29,7 +29,7 @@ namespace WellaBex.BusinessLayer.Services
         {
             // A blank value, or one that is not plain digits, reads as Disabled. NumberStyles.None
             // also rejects signs and whitespace.
-            string value = _optionsFactory.GetValue(101);
+            string value = _optionsFactory.GetValue((int)UserDefinedFieldId.RequireExplicitSharedPermissions);
             int intval;
             if (!string.IsNullOrEmpty(value) && int.TryParse(value, NumberStyles.None, CultureInfo.InvariantCulture, out intval))
             {
