@@ -287,14 +287,14 @@ namespace WellaBex.GoogleApi
 			} else {
 				request = service.Events.Insert(evt, CalendarId);
 			}
-			Event evt2;
+			Event savedEvent;
 			try {
 				try {
-					evt2 = request.Execute();
+					savedEvent = request.Execute();
 				} catch (System.InvalidOperationException) {
 					if (!string.IsNullOrEmpty(evtId)) {
 						request = service.Events.Insert(evt, CalendarId);
-						evt2 = request.Execute();
+						savedEvent = request.Execute();
 					} else {
 						throw;
 					}
@@ -304,7 +304,7 @@ namespace WellaBex.GoogleApi
 			    Trace.TraceError("Error updating Google data: " + ToJson(evt));
 			    throw;
 		    }
-		    return new GoogleCalendarItemWrapper(evt2);
+		    return new GoogleCalendarItemWrapper(savedEvent);
 		}
 	}
 }

@@ -71,7 +71,7 @@ Public Class frmOutlookFileMessageConfirm
     ''' search skips such entries.
     ''' </summary>
     Private Shared Function GetText(contact As IActivityContainer) As String
-        Dim ccStr As String
+        Dim companyStr As String
         Dim emailStr As String
         Dim sb As New System.Text.StringBuilder()
         Dim nameStr = contact.Name
@@ -82,10 +82,10 @@ Public Class frmOutlookFileMessageConfirm
             sb.Append(emailStr)
             emailStr = Nothing
         End If
-        ccStr = contact.CompanyName
-        If Not String.IsNullOrEmpty(ccStr) Then
+        companyStr = contact.CompanyName
+        If Not String.IsNullOrEmpty(companyStr) Then
             sb.Append(", ")
-            sb.Append(ccStr)
+            sb.Append(companyStr)
         End If
         If Not String.IsNullOrEmpty(emailStr) Then
             sb.Append(" (")

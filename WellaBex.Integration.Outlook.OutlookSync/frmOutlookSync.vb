@@ -638,14 +638,14 @@ Public Class frmOutlookSync
     ''' are still passed to the sync.
     ''' </summary>
     Private Sub chkMirrorMeetingsFromOutlook_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkMirrorMeetingsFromOutlook.CheckedChanged
-        Dim chk As Boolean = Not chkMirrorMeetingsFromOutlook.Checked
-        chkExportNewMeetingsToOutlook.Visible = chk
-        chkFromOutlookDeleteMeetings.Visible = chk
-        chkFromOutlookUpdateMeetings.Visible = chk
-        chkImportNewMeetingsFromOutlook.Visible = chk
-        chkToOutlookDeleteMeetings.Visible = chk
-        chkToOutlookUpdateMeetings.Visible = chk
-        chkExportNewMeetingsToOutlook.Visible = chk
+        Dim showMeetingOptions As Boolean = Not chkMirrorMeetingsFromOutlook.Checked
+        chkExportNewMeetingsToOutlook.Visible = showMeetingOptions
+        chkFromOutlookDeleteMeetings.Visible = showMeetingOptions
+        chkFromOutlookUpdateMeetings.Visible = showMeetingOptions
+        chkImportNewMeetingsFromOutlook.Visible = showMeetingOptions
+        chkToOutlookDeleteMeetings.Visible = showMeetingOptions
+        chkToOutlookUpdateMeetings.Visible = showMeetingOptions
+        chkExportNewMeetingsToOutlook.Visible = showMeetingOptions
     End Sub
 
 #Region "Expandable view"

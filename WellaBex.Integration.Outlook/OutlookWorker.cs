@@ -702,8 +702,8 @@ namespace WellaBex.Integration.Outlook
             {
                 // The registration is probed only when no application object is held. The flags
                 // returned are fixed.
-                var strType = Marshal.GetTypeFromProgID("Outlook.Application");
-                if (strType == null) throw new InvalidOperationException("Outlook application not found");
+                var outlookType = Marshal.GetTypeFromProgID("Outlook.Application");
+                if (outlookType == null) throw new InvalidOperationException("Outlook application not found");
             }
             return AvailableFunctionality.Outlook | AvailableFunctionality.PartialGetItems;
         }
@@ -717,8 +717,8 @@ namespace WellaBex.Integration.Outlook
             LogService.LogInformation("IsRunning call received");
             try
             {
-                var strType = Marshal.GetTypeFromProgID("Outlook.Application");
-                if (strType == null) throw new InvalidOperationException("Outlook application not found");
+                var outlookType = Marshal.GetTypeFromProgID("Outlook.Application");
+                if (outlookType == null) throw new InvalidOperationException("Outlook application not found");
                 OpenConnection();
                 return true;
             }
@@ -1715,11 +1715,11 @@ namespace WellaBex.Integration.Outlook
                 if (outlookApp == null)
                 {
                     LogService.Log("Getting type of Outlook.Application");
-                    Type strType = null;
+                    Type outlookType = null;
                     foreach (var n in associatedNames)
                     {
-                        strType = Marshal.GetTypeFromProgID(n);
-                        if (strType != null)
+                        outlookType = Marshal.GetTypeFromProgID(n);
+                        if (outlookType != null)
                         {
                             break;
                         }
@@ -1727,7 +1727,7 @@ namespace WellaBex.Integration.Outlook
                     // Throws when none of the ProgIDs is registered. A registered but uncreatable
                     // Outlook gives an InvalidOperationException with the COM error as inner
                     // exception.
-                    if (strType == null) throw new InvalidOperationException("Outlook application not found");
+                    if (outlookType == null) throw new InvalidOperationException("Outlook application not found");
                     try
                     {
                         LogService.Log("Getting active object of Outlook.Application");
@@ -1738,7 +1738,7 @@ namespace WellaBex.Integration.Outlook
                         try
                         {
                             LogService.Log("Creating instance of Outlook application");
-                            outlookApp = Activator.CreateInstance(strType);
+                            outlookApp = Activator.CreateInstance(outlookType);
                         }
                         catch (Exception ex)
                         {

@@ -456,11 +456,11 @@ namespace WellaBex.BusinessLayer.Services.Importing
                             throw new UnauthorizedAccessException("No access to create new objects of type Contact");
                         }
 
-                        IObjectWrapper<CContact> w0 = contactFactory.CreateStub(Guid.NewGuid());
-                        dataConversionManager.SetContactAccount(w0, AccountId, ContactUpdatedFlags.Duplicate, null);
-                        result = w0.CommonObject;
+                        IObjectWrapper<CContact> contactStub = contactFactory.CreateStub(Guid.NewGuid());
+                        dataConversionManager.SetContactAccount(contactStub, AccountId, ContactUpdatedFlags.Duplicate, null);
+                        result = contactStub.CommonObject;
                         result.CommonName = currentPartnerName;
-                        contactFactory.Insert(w0);
+                        contactFactory.Insert(contactStub);
                     }
 
                     if (!contactIDs.ContainsKey(AccountId))
