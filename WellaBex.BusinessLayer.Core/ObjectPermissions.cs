@@ -552,9 +552,7 @@ namespace WellaBex.BusinessLayer
         /// </summary>
         public static AccessPermissionLevels OwnershipModeToAccessPermissionLevel(DM.OwnershipMode mode)
         {
-            var om = mode;
-
-            switch (om)
+            switch (mode)
             {
                 case DM.OwnershipMode.Shared:
                     return AccessPermissionLevels.Delete;

@@ -45,8 +45,7 @@ namespace WellaBex.Integration.Outlook
 				{
 					foreach (var eachEmail in Email.Split(new char[] { ',', ';' }))
 					{
-						var email = eachEmail;
-						var trimmed = email.Trim();
+						var trimmed = eachEmail.Trim();
 
 						if (!string.IsNullOrEmpty(trimmed))
 						{
