@@ -80,9 +80,7 @@ namespace WellaBex.Integration.Outlook
 			// MeetingRequest.
 			get
 			{
-				var x = item.RequestType;
-
-				if (x == RequestType.Task)
+				if (item.RequestType == RequestType.Task)
 				{
 					return MailClass.TaskRequest;
 				}
