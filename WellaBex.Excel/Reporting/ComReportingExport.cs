@@ -550,11 +550,11 @@ namespace WellaBex.Excel.Reporting
             {
                 get {
                     var cols = this.Range.Columns;
-                    var ret = cols.Count;
+                    var columnCount = cols.Count;
                     Marshal.ReleaseComObject(cols);
                     // Absolute one-based last column. A region starting at column 3 and four
                     // columns wide gives 3 + 4 - 1 = 6.
-                    return this.Range.Column + ret - 1;
+                    return this.Range.Column + columnCount - 1;
                 }
             }
 
