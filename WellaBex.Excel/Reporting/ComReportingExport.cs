@@ -358,10 +358,10 @@ namespace WellaBex.Excel.Reporting
             var original = (Excel._Worksheet)wses[1];
             var ws = (Excel._Worksheet)wses[1];
             Marshal.ReleaseComObject(wses);
-            using (var original2 = new WorksheetAccessor(original))
-            using (var shift = new WorksheetAccessor(ws))
+            using (var sourceAccessor = new WorksheetAccessor(original))
+            using (var targetAccessor = new WorksheetAccessor(ws))
             {
-                var wm = new WorksheetMerger(original2, shift, data);
+                var wm = new WorksheetMerger(sourceAccessor, targetAccessor, data);
                 // A CopyCellFormat of "always" maps to true and "never" to false. Any other value,
                 // including null, passes null.
                 wm.Merge(topLevel, false, copyRowFormat, topLevel.CopyCellFormat == "always" ? (bool?)true : (topLevel.CopyCellFormat == "never" ? (bool?)false : null));

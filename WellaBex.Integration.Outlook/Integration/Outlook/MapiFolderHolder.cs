@@ -69,10 +69,10 @@ namespace WellaBex.Integration.Outlook
 
             // The cached per-folder flag is passed by ref so the add call can change it when the
             // folder refuses custom fields, and AfterOperation then stores the outcome.
-            bool ops = BeforeOperation();
+            bool canHaveUserDefinedFields = BeforeOperation();
             bool isNew;
-            var mp = ComHelper.AddUserPropertyEx(ups, propName, ref ops, out isNew);
-            AfterOperation(ops);
+            var mp = ComHelper.AddUserPropertyEx(ups, propName, ref canHaveUserDefinedFields, out isNew);
+            AfterOperation(canHaveUserDefinedFields);
             if (mp != null) {
                 // A new property, or one with tracking off, is always written; an existing tracked
                 // one counts as new only when its value actually changed.
@@ -172,7 +172,7 @@ namespace WellaBex.Integration.Outlook
             // otherwise.
             return pp.CanHaveUserDefinedFields.GetValueOrDefault(true);
         }
-        void AfterOperation(bool bb)
+        void AfterOperation(bool canHaveUserDefinedFields)
         {
             // check that the property is cached; save the value if it has changed
 
@@ -180,8 +180,8 @@ namespace WellaBex.Integration.Outlook
 
             // Saves when the flag was never recorded or has changed; otherwise the disk is left
             // alone.
-            if (pp.CanHaveUserDefinedFields == null || bb != pp.CanHaveUserDefinedFields.Value) {
-                pp.CanHaveUserDefinedFields = bb;
+            if (pp.CanHaveUserDefinedFields == null || canHaveUserDefinedFields != pp.CanHaveUserDefinedFields.Value) {
+                pp.CanHaveUserDefinedFields = canHaveUserDefinedFields;
                 UpdateMapiFolderProperties(pp);
             }
         }
@@ -193,9 +193,9 @@ namespace WellaBex.Integration.Outlook
         /// <param name="propName">the name of the field</param>
         public object AddUserProperty(object ups, string propName)
         {
-            var bb = BeforeOperation();
-            var res = ComHelper.AddUserProperty2(ups, propName, ref bb);
-            AfterOperation(bb);
+            var canHaveUserDefinedFields = BeforeOperation();
+            var res = ComHelper.AddUserProperty2(ups, propName, ref canHaveUserDefinedFields);
+            AfterOperation(canHaveUserDefinedFields);
             return res;
         }
         /// <summary>
@@ -206,9 +206,9 @@ namespace WellaBex.Integration.Outlook
         /// <param name="propValue">the value of the field</param>
         public void AddUserProperty(object ups, string propName, string propValue)
         {
-            var bb = BeforeOperation();
-            ComHelper.AddUserProperty(ups, propName, propValue, ref bb);
-            AfterOperation(bb);
+            var canHaveUserDefinedFields = BeforeOperation();
+            ComHelper.AddUserProperty(ups, propName, propValue, ref canHaveUserDefinedFields);
+            AfterOperation(canHaveUserDefinedFields);
         }
 
         #region MapiFolderProperties
