@@ -121,26 +121,26 @@ namespace WellaBex.Integration.ApiSyncClient.Factories
 				newContact.Email = contact.Email;
 				if (accountInfo.HasValue)
 				{
-					var accIdNName = accountInfo.Value;
-					if (accIdNName.Id == Guid.Empty && !String.IsNullOrEmpty(accIdNName.Name))
+					var accountIdAndName = accountInfo.Value;
+					if (accountIdAndName.Id == Guid.Empty && !String.IsNullOrEmpty(accountIdAndName.Name))
 					{
-						var account_learned = accountWorker.Query(ApiReader.BuildFilter("Name eq {0}", accIdNName.Name.Trim())).FirstOrDefault();
-						if (account_learned != null)
+						var foundAccount = accountWorker.Query(ApiReader.BuildFilter("Name eq {0}", accountIdAndName.Name.Trim())).FirstOrDefault();
+						if (foundAccount != null)
 						{
-							accIdNName.Id = account_learned.AccountId;
+							accountIdAndName.Id = foundAccount.AccountId;
 						}
 
-						if (accIdNName.Id == Guid.Empty)
+						if (accountIdAndName.Id == Guid.Empty)
 						{
-							var saccount = accountWorker.CreateStub(Guid.NewGuid());
-							saccount.Name = accIdNName.Name;
+							var newAccount = accountWorker.CreateStub(Guid.NewGuid());
+							newAccount.Name = accountIdAndName.Name;
 							accountWorker.SaveChanges();
-							accIdNName.Id = saccount.AccountId;
+							accountIdAndName.Id = newAccount.AccountId;
 						}
 					}
-					if (accIdNName.Id != Guid.Empty)
+					if (accountIdAndName.Id != Guid.Empty)
 					{
-						newContact.AccountId = accIdNName.Id;
+						newContact.AccountId = accountIdAndName.Id;
 					}
 				}
 
