@@ -179,17 +179,17 @@ Public Class AccountsDevXGridView
             query = query.[And](Of AccountsView)(Function(x) x.DbProducts.Any(Function(t) Me.AsLargeList(acp.Products).Contains(t.AccountProductId)))
         End If
         If Not acp.ListObject Is Nothing Then
-            Dim l1 As Guid() = WellaBex.BusinessLayer.BizUtils.ToNonNullArray(acp.ListObject.IdList)
-            Dim l2 As Guid() = WellaBex.BusinessLayer.BizUtils.ToNonNullArray(acp.ListObject.LeadList)
-            If l1.Any OrElse l2.Any Then
-                If l1.Any AndAlso l2.Any Then
+            Dim accountIds As Guid() = WellaBex.BusinessLayer.BizUtils.ToNonNullArray(acp.ListObject.IdList)
+            Dim leadIds As Guid() = WellaBex.BusinessLayer.BizUtils.ToNonNullArray(acp.ListObject.LeadList)
+            If accountIds.Any OrElse leadIds.Any Then
+                If accountIds.Any AndAlso leadIds.Any Then
                     ' When both lists are given, an account matches by its own id or by its lead
                     ' id. A missing LeadID never matches the lead list.
-                    query = query.[And](Of AccountsView)(Function(x) Me.AsLargeList(l1).Contains(x.AccountId) OrElse x.LeadID.HasValue AndAlso Me.AsLargeList(l2).Contains(x.LeadID.Value))
-                ElseIf l1.Any Then
-                    query = query.[And](Of AccountsView)(Function(x) Me.AsLargeList(l1).Contains(x.AccountId))
-                ElseIf l2.Any Then
-                    query = query.[And](Of AccountsView)(Function(x) x.LeadID.HasValue AndAlso Me.AsLargeList(l2).Contains(x.LeadID.Value))
+                    query = query.[And](Of AccountsView)(Function(x) Me.AsLargeList(accountIds).Contains(x.AccountId) OrElse x.LeadID.HasValue AndAlso Me.AsLargeList(leadIds).Contains(x.LeadID.Value))
+                ElseIf accountIds.Any Then
+                    query = query.[And](Of AccountsView)(Function(x) Me.AsLargeList(accountIds).Contains(x.AccountId))
+                ElseIf leadIds.Any Then
+                    query = query.[And](Of AccountsView)(Function(x) x.LeadID.HasValue AndAlso Me.AsLargeList(leadIds).Contains(x.LeadID.Value))
                 End If
             End If
         End If
