@@ -607,14 +607,13 @@ Partial Public NotInheritable Class Campaign
   End Sub
 
   Protected Overrides Sub CopyFieldsFrom(ByVal source As Campaign, ByVal mode As DuplicateObjectMode)
-    Dim value As Campaign = source
     Dim id As Guid = Me.Id
-    _innerObj = value._innerObj.Clone()
+    _innerObj = source._innerObj.Clone()
     If mode = DuplicateObjectMode.ExactCopy Then
       ' preserve Id
       If id <> Guid.Empty Then _innerObj.CampaignID = id
-      _lastEditDate = value._lastEditDate
-      _creationDate = value._creationDate
+      _lastEditDate = source._lastEditDate
+      _creationDate = source._creationDate
     Else
       ' replace id and name with unique values
       _innerObj.CampaignID = Guid.NewGuid()
@@ -628,7 +627,7 @@ Partial Public NotInheritable Class Campaign
       End If
     End If
     ' copy extended fields
-    FetchExtendedFields(value)
+    FetchExtendedFields(source)
   End Sub
 
   Public ReadOnly Property LastEditDate() As DateTime

@@ -510,15 +510,14 @@ Public NotInheritable Class CaseGeneral
     End Sub
 
     Protected Overloads Overrides Sub CopyFieldsFrom(ByVal source As CaseGeneral, ByVal mode As DuplicateObjectMode)
-        Dim src As CaseGeneral = source
         Dim currentId As Guid = Id
-        _innerObj = src._innerObj.Clone()
+        _innerObj = source._innerObj.Clone()
         ' ExactCopy keeps this object's own id when it has one. Otherwise the source's id stays
         ' from the clone. The dates are copied as well.
         If mode = DuplicateObjectMode.ExactCopy Then
             If currentId <> Guid.Empty Then _innerObj.CaseID = currentId
-            _lastEditDate = src._lastEditDate
-            _creationDate = src._creationDate
+            _lastEditDate = source._lastEditDate
+            _creationDate = source._creationDate
         Else
             _innerObj.CaseID = Guid.NewGuid
             If mode = DuplicateObjectMode.DifferentInternalIdAndName Then
@@ -529,10 +528,10 @@ Public NotInheritable Class CaseGeneral
         End If
         ' The cached lookups match the cloned ids, so the names resolve without another cache
         ' lookup.
-        _category = src._category
-        _status = src._status
-        _assignedUserInfo = src._assignedUserInfo
-        FetchExtendedFields(src)
+        _category = source._category
+        _status = source._status
+        _assignedUserInfo = source._assignedUserInfo
+        FetchExtendedFields(source)
 
 
     End Sub

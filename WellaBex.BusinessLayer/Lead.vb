@@ -642,9 +642,8 @@ Public NotInheritable Class Lead
     ''' The inner record is replaced by a clone of the source's.
     ''' </summary>
     Protected Overloads Overrides Sub CopyFieldsFrom(ByVal source As Lead, ByVal mode As DuplicateObjectMode)
-        Dim duplicate As Lead = source
         Dim id As Guid = Me.Id
-        Me._innerObj = duplicate._innerObj.Clone()
+        Me._innerObj = source._innerObj.Clone()
         If mode = DuplicateObjectMode.ExactCopy Then
             ' After the clone, Me.Id reads the source's LeadID, so ExactCopy keeps the
             ' source's id and both dates.
@@ -652,8 +651,8 @@ Public NotInheritable Class Lead
             If newId <> Guid.Empty Then
                 Me._innerObj.LeadID = newId
             End If
-            Me._lastEditDate = duplicate._lastEditDate
-            Me._creationDate = duplicate._creationDate
+            Me._lastEditDate = source._lastEditDate
+            Me._creationDate = source._creationDate
         Else
             ' Other modes put back this object's own id that was saved before the clone.
             Me._innerObj.LeadID = id
@@ -672,12 +671,12 @@ Public NotInheritable Class Lead
 
         ' Cached lookups are shared so display names need no new lookup. Each cache is
         ' refreshed when its id no longer matches.
-        Me._contact = duplicate._contact
-        Me._employeeUserInfo = duplicate._employeeUserInfo
-        Me._leadStage = duplicate._leadStage
-        Me._leadQuality = duplicate._leadQuality
+        Me._contact = source._contact
+        Me._employeeUserInfo = source._employeeUserInfo
+        Me._leadStage = source._leadStage
+        Me._leadQuality = source._leadQuality
 
-        FetchExtendedFields(duplicate)
+        FetchExtendedFields(source)
 
     End Sub
 

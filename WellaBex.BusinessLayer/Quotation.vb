@@ -1589,58 +1589,57 @@ Partial Public NotInheritable Class Quotation
   ''' a unique copy name.
   ''' </summary>
   Protected Overrides Sub CopyFieldsFrom(ByVal source As Quotation, ByVal mode As DuplicateObjectMode)
-    Dim sourceOgg As Quotation = source
-    _accountName = sourceOgg._accountName
-    _contact = sourceOgg._contact
-    _contactFullName = sourceOgg._contactFullName
-    _quoteNumber = sourceOgg._quoteNumber
-    _description = sourceOgg._description
-    _status = sourceOgg._status
-    _quoteDate = sourceOgg._quoteDate
-    _expDate = sourceOgg._expDate
-    _sh = sourceOgg._sh
-    _rate = sourceOgg._rate
-    _termId = sourceOgg._termId
-    _accountId = sourceOgg._accountId
-    _contactId = sourceOgg._contactId
-    _btAddress1 = sourceOgg._btAddress1
-    _btAddress2 = sourceOgg._btAddress2
-    _btCity = sourceOgg._btCity
-    _btState = sourceOgg._btState
-    _btZip = sourceOgg._btZip
-    _stAddress1 = sourceOgg._stAddress1
-    _stAddress2 = sourceOgg._stAddress2
-    _stCity = sourceOgg._stCity
-    _stState = sourceOgg._stState
-    _stZip = sourceOgg._stZip
-    _note = sourceOgg._note
+    _accountName = source._accountName
+    _contact = source._contact
+    _contactFullName = source._contactFullName
+    _quoteNumber = source._quoteNumber
+    _description = source._description
+    _status = source._status
+    _quoteDate = source._quoteDate
+    _expDate = source._expDate
+    _sh = source._sh
+    _rate = source._rate
+    _termId = source._termId
+    _accountId = source._accountId
+    _contactId = source._contactId
+    _btAddress1 = source._btAddress1
+    _btAddress2 = source._btAddress2
+    _btCity = source._btCity
+    _btState = source._btState
+    _btZip = source._btZip
+    _stAddress1 = source._stAddress1
+    _stAddress2 = source._stAddress2
+    _stCity = source._stCity
+    _stState = source._stState
+    _stZip = source._stZip
+    _note = source._note
     'The doc is not yet saved. SaveObject will use this information to insert the coord record; Otherwise, will use the UPDATE statement
-    _coord = sourceOgg._coord
+    _coord = source._coord
     _coord.DocumentID = Guid.Empty
-    _btCountry = sourceOgg._btCountry
-    _stCountry = sourceOgg._stCountry
-    _btCountryName = sourceOgg._btCountryName
-    _stCountryName = sourceOgg._stCountryName
-    _hasShippingAddress = sourceOgg._hasShippingAddress
-    _ownerID = sourceOgg._ownerID
-    _formID = sourceOgg._formID
-    _leadID = sourceOgg._leadID
-    _leadSourceID = sourceOgg._leadSourceID
-    _subTotal = sourceOgg._subTotal
-    _tax = sourceOgg._tax
-    _cost = sourceOgg._cost
+    _btCountry = source._btCountry
+    _stCountry = source._stCountry
+    _btCountryName = source._btCountryName
+    _stCountryName = source._stCountryName
+    _hasShippingAddress = source._hasShippingAddress
+    _ownerID = source._ownerID
+    _formID = source._formID
+    _leadID = source._leadID
+    _leadSourceID = source._leadSourceID
+    _subTotal = source._subTotal
+    _tax = source._tax
+    _cost = source._cost
 
-    _campaignId = sourceOgg._campaignId
+    _campaignId = source._campaignId
 
     Select Case mode
       Case DuplicateObjectMode.ExactCopy
-        _quotationId = sourceOgg._quotationId
-        _creationDate = sourceOgg._creationDate
-        _lastEdit = sourceOgg._lastEdit
+        _quotationId = source._quotationId
+        _creationDate = source._creationDate
+        _lastEdit = source._lastEdit
       Case DuplicateObjectMode.DifferentInternalIdAndName
         Me._quoteNumber = FindUniqueCopyName(Me._quoteNumber)
     End Select
-    FetchExtendedFields(sourceOgg)
+    FetchExtendedFields(source)
   End Sub
 
   ''' <summary>
