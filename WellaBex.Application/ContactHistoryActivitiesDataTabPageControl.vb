@@ -63,7 +63,7 @@ Public Class ContactHistoryActivitiesDataTabPageControl
                             frm.Text = "Edit Activity"
                             frm.Task = tsk
                             ' The contact field is required only when the container is a contact.
-                            If prvContact IsNot Nothing AndAlso CType(DirectCast(prvContact, IObjectMoniker).ObjectTypeId, Guid) = ObjectTypeID.ContactID Then
+                            If prvContact IsNot Nothing AndAlso CType(prvContact.ObjectTypeId, Guid) = ObjectTypeID.ContactID Then
                                 frm.SetContactRequired(True)
                             End If
                             Dim result As DialogResult = frm.ShowDialog(Me.ParentForm)
@@ -130,7 +130,7 @@ Public Class ContactHistoryActivitiesDataTabPageControl
                         frm.cmbContacts.ShowLabelOnly()
                     End If
                 End If
-                T.SetSource(DirectCast(prvContact, IObjectMoniker))
+                T.SetSource(prvContact)
             End If
             frm.Task = T
             Dim result As DialogResult = frm.ShowDialog(Me.ParentForm)
@@ -147,14 +147,14 @@ Public Class ContactHistoryActivitiesDataTabPageControl
 
                 'update the contact
                 If TypeOf (prvContact) Is IContactObject Then
-                    Dim contact = GlobalCache.Instance.FetchActiveContact(DirectCast(prvContact, IHasId).Id, False)
+                    Dim contact = GlobalCache.Instance.FetchActiveContact(prvContact.Id, False)
                     If contact IsNot Nothing Then
                         contact.RefreshSubObject(T)
                     End If
                 End If
                 'update the lead
                 If TypeOf (prvContact) Is ILead Then
-                    Dim Lead = GlobalCache.Instance.FetchActiveLead(DirectCast(prvContact, IHasId).Id, False)
+                    Dim Lead = GlobalCache.Instance.FetchActiveLead(prvContact.Id, False)
                     If Lead IsNot Nothing Then
                         Lead.RefreshSubObject(T)
                     End If

@@ -74,7 +74,7 @@ Partial Public Class ContactsDevXGridView
                 dataBeforeUserChange.ContactTypes2.Assign(cp.ContactProductId)
             Next
 
-            oldOutlookSync = DirectCast(currentContact, ClarityObjectCsla(Of Contact)).LoadTrackingObject().OutlookSync
+            oldOutlookSync = currentContact.LoadTrackingObject().OutlookSync
             oldIsPrimaryContact = currentContact.IsPrimaryContact
             oldOptOutFromMassMail = currentContact.OptOutFromMassMail
 
@@ -287,7 +287,7 @@ Partial Public Class ContactsDevXGridView
                                 ' Multi-select fields keep the items common to both values.
                                 ' Example: "A,B,C" and "B,C,D" give "B,C". Any other field type is
                                 ' blanked when the values differ.
-                                Select Case DirectCast(member.DetailDatas(j), ContactDetailData).FieldType
+                                Select Case member.DetailDatas(j).FieldType
                                     Case "DropDownMultiSelect"
                                         delimiter = Environment.NewLine
                                     Case "HierarchicalMultiSelect"

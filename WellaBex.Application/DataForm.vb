@@ -851,8 +851,8 @@ Partial Public Class DataForm
                                     DirectCast(pv, IEditableObject).CancelEdit()
                                     If Not iEdit.IsDirty Then
                                         proceed = False
-                                    ElseIf DirectCast(iEdit, IUndoableObject).EditLevel > v.EditLevel.GetValueOrDefault() Then
-                                        DirectCast(iEdit, IUndoableObject).UndoChanges(v.EditLevel.GetValueOrDefault(), False)
+                                    ElseIf iEdit.EditLevel > v.EditLevel.GetValueOrDefault() Then
+                                        iEdit.UndoChanges(v.EditLevel.GetValueOrDefault(), False)
                                         If Not iEdit.IsDirty Then proceed = False
                                     End If
 

@@ -393,7 +393,7 @@ Public Class DataTabPageControl
         End If
         pc.AddItem(item)
         Dim dataSrc As Object = DataSource
-        CType(pc, IClaritySaveable).SaveObject()
+        pc.SaveObject()
         ' If DataSource now refers to another collection, the item is added there too.
         If (Not pc Is dataSrc) AndAlso TypeOf (dataSrc) Is IAppendableCollection Then
           CType(dataSrc, IAppendableCollection).AddItem(item)

@@ -217,7 +217,7 @@ Public Class DocumentItemsDataTabPageControl
                         Dim i As DocumentItem
                         ' New lines are owned by the document's id, so the document object
                         ' must implement IHasId.
-                        i = BusinessLayer.DocumentItem.NewDocumentItem(CType(obj, IHasId).Id)
+                        i = BusinessLayer.DocumentItem.NewDocumentItem(obj.Id)
                         i.SetItem(m)
                         i.Quantity = 1
                         Dim price As Decimal = m.GetPrice(currentPriceLevelId)
@@ -438,7 +438,7 @@ Public Class DocumentItemsDataTabPageControl
                 ' repeated clicks do not pile up empty rows.
                 item = items.FirstOrDefault(Function(x) (x.ItemId = Guid.Empty AndAlso String.IsNullOrEmpty(x.ItemNumber)))
                 If item Is Nothing Then
-                    item = BusinessLayer.DocumentItem.NewDocumentItem(CType(obj, IHasId).Id)
+                    item = BusinessLayer.DocumentItem.NewDocumentItem(obj.Id)
                     item.ListPrice = 0
                     item.ItemChapterId = ChapterID
 

@@ -75,16 +75,16 @@ Partial Public Class FieldListEditControl
             Dim shouldStartTimer As Boolean = False
             ' Fields with an empty FieldId are skipped, and the rest are ordered by SortOrder.
             ' Details is loaded on first use.
-            For Each field In (From f In Details Where DirectCast(f, CommonData.ICustomFieldRef).FieldId <> Guid.Empty Order By DirectCast(f, CommonData.ICustomFieldDescriptor).SortOrder)
+            For Each field In (From f In Details Where f.FieldId <> Guid.Empty Order By f.SortOrder)
 
-                If Not DirectCast(field, CommonData.ICustomFieldDescriptor).Enabled Then
+                If Not field.Enabled Then
                     Continue For
                 End If
 
                 ' Values are looked up by FieldId, then by name. A field found neither way is
                 ' skipped without using up a row.
                 Dim fieldValue As CommonData.IDescriptorInfo =
-                    mDataSource.GetItem(DirectCast(field, CommonData.ICustomFieldRef).FieldId)
+                    mDataSource.GetItem(field.FieldId)
 
                 If fieldValue Is Nothing Then
                     'this code is only a fix for fields missing from the descriptors... this needs refactoring.

@@ -280,7 +280,7 @@ Public Class FieldListViewControl
             UIUtils.ClearControls(Me.Controls)
             pos = 0
             For Each info As IDescriptorInfo In allRows
-                If CType(info, ICustomFieldDescriptor).Enabled Then
+                If info.Enabled Then
                     Dim ctrl As New FieldViewControl
                     AddHandler ctrl.PropertyClicked, AddressOf FieldViewCtrl_PropertyClicked
                     ctrl.TabStop = True
@@ -346,7 +346,7 @@ Public Class FieldListViewControl
                     ' standard fields only.
                     fieldCtrl.Tag = Nothing
                     If fld Is Nothing Then
-                        Dim fldId As Guid = CType(info, ICustomFieldRef).FieldId
+                        Dim fldId As Guid = info.FieldId
                         Dim descriptor As IDescriptorInfo = detailDescriptors.GetItem(fldId)
                         Try
                             If Not descriptor Is Nothing Then
@@ -433,7 +433,7 @@ Public Class FieldListViewControl
         ' The filtered list is cached per array instance. A new array from GetDetailDescriptors
         ' recomputes it.
         If descriptors IsNot _filteredDescriptorSource Then
-            _filteredDescriptors = descriptors.Where(Function(x) CType(x, ICustomFieldDescriptor).Enabled).ToArray()
+            _filteredDescriptors = descriptors.Where(Function(x) x.Enabled).ToArray()
             ' If no descriptor is enabled, all of them are returned.
             If _filteredDescriptors.Length() = 0 Then
                 _filteredDescriptors = descriptors

@@ -249,7 +249,7 @@ Partial Public Class GridDevXViewBase
                                 Case AsyncLoadingState.Loading
                                     hsRefreshing.Add(rowHandle)
                                 Case AsyncLoadingState.Queued
-                                    lstBoost.Add(CType(oObj, IHasId).Id)
+                                    lstBoost.Add(oObj.Id)
                                 Case Else 'idle
                             End Select
 
@@ -263,8 +263,8 @@ Partial Public Class GridDevXViewBase
                                     If newHits >= 3 Then
                                         oObj.OkToDataFetch = True
                                         hsRefreshing.Add(rowHandle)
-                                        If Not lstBoost.Contains(CType(oObj, IHasId).Id) Then
-                                            lstBoost.Add(CType(oObj, IHasId).Id)
+                                        If Not lstBoost.Contains(oObj.Id) Then
+                                            lstBoost.Add(oObj.Id)
                                         End If
                                     Else
                                         ' Only objects seen on this tick survive into dictHits. An

@@ -173,8 +173,8 @@ Partial Public Class GridEXView
             If fieldInfo.DataType = "DropDown" Then
                 column.EditType = EditType.DropDownList
                 Dim items As New GridEXValueListItemCollection
-                ' This cast throws if a DropDown field is not an IFieldInfo.
-                Dim valList = DirectCast(fieldInfo, WellaBex.BusinessLayer.IFieldInfo).GetDropDownValueList()
+                ' ILegacyFieldInfo is an IFieldInfo, which gives the drop-down values.
+                Dim valList = fieldInfo.GetDropDownValueList()
                 If valList IsNot Nothing Then
                     For Each listItem In valList
                         items.Add(listItem, listItem)

@@ -609,7 +609,7 @@ Partial Public Class GridEXView
                         End If
                     Next
 
-                    CType(col, IClaritySaveable).SaveObject()
+                    col.SaveObject()
                     If findNext Then
                         grid.SetDataBinding(col.ToDataSource, "")
                     End If

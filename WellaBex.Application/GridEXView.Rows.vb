@@ -686,7 +686,7 @@ Partial Public Class GridEXView
         e.HasValueList = Janus.Windows.FilterEditor.TriState.True
         Dim col As New GridEXValueListItemCollection()
         e.ValueList = col
-        Dim h = GlobalCache.Instance.GetNamedObjectsAsHierarchy(DirectCast(associatedField, ICustomFieldRef).FieldId)
+        Dim h = GlobalCache.Instance.GetNamedObjectsAsHierarchy(associatedField.FieldId)
         FillValuesByHierarchy(col, h, h.FindRoots(), "")
 
       Else

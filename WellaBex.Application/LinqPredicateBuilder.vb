@@ -26,7 +26,7 @@ Friend Class LinqPredicateBuilder(Of T)
       tableInfo = fieldService.GetTableInfo(Me._tableName)
     End If
 
-    Dim fieldMap As DAL.FieldAliasMapping = tableInfo.Fields.FirstOrDefault(Function(x) x.Field.Id = DirectCast(field, CommonData.ICustomFieldRef).FieldId)
+    Dim fieldMap As DAL.FieldAliasMapping = tableInfo.Fields.FirstOrDefault(Function(x) x.Field.Id = field.FieldId)
     Dim fieldAlias As String = fieldMap.Alias
 
     If Not String.IsNullOrEmpty(fieldAlias) Then

@@ -301,7 +301,7 @@ Partial Public Class MainForm
         advancedBox.Init("Software update", WellaBexApp.MessageCaption, "Please sync before proceeding with this update.", SystemIcons.Warning, MessageBoxButtons.YesNoCancel, MessageBoxDefaultButton.Button1, AdvancedMessageBoxOptions.None, "")
         ' Set before the dialog is shown, so the warning counts as shown even if the user cancels.
         ensureSyncWarningDisplayed = True
-        Using hostForm As Form = CType(advancedBox, IFormHost).Form
+        Using hostForm As Form = advancedBox.Form
             ' With no active form, the first open form becomes the owner, so the dialog stays in
             ' front of the application.
             Dim owner As Form = Form.ActiveForm
@@ -310,7 +310,7 @@ Partial Public Class MainForm
             End If
             ' "Update now" (No) continues the install. "Sync now" (Yes) runs a sync and still
             ' cancels this install. Cancel also cancels it.
-            Select Case CType(advancedBox, IFormHost).Form.ShowDialog(owner)
+            Select Case advancedBox.Form.ShowDialog(owner)
                 Case DialogResult.No
                     Return True
                 Case DialogResult.Yes

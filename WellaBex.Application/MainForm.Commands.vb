@@ -566,7 +566,7 @@ Partial Public Class MainForm
                                                 ' Cancelling the parameter dialog abandons the whole
                                                 ' report. The enclosing Using blocks still dispose
                                                 ' on Exit Sub.
-                                                If CType(parameters, IFormHost).Form.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then
+                                                If parameters.Form.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then
                                                     Exit Sub
                                                 End If
 

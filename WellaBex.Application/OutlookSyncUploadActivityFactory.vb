@@ -48,11 +48,11 @@ Public Class OutlookSyncUploadActivityFactory
         Private ReadOnly _data As IContactInfo
 
         Public Sub EnsureSaved()
-            ' Data must implement both ICslaTransition and IClaritySaveable, otherwise these casts
-            ' throw InvalidCastException.
+            ' Data must implement ICslaTransition, otherwise this cast throws
+            ' InvalidCastException.
             Dim ta = DirectCast(Data, ICslaTransition)
             If ta.IsDirty Then
-                DirectCast(Data, IClaritySaveable).SaveObject()
+                Data.SaveObject()
             End If
         End Sub
 
@@ -191,7 +191,7 @@ Public Class OutlookSyncUploadActivityFactory
                 ' contact is then saved with it.
                 targetContact.ActivityLoader.EnsureLoadInSync()
                 targetContact.GetActivities.Add(uploadActivity)
-                DirectCast(targetContact, IClaritySaveable).SaveObject()
+                targetContact.SaveObject()
             End If
             Return ExceptionInfo.Success
         Else

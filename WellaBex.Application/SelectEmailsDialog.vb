@@ -45,7 +45,7 @@ Partial Public Class SelectEmailsDialog
     Private Sub OnSelect(ByVal obj As Object)
         Dim contact = TryCast(obj, IContactInfo)
         If contact IsNot Nothing Then
-            Dim email = CType(contact, IContactData).Email
+            Dim email = contact.Email
             If Not String.IsNullOrWhiteSpace(email) Then
                 Dim val As String = email
                 ' A separator is added only when the box already holds text, so picking "a@x" then

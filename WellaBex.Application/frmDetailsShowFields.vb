@@ -205,9 +205,9 @@ Public Class frmDetailsShowFields
                                 _standardField.Format, _
                                 visible)
             Else
-                ' Any field that is not a StandardField is cast to ICustomFieldRef, so it must
-                ' implement it or this throws InvalidCastException. Only its FieldId is kept.
-                WellaBexApp.ConfigDataSet.Tables(mConfigTableName).Rows.Add(CType(_fieldInfo, ICustomFieldRef).FieldId, _
+                ' Any field that is not a StandardField is stored by its ICustomFieldRef.FieldId
+                ' alone; the other columns are left empty.
+                WellaBexApp.ConfigDataSet.Tables(mConfigTableName).Rows.Add(_fieldInfo.FieldId, _
                                 "", "", "", "", visible)
             End If
         Next
