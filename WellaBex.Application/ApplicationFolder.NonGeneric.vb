@@ -101,7 +101,7 @@ Public MustInherit Class ApplicationFolder
         End If
 
         If newFolder Is Nothing Then
-            newFolder = DirectCast(Activator.CreateInstance(Of T)(), ApplicationFolder)
+            newFolder = Activator.CreateInstance(Of T)()
         End If
 
         AddChildFolder(newFolder)

@@ -13,7 +13,7 @@ Public MustInherit Class ApplicationFolder(Of T As DataProvider)
         Dim _dataProvider As T = Nothing
         GCF.GetService(Of T)(_dataProvider)
 
-        Return CType(_dataProvider, DataProvider)
+        Return _dataProvider
     End Function
 
     ''' <summary>

@@ -192,7 +192,7 @@ Public Class AttachmentsDataTabPageControl
         End If
 
         ' In AddNew mode GetDataFormInner always returns a form. Only Edit mode gives Nothing.
-        Using attachmentDataForm As AttachmentsDataForm = CType(GetDataFormInner(Application.DataFormMode.AddNew), AttachmentsDataForm)
+        Using attachmentDataForm As AttachmentsDataForm = GetDataFormInner(Application.DataFormMode.AddNew)
             'show attachment dialog
             attachmentDataForm.DataSource = newItem
 

@@ -40,7 +40,7 @@ Partial Public Class ContactsDevXGridView
         MyBase.OnLoad(e)
         ' The base load runs first, and the icon is set only after it. Images.Item(1) is the
         ' second image in the list and throws if the list holds fewer than two.
-        cmdShowOnMap.Image = CType(images.Images.Item(1), System.Drawing.Image)
+        cmdShowOnMap.Image = images.Images.Item(1)
     End Sub
 
 End Class

@@ -67,7 +67,7 @@ Public Class CountrySelector
                 'tab to the field after this one
                 If Me.Parent IsNot Nothing Then
 
-                    Dim f = From c As Control In CType(Me.Parent.Controls, IEnumerable)
+                    Dim f = From c As Control In Me.Parent.Controls
                             Where c.CanFocus AndAlso c.TabStop Select c
                     Dim otherField = (From f2 In f Where f2.TabIndex > Me.TabIndex Order By f2.TabIndex).FirstOrDefault
                     If otherField Is Nothing Then

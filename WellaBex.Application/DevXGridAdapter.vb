@@ -105,7 +105,7 @@ Public Structure DevXGridAdapter
         restrictedToSelected = True
       ElseIf restrictedObjects.Any() Then
         For Each val As GridDevXViewBase.LinqItem In Me._gridEx.GetSelectedLinqItems
-          Dim businessObject As IHasId = TryCast(val.BusinessObject, IHasId)
+          Dim businessObject As IHasId = val.BusinessObject
           ' Only rows whose business object appears in the returned objects are kept.
           If businessObject IsNot Nothing AndAlso restrictedObjects.Contains(businessObject) Then selected.Add(val.RowHandle)
         Next

@@ -96,10 +96,10 @@ Public Class EmailContactsDataForm
                 mode = Application.RecordActivityMode.RecordOnly
                 If Not Me.DisableSaveAttachments Then
                     If Me.cbSaveIndividualAttachments.Checked Then
-                        mode = CType(mode Or Application.RecordActivityMode.IndividualAttachments, Application.RecordActivityMode)
+                        mode = mode Or Application.RecordActivityMode.IndividualAttachments
                     End If
                     If Me.cbSaveMailMessageAsAttachment.Checked Then
-                        mode = CType(mode Or Application.RecordActivityMode.MhtArchive, Application.RecordActivityMode)
+                        mode = mode Or Application.RecordActivityMode.MhtArchive
                     End If
                 End If
             End If

@@ -520,7 +520,7 @@ Public Class FieldValueControl
         If activeEditControl Is txtNumeric Then
             Dim obj As Object = txtNumeric.Value
             If obj Is Nothing Then
-                _fieldValue.Numeric = CType(Nothing, Decimal?)
+                _fieldValue.Numeric = Nothing
             Else
                 _fieldValue.Numeric = CDec(obj)
             End If
@@ -545,7 +545,7 @@ Public Class FieldValueControl
     Private Function UpdateDateValue() As Boolean
         If activeEditControl Is txtCalendar Then
             If txtCalendar.IsNullDate Then
-                _fieldValue.Date = CType(Nothing, Date?)
+                _fieldValue.Date = Nothing
             Else
                 If Not DateTimePartSupported Then
                     ' The time is dropped unless the format shows hours, matching how the

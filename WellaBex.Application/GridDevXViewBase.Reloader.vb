@@ -40,9 +40,9 @@ Partial Public Class GridDevXViewBase
             ' sequence is enumerated, so a handle that has since moved maps to whatever row the
             ' grid holds then.
             For Each checkedItem In Me.items
-                ' DirectCast throws if the item is not an IObjectPointer; a Nothing item is
+                ' Each LinqItem is yielded as its IObjectPointer; a Nothing item is
                 ' yielded as Nothing.
-                Yield DirectCast(Me.grid.GetLinqItemByRowHandle(checkedItem.RowHandle), IObjectPointer)
+                Yield Me.grid.GetLinqItemByRowHandle(checkedItem.RowHandle)
             Next
         End Function
     End Class

@@ -575,7 +575,7 @@ Partial Class GridEXView
 
         Dim propName As String = Me.GetType().FullName
         Dim lo As GridFormInfo
-        lo = CType(GridFormInfo.Load(Me.GetType), GridFormInfo)
+        lo = GridFormInfo.Load(Me.GetType)
 
         lo.Layout.Merge(Me.GridEX)
         lo.ShowFilterEditor = Me.pnlFilter.Visible
@@ -609,7 +609,7 @@ Partial Class GridEXView
                     Me.lastLayoutLoaded = Me.GridEX.CurrentLayout.Key
                 End If
 
-                Dim formInfo As GridFormInfo = CType(GridFormInfo.Load(Me.GetType), GridFormInfo)
+                Dim formInfo As GridFormInfo = GridFormInfo.Load(Me.GetType)
                 If Not formInfo Is Nothing Then
 
                     Try

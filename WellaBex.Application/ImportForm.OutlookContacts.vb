@@ -99,7 +99,7 @@ Partial Public Class ImportForm
                     ' gives an empty field name.
                     For i As Integer = 0 To table.Columns.Count - 1
 
-                        Dim fieldObj = CType(Me.gridContactMapping.GetRows()(i).Cells(1).Value, Object)
+                        Dim fieldObj = Me.gridContactMapping.GetRows()(i).Cells(1).Value
                         Dim fieldName As String = CStr(IIf(
                             TypeOf fieldObj Is String, fieldObj, ""))
 

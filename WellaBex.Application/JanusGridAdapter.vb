@@ -15,7 +15,7 @@ Partial Public Structure JanusGridAdapter
             Dim row = item.GetRow()
             ' Only rows whose Selected flag is set are returned.
             If row.Selected Then
-                Yield DirectCast(New JanusGridRowAdapter() With {.Row = row}, IGridRowAdapter)
+                Yield New JanusGridRowAdapter() With {.Row = row}
             End If
         Next
     End Function
@@ -25,7 +25,7 @@ Partial Public Structure JanusGridAdapter
     ''' </summary>
     Public Iterator Function GetAllRows() As IEnumerable(Of IGridRowAdapter) Implements IGridAdapter.GetAllRows
         For Each row In Me._grid.GetRows()
-            Yield DirectCast(New JanusGridRowAdapter() With {.Row = row}, IGridRowAdapter)
+            Yield New JanusGridRowAdapter() With {.Row = row}
         Next
     End Function
 End Structure

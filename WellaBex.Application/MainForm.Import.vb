@@ -34,7 +34,7 @@ Partial Public Class MainForm
 
             ' The worker reads this array by position, so the order of items here must match how
             ' it unpacks them.
-            Me.saveResultsWorker.RunWorkerAsync(New Object() {frm.GetAccountImportData(), frm.GetContactImportData(), actImport, frm.ActNotesTable, frm.ActActivitiesTable, CType(frm.gridOpportunitiesResult, Janus.Windows.GridEX.GridEX).DataSource, CType(frm.gridActivitiesResult, Janus.Windows.GridEX.GridEX).DataSource, frm.chkOverwriteExistingRecords.Checked, CType(frm.gridQuotationsResult, Janus.Windows.GridEX.GridEX).DataSource, frm.GetSaleImportData(), frm.GetCampaignImportData(), frm.GetCaseImportData()})
+            Me.saveResultsWorker.RunWorkerAsync(New Object() {frm.GetAccountImportData(), frm.GetContactImportData(), actImport, frm.ActNotesTable, frm.ActActivitiesTable, frm.gridOpportunitiesResult.DataSource, frm.gridActivitiesResult.DataSource, frm.chkOverwriteExistingRecords.Checked, frm.gridQuotationsResult.DataSource, frm.GetSaleImportData(), frm.GetCampaignImportData(), frm.GetCaseImportData()})
 
             ' The wait dialog blocks here until the completion handler closes it with CloseWait.
             currentWaitDialog = ActionHelper.GetShowDialogWait("Importing...", Me, -1)
@@ -372,7 +372,7 @@ Partial Public Class MainForm
         Dim n As String = UIUtils.GetStr(row, index, 255)
         If Not String.IsNullOrEmpty(n) Then
 
-            Dim namedObjects As NamedObjects = CType(GlobalCache.Instance.GetNamedObjects(objectType), NamedObjects)
+            Dim namedObjects As NamedObjects = GlobalCache.Instance.GetNamedObjects(objectType)
 
             Dim existing As NamedObject = namedObjects.Find(n)
             If existing IsNot Nothing Then
@@ -381,7 +381,7 @@ Partial Public Class MainForm
 
             ' A name not found becomes a new lookup value saved at once. If the new object is not
             ' valid, Nothing is returned.
-            Dim newObject As NamedObject = CType(namedObjects.AddNew(), NamedObject)
+            Dim newObject As NamedObject = namedObjects.AddNew()
             newObject.ObjectTypeID = CType(objectType, Guid)
             newObject.Name = n
             If newObject.IsValid Then
@@ -517,7 +517,7 @@ Partial Public Class MainForm
             If frm.ShowDialog(Me.ParentForm) = DialogResult.OK Then
                 Me.Cursor = Cursors.WaitCursor
                 ' The items worker reads the grid source first and the group separator second.
-                Me.saveItemsResultsWorker.RunWorkerAsync(New Object() {CType(frm.gridItemsResult, Janus.Windows.GridEX.GridEX).DataSource, frm.cmbGroupSeperator.Text})
+                Me.saveItemsResultsWorker.RunWorkerAsync(New Object() {frm.gridItemsResult.DataSource, frm.cmbGroupSeperator.Text})
                 ActionHelper.ShowDialogWait("Please wait...", Me)
             End If
         End Using

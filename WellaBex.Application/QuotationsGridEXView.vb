@@ -358,7 +358,7 @@ Partial Public Class QuotationsGridEXView
 
         Dim item As Quotation
         For index As Integer = 1 To objsToEdit.Count - 1
-            item = CType(objsToEdit.Item(index), Quotation)
+            item = objsToEdit.Item(index)
 
             If hasShipAddress.HasValue AndAlso hasShipAddress.Value <> item.HasShippingAddress Then
                 ' This makes the flag three-state: True or False when all quotations agree,

@@ -336,7 +336,7 @@ Friend MustInherit Class SendMailProcessData
             If e.State IsNot Nothing Then
                 Dim serializer = New System.Runtime.Serialization.DataContractSerializer(GetType(SendEmailResponse))
                 ' e.State holds a SendEmailResponse serialized as XML.
-                Using reader = New StringReader(CStr(e.State)).Wrap().Wrap(Function(x) XmlReader.Create(CType(x, IO.TextReader)))
+                Using reader = New StringReader(CStr(e.State)).Wrap().Wrap(Function(x) XmlReader.Create(x))
                     response = CType(serializer.ReadObject(reader.Source), SendEmailResponse)
                 End Using
             Else

@@ -36,7 +36,7 @@ Public Class ShellExecuteForm
             Me.Close()
         Else
             pbAction.Visible = False
-            lblError.Text = DirectCast(e.Error, Exception).Message
+            lblError.Text = e.Error.Message
             ' lblFailOpen sits at the same spot as lblOpening, so the two labels are swapped.
             lblFailOpen.Visible = True
             lblOpening.Visible = False

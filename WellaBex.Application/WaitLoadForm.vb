@@ -192,7 +192,7 @@ Public Class WaitLoadForm
 		If _countTotal <= 0 OrElse _countTotal <= _countCurrent Then
 			progress = 1
 		Else
-			progress = CDbl(_countCurrent) / _countTotal
+			progress = _countCurrent / _countTotal
 		End If
 		pbStatus.Value = CInt(progress * 100)
 		lblProgress.Text = String.Format(lblFormat, _countCurrent, _countTotal, progress)

@@ -32,7 +32,7 @@ Class frmEmailConfig
 
         ' Lotus Notes has no mode of its own. It is stored as Outlook mode plus a custom email
         ' client path, and a non-empty path is read back as Lotus Notes.
-        Select Case CInt(currentData.Mode)
+        Select Case currentData.Mode
             Case SmtpMode.Smtp
                 optionSMTP.Checked = True
             Case SmtpMode.Gmail
