@@ -36,7 +36,7 @@ Public Class AccountsSnapshotHelper
             percentCompleted = -1
             Return "Checking Accounts cache"
         Else
-            percentCompleted = CInt(Math.Min(CDbl(allDataIndex * 100) / allData.Count, 100))
+            percentCompleted = CInt(Math.Min(allDataIndex * 100 / allData.Count, 100))
             Return String.Format(String.Format("Refreshing Accounts cache; {0:#,##0} records completed out of {1:#,##0}", allDataIndex, allData.Count))
         End If
     End Function

@@ -712,10 +712,10 @@ Partial Public NotInheritable Class Activity
         If TypeOf contactObj Is IContactRefObject Then
             Me.ContactId = DirectCast(contactObj, IContactRefObject).ContactId
             ' Throws InvalidCastException if the object does not implement IHasId.
-            needID = (Me.ContactId <> DirectCast(contactObj, IHasId).Id)
+            needID = (Me.ContactId <> contactObj.Id)
         End If
         If needID Then
-            Me.SetSourceObject(CType(contactObj, IObjectMoniker))
+            Me.SetSourceObject(contactObj)
         End If
     End Sub
 
@@ -724,7 +724,7 @@ Partial Public NotInheritable Class Activity
         If parent Is Nothing Then
             SetSourceObject(Guid.Empty, Guid.Empty)
         Else
-            SetSourceObject(CType(parent, IHasId).Id, CType(parent.ObjectTypeId, Guid))
+            SetSourceObject(parent.Id, CType(parent.ObjectTypeId, Guid))
         End If
     End Sub
 

@@ -228,7 +228,7 @@ Public MustInherit Class AsyncLoader(Of T As Class, X)
             End If
             ' The parent must also implement IHasId.
             Dim element As ThisWorkerElement = Nothing
-            element = New ThisWorkerElement(CType(parent, WellaBex.IHasId).Id, InputData(), _initializer, _batchInitializer, Sub(v As Object) SetDoneFrom(element, v), parent.Seed)
+            element = New ThisWorkerElement(parent.Id, InputData(), _initializer, _batchInitializer, Sub(v As Object) SetDoneFrom(element, v), parent.Seed)
             _workerElement = element
             parent.SetAsyncLoadingState(Me, AsyncLoadingState.Loading)
             DataLayer.DatabaseHelper.Instance.BWorker.Enqueue(_workerElement)

@@ -20,7 +20,7 @@ Partial Public Class Attachments
             If _loading Is Nothing Then
                 ' The placeholder has an empty contact and a single "..loading.." item.
                 _loading = New Attachments( _
-                                                         CType(New ContactMoniker(Guid.Empty), IContactRefObject) _
+                                                         New ContactMoniker(Guid.Empty) _
                                                          , New Attachment() {New Attachment("..loading..")})
             End If
             ret = _loading
@@ -50,7 +50,7 @@ Partial Public Class Attachments
 
     Protected ReadOnly Property ParentObj() As IContactRefObject
         Get
-            Return CType(parentRef, IContactRefObject)
+            Return parentRef
         End Get
     End Property
 

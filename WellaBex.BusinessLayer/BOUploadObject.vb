@@ -294,8 +294,8 @@ Public Structure UploadObject
                 Dim name As String
                 ' Fields with an id are named "Ext_" plus the id in "n" form. Otherwise the key's
                 ' own name is used, and unnamed fields are skipped.
-                If DirectCast(info.Key, ICustomFieldRef).FieldId <> Guid.Empty Then
-                    name = "Ext_" & DirectCast(info.Key, ICustomFieldRef).FieldId.ToString("n")
+                If info.Key.FieldId <> Guid.Empty Then
+                    name = "Ext_" & info.Key.FieldId.ToString("n")
                 Else
                     name = info.Key.Name
                 End If

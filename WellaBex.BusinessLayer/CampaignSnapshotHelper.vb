@@ -170,12 +170,12 @@ Public Class CampaignSnapshotHelper
 						Dim fv As DatabaseFieldAndValue = allFvs(n)
 						' Every item in sourceFields must implement ICustomFieldRef. Otherwise
 						' DirectCast throws InvalidCastException.
-						Dim fieldId = DirectCast(sourceFields(n), ICustomFieldRef).FieldId
+						Dim fieldId = sourceFields(n).FieldId
 						Dim storedValue As FieldValue
 						If cfHash.ContainsKey(fieldId) Then
 							storedValue = cfHash(fieldId)
 							Dim dataType As String = sourceFields(n).FieldType
-							Dim fieldRefId As Guid = DirectCast(sourceFields(n), ICustomFieldRef).FieldId
+							Dim fieldRefId As Guid = sourceFields(n).FieldId
 							If dataType = "HierarchicalMultiSelect" Then
 								fv.LegacyValue = UserFieldsHelper.GetHierarchicalText(fieldRefId, storedValue.Data, Nothing)
 								fv.DataValue = storedValue.Data

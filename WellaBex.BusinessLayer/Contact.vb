@@ -2474,7 +2474,7 @@ Partial Public NotInheritable Class Contact
             If mode = DuplicateObjectMode.DifferentInternalIdAndName Then
                 For Each n In GenerateCopyNames(Me._info.LastName, 32)
                     Me._info.LastName = n
-                    If GetContact(CType(source.AccountId, Guid?), Me._info.ContactName) Is Nothing Then Exit For
+                    If GetContact(source.AccountId, Me._info.ContactName) Is Nothing Then Exit For
                 Next
             End If
         End If

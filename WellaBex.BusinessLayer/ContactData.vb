@@ -38,7 +38,7 @@ Public Structure ContactData
     Public Property SourceObjectID As Guid
 
     Public Overrides Function ToString() As String
-        Return BizUtils.ToString(CType(Me, IContactData))
+        Return BizUtils.ToString(Me)
     End Function
 
     ''' <summary>

@@ -162,11 +162,11 @@ Public Class ContactDetailDatas
                     For Each itm As ContactDetailData In Me
                         ' DirectCast throws if the descriptor is not an ICustomFieldRef or the
                         ' field is not an IContainsFieldValue.
-                        If itm.FieldId.Equals(DirectCast(field.Descriptor, ICustomFieldRef).FieldId) Then
+                        If itm.FieldId.Equals(field.Descriptor.FieldId) Then
                             Dim hasId As IHasId = TryCast(field, IHasId)
                             ' Data without an IHasId gets Guid.Empty as its id.
                             Dim dataId As Guid = If(hasId Is Nothing, Guid.Empty, hasId.Id)
-                            itm.SetIDandData(dataId, DirectCast(field, IContainsFieldValue).Value)
+                            itm.SetIDandData(dataId, field.Value)
 
                             ' known simplification: add also PK info DescID, ContactID -- we don't need it here 
                             Exit For    ' next detailData

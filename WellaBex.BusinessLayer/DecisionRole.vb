@@ -271,9 +271,9 @@ End Class
     ''' order. propertyName must name a DecisionRole property.
     ''' </summary>
     Public Function GetSortedDecisionRoles(ByVal propertyName As String, ByVal direction As System.ComponentModel.ListSortDirection) As DecisionRoles
-        Dim list As New SortedBindingList(Of DecisionRole)(DirectCast(Me, IList(Of DecisionRole)))
+        Dim list As New SortedBindingList(Of DecisionRole)(Me)
         list.ApplySort(propertyName, direction)
-        Return New DecisionRoles(DirectCast(list, IList(Of DecisionRole)))
+        Return New DecisionRoles(list)
     End Function
 
 #End Region

@@ -119,7 +119,7 @@ Partial Public MustInherit Class DescriptorListBase(Of C As CslaBusinessCollecti
                                         ' imported id is looked up against both, and ids with no
                                         ' match are dropped.
                                         Dim optionSet = GlobalCache.Instance.GetNamedObjectsAsHierarchy(fileItem.FieldId)
-                                        Dim field = GlobalCache.Instance.GetNamedObjectsAsHierarchy(CType(descriptor, CommonData.ICustomFieldRef).FieldId)
+                                        Dim field = GlobalCache.Instance.GetNamedObjectsAsHierarchy(descriptor.FieldId)
 
                                         For Each valueId As Guid In importedValues
                                             Dim obj = field.FindByNameAndHierarchy(Of NamedObject)(optionSet, valueId)

@@ -328,7 +328,7 @@ Partial Public MustInherit Class DetailDataBase(Of T As {Csla.BusinessBase(Of T)
 
     Public ReadOnly Property StrongType() As DAL.DatabaseFieldTypes
         Get
-            Return UserFieldsHelper.GetDatabaseFieldType(CType(Me, IDescriptorInfo))
+            Return UserFieldsHelper.GetDatabaseFieldType(Me)
         End Get
     End Property
 

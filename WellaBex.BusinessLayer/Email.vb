@@ -303,7 +303,7 @@ Partial Public Class EmailContactsModule
         Dim template As String = templateValue
 
         ' Add FullName Field for Bulk Email
-        Dim obj_contactname As ContactName = DirectCast(obj, IHasContactName).ContactName
+        Dim obj_contactname As ContactName = obj.ContactName
 
         ' Placeholders are bare words replaced by case-sensitive String.Replace, so the same
         ' word anywhere in ordinary text is replaced too. A Nothing value removes the

@@ -24,7 +24,7 @@ Public Class AsyncLoader(Of T As {Class, ICslaTransition})
 
     Protected Overrides Function CreateDefaultValue() As T
         If _defaultValueFunc IsNot Nothing Then
-            Return _defaultValueFunc(CType(Parent, IHasId).Id)
+            Return _defaultValueFunc(Parent.Id)
         Else
             Return Nothing
         End If
@@ -32,7 +32,7 @@ Public Class AsyncLoader(Of T As {Class, ICslaTransition})
 
     Protected Overrides Function InputData() As Guid
         ' With no parent, the loader keys on Guid.Empty rather than failing the cast.
-        Return If(Parent Is Nothing, Guid.Empty, CType(Parent, IHasId).Id)
+        Return If(Parent Is Nothing, Guid.Empty, Parent.Id)
     End Function
 
     Public ReadOnly Property IsDirty() As Boolean
@@ -76,7 +76,7 @@ Public Class AsyncLoaderSub(Of T As {CslaSubObjectCollectionBase(Of T, C), ICsla
 
     Private Function CreateEmpty() As T
         Dim emptyItem = Activator.CreateInstance(Of T)()
-        emptyItem.Init(DirectCast(Parent, IHasId).Id, True)
+        emptyItem.Init(Parent.Id, True)
         Return emptyItem
     End Function
 

@@ -85,7 +85,7 @@ Partial Public Class ItemGroups
 
         ' The sort is applied to a SortedBindingList view; the result is a new child
         ' collection in sorted order, and this collection keeps its own order.
-        Dim sortedList As New SortedBindingList(Of ItemGroup)(CType(Me, IList(Of ItemGroup)))
+        Dim sortedList As New SortedBindingList(Of ItemGroup)(Me)
 
         sortedList.ApplySort(propertyName, direction)
         Return New ItemGroups(sortedList)

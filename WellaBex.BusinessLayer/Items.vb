@@ -64,7 +64,7 @@ End Sub
 
 Public Function GetSortedItems(ByVal propertyName As String, ByVal direction As ListSortDirection) As Items
 
-    Dim sortedList As New SortedBindingList(Of Item)(CType(Me, IList(Of Item)))
+    Dim sortedList As New SortedBindingList(Of Item)(Me)
 
     sortedList.ApplySort(propertyName, direction)
     Return New Items(sortedList)

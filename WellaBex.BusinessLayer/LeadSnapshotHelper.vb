@@ -171,20 +171,20 @@ Public Class LeadSnapshotHelper
                 End If
                 For ix As Int32 = 0 To allFields.Count - 1
                     Dim pair2 As DatabaseFieldAndValue = updateFieldValues(ix)
-                    Dim fieldId As Guid = CType(sourceFields(ix), ICustomFieldRef).FieldId
+                    Dim fieldId As Guid = sourceFields(ix).FieldId
                     If pair.Value.ContainsKey(fieldId) Then
                         Dim v As FieldValue = pair.Value(fieldId)
                         With sourceFields(ix)
                             ' Hierarchical multi-select keeps the raw data as DataValue and stores
                             ' the resolved hierarchy text as LegacyValue.
                             If .FieldType = "HierarchicalMultiSelect" Then
-                                Dim hierarchyFieldId As Guid = CType(sourceFields(ix), ICustomFieldRef).FieldId
+                                Dim hierarchyFieldId As Guid = sourceFields(ix).FieldId
                                 Dim domainValue As Guid() = Nothing
                                 pair2.LegacyValue = UserFieldsHelper.GetHierarchicalText(hierarchyFieldId, v.Data, domainValue)
                                 pair2.DataValue = v.Data
                             Else
                                 If ConnectionManager.CustomFieldsExplicit Then
-                                    pair2.DataValue = UserFieldsHelper.GetObjValue(.FieldType, v, CType(sourceFields(ix), ICustomFieldRef).FieldId)
+                                    pair2.DataValue = UserFieldsHelper.GetObjValue(.FieldType, v, sourceFields(ix).FieldId)
                                     If pair2.DataValue Is Nothing Then
                                         pair2.LegacyValue = ""      'assignment to null triggers exception
                                     Else
@@ -192,7 +192,7 @@ Public Class LeadSnapshotHelper
                                     End If
                                 Else
                                     pair2.LegacyValue = v.Data
-                                    pair2.DataValue = UserFieldsHelper.GetObjValue(.FieldType, v.Data, CType(sourceFields(ix), ICustomFieldRef).FieldId)
+                                    pair2.DataValue = UserFieldsHelper.GetObjValue(.FieldType, v.Data, sourceFields(ix).FieldId)
                                 End If
                             End If
                         End With

@@ -123,7 +123,7 @@ Public Class ObjectAttachments
         For Each item As ObjectAttachment In Me.ToArray()
             Dim source As ObjectAttachment = item
             If dest.Any(Function(x) x.Title = source.Title AndAlso x.Path = source.Path) Then Continue For
-            Dim copy As ObjectAttachment = DirectCast(dest.AddNew(), ObjectAttachment)
+            Dim copy As ObjectAttachment = dest.AddNew()
             copy.Title = source.Title
             copy.Path = source.Path
             copy.Note = source.Note

@@ -1417,7 +1417,7 @@ Partial Public NotInheritable Class Quotation
   End Sub
 
   Public Overrides Function ToCommonObject() As Object
-    Return DirectCast(Me.GetData, CloneTableBase).CommonData
+    Return Me.GetData.CommonData
   End Function
 
   <RunLocal()> Protected Sub DataPortal_Create(ByVal criteria As RootCriteria)

@@ -153,11 +153,11 @@ Public Class QuotationsSnapshotHelper
                     Dim newField As WellaBex.DataLayer.DatabaseFieldAndValue
                     For field = 0 To allFields.Count - 1 Step +1
                         newField = emptyFields(field)
-                        Dim fieldId As Guid = DirectCast(sourceFields(field), CommonData.ICustomFieldRef).FieldId
+                        Dim fieldId As Guid = sourceFields(field).FieldId
                         If entry.Value.ContainsKey(fieldId) Then
                             Dim fieldData = entry.Value.Item(fieldId)
                             Dim customFieldType As String = sourceFields(field).FieldType
-                            Dim customFieldId As Guid = DirectCast(sourceFields(field), CommonData.ICustomFieldRef).FieldId
+                            Dim customFieldId As Guid = sourceFields(field).FieldId
                             ' For hierarchical multi-select fields, the legacy column holds
                             ' the display text and the data column keeps the raw value.
                             If customFieldType = "HierarchicalMultiSelect" Then

@@ -68,7 +68,7 @@ Public Class SalesSnapshotHelper
       Return "Checking Orders cache"
     Else
       ' Example: 250 of 1000 records gives 25. The result is capped at 100.
-      percentCompleted = CInt(Math.Min(CDbl(Me.allDataIndex * 100) / CDbl(Me.allData.Count), 100R))
+      percentCompleted = CInt(Math.Min(Me.allDataIndex * 100 / Me.allData.Count, 100R))
       ' do not use ToString, GetString
       Return String.Format(String.Format("Refreshing Orders cache; {0:#,##0} records completed out of {1:#,##0}", Me.allDataIndex, Me.allData.Count))
     End If
@@ -142,14 +142,14 @@ FILL_RESULT_ARRAY:
         If entry.Key = Guid.Empty Then Continue For
         For fldCounter As Integer = 0 To Me.allFields.Count - 1
           Dim pair As DatabaseFieldAndValue = arrResults(fldCounter)
-          Dim fldId As Guid = DirectCast(Me.sourceFields(fldCounter), ICustomFieldRef).FieldId
+          Dim fldId As Guid = Me.sourceFields(fldCounter).FieldId
           Dim val As FieldValue
           Dim fieldType As String
           Dim fieldId2 As Guid
           If entry.Value.ContainsKey(fldId) Then
             val = entry.Value.Item(fldId)
             fieldType = Me.sourceFields(fldCounter).FieldType
-            fieldId2 = DirectCast(Me.sourceFields(fldCounter), ICustomFieldRef).FieldId
+            fieldId2 = Me.sourceFields(fldCounter).FieldId
             Select Case fieldType
               Case "HierarchicalMultiSelect"
                 pair.LegacyValue = UserFieldsHelper.GetHierarchicalText(fieldId2, val.Data, Nothing)

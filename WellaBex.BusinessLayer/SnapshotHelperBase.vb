@@ -142,7 +142,7 @@ Public MustInherit Class SnapshotHelperBase(Of T As SnapshotHelperBase(Of T))
                         ' A field is hidden only when sourceFields has an entry at the same
                         ' position. That entry must be an ICustomFieldDescriptor, or DirectCast
                         ' throws.
-                        If sourceFields.Count > i AndAlso Not DirectCast(sourceFields(i), CommonData.ICustomFieldDescriptor).Enabled Then
+                        If sourceFields.Count > i AndAlso Not sourceFields(i).Enabled Then
                             .Hidden = True
                         End If
                     End With

@@ -59,7 +59,7 @@ Public Class SyncBackstageInformation
     Private Shared Sub Refresh(Of T As {SnapshotHelperBase(Of T), New})(ByVal ids As HashSet(Of Guid))
         If ids IsNot Nothing AndAlso ids.Count = 0 Then Return
         Using helper As New T
-            helper.DoWork(DirectCast(ids, IEnumerable(Of Guid)))
+            helper.DoWork(ids)
         End Using
     End Sub
 End Class
@@ -409,7 +409,7 @@ Public Class ServiceManager(Of T As IClientServiceBase)
                 NoSecurityNotified = True
                 MsgBox("WellaBex: No security context", MsgBoxStyle.SystemModal)
             End If
-            _opContextScope = New OperationContextScope(DirectCast(ClientChannel, IContextChannel))
+            _opContextScope = New OperationContextScope(ClientChannel)
             Dim myHeader = MessageHeader.CreateHeader("userName", "http://www.crm-host.example/headers", userName)
             OperationContext.Current().OutgoingMessageHeaders.Add(myHeader)
             Dim myHeader2 = MessageHeader.CreateHeader("password", "http://www.crm-host.example/headers", password)
@@ -448,7 +448,7 @@ Public Class ServiceManager(Of T As IClientServiceBase)
     ''' <remarks></remarks>
     Public Sub DisposeFactory()
         Try
-            _manager = CType(Nothing, T)
+            _manager = Nothing
             If _factory IsNot Nothing Then _factory.Close()
         Catch
             If _factory IsNot Nothing Then _factory.Abort()

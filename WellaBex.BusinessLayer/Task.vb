@@ -905,7 +905,7 @@ Partial Public NotInheritable Class Task
     Private _sourceObjectTypeID As Guid
 
     Public Sub SetSource(source As IObjectMoniker)
-        SetSource(CType(source, IHasId).Id, CType(source.ObjectTypeId, Guid))
+        SetSource(source.Id, CType(source.ObjectTypeId, Guid))
     End Sub
 
     Public Sub SetSource(parentId As Guid, typeId As Guid)

@@ -199,12 +199,12 @@ Public Class TaskSnapshotHelper
 
                         ' This relies on the shared indexes from PrepareFieldsLogic to find the
                         ' custom field behind this column.
-                        Dim fieldId As Guid = CType(sourceFields(allFieldsIndex), ICustomFieldRef).FieldId
+                        Dim fieldId As Guid = sourceFields(allFieldsIndex).FieldId
                         Dim dataElement As FieldValue
                         If idData.Value.ContainsKey(fieldId) Then
                             dataElement = idData.Value.Item(fieldId)
                             Dim fieldType As String = sourceFields(allFieldsIndex).FieldType
-                            Dim fieldGuid As Guid = CType(sourceFields(allFieldsIndex), ICustomFieldRef).FieldId
+                            Dim fieldGuid As Guid = sourceFields(allFieldsIndex).FieldId
 
 
                             ' DataValue keeps the raw data, and LegacyValue gets the text built
