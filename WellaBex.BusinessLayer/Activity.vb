@@ -711,7 +711,6 @@ Partial Public NotInheritable Class Activity
         Dim needID As Boolean = True
         If TypeOf contactObj Is IContactRefObject Then
             Me.ContactId = DirectCast(contactObj, IContactRefObject).ContactId
-            ' Throws InvalidCastException if the object does not implement IHasId.
             needID = (Me.ContactId <> contactObj.Id)
         End If
         If needID Then

@@ -226,7 +226,6 @@ Public MustInherit Class AsyncLoader(Of T As Class, X)
             If parent Is Nothing Then
                 GoTo NoParent
             End If
-            ' The parent must also implement IHasId.
             Dim element As ThisWorkerElement = Nothing
             element = New ThisWorkerElement(parent.Id, InputData(), _initializer, _batchInitializer, Sub(v As Object) SetDoneFrom(element, v), parent.Seed)
             _workerElement = element

@@ -168,8 +168,6 @@ Public Class CampaignSnapshotHelper
 
 					For n As Integer = 0 To allFields.Count - 1
 						Dim fv As DatabaseFieldAndValue = allFvs(n)
-						' Every item in sourceFields must implement ICustomFieldRef. Otherwise
-						' DirectCast throws InvalidCastException.
 						Dim fieldId = sourceFields(n).FieldId
 						Dim storedValue As FieldValue
 						If cfHash.ContainsKey(fieldId) Then

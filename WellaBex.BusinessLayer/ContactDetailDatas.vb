@@ -160,8 +160,6 @@ Public Class ContactDetailDatas
 
                     ' search among details for given contact the one to fill by value in FieldData
                     For Each itm As ContactDetailData In Me
-                        ' DirectCast throws if the descriptor is not an ICustomFieldRef or the
-                        ' field is not an IContainsFieldValue.
                         If itm.FieldId.Equals(field.Descriptor.FieldId) Then
                             Dim hasId As IHasId = TryCast(field, IHasId)
                             ' Data without an IHasId gets Guid.Empty as its id.

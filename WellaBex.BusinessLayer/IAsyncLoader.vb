@@ -6,8 +6,6 @@ Public Class AsyncLoader(Of T As {Class, ICslaTransition})
     Private _defaultValueFunc As Converter(Of Guid, T)
 
     Public Sub New(ByVal parent As IBusinessObject, ByVal DefaultValue As Converter(Of Guid, T), ByVal initializer As Converter(Of Guid, T))
-        ' CreateDefaultValue reads the parent's Id through IHasId, so the parent must
-        ' implement IHasId when this converter is used.
         MyClass.New(parent, CType(Nothing, T), initializer, CType(Nothing, Converter(Of Guid(), T())))
         ' The converter is stored after chaining because the chained constructor only accepts
         ' a fixed default value.
@@ -31,7 +29,7 @@ Public Class AsyncLoader(Of T As {Class, ICslaTransition})
     End Function
 
     Protected Overrides Function InputData() As Guid
-        ' With no parent, the loader keys on Guid.Empty rather than failing the cast.
+        ' With no parent, the loader keys on Guid.Empty rather than failing.
         Return If(Parent Is Nothing, Guid.Empty, Parent.Id)
     End Function
 

@@ -139,9 +139,7 @@ Public MustInherit Class SnapshotHelperBase(Of T As SnapshotHelperBase(Of T))
                 For i As Integer = 0 To Math.Min(allFields.Count, viewFields.Length) - 1
                     Dim d2 As New XmlViewFieldInfo With {.FieldInfo = allFields(i), .ViewFieldName = viewFields(i)}
                     With d2
-                        ' A field is hidden only when sourceFields has an entry at the same
-                        ' position. That entry must be an ICustomFieldDescriptor, or DirectCast
-                        ' throws.
+                        ' A field is hidden only when sourceFields has an entry at the same position.
                         If sourceFields.Count > i AndAlso Not sourceFields(i).Enabled Then
                             .Hidden = True
                         End If
