@@ -683,7 +683,7 @@ Public NotInheritable Class CommandHelper
       ' outcome; if it returns True the original exception is not reported. DbFactory must
       ' implement IDbExceptionHandler whenever a callback is given.
       If (handleUpsert IsNot Nothing) AndAlso
-      CType(DatabaseHelper.DbFactory, IDbExceptionHandler).IsExceptionInsert(ex) Then
+      DatabaseHelper.DbFactory.IsExceptionInsert(ex) Then
         executionSucceeded = handleUpsert.Invoke()
       End If
       If Not executionSucceeded Then

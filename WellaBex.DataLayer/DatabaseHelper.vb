@@ -1171,7 +1171,7 @@ Partial Public NotInheritable Class DatabaseHelper
         Try
             GCF.GetService(Of IDbFactory)(_dbFactory)
             GCF.ServiceMap.RegisterService(Of IDbFactory)(_dbFactory, True)
-            GCF.ServiceMap.RegisterService(Of IDbEngineInfo)(CType(_dbFactory, IDbEngineInfo), True)
+            GCF.ServiceMap.RegisterService(Of IDbEngineInfo)(_dbFactory, True)
         Catch
             Using currentProcess As Process = Process.GetCurrentProcess()
                 If currentProcess.ProcessName <> "devenv" Then
@@ -2043,7 +2043,7 @@ Partial Public NotInheritable Class DatabaseHelper
 
                                         Dim userFactory As CommonData.DataFactory.IUserFactory = Nothing
                                         WellaBex.GCF.GetService(Of CommonData.DataFactory.IUserFactory)(userFactory)
-                                        Dim user As CommonData.CUser = CType(userFactory, CommonData.DataFactory.IDataRecordObjectFactory(Of CommonData.CUser)).LoadFromDataRecord(rr).CommonObject
+                                        Dim user As CommonData.CUser = userFactory.LoadFromDataRecord(rr).CommonObject
 
                                         If Not user.DetermineIsActive() Then
                                             uid = Nothing
@@ -2406,7 +2406,7 @@ Partial Public NotInheritable Class DatabaseHelper
 
     Public ReadOnly Property Info As DbEngineInfo Implements IDbEngineHandler.Info
         Get
-            Return CType(DbFactory, IDbEngineInfo).DbEngineInfo
+            Return DbFactory.DbEngineInfo
         End Get
     End Property
 

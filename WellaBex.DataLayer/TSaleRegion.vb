@@ -210,7 +210,7 @@ Public Structure TSaleRegion
     Public Shared Function SelectAll() As ExclusiveDataReader
         Dim reader As ExclusiveDataReader
         ' Nothing means no WHERE clause, so all regions come back sorted by Order.
-        reader = SelectByID(CType(Nothing, Guid?))
+        reader = SelectByID(Nothing)
         Return reader
     End Function
 
