@@ -117,7 +117,7 @@ Public Class DatabaseErrorTests
 
     Private Shared ReadOnly Property Handler As IDbExceptionHandler
         Get
-            Return CType(ConnectionManager.DbFactory, IDbExceptionHandler)
+            Return ConnectionManager.DbFactory
         End Get
     End Property
 
