@@ -680,8 +680,7 @@ Public NotInheritable Class CommandHelper
         GCF.LogService.Log(ex, query)
       End If
       ' When the provider classifies the failure as an insert error, the callback decides the
-      ' outcome; if it returns True the original exception is not reported. DbFactory must
-      ' implement IDbExceptionHandler whenever a callback is given.
+      ' outcome; if it returns True the original exception is not reported.
       If (handleUpsert IsNot Nothing) AndAlso
       DatabaseHelper.DbFactory.IsExceptionInsert(ex) Then
         executionSucceeded = handleUpsert.Invoke()
