@@ -37,7 +37,10 @@ Partial Public Class DataFormTests
             Function()
                 Dim opportunity As Opportunity = Opportunity.NewOpportunity()
                 Dim form As New DataForm(DataFormMode.Edit) With {.DataSource = opportunity}
-                Dim pane As New OpportunityDataTabsControl With {.Dock = DockStyle.Fill, .DataSource = opportunity}
+                Dim pane As New OpportunityDataTabsControl With {.Dock = DockStyle.Fill}
+                ' The tab layout that an earlier run saved would show the pages this test ticks.
+                IO.File.Delete(BizUtils.GetSharedSettingsPath("tabLayout.xml", pane))
+                pane.DataSource = opportunity
                 form.Controls.Add(pane)
                 tabs = Member(Of UITab)(pane, "contentTabs")
                 Return form
