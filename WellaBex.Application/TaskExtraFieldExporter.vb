@@ -29,7 +29,7 @@ Friend Class TaskExtraFieldExporter
 
         ' Try to load Task
         Dim task As Task = GlobalCache.Instance.FetchActiveTask(taskId, False)
-        If task IsNot Nothing Then Return New TaskWrapper() With {.ContactId = task.TaskId, .LeadId = task.LeadID}
+        If task IsNot Nothing Then Return New TaskWrapper() With {.ContactId = task.ContactId, .LeadId = task.LeadID}
 
         ' Try to load Activity
         Dim activity As Activity = GlobalCache.Instance.FetchActiveActivity(taskId, False)

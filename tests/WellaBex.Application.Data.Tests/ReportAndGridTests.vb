@@ -118,6 +118,29 @@ Public Class ReportAndGridTests
     End Sub
 
     <Fact>
+    Public Sub ActivitiesExport_ResolvedTask_GivesItsContactsCustomField()
+        Dim field As ContactDetailField = ContactDetailField.NewContactDetailField()
+        field.Name = "Export " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        field.DataType = "Text"
+        field.Save()
+        GlobalCache.ClearCache()
+        Dim contact As Contact = Contact.NewContact()
+        contact.LastName = "Export"
+        contact.DetailDatas.GetItem(field.DetailFieldId).Data = "Gold"
+        contact.SaveObject()
+        Dim task As Task = Task.NewTask()
+        task.Name = "Call"
+        task.ContactId = contact.Id
+        task.SaveObject()
+
+        ' The activities grids' exporter, as a report's script resolves a row's key and asks for a contact field.
+        Dim exporterType As Type = GetType(ContentViewControl).Assembly.GetType("WellaBex.Application.TaskExtraFieldExporter")
+        Dim wrapper As Object = exporterType.GetMethod("Resolve").Invoke(Activator.CreateInstance(exporterType, True), {New Object() {task.TaskId}})
+
+        Assert.Equal("Gold", wrapper.GetType().GetMethod("GetContactCustomField").Invoke(wrapper, {field.Name}))
+    End Sub
+
+    <Fact>
     Public Sub AccountsGrid_HeaderMenu_GroupsByTheColumn_AndBestFitWidensIt()
         Dim captions As New List(Of String)
         Dim width As Integer
