@@ -529,7 +529,7 @@ Partial Public Class MainForm
         End If
         If WellaBexApp.IsSingleVersion Then
             scripts.Add(
-                "INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastEditDate],[CreationDate]) VALUES('00000000-0000-0000-0000-0000000000ad','admin','admin','admin', '1/1/1900','1/1/1900')"
+                "INSERT INTO [Users] ([UserId],[UserName],[Password],[FirstName],[LastEditDate],[CreationDate]) VALUES('00000000-0000-0000-0000-0000000000ad','admin','" & New UserPassword("admin").Encoded & "','admin', '1/1/1900','1/1/1900')"
                 )
         End If
 
