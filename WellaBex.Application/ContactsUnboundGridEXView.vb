@@ -101,9 +101,9 @@ Partial Public Class ContactsUnboundGridEXView
             cnColumn.AutoSizeMode = ColumnAutoSizeMode.DataWidth
         End If
 
-        ' Hidden rather than removed, because OnLinkClicked reads the ContactID cell of the
-        ' current row.
-        HideColumn("ContactID", True)
+        ' Hidden rather than removed, and left bound, because OnLinkClicked reads the ContactID
+        ' cell of the current row.
+        HideColumn("ContactID", False)
     End Sub
 
     Protected Overrides ReadOnly Property ReportingFolderName() As String

@@ -131,7 +131,7 @@ Partial Public Class GridEXView
         c.ShowRowSelector = False
         c.ShowInFieldChooser = False
         c.Selectable = False
-        If unbindColumn Then c.BoundMode = Janus.Windows.GridEX.ColumnBoundMode.Bound
+        If unbindColumn Then c.BoundMode = Janus.Windows.GridEX.ColumnBoundMode.Unbound
     End Sub
 
     Protected Function HideColumn(ByVal key As String, Optional ByVal unbindColumn As Boolean = True) As Boolean

@@ -179,4 +179,19 @@ Public Class ReportAndGridTests
         Assert.Equal({"group", "Alpha", "Beta", "group", "Gamma Industries International Holdings"}, captions)
         Assert.True(bestWidth > width, String.Format("Best Fit width {0}, before {1}", bestWidth, width))
     End Sub
+    <Fact>
+    Public Sub SalesGrid_EnterDateColumn_IsHiddenAndUnbound()
+        Dim mode As Janus.Windows.GridEX.ColumnBoundMode
+
+        OnUi(Sub()
+                 Using view As New SalesGridEXView()
+                     Dim grid = DataFormTests.Member(Of Janus.Windows.GridEX.GridEX)(view, "GridEX")
+                     grid.RootTable.Columns.Add("EnterDate")
+                     view.GetType().GetMethod("FixColumns", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(view, Nothing)
+                     mode = grid.RootTable.Columns("EnterDate").BoundMode
+                 End Using
+             End Sub)
+
+        Assert.Equal(Janus.Windows.GridEX.ColumnBoundMode.Unbound, mode)
+    End Sub
 End Class
