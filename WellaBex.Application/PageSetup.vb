@@ -182,7 +182,7 @@ Public Class PageSetup
         mCurrentView = schedulePrintDocument.Schedule.View
         If mCurrentView = ScheduleView.Day OrElse mCurrentView = ScheduleView.Timeline Then
             Me.cboLayout.Items.Add("One Page/Day", DayViewPrintMode.DayPage)
-            Me.cboLayout.Items.Add("One Page/View", DayViewPrintMode.DayPage)
+            Me.cboLayout.Items.Add("One Page/View", DayViewPrintMode.ViewPage)
             Me.cboLayout.SelectedValue = schedulePrintDocument.DayViewPrintMode
         Else
             Me.cboLayout.Items.Add("One Page", LayoutPages.OnePage)

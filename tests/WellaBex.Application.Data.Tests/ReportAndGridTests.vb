@@ -194,4 +194,20 @@ Public Class ReportAndGridTests
 
         Assert.Equal(Janus.Windows.GridEX.ColumnBoundMode.Unbound, mode)
     End Sub
+
+    <Fact>
+    Public Sub PageSetup_DayView_OnePagePerViewThenOk_IsThePrintMode()
+        Dim document As New Janus.Windows.Schedule.SchedulePrintDocument()
+        document.Schedule.View = Janus.Windows.Schedule.ScheduleView.Day
+
+        OnUi(Sub()
+                 Using form As Form = DataFormTests.UnderMainWindow(New PageSetup With {.schedulePrintDocument = document})
+                     form.Show()
+                     DataFormTests.Member(Of Janus.Windows.EditControls.UIComboBox)(form, "cboLayout").SelectedIndex = 1
+                     Click(form, "btnOK_Click")
+                 End Using
+             End Sub)
+
+        Assert.Equal(Janus.Windows.Schedule.DayViewPrintMode.ViewPage, document.DayViewPrintMode)
+    End Sub
 End Class
