@@ -294,15 +294,13 @@ Public Class frmFormatConditionsDev
                 mGridEX.EndUpdate()
                 mGridEX.RefreshData()
                 ' A failed layout save or restore is caught and does not stop the dialog closing.
-                ' The file names are relative, so they resolve against the current working
-                ' directory.
+                ' Only the view's own layout file (its DefaultLayoutFileName) is written. The file
+                ' names are relative, so they resolve against the current working directory.
                 Try
-                    mGridEX.SaveLayoutToXml("contactview.xml")
-                    mGridEX.RestoreLayoutFromXml("contactview.xml")
-                    mGridEX.SaveLayoutToXml("accountview.xml")
-                    mGridEX.RestoreLayoutFromXml("accountview.xml")
-                    mGridEX.SaveLayoutToXml("leadsview.xml")
-                    mGridEX.RestoreLayoutFromXml("leadsview.xml")
+                    For Each attribute As DefaultLayoutFileNameAttribute In mGridEX.GridControl.Parent.GetType().GetCustomAttributes(GetType(DefaultLayoutFileNameAttribute), True)
+                        mGridEX.SaveLayoutToXml(attribute.FileName & ".xml")
+                        mGridEX.RestoreLayoutFromXml(attribute.FileName & ".xml")
+                    Next
                 Catch ex As Exception
 
                 End Try

@@ -210,4 +210,27 @@ Public Class ReportAndGridTests
 
         Assert.Equal(Janus.Windows.Schedule.DayViewPrintMode.ViewPage, document.DayViewPrintMode)
     End Sub
+
+    <Fact>
+    Public Sub AccountsGrid_AutomaticFormattingOk_WritesOnlyTheAccountsLayoutFile()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "layouts-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim current As String = Environment.CurrentDirectory
+        Try
+            ' The dialog's layout file names resolve against the working directory.
+            Environment.CurrentDirectory = folder
+            OnUi(Sub()
+                     Using host As Form = DataFormTests.UnderMainWindow(New Form()), view As New AccountsDevXGridView()
+                         host.Controls.Add(view)
+                         view.ShowFormatConditionsDialog()
+                     End Using
+                 End Sub,
+                 Sub(dialog) DataFormTests.Member(Of Janus.Windows.EditControls.UIButton)(dialog, "btnOK").PerformClick())
+        Finally
+            Environment.CurrentDirectory = current
+        End Try
+
+        Assert.Equal({"accountview.xml"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).ToArray())
+        Directory.Delete(folder, True)
+    End Sub
 End Class
