@@ -42,7 +42,7 @@ Public NotInheritable Class EmailContactsController
 
     Private _contacts As IContactData()
     Public Sub Init(Of T As WellaBex.BusinessLayer.IContactData)(contacts As System.Collections.Generic.IEnumerable(Of T)) Implements IEmailContactsController.Init
-        _contacts = contacts.Cast(Of IContactInfo)().ToArray()
+        _contacts = contacts.Cast(Of IContactData)().ToArray()
         ' Saving attachments is turned off for ten or more contacts. For example, 9 contacts keep
         ' it and 10 disable it.
         dataForm.DisableSaveAttachments = _contacts.Length >= 10

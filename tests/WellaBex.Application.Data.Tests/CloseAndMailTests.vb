@@ -114,6 +114,23 @@ Partial Public Class DataFormTests
     End Sub
 
     <Fact>
+    Public Sub EmailContacts_InitWithContactDataOnly_ShowsItsAddressAsRecipient()
+        Dim recipients As String = Nothing
+        ShowDialogWithSteps(
+            Function() New Form(),
+            Sub(host)
+                Using controller As New EmailContactsController()
+                    ' A sale's contact, as the e-mail link of a sale hands it over: contact data, not a contact.
+                    controller.Init({New ContactData With {.Email = "eve@example.com", .CompanyName = "Contoso"}})
+                    Dim form As Object = GetType(EmailContactsController).GetField("_dataForm", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(controller)
+                    recipients = Member(Of Control)(form, "txtRecipients").Text
+                End Using
+            End Sub)
+
+        Assert.Contains("<eve@example.com>", recipients)
+    End Sub
+
+    <Fact>
     Public Sub LockedTemplate_ImageLinkingALocalFile_KeepsPointingAtTheFile()
         Dim picture As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
         File.WriteAllBytes(picture, New Byte() {137, 80, 78, 71})
