@@ -122,7 +122,7 @@ Public Enum ActContactFields
     CVF_EmailAddress = 200
     CVF_Note = 201
     CVF_EmailLogon = 202
-    CVF_EmailCarrier = 20
+    CVF_EmailCarrier = 203
 End Enum
 
 ''' <summary>
