@@ -204,7 +204,7 @@ Partial Class User
             Try
                 _password = UserPassword.FromDb(dr.GetString("Password"))
             Catch
-                _password = New UserPassword()  ' Plain text = Empty. This lets users log in and set a password.
+                _password = New UserPassword(dr.GetString("Password"))  ' The stored text, as Decode keeps text it cannot read; never an empty password.
                 _isBadPassword = True
             End Try
 

@@ -81,6 +81,25 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub UserWithAnUnreadableStoredPassword_KeepsAPasswordWhenEditedAndSaved()
+        ' The Users page's Edit of a user whose stored password cannot be decoded, saved with another title.
+        Dim user As User = Users.GetUsers().CreateNew()
+        user.UserName = "temp" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        user.Password = "s3cret"
+        user.SaveObject()
+        Using cmd As DataLayer.CommandHelper = DataLayer.DatabaseHelper.Instance.CreateCommand(True)
+            cmd.AddParameter("@id", user.UserId)
+            cmd.ExecuteNonQuery("UPDATE [Users] SET [Password] = 'AAAAAAAAAAAAAAAAAAAAAA==' WHERE [UserId] = @id")
+        End Using
+
+        Dim edited As User = User.GetUser(user.UserId)
+        edited.Title = "Clerk"
+        edited.SaveObject()
+
+        Assert.NotEqual("", User.GetUser(user.UserId).ToCommonData().Password)
+    End Sub
+
+    <Fact>
     Public Sub User_ModulesDenied_StayDeniedWhenReadAgain()
         ' The Users page lists each user's module flags (AllowLeads, AllowCampaigns, ...).
         Dim user As User = Users.GetUsers().CreateNew()
