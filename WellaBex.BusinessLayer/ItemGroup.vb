@@ -277,6 +277,9 @@ Public Class ItemGroup
         If _childGroups IsNot Nothing Then
             _childGroups.Update(Me)
         End If
+        If _childItems IsNot Nothing Then
+            _childItems.SaveAllItems()
+        End If
 
     End Sub
 

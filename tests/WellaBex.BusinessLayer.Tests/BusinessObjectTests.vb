@@ -178,3 +178,35 @@ Public Class ContactProductRuleTests
         Assert.Equal("Description", Assert.Single(product.BrokenRulesCollection).Property)
     End Sub
 End Class
+
+''' <summary>
+''' A product group with its products (ItemGroup.ChildItems), saved as one.
+''' </summary>
+<Collection("Local database")>
+Public Class ItemGroupTests
+    Private ReadOnly db As LocalDatabase
+
+    Public Sub New(ByVal db As LocalDatabase)
+        Me.db = db
+    End Sub
+
+    <Fact>
+    Public Sub ProductEditedInItsGroup_IsSavedWithTheGroup()
+        Dim group As ItemGroup = ItemGroup.NewItemGroup()
+        group.Group = "Tools " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        group.SaveObject()
+        Dim product As Item = Item.NewItem()
+        product.Name = "Hammer"
+        product.Number = "H-1"
+        product.UofM = "Each"
+        product.GroupId = group.ItemGroupId
+        product.SaveObject()
+
+        Dim loaded As ItemGroup = ItemGroup.GetItemGroup(group.ItemGroupId)
+        loaded.ChildItems.Single().Name = "Claw hammer"
+        Assert.True(loaded.IsDirty)
+        loaded.SaveObject()
+
+        Assert.Equal("Claw hammer", Item.GetItem(product.ItemId).Name)
+    End Sub
+End Class
