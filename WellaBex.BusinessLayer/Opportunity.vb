@@ -1803,6 +1803,7 @@ Partial Public NotInheritable Class Opportunity
     Public ReadOnly Property Address() As ContactAddress Implements IContactAddressReadOnly.Address
         Get
             EnsureAccount()
+            If _account Is Nothing Then Return ContactAddress.Empty
             Return _account.Address
         End Get
     End Property
@@ -1828,6 +1829,7 @@ Partial Public NotInheritable Class Opportunity
     Public ReadOnly Property Country() As CountryInfo Implements IContactAddressReadOnly.Country
         Get
             EnsureAccount()
+            If _account Is Nothing Then Return CountryInfo.Empty
             ' роняет тест
             Return GlobalCache.Instance.ResolveCountry(_account.CountryInfo)
         End Get

@@ -38,6 +38,14 @@ Public Class DocumentItemsSaveTests
     End Sub
 
     <Fact>
+    Public Sub NewOpportunity_WithNoAccount_HasAnEmptyAddressAndCountry()
+        Dim opportunity As Opportunity = Opportunity.NewOpportunity()
+
+        Assert.True(String.IsNullOrEmpty(opportunity.City))
+        Assert.True(opportunity.Country.IsEmpty)
+    End Sub
+
+    <Fact>
     Public Sub NewQuotation_WithTwoLines_SavesAndReadsBackBoth()
         Dim quotation As Quotation = Quotation.NewQuotation()
         quotation.Description = "Two lines " & Guid.NewGuid().ToString("N").Substring(0, 8)
