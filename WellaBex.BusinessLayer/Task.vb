@@ -141,13 +141,13 @@ Partial Public NotInheritable Class Task
 
     Public ReadOnly Property CategoryName1() As String
         Get
-            Return GetName(GlobalCache.Instance.GetNamedObject(ObjectTypeID.ActivityCat2, Me.CategoryID2))
+            Return GetName(GlobalCache.Instance.GetNamedObject(ObjectTypeID.ActivityCat1, Me.CategoryID1))
         End Get
     End Property
 
     Public ReadOnly Property CategoryName2() As String
         Get
-            Return GetName(GlobalCache.Instance.GetNamedObject(ObjectTypeID.ActivityCat1, Me.CategoryID1))
+            Return GetName(GlobalCache.Instance.GetNamedObject(ObjectTypeID.ActivityCat2, Me.CategoryID2))
         End Get
     End Property
 

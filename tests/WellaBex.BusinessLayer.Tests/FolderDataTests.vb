@@ -46,6 +46,25 @@ Public Class ActivityDataTests
     End Sub
 
     <Fact>
+    Public Sub TaskCategoryNames_AreTheNamesOfItsOwnCategories()
+        ' The activities grid's Category 1 and Category 2 columns show CategoryName1 and CategoryName2.
+        Dim first As NamedObject = NamedObjects.GetNamedObjects(CommonData.ObjectTypeID.ActivityCat1, False).CreateNew()
+        first.Name = "Call " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        first.SaveObject()
+        Dim second As NamedObject = NamedObjects.GetNamedObjects(CommonData.ObjectTypeID.ActivityCat2, False).CreateNew()
+        second.Name = "Visit " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        second.SaveObject()
+        GlobalCache.ClearCache()
+
+        Dim task As Task = Task.NewTask()
+        task.CategoryID1 = first.ID
+        task.CategoryID2 = second.ID
+
+        Assert.Equal(first.Name, task.CategoryName1)
+        Assert.Equal(second.Name, task.CategoryName2)
+    End Sub
+
+    <Fact>
     Public Sub TaskCustomValue_IsWrittenToTheTasksCache()
         Dim task As Task = SaveNewTask("Visit " & Guid.NewGuid().ToString("N").Substring(0, 8), TActivityType.ActivityTypeMeetingID, "")
         Dim key As New ObjectDetailDataKey(Guid.NewGuid(), CommonData.ObjectTypeID.TaskID, "Room " & Guid.NewGuid().ToString("N").Substring(0, 6))
