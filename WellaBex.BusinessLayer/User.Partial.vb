@@ -305,7 +305,7 @@ Partial Class User
                         _allowAccounts = False
                     Case ObjectTypeID.ContactID
                         _allowContacts = False
-                    Case ObjectTypeID.ActivityID
+                    Case ObjectTypeID.CalendarID
                         _allowCalendar = False
                     Case ObjectTypeID.TaskID
                         _allowActivities = False

@@ -118,6 +118,20 @@ Public Class CustomizeTests
     End Sub
 
     <Fact>
+    Public Sub User_CalendarDenied_StaysDeniedWhenReadAgain()
+        ' The Users page's AllowCalendar column, unticked and saved.
+        Dim user As User = Users.GetUsers().CreateNew()
+        user.UserName = "desk" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        user.Password = "s3cret"
+        user.SaveObject()
+
+        user.AllowCalendar = False
+        user.SaveObject()
+
+        Assert.False(User.GetUser(user.UserId).AllowCalendar)
+    End Sub
+
+    <Fact>
     Public Sub NewAccessProfile_IsSavedWithItsNameAndActionRights()
         Dim name As String = "Clerk " & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim profile As NamedObject = NamedObjects.GetNamedObjects(ObjectTypeID.AccessProfileID, False).CreateNew()
