@@ -1830,7 +1830,6 @@ Partial Public NotInheritable Class Opportunity
         Get
             EnsureAccount()
             If _account Is Nothing Then Return CountryInfo.Empty
-            ' роняет тест
             Return GlobalCache.Instance.ResolveCountry(_account.CountryInfo)
         End Get
     End Property
