@@ -80,10 +80,10 @@ Public NotInheritable Class ContactSortOrder
         Dim field As ContactField
         field = CType(fieldValue, ContactField)
         Select Case field
-            ' This writes two columns, but ToSQL appends ASC/DESC only after LastName.
-            ' FirstName therefore always sorts with the SQL default, ascending.
+            ' This writes two columns. ToSQL appends ASC/DESC only after LastName, so the
+            ' field's direction is written after FirstName here.
             Case ContactField.ContactName
-                sb.AppendFormat("{0}.FirstName,{0}.LastName", TableName)
+                sb.AppendFormat("{0}.FirstName{1},{0}.LastName", TableName, If(lSort(lFields.IndexOf(fieldValue)) = FieldSortMode.Descending, " DESC", " ASC"))
             Case ContactField.AccountName
                 ' Valid only in a query that includes the Accounts table.
                 sb.Append("Accounts.Name")

@@ -414,3 +414,23 @@ Public Class ObjectFeatureFetchTests
         Assert.Equal(ids(3), feature.FeatureID)
     End Sub
 End Class
+
+''' <summary>
+''' The contact select sorted by contact name.
+''' </summary>
+Public Class ContactSortCommandTests
+
+    Public Sub New()
+        TestDatabase.Reset()
+    End Sub
+
+    <Fact>
+    Public Sub SelectAll_ByContactNameDescending_SortsBothNameColumnsDescending()
+        Dim order As New ContactSortOrder()
+        order.Add(ContactField.ContactName, FieldSortMode.Descending)
+
+        TContacts.SelectAll(Nothing, order, False, 0, FillRecordParameters.Full)
+
+        Assert.EndsWith(" ORDER BY Contacts.FirstName DESC,Contacts.LastName DESC", Assert.Single(TestDatabase.Sent).Sql)
+    End Sub
+End Class
