@@ -8,7 +8,7 @@ namespace WellaBex.Integration.Outlook.ComImport
     /// member, so member names and their order here do not matter, but each DispId must match the
     /// one the mail client exposes or the call reaches the wrong property or fails at run time.
     /// </summary>
-    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("00063021-0000-0000-C000-000000000046"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [AutomationProxy(true)]
     public interface _ContactItem
     {
@@ -512,7 +512,7 @@ namespace WellaBex.Integration.Outlook.ComImport
     }
 
     /// <summary>
-    /// Unlike _ContactItem this interface carries ComImport and a Guid, so the runtime can cast a
+    /// Like _ContactItem this interface carries ComImport and a Guid, so the runtime can cast a
     /// client task object to it; it still dispatches through IDispatch by DispId.
     /// </summary>
     [ComImport, Guid("00063035-0000-0000-C000-000000000046"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
