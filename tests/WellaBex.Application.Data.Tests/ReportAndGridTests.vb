@@ -179,6 +179,7 @@ Public Class ReportAndGridTests
         Assert.Equal({"group", "Alpha", "Beta", "group", "Gamma Industries International Holdings"}, captions)
         Assert.True(bestWidth > width, String.Format("Best Fit width {0}, before {1}", bestWidth, width))
     End Sub
+
     <Fact>
     Public Sub SalesGrid_EnterDateColumn_IsHiddenAndUnbound()
         Dim mode As Janus.Windows.GridEX.ColumnBoundMode
