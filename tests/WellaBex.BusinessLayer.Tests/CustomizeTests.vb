@@ -119,7 +119,7 @@ Public Class CustomizeTests
 
     <Fact>
     Public Sub User_CalendarDenied_StaysDeniedWhenReadAgain()
-        ' The Users page's AllowCalendar column, unticked and saved.
+        ' A user's calendar module denied and saved, then read back.
         Dim user As User = Users.GetUsers().CreateNew()
         user.UserName = "desk" & Guid.NewGuid().ToString("N").Substring(0, 6)
         user.Password = "s3cret"
