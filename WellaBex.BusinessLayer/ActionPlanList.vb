@@ -63,7 +63,7 @@ Public Class ActionPlanList
         Dim contactIdList = DatabaseHelper.GetUserContactIdList(ConnectionManager.UserId)
 
         Using dr As New SafeExclusiveDataReader(WellaBex.DataLayer.TActionPlans.SelectAll)
-            Fetch(dr, contactIdList)
+            Fetch(dr, contactIdList, True)
         End Using
     End Sub
 
@@ -76,20 +76,23 @@ Public Class ActionPlanList
         End If
 
         Using dr As New SafeExclusiveDataReader(WellaBex.DataLayer.TActionPlans.SelectAll)
-            Fetch(dr, forContact)
+            Fetch(dr, forContact, True)
         End Using
     End Sub
 
 
-    Private Overloads Sub Fetch(ByVal reader As SafeDataReader, ByVal cntIdList As HashSet(Of Guid))
+    Private Overloads Sub Fetch(ByVal reader As SafeDataReader, ByVal cntIdList As HashSet(Of Guid), Optional ByVal completedOnly As Boolean = False)
 
         StartFetch()
         Dim info As ActionPlanInfo
+        ' A plan is completed when none of its tasks is in process, as ActionPlan.Status tells.
+        Dim openPlanIds As New HashSet(Of Guid)
+        If completedOnly Then openPlanIds.UnionWith(From p In Tasks.GetTasksForActionPlans(Nothing) Where p.Value.Any(Function(t) t.Status = Task.STATUS_INPROCESS) Select p.Key)
 
         While reader.Read
             info = New ActionPlanInfo(reader)
             ' A Nothing list keeps every row. An empty set keeps none.
-            If cntIdList Is Nothing OrElse cntIdList.Contains(info.ContactId) Then
+            If (cntIdList Is Nothing OrElse cntIdList.Contains(info.ContactId)) AndAlso Not openPlanIds.Contains(info.Id) Then
                 Me.Add(info)
             End If
         End While

@@ -266,6 +266,33 @@ Public Class ActionPlanDataTests
         read.DeleteObject()
         Assert.DoesNotContain(ActionPlans.GetActionPlans(), Function(p) p.ActionPlanId = plan.ActionPlanId)
     End Sub
+
+    <Fact>
+    Public Sub CompletedPlanLists_LeaveOutAPlanWithATaskInProcess()
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Plans " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        account.SaveObject()
+        Dim contact As Contact = Contact.NewContactByAccountID(account.AccountId)
+        contact.LastName = "Closer"
+        contact.SaveObject()
+        Dim plans As New Dictionary(Of String, ActionPlan)
+        For Each status As String In {Task.STATUS_INPROCESS, Task.STATUS_COMPLETED}
+            Dim plan As ActionPlan = ActionPlan.NewActionPlan(contact.ContactId)
+            Dim planTask As Task = Task.NewChildTask()
+            planTask.Name = "Follow-up"
+            planTask.Status = status
+            planTask.AssignedToId = ConnectionManager.UserId
+            planTask.ContactId = contact.ContactId
+            plan.ActionPlanTasks.Add(planTask)
+            plan.SaveObject()
+            plans.Add(status, plan)
+        Next
+
+        For Each completed As ActionPlanList In {ActionPlanList.GetCompletedActionPlanList(), ActionPlanList.GetCompletedActionPlanListForContact(contact.ContactId)}
+            Assert.Contains(completed, Function(p) p.Id = plans(Task.STATUS_COMPLETED).ActionPlanId)
+            Assert.DoesNotContain(completed, Function(p) p.Id = plans(Task.STATUS_INPROCESS).ActionPlanId)
+        Next
+    End Sub
 End Class
 
 ''' <summary>
