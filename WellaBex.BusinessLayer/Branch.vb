@@ -309,7 +309,7 @@ Public Class Branch
 
 	Private Sub DataPortal_Fetch(ByVal criteria As CriteriaWithParent)
 		Dim fillRecords As FillRecordParameters = FillRecordParameters.Full
-		Using rdr As New SafeExclusiveDataReader(TBranches.SelectOne(criteria.ParentID))
+		Using rdr As New SafeExclusiveDataReader(TBranches.SelectByAccount(criteria.ParentID))
 			If rdr.Read() Then
 				FetchObject(rdr, fillRecords)
 				ValidationRules.CheckRules()

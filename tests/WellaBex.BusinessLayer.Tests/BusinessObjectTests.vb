@@ -139,6 +139,19 @@ Public Class AccountAndContactRuleTests
         Assert.Equal(255, account.Website.Length)
         Assert.Equal(32, contact.FirstName.Length)
     End Sub
+
+    <Fact>
+    Public Sub BranchFetchedForItsAccount_IsThatAccountsBranch()
+        Dim account As Account = Account.NewAccount()
+        account.CoreName = "Fabrikam"
+        account.Address1 = "1 Harbour Road"
+        account.SaveObject()
+
+        Dim branch As Branch = Csla.DataPortal.Fetch(Of Branch)(New CriteriaWithParent(account.AccountId))
+
+        Assert.Equal(account.AccountId, branch.AccountId)
+        Assert.Equal("1 Harbour Road", branch.Address1)
+    End Sub
 End Class
 
 ''' <summary>
