@@ -435,9 +435,8 @@ Partial Public NotInheritable Class Task
                 b.Append(Me.ActivityTypeName)
             End If
 
-            ' Notes.Trim needs a non-Nothing value; the Notes setter maps Nothing to an empty
-            ' string.
-            If Not String.IsNullOrEmpty(Me.Notes.Trim) Then
+            ' Notes is Nothing until it is first set; blank notes add no line.
+            If Not String.IsNullOrWhiteSpace(Me.Notes) Then
                 b.AppendLine()
                 b.Append("Note: ").Append(Me.Notes)
             End If

@@ -65,6 +65,14 @@ Public Class ActivityDataTests
     End Sub
 
     <Fact>
+    Public Sub NewTaskWithoutNotes_HasANoteTextWithoutANote()
+        Dim task As Task = Task.NewTask()
+
+        Assert.StartsWith("Contact: ", task.NoteText)
+        Assert.DoesNotContain("Note:", task.NoteText)
+    End Sub
+
+    <Fact>
     Public Sub TaskCustomValue_IsWrittenToTheTasksCache()
         Dim task As Task = SaveNewTask("Visit " & Guid.NewGuid().ToString("N").Substring(0, 8), TActivityType.ActivityTypeMeetingID, "")
         Dim key As New ObjectDetailDataKey(Guid.NewGuid(), CommonData.ObjectTypeID.TaskID, "Room " & Guid.NewGuid().ToString("N").Substring(0, 6))
