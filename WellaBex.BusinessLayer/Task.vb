@@ -383,7 +383,7 @@ Partial Public NotInheritable Class Task
 
     Public Property NameText As String Implements IAsActivityData.NameText
         Get
-            Dim b As New StringBuilder(Me.Name.Trim)
+            Dim b As New StringBuilder(If(Me.Name, String.Empty).Trim)
             ' The text is built as "Name | Contact (Account)". For example, name "Call", contact
             ' "C" and account "A" give "Call | C (A)".
             If b.Length > 0 Then b.Append(" "c).Append("|"c).Append(" "c)

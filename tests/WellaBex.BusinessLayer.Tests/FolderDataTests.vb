@@ -73,6 +73,15 @@ Public Class ActivityDataTests
     End Sub
 
     <Fact>
+    Public Sub NewTaskWithoutAName_HasANameText()
+        Dim task As Task = Task.NewTask()
+        task.Notes = "Bring the offer"
+
+        Assert.Equal("", task.NameText)
+        Assert.Contains("Note: Bring the offer", task.QueryObjectHumanReadableName())
+    End Sub
+
+    <Fact>
     Public Sub TaskCustomValue_IsWrittenToTheTasksCache()
         Dim task As Task = SaveNewTask("Visit " & Guid.NewGuid().ToString("N").Substring(0, 8), TActivityType.ActivityTypeMeetingID, "")
         Dim key As New ObjectDetailDataKey(Guid.NewGuid(), CommonData.ObjectTypeID.TaskID, "Room " & Guid.NewGuid().ToString("N").Substring(0, 6))
