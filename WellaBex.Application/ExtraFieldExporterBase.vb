@@ -207,13 +207,15 @@ Partial Public Class ExtraFieldExporterBase
             For Each item In items
                 Dim enabled As String
                 enabled = item.Enabled
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressFull, GetType(String), False, -2, enabled)
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressLine1, GetType(String), False, -2, enabled)
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressLine2, GetType(String), False, -2, enabled)
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressCity, GetType(String), False, -2, enabled)
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressState, GetType(String), False, -2, enabled)
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressCountry, GetType(String), False, -2, enabled)
-                Yield GridColumnData.Create(item.Name, item.Name & "_" & Suffix_AddressZip, GetType(String), False, -2, enabled)
+                ' The key is prefix:id:suffix, as GetExtraField reads it.
+                Dim keyPrefix As String = Prefix_ExtendedAddress & Prefix_Separator & item.Id.ToString() & Prefix_Separator
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressFull, GetType(String), False, -2, enabled)
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressLine1, GetType(String), False, -2, enabled)
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressLine2, GetType(String), False, -2, enabled)
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressCity, GetType(String), False, -2, enabled)
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressState, GetType(String), False, -2, enabled)
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressCountry, GetType(String), False, -2, enabled)
+                Yield GridColumnData.Create(item.Name, keyPrefix & Suffix_AddressZip, GetType(String), False, -2, enabled)
             Next
         End If
     End Function

@@ -141,6 +141,18 @@ Public Class ReportAndGridTests
     End Sub
 
     <Fact>
+    Public Sub AccountsExport_BillingAddressColumns_GiveTheAccountsCity()
+        Dim account As Account = Account.NewAccount()
+        account.Coords.GetCoord(Coords.CoordTypeID_AccountBillingAddress, True).City = "Leeds"
+
+        ' The accounts grids' exporter, as the export asks it for each of its extra columns.
+        Dim exporter = DirectCast(Activator.CreateInstance(GetType(ContentViewControl).Assembly.GetType("WellaBex.Application.AccountsExtraFieldExporter"), True), IExtraFieldExporter)
+        Dim values = exporter.ExtraFields().Select(Function(f) exporter.ConvertExtraField(account, New DevXGridColumnAdapter(New DevExpress.XtraGrid.Columns.GridColumn With {.FieldName = f.Key}), New ReportExportInfo())).ToList()
+
+        Assert.Contains("Leeds", values)
+    End Sub
+
+    <Fact>
     Public Sub AccountsGrid_HeaderMenu_GroupsByTheColumn_AndBestFitWidensIt()
         Dim captions As New List(Of String)
         Dim width As Integer
