@@ -79,8 +79,8 @@ Public Class UserGroupSelectorDataForm
             Close()
         Catch ex As Exception
             GCF.LogService.ShowEx(ex)
-            ' A failed save still closes the dialog with OK, as the button's own DialogResult did.
-            DialogResult = System.Windows.Forms.DialogResult.OK
+            ' A failed save keeps the dialog open, so the caller does not take it as saved.
+            DialogResult = System.Windows.Forms.DialogResult.None
         End Try
 
     End Sub

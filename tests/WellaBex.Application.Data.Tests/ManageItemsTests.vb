@@ -75,4 +75,55 @@ Partial Public Class DataFormTests
         groups.AddNew()
         Assert.Equal(1, added)
     End Sub
+
+    ''' <summary>
+    ''' Tools > Customize > Groups > Manage...: OK while another connection holds the database's write lock shows the
+    ''' error and keeps the dialog open; OK once the lock is gone saves the members and closes it.
+    ''' </summary>
+    <Fact>
+    Public Sub ManageGroupMembers_OkThatFailsToSave_KeepsTheDialogOpen()
+        Dim group As NamedObject = NamedObject.NewNamedObject()
+        group.ObjectTypeID = CommonData.ObjectTypeID.UserGroupID
+        group.Name = "Team " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        group.SaveObject()
+        Dim openAfterFailedOk As Boolean
+        Dim result As DialogResult
+
+        Dim factory = DirectCast(DataLayer.DatabaseHelper.DbFactory, DataLayer.SqlExpressAttachedDbFactory)
+        Using other As New SqlClient.SqlConnection(factory.GetLocalConnectionString(db.Db, db.Password))
+            other.Open()
+            ' The stand-in begins a transaction by taking the database's write lock.
+            Using lock As SqlClient.SqlTransaction = other.BeginTransaction()
+                result = ShowDialogWithSteps(
+                    Function()
+                        Dim form As New UserGroupSelectorDataForm()
+                        form.Init(group)
+                        Return form
+                    End Function,
+                    Sub(form)
+                        Member(Of IdCheckedListBox)(form, "cbUsers").CheckedIDs = {LocalDatabase.AdminId}
+                        ' The error the failed save shows is answered with its OK button.
+                        Using answer As New Timer With {.Interval = 300}
+                            AddHandler answer.Tick,
+                                Sub()
+                                    For Each box In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal AndAlso f IsNot form).ToList()
+                                        box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                    Next
+                                End Sub
+                            answer.Start()
+                            form.AcceptButton.PerformClick()
+                        End Using
+                    End Sub,
+                    Sub(form)
+                        openAfterFailedOk = form.Visible
+                        lock.Rollback()
+                        form.AcceptButton.PerformClick()
+                    End Sub)
+            End Using
+        End Using
+
+        Assert.True(openAfterFailedOk)
+        Assert.Equal(DialogResult.OK, result)
+        Assert.Contains(LocalDatabase.AdminId, RelationshipLoader.CreateForUsersMembersOfGroup(group.ID).Value)
+    End Sub
 End Class
