@@ -68,6 +68,8 @@ Public Class NamedObjectDataControl_Grace
       Dim tmpNamedObject As NamedObject
 
       tmpId = CType(cmbRegion.SelectedValue, Guid)
+      ' Starts empty, so a region with no stored data shows none of the previous region's plans.
+      xmlData = New GraceXmlData()
       tmpNamedObject = NamedObject.GetNamedObject(tmpId)
       If tmpNamedObject IsNot Nothing Then
         tmpNamedObject.ReadData(Of GraceXmlData)(xmlData)

@@ -65,4 +65,43 @@ Partial Public Class DataFormTests
             Sub(fields) Member(Of Control)(fields, "txtOpportunity").Focus()}))
         Assert.Equal(tradeFair, Opportunity.GetOpportunity(saved.OpportunityID).LeadSourceId)
     End Sub
+
+    ''' <summary>Territory Plans: a region picked after another shows no plan until one is typed for it.</summary>
+    <Fact>
+    Public Sub TerritoryPlans_RegionWithoutPlans_ShowsNoneOfThePreviousRegionsPlan()
+        Dim suffix As String = " " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim regions As New List(Of Guid)
+        For Each name In {"North", "South"}
+            Dim region As SaleRegion = SaleRegion.NewSaleRegion()
+            region.Name = name & suffix
+            region.Enabled = True
+            region.Save()
+            regions.Add(region.SaleRegionID)
+        Next
+        GlobalCache.ClearCache()
+        Dim shownForSouth As String = Nothing
+        Dim pick As Action(Of Control, Guid) =
+            Sub(plans, id)
+                Dim combo As UIComboBox = Member(Of UIComboBox)(plans, "cmbRegion")
+                combo.SelectedIndex = combo.Items.IndexOf(combo.Items.Cast(Of UIComboBoxItem)().First(Function(i) id.Equals(i.Value)))
+            End Sub
+
+        ' As Tools > Territory Plans shows it: the plans control filling a form.
+        ShowDialogWithSteps(
+            Function()
+                Dim form As New Form With {.Text = "Territory Plans"}
+                form.Controls.Add(New NamedObjectDataControl_Grace With {.Dock = DockStyle.Fill})
+                Return form
+            End Function,
+            Sub(form)
+                pick(form.Controls(0), regions(0))
+                Member(Of Control)(form.Controls(0), "txtPlanForGAP").Text = "Open two stores"
+            End Sub,
+            Sub(form)
+                pick(form.Controls(0), regions(1))
+                shownForSouth = Member(Of Control)(form.Controls(0), "txtPlanForGAP").Text
+            End Sub)
+
+        Assert.Equal("", shownForSouth)
+    End Sub
 End Class
