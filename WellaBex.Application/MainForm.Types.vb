@@ -218,6 +218,9 @@ FoundExistingContact:
                         If DateTime.Now > deadline Then
                             Exit Do
                         End If
+                    Catch accessEx As UnauthorizedAccessException
+                        ' A read-only file never opens for writing, so the wait ends at once.
+                        Exit Do
                     End Try
                     System.Threading.Thread.Sleep(1000)
                 Loop

@@ -109,4 +109,26 @@ Public Class ProgramStartTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Opening a file (StartShellEx: an attachment's title, an export) that may not be written: the wait for a file
+    ''' still being written ends and the file goes to the system, which Mono here refuses with the program's own
+    ''' message. Linux's immutable attribute stands for the read-only one, as it holds for root too.
+    ''' </summary>
+    <Fact>
+    Public Sub ShellEx_ReadOnlyFile_IsHandedToTheSystem()
+        Dim fileName As String = IO.Path.GetTempFileName()
+        Process.Start("chattr", "+i """ & fileName & """").WaitForExit()
+        Try
+            Dim data As Object = Activator.CreateInstance(GetType(MainForm).GetNestedType("ShellExProcessData", Reflection.BindingFlags.NonPublic), True)
+            Dim runInner As Reflection.MethodInfo = data.GetType().GetMethod("RunInner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+
+            Dim err As Exception = Record.Exception(Sub() runInner.Invoke(data, {fileName}))
+
+            If err IsNot Nothing Then Assert.IsType(Of NotifyUserException)(err.InnerException)
+        Finally
+            Process.Start("chattr", "-i """ & fileName & """").WaitForExit()
+            IO.File.Delete(fileName)
+        End Try
+    End Sub
+
 End Class
