@@ -458,7 +458,8 @@ FoundExistingContact:
         ''' Different lead sources never match when both are set. Otherwise the first contact field
         ''' present on both sides decides alone, in this order: email, phone, mobile, then
         ''' UniquePhone. For example, Mobile "555" on one side and only Phone "555" on the other
-        ''' match through UniquePhone. Names are compared only when no such field is shared.
+        ''' match through UniquePhone. Names are compared only when no such field is shared, and
+        ''' match only when neither side has an email.
         ''' </summary>
         Public Overloads Function Equals(ByVal other As LeadImportUniqueKey) As Boolean Implements IEquatable(Of LeadImportUniqueKey).Equals
             If LeadSourceID <> Guid.Empty AndAlso other.LeadSourceID <> Guid.Empty AndAlso LeadSourceID <> other.LeadSourceID Then
@@ -476,7 +477,7 @@ FoundExistingContact:
             If Not String.IsNullOrEmpty(UniquePhone) AndAlso Not String.IsNullOrEmpty(other.UniquePhone) Then
                 Return String.Equals(UniquePhone, other.UniquePhone, StringComparison.CurrentCultureIgnoreCase)
             End If
-            If Not String.Equals(CompanyName, other.CompanyName, StringComparison.CurrentCultureIgnoreCase) OrElse Not String.Equals(FirstName, other.FirstName, StringComparison.CurrentCultureIgnoreCase) OrElse Not String.Equals(LastName, other.LastName, StringComparison.CurrentCultureIgnoreCase) OrElse Not String.IsNullOrEmpty(other.Email) Then
+            If Not String.Equals(CompanyName, other.CompanyName, StringComparison.CurrentCultureIgnoreCase) OrElse Not String.Equals(FirstName, other.FirstName, StringComparison.CurrentCultureIgnoreCase) OrElse Not String.Equals(LastName, other.LastName, StringComparison.CurrentCultureIgnoreCase) OrElse Not String.IsNullOrEmpty(Email) OrElse Not String.IsNullOrEmpty(other.Email) Then
                 Return False
             End If
             Return True

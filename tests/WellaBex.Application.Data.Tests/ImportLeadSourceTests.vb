@@ -21,4 +21,25 @@ Partial Public Class DataFormTests
 
         Assert.Equal(stored.ID, DirectCast(id, Guid))
     End Sub
+
+    ''' <summary>
+    ''' Two rows of a lead import with the same company and names, only one with an email: the import's key matches them
+    ''' the same way whichever row comes first.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportedLeadKeys_SameNamesOneWithEmail_MatchTheSameBothWays()
+        Dim keyType As Type = GetType(MainForm).GetNestedType("LeadImportUniqueKey", BindingFlags.NonPublic)
+        ' As ValueType, not Object: VB copies a boxed structure at each use of an Object, and the fields set would be lost.
+        Dim withEmail As ValueType = DirectCast(Activator.CreateInstance(keyType), ValueType)
+        Dim withoutEmail As ValueType = DirectCast(Activator.CreateInstance(keyType), ValueType)
+        For Each key As ValueType In {withEmail, withoutEmail}
+            keyType.GetField("CompanyName").SetValue(key, "Acme")
+            keyType.GetField("FirstName").SetValue(key, "Ann")
+            keyType.GetField("LastName").SetValue(key, "Lee")
+        Next
+        keyType.GetField("Email").SetValue(withEmail, "ann@acme.example")
+        Dim sameLead As MethodInfo = keyType.GetMethod("Equals", {keyType})
+
+        Assert.Equal(sameLead.Invoke(withEmail, {withoutEmail}), sameLead.Invoke(withoutEmail, {withEmail}))
+    End Sub
 End Class
