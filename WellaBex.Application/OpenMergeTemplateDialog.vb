@@ -80,8 +80,12 @@ Public Class OpenMergeTemplateDialog
                 Exit Sub
             End If
             ' The new name always gets a .doc extension, whatever the old file's extension was.
-            My.Computer.FileSystem.RenameFile(sOldFileName, e.Label & ".doc")
-            LoadTemplates()
+            Try
+                My.Computer.FileSystem.RenameFile(sOldFileName, e.Label & ".doc")
+                LoadTemplates()
+            Catch ex As Exception
+                WellaBexApp.ShowEx(ex)
+            End Try
         End If
     End Sub
 

@@ -96,3 +96,32 @@ Public Class MailMergeTests
         Assert.Equal(contact.Id, Assert.Single(taken).Id)
     End Sub
 End Class
+
+''' <summary>
+''' Mail Merge's Manage Templates dialog (OpenMergeTemplateDialog) over the merge templates folder: a rename that the
+''' file system refuses is shown, and the templates stay as they were.
+''' </summary>
+Partial Public Class ReportAndGridTests
+
+    <Fact>
+    Public Sub MergeTemplates_RenamedToAnExistingName_KeepsBothTemplates()
+        Dim name As String = "Letter " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim existing As String = Path.Combine(WellaBex.Application.WellaBexApp.GetMergeTemplatesFolder(), name & ".doc")
+        Dim renamed As String = Path.Combine(WellaBex.Application.WellaBexApp.GetMergeTemplatesFolder(), name & " Copy.doc")
+        File.WriteAllText(existing, "")
+        File.WriteAllText(renamed, "")
+
+        OnUi(Sub()
+                 Using dialog As New WellaBex.Application.OpenMergeTemplateDialog()
+                     dialog.Show()
+                     Dim list As ListView = DataFormTests.Member(Of ListView)(dialog, "lvTemplates")
+                     Dim item As ListViewItem = list.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name & " Copy")
+                     ' The label typed over the item's, as the list's edit ends.
+                     dialog.GetType().GetMethod("lvReports_AfterLabelEdit", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dialog, {list, New LabelEditEventArgs(item.Index, name)})
+                 End Using
+             End Sub)
+
+        Assert.True(File.Exists(existing))
+        Assert.True(File.Exists(renamed))
+    End Sub
+End Class
