@@ -123,8 +123,12 @@ Public Class OpenMergeTemplateDialog
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         If lvTemplates.SelectedItems.Count > 0 Then
             Dim lvItem As ListViewItem = lvTemplates.SelectedItems(0)
-            IO.File.Delete(lvItem.Tag)
-            LoadTemplates()
+            Try
+                IO.File.Delete(lvItem.Tag)
+                LoadTemplates()
+            Catch ex As Exception
+                WellaBexApp.ShowEx(ex)
+            End Try
         End If
 
         ' The reload selects the first remaining template, if any, so the buttons follow that.

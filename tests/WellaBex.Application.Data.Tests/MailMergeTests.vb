@@ -98,8 +98,8 @@ Public Class MailMergeTests
 End Class
 
 ''' <summary>
-''' Mail Merge's Manage Templates dialog (OpenMergeTemplateDialog) over the merge templates folder: a rename that the
-''' file system refuses is shown, and the templates stay as they were.
+''' Mail Merge's Manage Templates dialog (OpenMergeTemplateDialog) over the merge templates folder: a rename or delete
+''' that the file system refuses is shown, and the templates stay as they were.
 ''' </summary>
 Partial Public Class ReportAndGridTests
 
@@ -123,5 +123,27 @@ Partial Public Class ReportAndGridTests
 
         Assert.True(File.Exists(existing))
         Assert.True(File.Exists(renamed))
+    End Sub
+
+    <Fact>
+    Public Sub MergeTemplates_DeleteRefused_KeepsTheTemplate()
+        Dim template As String = Path.Combine(WellaBex.Application.WellaBexApp.GetMergeTemplatesFolder(), "Letter " & Guid.NewGuid().ToString("N").Substring(0, 8) & ".doc")
+        File.WriteAllText(template, "")
+        ' Linux's immutable attribute refuses the delete (for root too), as Windows does for a template open in Word.
+        Diagnostics.Process.Start("chattr", "+i """ & template & """").WaitForExit()
+        Try
+            OnUi(Sub()
+                     Using dialog As New WellaBex.Application.OpenMergeTemplateDialog()
+                         dialog.Show()
+                         Dim list As ListView = DataFormTests.Member(Of ListView)(dialog, "lvTemplates")
+                         list.Items.Cast(Of ListViewItem)().Single(Function(i) CStr(i.Tag) = template).Selected = True
+                         Click(dialog, "btnDelete_Click")
+                     End Using
+                 End Sub)
+
+            Assert.True(File.Exists(template))
+        Finally
+            Diagnostics.Process.Start("chattr", "-i """ & template & """").WaitForExit()
+        End Try
     End Sub
 End Class
