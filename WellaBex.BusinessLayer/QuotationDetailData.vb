@@ -270,7 +270,7 @@ Public Class QuotationDetailData : Inherits DetailDataBase(Of QuotationDetailDat
     _creationDate = dr.GetDateTimeUtc("CreationDate")
 
     ' A row whose field definition is missing from the list keeps an empty name, type and
-    ' format, and its value is never read. It is still marked old below.
+    ' format, but its value is still read, so a later save writes back what the row holds.
     Dim fieldData As QuotationDetailFieldInfo = fields.Find(_detailFieldId)
     If Not fieldData Is Nothing Then
       _fieldName = fieldData.Name
@@ -279,11 +279,11 @@ Public Class QuotationDetailData : Inherits DetailDataBase(Of QuotationDetailDat
       _fieldDropDownValues = fieldData.DropDownValues
       _sortOrder = fieldData.SortOrder
       _enabled = fieldData.Enabled
-
-      ' Passes True when custom fields are not explicit, which matches the single Data column
-      ' that FillParameters writes in that mode.
-      ReadFieldValue(dr, Not ConnectionManager.CustomFieldsExplicit)
     End If
+
+    ' Passes True when custom fields are not explicit, which matches the single Data column
+    ' that FillParameters writes in that mode.
+    ReadFieldValue(dr, Not ConnectionManager.CustomFieldsExplicit)
 
     MyBase.MarkOld(True)
   End Sub
@@ -320,9 +320,10 @@ Public Class QuotationDetailData : Inherits DetailDataBase(Of QuotationDetailDat
   Private Sub FillParameters(ByVal detailalDataTable As SelectObjDB)
     detailalDataTable.QuotationDetailDataId = _detailDataId
     detailalDataTable.QuotationDetailFieldId = _detailFieldId
-    ' Explicit mode writes the text, numeric and date parts to separate columns. Otherwise only
-    ' Data is written, converted according to the field type.
-    If ConnectionManager.CustomFieldsExplicit Then
+    ' Explicit mode, or a field with no known type, writes the text, numeric and date parts to
+    ' separate columns as they are. Otherwise only Data is written, converted according to the
+    ' field type.
+    If ConnectionManager.CustomFieldsExplicit OrElse _fieldType = String.Empty Then
       detailalDataTable.Data = Me.Value.Data
       detailalDataTable.NumericData = Me.Value.Numeric
       detailalDataTable.DateData = Me.Value.Date

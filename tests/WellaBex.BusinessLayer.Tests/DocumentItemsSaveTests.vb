@@ -56,4 +56,27 @@ Public Class DocumentItemsSaveTests
         Assert.Equal(quotation.Description, stored.Description)
         Assert.Equal(New Decimal() {5D, 7D}, stored.Items.Select(Function(i) i.ListPrice).OrderBy(Function(p) p).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub QuotationDetail_OfAFieldNotDefined_KeepsItsValueWhenSavedAgain()
+        Dim quotation As Quotation = Quotation.NewQuotation()
+        quotation.Description = "Detail " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        quotation.SaveObject()
+        Dim rowId As Guid = Guid.NewGuid()
+        Using cmd As WellaBex.DataLayer.CommandHelper = WellaBex.DataLayer.DatabaseHelper.Instance.CreateCommand(True)
+            cmd.AddParameter("@id", rowId)
+            cmd.AddParameter("@field", Guid.NewGuid())
+            cmd.AddParameter("@quotation", quotation.QuotationID)
+            cmd.ExecuteNonQuery("INSERT INTO [QuotationDetailData] ([QuotationDetailDataId],[QuotationDetailFieldId],[QuotationId],[Data],[LastEditDate],[CreationDate]) VALUES (@id,@field,@quotation,'blue',GETDATE(),GETDATE())")
+        End Using
+
+        Dim detail As QuotationDetailData = QuotationDetailData.GetQuotationDetailData(rowId)
+        detail.SetUpdated(New UpdateScope())
+        detail.SaveObject()
+
+        Using cmd As WellaBex.DataLayer.CommandHelper = WellaBex.DataLayer.DatabaseHelper.Instance.CreateCommand(True)
+            cmd.AddParameter("@id", rowId)
+            Assert.Equal("blue", Convert.ToString(cmd.ExecuteScalar("SELECT [Data] FROM [QuotationDetailData] WHERE [QuotationDetailDataId] = @id")))
+        End Using
+    End Sub
 End Class
