@@ -1196,6 +1196,7 @@ namespace WellaBex.BusinessLayer.Services.Importing
 		void ImportCustomFields(ICustomFieldProvider fieldProvider, ObjectValidationTypeInfo objectValidationTypeInfo)
 		{
 			IExtendedField[] fields = fieldProvider.GetFields();
+			List<IExtendedField> imported = new List<IExtendedField>();
 
 			foreach (IExtendedField field in fields)
 			{
@@ -1329,7 +1330,18 @@ namespace WellaBex.BusinessLayer.Services.Importing
 					// characters used when reading.
 					fieldValue.Data = this.logic.GetStringValue(value, metaDataProvider.GetMetaDataInfo(objectValidationTypeInfo).MaxCustomFieldLength);
 				}
+
+				// A value that resolved to nothing leaves the field as it is.
+				if (fieldValue.HasValue)
+				{
+					field.Value = fieldValue;
+					imported.Add(field);
+				}
 			}
+
+			// The provider writes the imported values to the object and saves it.
+			if (imported.Count > 0)
+				fieldProvider.UpdateFields(imported.ToArray());
 		}
 		#endregion
 	}

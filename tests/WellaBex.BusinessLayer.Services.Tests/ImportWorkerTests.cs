@@ -147,5 +147,63 @@ namespace WellaBex.BusinessLayer.Services.Tests
             Assert.Contains("Source line 2: No access to create new objects of type Account", worker.ImportStatistics.Logs);
             Assert.DoesNotContain(accounts.Stored.Values, a => a.CoreName == "Hooli");
         }
+
+        [Fact]
+        public void CustomFieldColumn_IsWrittenToTheAccountsField()
+        {
+            var region = new CustomTextField { Name = "Region" };
+            var custom = new CustomFieldAccount(region);
+            GCF.ServiceMap.RegisterService<IExtendedFieldProviderFactory>(custom);
+            table.Columns.Add("Region", typeof(string));
+            table.Rows.Add("Acme", null, null, null, null, null, null, null, null, "North");
+
+            Import();
+
+            Assert.Equal("North", region.Value.Data);
+            Assert.Equal(new IExtendedField[] { region }, custom.Updated);
+        }
+
+        /// <summary>A text custom field of the accounts.</summary>
+        private sealed class CustomTextField : IExtendedField, IExtendedDescriptorInfo
+        {
+            public string Name { get; set; }
+            public FieldValue Value { get; set; }
+            public IExtendedDescriptorInfo FieldInfo { get { return this; } }
+            public string FormattedValue { get { return Value.Data; } }
+            public object UntypedValue { get { return Value.Data; } set { throw new NotSupportedException(); } }
+            public WellaBex.DAL.DatabaseFieldTypes StrongType { get { return WellaBex.DAL.DatabaseFieldTypes.Text; } }
+            public string[] DropDownValues() { return null; }
+            public System.Collections.Generic.IEnumerable<string> FieldAliases { get { return new string[0]; } }
+            public string DataType { get { return "Text"; } }
+            public string DataFormat { get { return null; } }
+            public int SortOrder { get { return 0; } }
+            public bool Enabled { get { return true; } }
+            public Guid FieldId { get; } = Guid.NewGuid();
+        }
+
+        /// <summary>The extended fields of every imported account: one custom field; what UpdateFields was given is kept.</summary>
+        private sealed class CustomFieldAccount : IExtendedFieldProviderFactory, IAccountExtendedFieldProvider
+        {
+            private readonly IExtendedField field;
+            public IExtendedField[] Updated;
+
+            public CustomFieldAccount(IExtendedField field) { this.field = field; BillingAddress = new CAddressInfo(); }
+
+            public IAccountExtendedFieldProvider ExtendAccount(IAccountRefObject account) { return this; }
+            public IContactExtendedFieldProvider ExtendContact(IContactRefObject contact) { throw new NotSupportedException(); }
+            public CAddressInfo BillingAddress { get; set; }
+            public CAddressInfo ShipmentAddress { get; set; }
+            public IExtendedField[] GetFields() { return new[] { field }; }
+            public void UpdateFields(IExtendedField[] fields) { Updated = fields; }
+            public IExtendedField FindExtendedField(string name) { return null; }
+            public bool ImportNote(string note, bool checkUniqueness) { throw new NotSupportedException(); }
+            public ITypeList GetTypeList(int ordinal) { throw new NotSupportedException(); }
+            public bool HasExtraCooords { get { return false; } }
+            public CAddressInfo GetExtraAddress(Guid coordId) { throw new NotSupportedException(); }
+            public CAddressInfo GetExtraAddress(Guid coordId, bool autoCreate) { throw new NotSupportedException(); }
+            public SetCoordResult SetExtraAddress(Guid coordId, CAddressInfo address) { throw new NotSupportedException(); }
+            public SetCoordResult SetExtraCoord(Guid coordId, string value, bool emptyOnly) { throw new NotSupportedException(); }
+            public string GetExtraCoord(Guid coordId) { throw new NotSupportedException(); }
+        }
     }
 }
