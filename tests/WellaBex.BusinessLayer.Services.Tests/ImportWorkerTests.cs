@@ -152,15 +152,14 @@ namespace WellaBex.BusinessLayer.Services.Tests
         public void CustomFieldColumn_IsWrittenToTheAccountsField()
         {
             var region = new CustomTextField { Name = "Region" };
-            var custom = new CustomFieldAccount(region);
-            GCF.ServiceMap.RegisterService<IExtendedFieldProviderFactory>(custom);
+            fields.Custom = new IExtendedField[] { region };
             table.Columns.Add("Region", typeof(string));
             table.Rows.Add("Acme", null, null, null, null, null, null, null, null, "North");
 
             Import();
 
             Assert.Equal("North", region.Value.Data);
-            Assert.Equal(new IExtendedField[] { region }, custom.Updated);
+            Assert.Equal(new IExtendedField[] { region }, fields.For(Stored("Acme").AccountId).Updated);
         }
 
         /// <summary>A text custom field of the accounts.</summary>
@@ -179,31 +178,6 @@ namespace WellaBex.BusinessLayer.Services.Tests
             public int SortOrder { get { return 0; } }
             public bool Enabled { get { return true; } }
             public Guid FieldId { get; } = Guid.NewGuid();
-        }
-
-        /// <summary>The extended fields of every imported account: one custom field; what UpdateFields was given is kept.</summary>
-        private sealed class CustomFieldAccount : IExtendedFieldProviderFactory, IAccountExtendedFieldProvider
-        {
-            private readonly IExtendedField field;
-            public IExtendedField[] Updated;
-
-            public CustomFieldAccount(IExtendedField field) { this.field = field; BillingAddress = new CAddressInfo(); }
-
-            public IAccountExtendedFieldProvider ExtendAccount(IAccountRefObject account) { return this; }
-            public IContactExtendedFieldProvider ExtendContact(IContactRefObject contact) { throw new NotSupportedException(); }
-            public CAddressInfo BillingAddress { get; set; }
-            public CAddressInfo ShipmentAddress { get; set; }
-            public IExtendedField[] GetFields() { return new[] { field }; }
-            public void UpdateFields(IExtendedField[] fields) { Updated = fields; }
-            public IExtendedField FindExtendedField(string name) { return null; }
-            public bool ImportNote(string note, bool checkUniqueness) { throw new NotSupportedException(); }
-            public ITypeList GetTypeList(int ordinal) { throw new NotSupportedException(); }
-            public bool HasExtraCooords { get { return false; } }
-            public CAddressInfo GetExtraAddress(Guid coordId) { throw new NotSupportedException(); }
-            public CAddressInfo GetExtraAddress(Guid coordId, bool autoCreate) { throw new NotSupportedException(); }
-            public SetCoordResult SetExtraAddress(Guid coordId, CAddressInfo address) { throw new NotSupportedException(); }
-            public SetCoordResult SetExtraCoord(Guid coordId, string value, bool emptyOnly) { throw new NotSupportedException(); }
-            public string GetExtraCoord(Guid coordId) { throw new NotSupportedException(); }
         }
     }
 }

@@ -107,11 +107,13 @@ namespace WellaBex.BusinessLayer.Services.Tests
         public readonly List<string> Notes = new List<string>();
         public readonly Dictionary<int, FakeTypeList> TypeLists = new Dictionary<int, FakeTypeList>();
         public readonly List<string> LeadImports = new List<string>();
+        public IExtendedField[] Custom = new IExtendedField[0];
+        public IExtendedField[] Updated;
 
         public FakeFields() { BillingAddress = new CAddressInfo(); }
 
-        public IExtendedField[] GetFields() { return new IExtendedField[0]; }
-        public void UpdateFields(IExtendedField[] fields) { }
+        public IExtendedField[] GetFields() { return Custom; }
+        public void UpdateFields(IExtendedField[] fields) { Updated = fields; }
         public IExtendedField FindExtendedField(string name) { return null; }
         public bool ImportNote(string note, bool checkUniqueness) { Notes.Add(note); return true; }
 
@@ -147,12 +149,13 @@ namespace WellaBex.BusinessLayer.Services.Tests
     internal sealed class FakeExtendedFields : IExtendedFieldProviderFactory
     {
         public readonly Dictionary<Guid, FakeFields> Fields = new Dictionary<Guid, FakeFields>();
+        public IExtendedField[] Custom = new IExtendedField[0];
 
         public FakeFields For(Guid id)
         {
             FakeFields f;
             if (!Fields.TryGetValue(id, out f))
-                Fields[id] = f = new FakeFields();
+                Fields[id] = f = new FakeFields { Custom = Custom };
             return f;
         }
 
