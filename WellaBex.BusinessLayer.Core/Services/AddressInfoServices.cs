@@ -131,9 +131,10 @@ namespace WellaBex.BusinessLayer.Services
 			//If the name is provided resolve the name
 			if (!string.IsNullOrWhiteSpace(source.Name))
 			{
-				// The name is preferred over the code; if the name is non-blank the code is never
-				// tried, and the source is returned unchanged when no result comes back.
-				return ResolveCountry(source.Name) ?? source;
+				// The name is preferred over the code. A name that is not recognized comes back with an
+				// empty code; then a source that holds a code is returned unchanged.
+				CCountryInfo byName = ResolveCountry(source.Name) ?? source;
+				return string.IsNullOrEmpty(byName.Code) && !string.IsNullOrWhiteSpace(source.Code) ? source : byName;
 			}
 
 			if (!string.IsNullOrWhiteSpace(source.Code))
